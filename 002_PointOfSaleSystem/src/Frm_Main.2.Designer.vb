@@ -1,0 +1,51 @@
+Partial Class Frm_Main
+    Inherits PointOfSale_System.Frm_Design
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents Men_MainInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Persons As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Users As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_CustAndSupp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Company As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Branches As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Units As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Tax As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Stores As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_ItemsGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Items As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Sales As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Sale As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Purchases As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_Purchase As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Reports As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Settings As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Sub_ProgramSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Tools As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Men_Exit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents الدعمالفنيToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents عنالبرنامجToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents الدعمالفنيToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents مجموعةالعروضToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents العروضToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents دوامالموظفينToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents المستودعToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents تقاريرالمبيعاتToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents تقاريرالمشترياتToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents بدايةالصندوقToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents سندقبضToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents سندصرفToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents العملاتToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents تعريفالمصاريفToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ادخالالمصاريفToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents التقاريرToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents التنبيهاتToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btn_Reports As System.Windows.Forms.Button
+    Friend WithEvents Button2 As System.Windows.Forms.Button
+    Friend WithEvents btn_Customers As System.Windows.Forms.Button
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Button3 As System.Windows.Forms.Button
+End Class

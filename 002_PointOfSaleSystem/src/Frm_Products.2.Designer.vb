@@ -1,0 +1,51 @@
+Partial Class Frm_Products
+    Inherits Frm_Design
+
+    Friend WithEvents Txt_ProductBarcode As System.Windows.Forms.TextBox
+    Friend WithEvents Btn_Barcode As System.Windows.Forms.Button
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage1 As System.Windows.Forms.TabPage
+    Friend WithEvents TabPage2 As System.Windows.Forms.TabPage
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TV_Data As System.Windows.Forms.TreeView
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Txt_Price3 As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_Price2 As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_SellPrice As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Txt_WarnPeriods As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_LimitsDemand As System.Windows.Forms.TextBox
+    Friend WithEvents Cmb_Tax As System.Windows.Forms.ComboBox
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents gv_MultiStore As MyDataGridView
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents txt_AddQty As System.Windows.Forms.TextBox
+    Friend WithEvents txt_Qty As System.Windows.Forms.TextBox
+    Friend WithEvents Pic_Items As System.Windows.Forms.PictureBox
+    Friend WithEvents Btn_AddQty As System.Windows.Forms.Button
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Friend WithEvents Txt_FirstCost As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_FinalCost As System.Windows.Forms.TextBox
+    Friend WithEvents Txt_Cost As System.Windows.Forms.TextBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Dtp_EndDate As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents CB_IsActive As System.Windows.Forms.CheckBox
+    Friend WithEvents Btn_PrintBarcodee As System.Windows.Forms.Button
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents Btn_Add As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripLabel1 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents Btn_Edit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripLabel2 As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents Btn_Delete As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripLabel3 As System.Windows.Forms.ToolStripLabel
+End Class

@@ -1,0 +1,2 @@
+Partial Public Class Frm_Products
+End Class

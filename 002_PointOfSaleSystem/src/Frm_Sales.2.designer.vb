@@ -1,0 +1,64 @@
+Partial Class Frm_Sales
+    Inherits PointOfSale_System.Frm_Design
+
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Lbl_ProductsNo As Label
+    Friend WithEvents Label7 As Label
+    Friend WithEvents Lbl_Discount As Label
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Lbl_Tax As Label
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Lbl_Total As Label
+    Friend WithEvents RB_SalesBack As RadioButton
+    Friend WithEvents RB_SalesBills As RadioButton
+    Friend WithEvents Cmb_Warehouse As ComboBox
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Cmb_Branch As ComboBox
+    Friend WithEvents Label10 As Label
+    Friend WithEvents Label13 As Label
+    Friend WithEvents Cmb_Users As ComboBox
+    Friend WithEvents Cmb_PointNo As ComboBox
+    Friend WithEvents Label14 As Label
+    Friend WithEvents Cb_PrintAfterSave As CheckBox
+    Friend WithEvents Btn_Opendrawer As Button
+    Friend WithEvents Btn_HoldInvoice As Button
+    Friend WithEvents Btn_Save As Button
+    Friend WithEvents GB_Items As GroupBox
+    Friend WithEvents TimerSales As Timer
+    Friend WithEvents Cb_Discount As CheckBox
+    Friend WithEvents Cb_DisValue As CheckBox
+    Friend WithEvents Cb_DisPer As CheckBox
+    Friend WithEvents Lbl_InvoiceNo As Label
+    Friend WithEvents Label17 As Label
+    Friend WithEvents Label16 As Label
+    Friend WithEvents Label8 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents DataGridViewImageColumn1 As DataGridViewImageColumn
+    Friend WithEvents Btn_SearchInvoice As Button
+    Friend WithEvents GB_ShortCut As GroupBox
+    Friend WithEvents btn_DeleteInvoice As Button
+    Friend WithEvents Pnl_GroupItems As FlowLayoutPanel
+    Friend WithEvents Btn_Payments As Button
+    Friend WithEvents btn_Move As Button
+    Friend WithEvents Label3 As Label
+    Friend WithEvents Cmb_CurrancyID As ComboBox
+
+    Friend WithEvents Button2 As Button
+    Friend WithEvents lbl_1 As Label
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents ErrorControls As ErrorProvider
+    Friend WithEvents Btn_AlrmMsg As Button
+    Friend WithEvents lbl_AlarmMsg As Label
+    Friend WithEvents Timer1 As Timer
+    Friend WithEvents Pnl_Items As FlowLayoutPanel
+    Friend WithEvents Btn_Settings As Button
+    Friend WithEvents Label18 As Label
+    Friend WithEvents Btn_Delivery As Button
+    Friend WithEvents lbl_Phone As Label
+    Friend WithEvents lbl_adress As Label
+    Friend WithEvents lbl_ContactUs As Label
+    Friend WithEvents Pic_Em As PictureBox
+    Friend WithEvents Pic_Ph As PictureBox
+End Class

@@ -1,0 +1,378 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Frm_ShiftWork
+    Inherits Frm_Design
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Frm_ShiftWork))
+        Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle3 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle4 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle5 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Dim DataGridViewCellStyle6 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
+        Me.GroupBox3 = New System.Windows.Forms.GroupBox()
+        Me.Dtp_EndShift = New System.Windows.Forms.DateTimePicker()
+        Me.Dtp_StartShift = New System.Windows.Forms.DateTimePicker()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.Label12 = New System.Windows.Forms.Label()
+        Me.ToolStrip1 = New System.Windows.Forms.ToolStrip()
+        Me.Btn_Add = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripLabel1 = New System.Windows.Forms.ToolStripLabel()
+        Me.Btn_Edit = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripLabel3 = New System.Windows.Forms.ToolStripLabel()
+        Me.Btn_Delete = New System.Windows.Forms.ToolStripButton()
+        Me.ToolStripLabel2 = New System.Windows.Forms.ToolStripLabel()
+        Me.ToolStripButton1 = New System.Windows.Forms.ToolStripButton()
+        Me.Lbl_ErrArName = New System.Windows.Forms.Label()
+        Me.Panel2 = New System.Windows.Forms.Panel()
+        Me.Panel1 = New System.Windows.Forms.Panel()
+        Me.Txt_EnName = New System.Windows.Forms.TextBox()
+        Me.Txt_ArName = New System.Windows.Forms.TextBox()
+        Me.GroupBox2 = New System.Windows.Forms.GroupBox()
+        Me.gv_data = New System.Windows.Forms.DataGridView()
+        Me.Col_ID = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Col_ArName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Col_EnName = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Col_StartShift = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Col_EndShift = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.ShiftWork = New System.Windows.Forms.DataGridViewTextBoxColumn()
+        Me.Label4 = New System.Windows.Forms.Label()
+        Me.Btn_CloseSol = New System.Windows.Forms.Button()
+        Me.GroupBox3.SuspendLayout()
+        Me.ToolStrip1.SuspendLayout()
+        Me.GroupBox2.SuspendLayout()
+        CType(Me.gv_data, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'lbl_Error
+        '
+        resources.ApplyResources(Me.lbl_Error, "lbl_Error")
+        '
+        'GroupBox3
+        '
+        Me.GroupBox3.Controls.Add(Me.Dtp_EndShift)
+        Me.GroupBox3.Controls.Add(Me.Dtp_StartShift)
+        Me.GroupBox3.Controls.Add(Me.Label1)
+        Me.GroupBox3.Controls.Add(Me.Label12)
+        Me.GroupBox3.Controls.Add(Me.ToolStrip1)
+        Me.GroupBox3.Controls.Add(Me.Lbl_ErrArName)
+        Me.GroupBox3.Controls.Add(Me.Panel2)
+        Me.GroupBox3.Controls.Add(Me.Panel1)
+        Me.GroupBox3.Controls.Add(Me.Txt_EnName)
+        Me.GroupBox3.Controls.Add(Me.Txt_ArName)
+        resources.ApplyResources(Me.GroupBox3, "GroupBox3")
+        Me.GroupBox3.Name = "GroupBox3"
+        Me.GroupBox3.TabStop = False
+        '
+        'Dtp_EndShift
+        '
+        resources.ApplyResources(Me.Dtp_EndShift, "Dtp_EndShift")
+        Me.Dtp_EndShift.Format = System.Windows.Forms.DateTimePickerFormat.Time
+        Me.Dtp_EndShift.Name = "Dtp_EndShift"
+        Me.Dtp_EndShift.Value = New Date(2020, 12, 15, 17, 0, 0, 0)
+        '
+        'Dtp_StartShift
+        '
+        resources.ApplyResources(Me.Dtp_StartShift, "Dtp_StartShift")
+        Me.Dtp_StartShift.Format = System.Windows.Forms.DateTimePickerFormat.Time
+        Me.Dtp_StartShift.Name = "Dtp_StartShift"
+        Me.Dtp_StartShift.Value = New Date(2020, 12, 15, 8, 0, 0, 0)
+        '
+        'Label1
+        '
+        resources.ApplyResources(Me.Label1, "Label1")
+        Me.Label1.BackColor = System.Drawing.Color.Transparent
+        Me.Label1.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Label1.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Label1.Name = "Label1"
+        '
+        'Label12
+        '
+        resources.ApplyResources(Me.Label12, "Label12")
+        Me.Label12.BackColor = System.Drawing.Color.Transparent
+        Me.Label12.FlatStyle = System.Windows.Forms.FlatStyle.Flat
+        Me.Label12.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.Label12.Name = "Label12"
+        '
+        'ToolStrip1
+        '
+        Me.ToolStrip1.BackColor = System.Drawing.SystemColors.ButtonHighlight
+        resources.ApplyResources(Me.ToolStrip1, "ToolStrip1")
+        Me.ToolStrip1.ImageScalingSize = New System.Drawing.Size(20, 20)
+        Me.ToolStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.Btn_Add, Me.ToolStripLabel1, Me.Btn_Edit, Me.ToolStripLabel3, Me.Btn_Delete, Me.ToolStripLabel2, Me.ToolStripButton1})
+        Me.ToolStrip1.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow
+        Me.ToolStrip1.Name = "ToolStrip1"
+        '
+        'Btn_Add
+        '
+        resources.ApplyResources(Me.Btn_Add, "Btn_Add")
+        Me.Btn_Add.Image = My.Resources.Resources.add
+        Me.Btn_Add.Name = "Btn_Add"
+        '
+        'ToolStripLabel1
+        '
+        resources.ApplyResources(Me.ToolStripLabel1, "ToolStripLabel1")
+        Me.ToolStripLabel1.ForeColor = System.Drawing.SystemColors.ActiveCaption
+        Me.ToolStripLabel1.Name = "ToolStripLabel1"
+        '
+        'Btn_Edit
+        '
+        resources.ApplyResources(Me.Btn_Edit, "Btn_Edit")
+        Me.Btn_Edit.Image = My.Resources.Resources.edit
+        Me.Btn_Edit.Name = "Btn_Edit"
+        '
+        'ToolStripLabel3
+        '
+        resources.ApplyResources(Me.ToolStripLabel3, "ToolStripLabel3")
+        Me.ToolStripLabel3.ForeColor = System.Drawing.SystemColors.ActiveCaption
+        Me.ToolStripLabel3.Name = "ToolStripLabel3"
+        '
+        'Btn_Delete
+        '
+        resources.ApplyResources(Me.Btn_Delete, "Btn_Delete")
+        Me.Btn_Delete.Image = My.Resources.Resources.delete
+        Me.Btn_Delete.Name = "Btn_Delete"
+        '
+        'ToolStripLabel2
+        '
+        resources.ApplyResources(Me.ToolStripLabel2, "ToolStripLabel2")
+        Me.ToolStripLabel2.ForeColor = System.Drawing.SystemColors.ActiveCaption
+        Me.ToolStripLabel2.Name = "ToolStripLabel2"
+        '
+        'ToolStripButton1
+        '
+        resources.ApplyResources(Me.ToolStripButton1, "ToolStripButton1")
+        Me.ToolStripButton1.Image = My.Resources.Resources.refresh
+        Me.ToolStripButton1.Name = "ToolStripButton1"
+        '
+        'Lbl_ErrArName
+        '
+        resources.ApplyResources(Me.Lbl_ErrArName, "Lbl_ErrArName")
+        Me.Lbl_ErrArName.ForeColor = System.Drawing.Color.Red
+        Me.Lbl_ErrArName.Name = "Lbl_ErrArName"
+        '
+        'Panel2
+        '
+        resources.ApplyResources(Me.Panel2, "Panel2")
+        Me.Panel2.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.Panel2.Name = "Panel2"
+        '
+        'Panel1
+        '
+        resources.ApplyResources(Me.Panel1, "Panel1")
+        Me.Panel1.BackColor = System.Drawing.SystemColors.ActiveCaption
+        Me.Panel1.Name = "Panel1"
+        '
+        'Txt_EnName
+        '
+        resources.ApplyResources(Me.Txt_EnName, "Txt_EnName")
+        Me.Txt_EnName.BackColor = System.Drawing.SystemColors.ButtonHighlight
+        Me.Txt_EnName.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.Txt_EnName.Name = "Txt_EnName"
+        '
+        'Txt_ArName
+        '
+        resources.ApplyResources(Me.Txt_ArName, "Txt_ArName")
+        Me.Txt_ArName.BackColor = System.Drawing.SystemColors.ButtonHighlight
+        Me.Txt_ArName.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.Txt_ArName.ForeColor = System.Drawing.SystemColors.MenuHighlight
+        Me.Txt_ArName.Name = "Txt_ArName"
+        '
+        'GroupBox2
+        '
+        Me.GroupBox2.Controls.Add(Me.gv_data)
+        resources.ApplyResources(Me.GroupBox2, "GroupBox2")
+        Me.GroupBox2.Name = "GroupBox2"
+        Me.GroupBox2.TabStop = False
+        '
+        'gv_data
+        '
+        Me.gv_data.AllowUserToAddRows = False
+        Me.gv_data.AllowUserToDeleteRows = False
+        Me.gv_data.AllowUserToResizeColumns = False
+        Me.gv_data.AllowUserToResizeRows = False
+        DataGridViewCellStyle1.BackColor = System.Drawing.Color.White
+        DataGridViewCellStyle1.Font = New System.Drawing.Font("Times New Roman", 10.0!, System.Drawing.FontStyle.Bold)
+        Me.gv_data.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
+        Me.gv_data.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
+        Me.gv_data.AutoSizeRowsMode = System.Windows.Forms.DataGridViewAutoSizeRowsMode.AllCells
+        Me.gv_data.BackgroundColor = System.Drawing.Color.White
+        Me.gv_data.BorderStyle = System.Windows.Forms.BorderStyle.None
+        Me.gv_data.CellBorderStyle = System.Windows.Forms.DataGridViewCellBorderStyle.SingleHorizontal
+        Me.gv_data.ColumnHeadersBorderStyle = System.Windows.Forms.DataGridViewHeaderBorderStyle.None
+        DataGridViewCellStyle2.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleCenter
+        DataGridViewCellStyle2.BackColor = System.Drawing.Color.Indigo
+        DataGridViewCellStyle2.Font = New System.Drawing.Font("Times New Roman", 10.0!, System.Drawing.FontStyle.Bold)
+        DataGridViewCellStyle2.ForeColor = System.Drawing.SystemColors.Window
+        DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.gv_data.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
+        Me.gv_data.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
+        Me.gv_data.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.Col_ID, Me.Col_ArName, Me.Col_EnName, Me.Col_StartShift, Me.Col_EndShift, Me.ShiftWork})
+        DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle3.BackColor = System.Drawing.Color.White
+        DataGridViewCellStyle3.Font = New System.Drawing.Font("Times New Roman", 10.0!, System.Drawing.FontStyle.Bold)
+        DataGridViewCellStyle3.ForeColor = System.Drawing.SystemColors.ControlText
+        DataGridViewCellStyle3.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.gv_data.DefaultCellStyle = DataGridViewCellStyle3
+        resources.ApplyResources(Me.gv_data, "gv_data")
+        Me.gv_data.EnableHeadersVisualStyles = False
+        Me.gv_data.GridColor = System.Drawing.Color.LightCyan
+        Me.gv_data.MultiSelect = False
+        Me.gv_data.Name = "gv_data"
+        Me.gv_data.ReadOnly = True
+        DataGridViewCellStyle4.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
+        DataGridViewCellStyle4.BackColor = System.Drawing.SystemColors.Control
+        DataGridViewCellStyle4.Font = New System.Drawing.Font("Times New Roman", 10.0!, System.Drawing.FontStyle.Bold)
+        DataGridViewCellStyle4.ForeColor = System.Drawing.SystemColors.WindowText
+        DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
+        DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
+        DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.gv_data.RowHeadersDefaultCellStyle = DataGridViewCellStyle4
+        Me.gv_data.RowHeadersVisible = False
+        Me.gv_data.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
+        '
+        'Col_ID
+        '
+        Me.Col_ID.DataPropertyName = "ID"
+        resources.ApplyResources(Me.Col_ID, "Col_ID")
+        Me.Col_ID.Name = "Col_ID"
+        Me.Col_ID.ReadOnly = True
+        '
+        'Col_ArName
+        '
+        Me.Col_ArName.DataPropertyName = "ArName"
+        Me.Col_ArName.FillWeight = 80.0!
+        resources.ApplyResources(Me.Col_ArName, "Col_ArName")
+        Me.Col_ArName.Name = "Col_ArName"
+        Me.Col_ArName.ReadOnly = True
+        '
+        'Col_EnName
+        '
+        Me.Col_EnName.DataPropertyName = "EnName"
+        Me.Col_EnName.FillWeight = 80.0!
+        resources.ApplyResources(Me.Col_EnName, "Col_EnName")
+        Me.Col_EnName.Name = "Col_EnName"
+        Me.Col_EnName.ReadOnly = True
+        '
+        'Col_StartShift
+        '
+        Me.Col_StartShift.DataPropertyName = "StartShift"
+        DataGridViewCellStyle5.Format = "T"
+        Me.Col_StartShift.DefaultCellStyle = DataGridViewCellStyle5
+        resources.ApplyResources(Me.Col_StartShift, "Col_StartShift")
+        Me.Col_StartShift.Name = "Col_StartShift"
+        Me.Col_StartShift.ReadOnly = True
+        '
+        'Col_EndShift
+        '
+        Me.Col_EndShift.DataPropertyName = "EndShift"
+        DataGridViewCellStyle6.Format = "T"
+        DataGridViewCellStyle6.NullValue = Nothing
+        Me.Col_EndShift.DefaultCellStyle = DataGridViewCellStyle6
+        resources.ApplyResources(Me.Col_EndShift, "Col_EndShift")
+        Me.Col_EndShift.Name = "Col_EndShift"
+        Me.Col_EndShift.ReadOnly = True
+        '
+        'ShiftWork
+        '
+        Me.ShiftWork.DataPropertyName = "ShiftWork"
+        resources.ApplyResources(Me.ShiftWork, "ShiftWork")
+        Me.ShiftWork.Name = "ShiftWork"
+        Me.ShiftWork.ReadOnly = True
+        '
+        'Label4
+        '
+        Me.Label4.BackColor = System.Drawing.Color.Indigo
+        resources.ApplyResources(Me.Label4, "Label4")
+        Me.Label4.ForeColor = System.Drawing.SystemColors.Window
+        Me.Label4.Name = "Label4"
+        '
+        'Btn_CloseSol
+        '
+        resources.ApplyResources(Me.Btn_CloseSol, "Btn_CloseSol")
+        Me.Btn_CloseSol.AutoEllipsis = True
+        Me.Btn_CloseSol.BackColor = System.Drawing.Color.White
+        Me.Btn_CloseSol.BackgroundImage = My.Resources.Resources.closetest
+        Me.Btn_CloseSol.FlatAppearance.BorderColor = System.Drawing.Color.Black
+        Me.Btn_CloseSol.FlatAppearance.BorderSize = 0
+        Me.Btn_CloseSol.ForeColor = System.Drawing.SystemColors.Window
+        Me.Btn_CloseSol.Name = "Btn_CloseSol"
+        Me.Btn_CloseSol.UseVisualStyleBackColor = False
+        '
+        'Frm_ShiftWork
+        '
+        resources.ApplyResources(Me, "$this")
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ControlBox = False
+        Me.Controls.Add(Me.GroupBox3)
+        Me.Controls.Add(Me.GroupBox2)
+        Me.Controls.Add(Me.Btn_CloseSol)
+        Me.Controls.Add(Me.Label4)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
+        Me.Name = "Frm_ShiftWork"
+        Me.Controls.SetChildIndex(Me.Label4, 0)
+        Me.Controls.SetChildIndex(Me.lbl_Error, 0)
+        Me.Controls.SetChildIndex(Me.Btn_CloseSol, 0)
+        Me.Controls.SetChildIndex(Me.GroupBox2, 0)
+        Me.Controls.SetChildIndex(Me.GroupBox3, 0)
+        Me.GroupBox3.ResumeLayout(False)
+        Me.GroupBox3.PerformLayout()
+        Me.ToolStrip1.ResumeLayout(False)
+        Me.ToolStrip1.PerformLayout()
+        Me.GroupBox2.ResumeLayout(False)
+        CType(Me.gv_data, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents Txt_EnName As TextBox
+    Friend WithEvents Txt_ArName As TextBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Panel2 As Panel
+    Friend WithEvents Panel1 As Panel
+    Friend WithEvents Lbl_ErrArName As Label
+    Public WithEvents Btn_CloseSol As Button
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents Btn_Add As ToolStripButton
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents Btn_Delete As ToolStripButton
+    Friend WithEvents ToolStripLabel3 As ToolStripLabel
+    Friend WithEvents Btn_Edit As ToolStripButton
+    Friend WithEvents ToolStripLabel2 As ToolStripLabel
+    Friend WithEvents ToolStripButton1 As ToolStripButton
+    Friend WithEvents gv_data As DataGridView
+    Friend WithEvents Dtp_EndShift As DateTimePicker
+    Friend WithEvents Dtp_StartShift As DateTimePicker
+    Friend WithEvents Label1 As Label
+    Friend WithEvents Label12 As Label
+    Friend WithEvents Col_ID As DataGridViewTextBoxColumn
+    Friend WithEvents Col_ArName As DataGridViewTextBoxColumn
+    Friend WithEvents Col_EnName As DataGridViewTextBoxColumn
+    Friend WithEvents Col_StartShift As DataGridViewTextBoxColumn
+    Friend WithEvents Col_EndShift As DataGridViewTextBoxColumn
+    Friend WithEvents ShiftWork As DataGridViewTextBoxColumn
+End Class

@@ -1,0 +1,3 @@
+Partial Class Frm_SupplierPicker
+    Inherits System.Windows.Forms.Form
+End Class

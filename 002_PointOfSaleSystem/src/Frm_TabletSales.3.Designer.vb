@@ -1,0 +1,64 @@
+Partial Class Frm_TabletSales
+    Inherits PointOfSale_System.Frm_Design
+
+    Friend WithEvents Gb_Calc As System.Windows.Forms.GroupBox
+    Friend WithEvents Btn_HideCalc As System.Windows.Forms.Button
+    Friend WithEvents txt_Calc As System.Windows.Forms.TextBox
+    Friend WithEvents Btn_Seven As System.Windows.Forms.Button
+    Friend WithEvents Btn_Dot As System.Windows.Forms.Button
+    Friend WithEvents Btn_nine As System.Windows.Forms.Button
+    Friend WithEvents Btn_Zero As System.Windows.Forms.Button
+    Friend WithEvents Btn_eight As System.Windows.Forms.Button
+    Friend WithEvents Btn_Done As System.Windows.Forms.Button
+    Friend WithEvents Btn_Five As System.Windows.Forms.Button
+    Friend WithEvents Btn_BackSpace As System.Windows.Forms.Button
+    Friend WithEvents Btn_Four As System.Windows.Forms.Button
+    Friend WithEvents Btn_Three As System.Windows.Forms.Button
+    Friend WithEvents Btn_Two As System.Windows.Forms.Button
+    Friend WithEvents Btn_One As System.Windows.Forms.Button
+    Friend WithEvents Btn_Six As System.Windows.Forms.Button
+    Friend WithEvents Btn_Delete As System.Windows.Forms.Button
+    Friend WithEvents CB_CheckAll As System.Windows.Forms.CheckBox
+    Friend WithEvents gv_data As System.Windows.Forms.DataGridView
+    Friend WithEvents Col_Item As System.Windows.Forms.DataGridViewImageColumn
+    Friend WithEvents Col_Check As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents Col_ID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Barcode As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_ItemName As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_SellPrice As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Qty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_ReurnQty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Total As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Tax As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_TaxValue As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Cost As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_DiscountPer As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_DisVal As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_GroupID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_SInvoiceID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_SPrintNo As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_SBranchID As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Price As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_ProductCost As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_TaxPer As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_serial As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_PtoductsDesc As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_ServicePer As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_IndexRow As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_OfferQty As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_OfferPrice As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents Col_Recycle As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Friend WithEvents Button1 As System.Windows.Forms.Button
+    Friend WithEvents Btn_addProducts As System.Windows.Forms.Button
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Txt_Barcode As System.Windows.Forms.TextBox
+    Friend WithEvents Btn_AddCustName As System.Windows.Forms.Button
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Cmb_Customers As System.Windows.Forms.ComboBox
+    Friend WithEvents lbl_TxtTotal As System.Windows.Forms.Label
+    Friend WithEvents lbl_ValTotal As System.Windows.Forms.Label
+    Friend WithEvents lbl_TxtChange As System.Windows.Forms.Label
+    Friend WithEvents lbl_ValChange As System.Windows.Forms.Label
+
+End Class

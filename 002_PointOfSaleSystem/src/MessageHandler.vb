@@ -1,0 +1,26 @@
+Module MessageHandler
+
+    Private p_ResManager As System.Resources.ResourceManager = Nothing
+    Public ReadOnly Property ResManager() As System.Resources.ResourceManager
+        Get
+            ' Rebuilt on every read, so a LanguageID change applies immediately; 1 selects
+            ' ArMessages, any other value EnMessages.
+            p_ResManager = New System.Resources.ResourceManager("PointOfSale_System." & _
+                            IIf(PublicVariables.LanguageID = 1, _
+                                "ArMessages", _
+                                "EnMessages"), _
+                                System.Reflection.Assembly.GetExecutingAssembly())
+            Return (p_ResManager)
+        End Get
+    End Property
+
+
+    Sub msg2(ByVal aa As Image, ByVal bb As String, ByVal cc As Color)
+        Dim F As New Alert
+        F.PictureBox1.Image = aa
+        F.Label1.Text = bb
+        F.BackColor = cc
+        ' Modal, so the caller waits until the alert closes.
+        F.ShowDialog()
+    End Sub
+End Module

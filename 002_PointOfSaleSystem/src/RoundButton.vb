@@ -1,0 +1,13 @@
+Imports System.Drawing.Drawing2D
+Imports System.Windows.Forms
+
+Public Class RoundButton
+    Inherits Button
+    Protected Overrides Sub OnPaint(e As PaintEventArgs)
+        Dim grPath As New GraphicsPath()
+        ' The region is reset on each paint, so the ellipse follows resizes.
+        grPath.AddEllipse(0, 0, ClientSize.Width, ClientSize.Height)
+        Region = New System.Drawing.Region(grPath)
+        MyBase.OnPaint(e)
+    End Sub
+End Class
