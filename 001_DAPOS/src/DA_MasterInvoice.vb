@@ -421,9 +421,9 @@ Public Class DA_MasterInvoice
                                         IntOr(obj_BR_MasterInvoice.Delivery_Man_No, -1) = -1
             If custOnlyOk Then
                 Dim _br As Integer = IntOr(obj_BR_MasterInvoice.BranchID, -1)
-                Dim _bq As Integer = If(_br > 0 AndAlso (DocScope.Mode = DocScope.ViewMode.All OrElse DocScope.CanAccess(_br)),
+                Dim _bq As Integer = If(_br > 0 AndAlso (DocScope.Mode = DocScope.ScopeMode.All OrElse DocScope.CanAccess(_br)),
                                         _br,
-                                        If(DocScope.Mode = DocScope.ViewMode.All, -1,
+                                        If(DocScope.Mode = DocScope.ScopeMode.All, -1,
                                            If(DocScope.BranchFilter > 0, DocScope.BranchFilter, _br)))
                 cmd.CommandText = "dbo.SP_Rpt_TotalSales"
                 cmd.Parameters.AddWithValue("@FromDate", obj_BR_MasterInvoice.FromDate)

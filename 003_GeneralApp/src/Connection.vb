@@ -185,7 +185,7 @@ Public NotInheritable Class LookupCache
     Private Shared ReadOnly _entries As New System.Collections.Concurrent.ConcurrentDictionary(Of String, Entry)(StringComparer.OrdinalIgnoreCase)
     Private Sub New()
     End Sub
-    Public Shared Function [Get](ByVal key As String, ByVal load As Func(Of DataTable)) As DataTable
+    Public Shared Function [Get](Of TTable As DataTable)(ByVal key As String, ByVal load As Func(Of TTable)) As TTable
         Dim e As Entry = Nothing
         ' An entry is served only while younger than Ttl. A copy is returned so callers cannot
         ' change the cached table.
