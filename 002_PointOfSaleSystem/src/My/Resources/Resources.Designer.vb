@@ -9,23 +9,20 @@ Namespace My.Resources
     '''  A strongly-typed resource class, for looking up localized strings, etc.
     '''</summary>
     <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "17.0.0.0"),  _
-     Global.System.Diagnostics.DebuggerNonUserCodeAttribute()>  _
-    Friend Class Resources
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
+    Friend Module Resources
         
-        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        Private resourceMan As Global.System.Resources.ResourceManager
         
-        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        Private resourceCulture As Global.System.Globalization.CultureInfo
         
-        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
-        Friend Sub New()
-            MyBase.New
-        End Sub
         
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+        Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
                     Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("PointOfSale_System.Resources", GetType(Resources).Assembly)
@@ -40,7 +37,7 @@ Namespace My.Resources
         '''  resource lookups using this strongly typed resource class.
         '''</summary>
         <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
-        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+        Friend Property Culture() As Global.System.Globalization.CultureInfo
             Get
                 Return resourceCulture
             End Get
@@ -52,7 +49,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property _10() As System.Drawing.Bitmap
+        Friend ReadOnly Property _10() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("10", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -62,7 +59,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property _5() As System.Drawing.Bitmap
+        Friend ReadOnly Property _5() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("5", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -72,7 +69,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property _exit() As System.Drawing.Bitmap
+        Friend ReadOnly Property _exit() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("exit", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -82,7 +79,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property add() As System.Drawing.Bitmap
+        Friend ReadOnly Property add() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("add", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -92,7 +89,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property addbutton() As System.Drawing.Bitmap
+        Friend ReadOnly Property addbutton() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("addbutton", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -102,7 +99,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property addnew() As System.Drawing.Bitmap
+        Friend ReadOnly Property addnew() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("addnew", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -112,7 +109,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property addrow___Copy() As System.Drawing.Bitmap
+        Friend ReadOnly Property addrow___Copy() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("addrow - Copy", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -122,7 +119,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property adjust() As System.Drawing.Bitmap
+        Friend ReadOnly Property adjust() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("adjust", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -132,7 +129,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property android_pos_benefits() As System.Drawing.Bitmap
+        Friend ReadOnly Property android_pos_benefits() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("android-pos-benefits", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -142,7 +139,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property answer() As System.Drawing.Bitmap
+        Friend ReadOnly Property answer() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("answer", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -152,7 +149,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property answer1() As System.Drawing.Bitmap
+        Friend ReadOnly Property answer1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("answer1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -162,7 +159,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property appointment() As System.Drawing.Bitmap
+        Friend ReadOnly Property appointment() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("appointment", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -172,7 +169,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property backspaceNew() As System.Drawing.Bitmap
+        Friend ReadOnly Property backspaceNew() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("backspaceNew", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -182,7 +179,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Backup() As System.Drawing.Bitmap
+        Friend ReadOnly Property Backup() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Backup", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -192,7 +189,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property backwardsave1() As System.Drawing.Bitmap
+        Friend ReadOnly Property backwardsave1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("backwardsave1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -202,7 +199,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property cash() As System.Drawing.Bitmap
+        Friend ReadOnly Property cash() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("cash", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -212,7 +209,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Cashdrawer() As System.Drawing.Bitmap
+        Friend ReadOnly Property Cashdrawer() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Cashdrawer", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -222,7 +219,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property check() As System.Drawing.Bitmap
+        Friend ReadOnly Property check() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("check", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -232,7 +229,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Close() As System.Drawing.Bitmap
+        Friend ReadOnly Property Close() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Close", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -242,7 +239,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property closetest() As System.Drawing.Bitmap
+        Friend ReadOnly Property closetest() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("closetest", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -252,7 +249,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property CloseSystem() As System.Drawing.Bitmap
+        Friend ReadOnly Property CloseSystem() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("CloseSystem", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -262,7 +259,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property complete() As System.Drawing.Bitmap
+        Friend ReadOnly Property complete() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("complete", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -272,7 +269,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property custacc() As System.Drawing.Bitmap
+        Friend ReadOnly Property custacc() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("custacc", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -282,7 +279,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Customers() As System.Drawing.Bitmap
+        Friend ReadOnly Property Customers() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Customers", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -292,7 +289,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property DEEP___3() As System.Drawing.Bitmap
+        Friend ReadOnly Property DEEP___3() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("DEEP - 3", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -302,7 +299,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property delete() As System.Drawing.Bitmap
+        Friend ReadOnly Property delete() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("delete", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -312,7 +309,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property delete1() As System.Drawing.Bitmap
+        Friend ReadOnly Property delete1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("delete1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -322,7 +319,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property deletedata() As System.Drawing.Bitmap
+        Friend ReadOnly Property deletedata() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("deletedata", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -332,7 +329,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property DeleteInvoice() As System.Drawing.Bitmap
+        Friend ReadOnly Property DeleteInvoice() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("DeleteInvoice", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -342,7 +339,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property delivery_bike1() As System.Drawing.Bitmap
+        Friend ReadOnly Property delivery_bike1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("delivery-bike1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -352,7 +349,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property delivery_bike2() As System.Drawing.Bitmap
+        Friend ReadOnly Property delivery_bike2() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("delivery-bike2", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -362,7 +359,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property discount() As System.Drawing.Bitmap
+        Friend ReadOnly Property discount() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("discount", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -372,7 +369,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property download() As System.Drawing.Bitmap
+        Friend ReadOnly Property download() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("download", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -382,7 +379,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property download1() As System.Drawing.Bitmap
+        Friend ReadOnly Property download1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("download1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -392,7 +389,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property edit() As System.Drawing.Bitmap
+        Friend ReadOnly Property edit() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("edit", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -402,7 +399,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property exit1() As System.Drawing.Bitmap
+        Friend ReadOnly Property exit1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("exit1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -412,7 +409,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property fixdata() As System.Drawing.Bitmap
+        Friend ReadOnly Property fixdata() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("fixdata", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -422,7 +419,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Fusion() As System.Drawing.Bitmap
+        Friend ReadOnly Property Fusion() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Fusion", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -432,7 +429,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Groups() As System.Drawing.Bitmap
+        Friend ReadOnly Property Groups() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Groups", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -442,7 +439,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property hidepass() As System.Drawing.Bitmap
+        Friend ReadOnly Property hidepass() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("hidepass", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -452,7 +449,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property holdinvoice() As System.Drawing.Bitmap
+        Friend ReadOnly Property holdinvoice() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("holdinvoice", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -462,7 +459,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property icons8_calculate_25() As System.Drawing.Bitmap
+        Friend ReadOnly Property icons8_calculate_25() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("icons8-calculate-25", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -472,7 +469,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property icons8_call_48() As System.Drawing.Bitmap
+        Friend ReadOnly Property icons8_call_48() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("icons8-call-48", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -482,7 +479,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property icons8_whatsapp_logo() As System.Drawing.Bitmap
+        Friend ReadOnly Property icons8_whatsapp_logo() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("icons8-whatsapp-logo", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -492,7 +489,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property images() As System.Drawing.Bitmap
+        Friend ReadOnly Property images() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("images", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -502,7 +499,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property InvDeta() As System.Drawing.Bitmap
+        Friend ReadOnly Property InvDeta() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("InvDeta", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -512,7 +509,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property item() As System.Drawing.Bitmap
+        Friend ReadOnly Property item() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("item", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -522,7 +519,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property items() As System.Drawing.Bitmap
+        Friend ReadOnly Property items() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("items", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -532,7 +529,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property languageicon() As System.Drawing.Bitmap
+        Friend ReadOnly Property languageicon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("languageicon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -542,7 +539,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property liability() As System.Drawing.Bitmap
+        Friend ReadOnly Property liability() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("liability", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -552,7 +549,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property login_icon() As System.Drawing.Bitmap
+        Friend ReadOnly Property login_icon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("login-icon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -562,7 +559,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property menu() As System.Drawing.Bitmap
+        Friend ReadOnly Property menu() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("menu", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -572,7 +569,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property message() As System.Drawing.Bitmap
+        Friend ReadOnly Property message() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("message", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -582,7 +579,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property money1() As System.Drawing.Bitmap
+        Friend ReadOnly Property money1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("money1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -592,7 +589,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Sybelio() As System.Drawing.Bitmap
+        Friend ReadOnly Property Sybelio() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sybelio", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -602,7 +599,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property okNew___Copy() As System.Drawing.Bitmap
+        Friend ReadOnly Property okNew___Copy() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("okNew - Copy", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -612,7 +609,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property ook() As System.Drawing.Bitmap
+        Friend ReadOnly Property ook() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("ook", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -622,7 +619,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property passicon() As System.Drawing.Bitmap
+        Friend ReadOnly Property passicon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("passicon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -632,7 +629,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Paymenticon() As System.Drawing.Bitmap
+        Friend ReadOnly Property Paymenticon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Paymenticon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -642,7 +639,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Plus() As System.Drawing.Bitmap
+        Friend ReadOnly Property Plus() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Plus", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -652,7 +649,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property poor() As System.Drawing.Bitmap
+        Friend ReadOnly Property poor() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("poor", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -662,7 +659,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property print_icon() As System.Drawing.Bitmap
+        Friend ReadOnly Property print_icon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("print-icon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -672,7 +669,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property printer() As System.Drawing.Bitmap
+        Friend ReadOnly Property printer() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("printer", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -682,7 +679,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property printer1() As System.Drawing.Bitmap
+        Friend ReadOnly Property printer1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("printer1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -692,7 +689,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property pro() As System.Drawing.Bitmap
+        Friend ReadOnly Property pro() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("pro", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -702,7 +699,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Purchase() As System.Drawing.Bitmap
+        Friend ReadOnly Property Purchase() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Purchase", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -712,7 +709,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Purchaserep() As System.Drawing.Bitmap
+        Friend ReadOnly Property Purchaserep() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Purchaserep", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -722,7 +719,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property recoverdata() As System.Drawing.Bitmap
+        Friend ReadOnly Property recoverdata() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("recoverdata", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -732,7 +729,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property recycle_bin_icon_57163() As System.Drawing.Bitmap
+        Friend ReadOnly Property recycle_bin_icon_57163() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("recycle-bin-icon-57163", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -742,7 +739,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property reduce() As System.Drawing.Bitmap
+        Friend ReadOnly Property reduce() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("reduce", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -752,7 +749,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property refresh() As System.Drawing.Bitmap
+        Friend ReadOnly Property refresh() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("refresh", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -762,7 +759,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property report() As System.Drawing.Bitmap
+        Friend ReadOnly Property report() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("report", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -772,7 +769,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property salesrep() As System.Drawing.Bitmap
+        Friend ReadOnly Property salesrep() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("salesrep", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -782,7 +779,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property savesales() As System.Drawing.Bitmap
+        Friend ReadOnly Property savesales() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("savesales", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -792,7 +789,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property schedule() As System.Drawing.Bitmap
+        Friend ReadOnly Property schedule() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("schedule", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -802,7 +799,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property searchinvoice1() As System.Drawing.Bitmap
+        Friend ReadOnly Property searchinvoice1() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("searchinvoice1", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -812,7 +809,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property showpass() As System.Drawing.Bitmap
+        Friend ReadOnly Property showpass() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("showpass", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -822,7 +819,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property sm_5b10e70ecb0e0() As System.Drawing.Bitmap
+        Friend ReadOnly Property sm_5b10e70ecb0e0() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("sm_5b10e70ecb0e0", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -832,7 +829,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property supplier() As System.Drawing.Bitmap
+        Friend ReadOnly Property supplier() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("supplier", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -842,7 +839,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Table() As System.Drawing.Bitmap
+        Friend ReadOnly Property Table() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Table", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -852,7 +849,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property unnamed() As System.Drawing.Bitmap
+        Friend ReadOnly Property unnamed() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("unnamed", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -862,7 +859,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property user() As System.Drawing.Bitmap
+        Friend ReadOnly Property user() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("user", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -872,7 +869,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property usericon() As System.Drawing.Bitmap
+        Friend ReadOnly Property usericon() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("usericon", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -882,7 +879,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property View() As System.Drawing.Bitmap
+        Friend ReadOnly Property View() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("View", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -892,7 +889,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property Visa() As System.Drawing.Bitmap
+        Friend ReadOnly Property Visa() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Visa", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -902,7 +899,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property visa__2_() As System.Drawing.Bitmap
+        Friend ReadOnly Property visa__2_() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("visa (2)", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -912,7 +909,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property wallet() As System.Drawing.Bitmap
+        Friend ReadOnly Property wallet() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("wallet", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -922,7 +919,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property استلام_عروض_اسعار_الموردين() As System.Drawing.Bitmap
+        Friend ReadOnly Property استلام_عروض_اسعار_الموردين() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("استلام عروض اسعار الموردين", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -932,7 +929,7 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property النسخة_التجريبية() As System.Drawing.Bitmap
+        Friend ReadOnly Property النسخة_التجريبية() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("النسخة-التجريبية", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
@@ -942,13 +939,13 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
-        Friend Shared ReadOnly Property لقطة_الشاشة_2026_06_05_030001() As System.Drawing.Bitmap
+        Friend ReadOnly Property لقطة_الشاشة_2026_06_05_030001() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("لقطة الشاشة 2026-06-05 030001", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
-    End Class
+    End Module
 End Namespace
 
 Namespace My.Resources
