@@ -11,6 +11,12 @@ Public NotInheritable Class DA_HR
         JobTitles
         Shifts
         LeaveTypes
+        ' The program's names for the same kinds.
+        Department = Departments
+        Job = JobTitles
+        JobTitle = JobTitles
+        Shift = Shifts
+        LeaveType = LeaveTypes
     End Enum
 
     ''' <summary>

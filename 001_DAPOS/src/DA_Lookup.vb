@@ -16,6 +16,12 @@ Public Class DA_Lookup
         Customer
         Supplier
         Account
+        ' The program's names for the same kinds.
+        Item = Product
+        Items = Product
+        AllStockCodes = Product
+        Customers = Customer
+        Accounts = Account
     End Enum
 
     ''' <summary>Optional filters applied uniformly across every kind.</summary>

@@ -106,6 +106,16 @@ Public NotInheritable Class DocScope
         All = 0
         Several = 1
         One = 2
+        ' The program's names for the same three modes.
+        None = All
+        AllBranches = All
+        Legacy = All
+        RunSet = All
+        Multi = Several
+        Branch = One
+        CurrentBranch = One
+        Own = One
+        SingleBranch = One
     End Enum
 
     Public Enum Masters

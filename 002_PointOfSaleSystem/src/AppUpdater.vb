@@ -123,7 +123,7 @@ Public NotInheritable Class AppUpdater
     Public Shared ReadOnly Property CurrentEditionMode As String
         Get
             Try
-                Return If(Configuration.ConfigurationManager.AppSettings("ZenviVo:Mode"), "Customer")
+                Return If(System.Configuration.ConfigurationManager.AppSettings("ZenviVo:Mode"), "Customer")
             Catch ex As Exception
                 ' If configuration cannot be read, the result is "Customer". Any value other
                 ' than demo or local selects the default package.

@@ -333,7 +333,7 @@ Public Class Frm_AccountPermissions
                               UiText.T("يرى كل الحسابات ويعمل عليها — الجدول للعرض فقط."))
         Else
             ' This counts accounts whose effective view flag is set, inherited or explicit.
-            Dim seen As Integer = _rows.Keys.Count(Function(id) Effective(id)(0))
+            Dim seen As Integer = _rows.Keys.Where(Function(id) Effective(id)(0)).Count()
             _status.Text = UiText.T("يرى ") & seen & UiText.T(" من ") & _rows.Count &
                            UiText.T(" حساباً.") & If(_dirty, UiText.T(" (تغييرات لم تُحفظ)"), "")
         End If

@@ -592,9 +592,9 @@ Public Class Frm_Accounting
         ' more is shown here.
         Dim found As DataTable = Nothing
         Act(UiText.T("فحص تطابق القيود"), Sub()
-            ' apply:=False only reports mismatches. The repost button repeats the call over the
-            ' same range with apply:=True.
-            found = _da.AuditSourcePostings(_jFrom.Value, _jTo.Value, apply:=False, AppSession.UserID)
+            ' fix:=False only reports mismatches. The repost button repeats the call over the
+            ' same range with fix:=True.
+            found = _da.AuditSourcePostings(_jFrom.Value, _jTo.Value, fix:=False, AppSession.UserID)
         End Sub)
         If found Is Nothing Then Return
         If found.Rows.Count = 0 Then
@@ -636,7 +636,7 @@ Public Class Frm_Accounting
                 Act(UiText.T("إعادة الترحيل"), Sub()
                     ' The dialog is modal, so the date pickers still hold the range that was
                     ' checked.
-                    repaired = _da.AuditSourcePostings(_jFrom.Value, _jTo.Value, apply:=True, AppSession.UserID)
+                    repaired = _da.AuditSourcePostings(_jFrom.Value, _jTo.Value, fix:=True, AppSession.UserID)
                 End Sub)
                 If repaired Is Nothing Then Return
                 ' Only rows whose Result is "REPOSTED" count as done. Every other row counts only

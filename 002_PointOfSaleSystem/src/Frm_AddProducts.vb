@@ -1161,7 +1161,7 @@ Public Class Frm_AddProducts
     ''' </summary>
     Private Sub Btn_addGroup_Click(sender As Object, e As EventArgs) Handles Btn_addGroup.Click
         Dim Frm As New Frm_ItemsGroup
-        ShowSubScreen(Frm, Me)
+        ScreenChrome.ShowSubScreen(Frm, Me)
         Withoutgroup = True
         IsClear()
         Call FillTreeView()

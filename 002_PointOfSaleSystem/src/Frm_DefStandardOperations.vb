@@ -40,7 +40,7 @@ Public Class Frm_DefStandardOperations
             Dim ordered As Integer
 
             ' A field that still shows its placeholder text counts as empty.
-            If txt_ArDescription.Text.Trim = "" OrElse txt_ArDescription.Text = IIf(LanguageID = 1, T("الاسم العربي"), "Arabic Name") Then
+            If txt_ArDescription.Text.Trim = "" OrElse txt_ArDescription.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
                 lbl_Error.Text = ResManager.GetString("PleaseEnterArDescription") ''  "من فضلك ادخل  الاسم بالعربى"
                 lbl_Error.ForeColor = Color.Red
                 Dim frm As New Frm_Message(ResManager.GetString("PleaseEnterArDescription"), ResManager.GetString("Save"), False, "", False)
@@ -53,7 +53,7 @@ Public Class Frm_DefStandardOperations
             ' combo. In that case nothing can be saved.
             If Cmb_ServiceName.SelectedValue Is Nothing Then
                 lbl_Error.ForeColor = Color.Red
-                lbl_Error.Text = T("اختر الخدمة أولاً")
+                lbl_Error.Text = UiText.T("اختر الخدمة أولاً")
                 Cmb_ServiceName.Focus()
                 Return False
             End If
@@ -168,7 +168,7 @@ Public Class Frm_DefStandardOperations
                 ' The prompt is skipped when RowActions.ConfirmedByRow is set. The default button
                 ' is No, so pressing Enter does not delete.
                 If Not RowActions.ConfirmedByRow AndAlso MessageBox.Show(
-                        T("حذف المهمة «") & txt_ArDescription.Text.Trim & T("»؟"), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
+                        UiText.T("حذف المهمة «") & txt_ArDescription.Text.Trim & UiText.T("»؟"), Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Exit Sub
 
                 BR.ID = _ID
                 DA.Delete(BR)
@@ -334,7 +334,7 @@ Public Class Frm_DefStandardOperations
         lbl_Error.Text = ""
         ArabicTextTextChanged(txt_ArDescription)
         ' If the text equals the placeholder, the error marker is shown again.
-        If txt_ArDescription.Text = IIf(LanguageID = 1, T("الاسم العربي"), "Arabic Name") Then
+        If txt_ArDescription.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""
@@ -476,15 +476,15 @@ Public Class Frm_DefStandardOperations
             GroupBox3.Controls.Remove(Panel3)
             Panel3.Anchor = AnchorStyles.Top Or AnchorStyles.Left
             FieldCard.Arrange(GroupBox3, Nothing, New FieldCard.Row() {
-                FieldCard.Field(T("الخدمة *"), Cmb_ServiceName, Nothing, False),
-                FieldCard.Field(T("الاسم العربي *"), Txt_ArDescription, Nothing, True),
-                FieldCard.Field(T("الاسم الانجليزي"), Txt_EnDescription, Nothing, True),
-                FieldCard.Field(T("الترتيب *"), Txt_Ordered, Nothing, False),
-                FieldCard.Field(T("موقع الكتابة"), Cmb_LocationText, Nothing, False),
-                FieldCard.Field(T("موقع الصورة"), Cmb_Location, Nothing, False),
-                FieldCard.Field(T("العرض"), ND_Width, Nothing, False),
-                FieldCard.Field(T("الارتفاع"), ND_hight, Nothing, False),
-                FieldCard.Field(T("ملف الفيديو"), txtVideoPath, btn_vedio, False),
+                FieldCard.Field(UiText.T("الخدمة *"), Cmb_ServiceName, Nothing, False),
+                FieldCard.Field(UiText.T("الاسم العربي *"), Txt_ArDescription, Nothing, True),
+                FieldCard.Field(UiText.T("الاسم الانجليزي"), Txt_EnDescription, Nothing, True),
+                FieldCard.Field(UiText.T("الترتيب *"), Txt_Ordered, Nothing, False),
+                FieldCard.Field(UiText.T("موقع الكتابة"), Cmb_LocationText, Nothing, False),
+                FieldCard.Field(UiText.T("موقع الصورة"), Cmb_Location, Nothing, False),
+                FieldCard.Field(UiText.T("العرض"), ND_Width, Nothing, False),
+                FieldCard.Field(UiText.T("الارتفاع"), ND_hight, Nothing, False),
+                FieldCard.Field(UiText.T("ملف الفيديو"), txtVideoPath, btn_vedio, False),
                 FieldCard.Check(Cb_IsActive)
             }, Panel3, New Control() {ToolStrip1}, 1)
 
@@ -492,7 +492,7 @@ Public Class Frm_DefStandardOperations
             ' comes last on the strip.
             ToolStrip1.Items.Add(New ToolStripSeparator())
             ToolStrip1.Items.Add(New ToolStripLabel("مهمة سابقة:"))
-            _prevTasks.ToolTipText = T("المهام المدخلة سابقاً — اختر واحدة لإعادة استعمالها أو تعديلها")
+            _prevTasks.ToolTipText = UiText.T("المهام المدخلة سابقاً — اختر واحدة لإعادة استعمالها أو تعديلها")
             ToolStrip1.Items.Add(_prevTasks)
             AddHandler _prevTasks.SelectedIndexChanged, AddressOf PrevTask_Picked
             ' Relaxed delegate conversion lets this parameterless method handle
@@ -510,7 +510,7 @@ Public Class Frm_DefStandardOperations
             btn_vedio.ImageAlign = ContentAlignment.MiddleCenter
             ButtonIcons.Keep(btn_vedio)
             Dim visitTip As New ToolTip()
-            visitTip.SetToolTip(btn_vedio, T("اختيار ملف الفيديو"))
+            visitTip.SetToolTip(btn_vedio, UiText.T("اختيار ملف الفيديو"))
         Catch ex As Exception
             Log_Error(Me.Text, "Tasks_Load", ex)
         End Try

@@ -57,7 +57,7 @@ Public Class Frm_DeliveryPayment
     Private Sub DataGridView1_CellContentClick(sender As System.Object, e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellContentClick
         ' Keep any cell handling below this check, which returns whenever GridGuard.IsDataRow is
         ' false.
-        If Not DA_POS.GridGuard.IsDataRow(sender, e) Then Return
+        If Not GridGuard.IsDataRow(sender, e) Then Return
     End Sub
 
     ''' <summary>

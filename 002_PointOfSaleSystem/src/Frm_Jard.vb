@@ -46,7 +46,7 @@ Public Class Frm_Jard
     End Sub
 
     Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles Me.Load
-        Watch(Me, "DA_GroupItems.", New Action(AddressOf FillItemsGroup))
+        DataWatch.Watch(Me, "DA_GroupItems.", New Action(AddressOf FillItemsGroup))
 
         Call ScreenFit.ReflowRow(GroupBox1, 36, Nothing)
         gv_data.AutoGenerateColumns = False
@@ -74,7 +74,7 @@ Public Class Frm_Jard
             Dim dt As DataTable = Obje.GetItemsGroupIsActive()
             Dim dr As DataRow = dt.NewRow
             If LanguageID = enuLanguage.Arabic Then
-                dr("ItemsGroupName") = T("الكل")
+                dr("ItemsGroupName") = UiText.T("الكل")
             Else
                 dr("ItemsGroupName") = "All"
             End If
@@ -101,7 +101,7 @@ Public Class Frm_Jard
                 Cmb_Warehouse.ValueMember = "ID"
                 Cmb_Warehouse.DisplayMember = "StoreName"
                 Cmb_Warehouse.DataSource = dt
-                ApplyStoreScope(Cmb_Warehouse)
+                AppSession.ApplyStoreScope(Cmb_Warehouse)
             End If
 
         Catch ex As Exception
@@ -141,8 +141,8 @@ Public Class Frm_Jard
                 ' Exit Sub leaves the grid on its previous source while DT now holds the empty
                 ' table, and Btn_Edit reads DT.
                 If hadRows AndAlso DT.Rows.Count = 0 AndAlso Txt_Barcode.Text.Trim() <> "" Then
-                    MessageBox.Show(Me, T("المادة غير فعّالة"), Me.Text,
-                                    MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, MsgRtl)
+                    MessageBox.Show(Me, UiText.T("المادة غير فعّالة"), Me.Text,
+                                    MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, UiText.MsgRtl)
                     Exit Sub
                 End If
             End If
@@ -234,7 +234,7 @@ Public Class Frm_Jard
         Dim storeID As Integer = Val(Cmb_Warehouse.SelectedValue)
         ' Val of a missing selection is 0, so this check also covers no warehouse being chosen.
         If storeID <= 0 OrElse DT Is Nothing OrElse DT.Rows.Count = 0 Then
-            MessageBox.Show(T("اختر المستودع واعرض المواد أولاً."), T("الجرد"),
+            MessageBox.Show(UiText.T("اختر المستودع واعرض المواد أولاً."), UiText.T("الجرد"),
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
@@ -257,7 +257,7 @@ Public Class Frm_Jard
             Dim counted As Decimal = ToDec(row("ActualQty"))
             ' A single negative count aborts the whole posting before any document is created.
             If counted < 0D Then
-                MessageBox.Show(T("الكمية المعدودة للمادة ") & bc & T(" سالبة."), T("الجرد"),
+                MessageBox.Show(UiText.T("الكمية المعدودة للمادة ") & bc & UiText.T(" سالبة."), UiText.T("الجرد"),
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
@@ -275,13 +275,13 @@ Public Class Frm_Jard
 
         ' --- تأكيد قبل الترحيل ---
         Dim confirmText As String =
-            T("سيُرحَّل جرد ") & dtCount.Rows.Count & T(" مادة في «") & Cmb_Warehouse.Text & "»:" & vbCrLf &
-            T("  بزيادة: ") & gained & T("    بنقص: ") & lost & vbCrLf &
-            T("  قيمة الفرق بالتكلفة: ") & gainCost.ToString("0.000") & vbCrLf & vbCrLf &
-            T("تصبح الأرصدة كما عددتها، ويُحفظ مستند جرد بالفروقات يمكن عكسه لاحقاً.") & vbCrLf &
-            T("المبيعات التي تمّت بعد عرض المواد تبقى محسوبة.") & vbCrLf & vbCrLf &
-            T("متابعة؟")
-        If MessageBox.Show(confirmText, T("ترحيل الجرد"),
+            UiText.T("سيُرحَّل جرد ") & dtCount.Rows.Count & UiText.T(" مادة في «") & Cmb_Warehouse.Text & "»:" & vbCrLf &
+            UiText.T("  بزيادة: ") & gained & UiText.T("    بنقص: ") & lost & vbCrLf &
+            UiText.T("  قيمة الفرق بالتكلفة: ") & gainCost.ToString("0.000") & vbCrLf & vbCrLf &
+            UiText.T("تصبح الأرصدة كما عددتها، ويُحفظ مستند جرد بالفروقات يمكن عكسه لاحقاً.") & vbCrLf &
+            UiText.T("المبيعات التي تمّت بعد عرض المواد تبقى محسوبة.") & vbCrLf & vbCrLf &
+            UiText.T("متابعة؟")
+        If MessageBox.Show(confirmText, UiText.T("ترحيل الجرد"),
                            MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
 
         Dim dSL As New DA_StockLedger
@@ -292,7 +292,7 @@ Public Class Frm_Jard
             Cursor = Cursors.WaitCursor
             ' إنشاء المستند ثم وضع الخطوط
             newDocID = dSL.CreateDoc(CByte(DocType.StockCount), storeID, Nothing,
-                                     T("جرد من شاشة الجرد"), userID, branchID)
+                                     UiText.T("جرد من شاشة الجرد"), userID, branchID)
             dSL.SetLines(newDocID, dtCount, userID, branchID)
             dSL.Approve(newDocID, userID, branchID)
             dSL.Post(newDocID, userID, branchID)
@@ -308,9 +308,9 @@ Public Class Frm_Jard
             ' The cursor is reset on both the failure path and the success path.
             Cursor = Cursors.Default
             Log_Error(Me.Text, "Btn_Edit_Click", ex)
-            MessageBox.Show(T("لم يُرحَّل الجرد:") & vbCrLf & ex.Message &
-                            If(newDocID > 0, vbCrLf & vbCrLf & T("المستند رقم ") & newDocID & T(" لم يغيّر أي رصيد."), ""),
-                            T("الجرد"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(UiText.T("لم يُرحَّل الجرد:") & vbCrLf & ex.Message &
+                            If(newDocID > 0, vbCrLf & vbCrLf & UiText.T("المستند رقم ") & newDocID & UiText.T(" لم يغيّر أي رصيد."), ""),
+                            UiText.T("الجرد"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End Try
         Cursor = Cursors.Default
@@ -461,10 +461,10 @@ Public Class Frm_Jard
             ' frm is disposed as soon as ShowAsMenuScreen returns.
             Using frm As New Frm_Products()
                 frm.BarcodeV = barcode
-                ShowAsMenuScreen(frm, Me)
+                AppPermissions.ShowAsMenuScreen(frm, Me)
             End Using
         Catch ex As Exception
-            ShowError(Me.Text, "OpenItemCard", ex, T("فتح كرت المادة"))
+            ShowError(Me.Text, "OpenItemCard", ex, UiText.T("فتح كرت المادة"))
         End Try
     End Sub
 

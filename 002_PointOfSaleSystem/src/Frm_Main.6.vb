@@ -5,7 +5,6 @@ Imports System.Data.SqlClient
 Partial Public Class Frm_Main
     Inherits PointOfSale_System.Frm_Design
 
-    Private Declare Function SendMessage Lib "user32.dll" Alias "SendMessageW" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As IntPtr) As IntPtr
 
     '---------------------------------- SUBSCRIPTION MENU ITEM ----------------------------------
     Private Sub AddSubscriptionMenu()

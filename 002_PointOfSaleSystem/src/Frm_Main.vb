@@ -77,7 +77,6 @@ Partial Public Class Frm_Main
     ''' <summary>
     ''' The number is kept as digits only, with no plus sign or separators.
     ''' </summary>
-    Const SupportWhatsApp As String = "962700000001"
     Const CompanySite As String = "https://www.vendor-support.example"
 
     Private _codeScreen As Form

@@ -367,7 +367,7 @@ Partial Public Class Frm_Products
 
     Private Sub Pic_Items_Click(sender As Object, e As EventArgs) Handles Pic_Items.Click
         Try
-            Dim img As Image = Global.GeneralApp.ImageFiles.Pick(Me)
+            Dim img As Image = ImageFiles.Pick(Me)
             If img IsNot Nothing Then
                 ' ImageLocation is cleared so the PictureBox does not reload an earlier file over
                 ' the picked image. imglocation marks the image as picked rather than a path.

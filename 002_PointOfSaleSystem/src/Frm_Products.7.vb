@@ -181,7 +181,7 @@ Partial Public Class Frm_Products
     ''' </summary>
     Public Sub FillSetting()
         Dim Obj_DA_ProgramSettings As DA_POS.DA_ProgramSettings = New DA_POS.DA_ProgramSettings
-        Dim DT_ProgramSettings1 As DataTable = ParallelData.Take(_pre, "settings", Function() Obj_DA_ProgramSettings.Get_BarcodePrinterName())
+        Dim DT_ProgramSettings1 As DataTable = ParallelData.Take(_pre, "settings", Function() Obj_DA_ProgramSettings.SelectAll(Frm_Login.PointNumber))
         BarcodePrinterName = Selectby(DT_ProgramSettings1, 12)
 
     End Sub

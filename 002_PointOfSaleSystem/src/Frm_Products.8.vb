@@ -19,11 +19,11 @@ Partial Public Class Frm_Products
         ' ParallelData prefetch. يجلب lookup data لـ ComboBoxes
         _pre = ParallelData.Prefetch(New Dictionary(Of String, Func(Of DataTable)) From {
             {"settings", Function() New DA_Settings().GetSellingSittings()},
-            {"coins", Function() New DA_Coins().getCoinsDetaills()},
-            {"stores", Function() New DA_Store().StoresList()},
-            {"groups", Function() New DA_GroupItems().ItemsGroup()},
-            {"units", Function() New DA_Units().UnitsList()},
-            {"tax", Function() New DA_Tax().ListOfTax()}
+            {"coins", Function() New DA_Coins().GetLocalCoins()},
+            {"stores", Function() New DA_Store().SelectAll()},
+            {"groups", Function() New DA_GroupItems().GetItemsGroupIsActive()},
+            {"units", Function() New DA_Units().SelectAll()},
+            {"tax", Function() New DA_Tax().SelectAll()}
         })
 
         ApplyManualQtyLock()
@@ -151,7 +151,7 @@ Partial Public Class Frm_Products
         Try
             ' Prefer the preloaded currency row from ParallelData.Take,
             ' falling back to querying the currency details directly.
-            Dim dt As DataTable = ParallelData.Take(_pre, "coins", Function() Coiins.getCoinsDetaills)
+            Dim dt As DataTable = ParallelData.Take(_pre, "coins", Function() Coiins.GetLocalCoins)
             ' Only the first row is read. An empty table throws, and the empty Catch leaves the
             ' previous currency values in place.
             VarCurrencyValue = dt.Rows(0)("ConversionFactor")
@@ -165,7 +165,7 @@ Partial Public Class Frm_Products
     Public Sub FillGvComboBox()
         Try
             Dim dao As New DA_Store
-            Dim dt As DataTable = ParallelData.Take(_pre, "stores", Function() dao.StoresList)
+            Dim dt As DataTable = ParallelData.Take(_pre, "stores", Function() dao.SelectAll)
             ' Column index 3 is the store combo column that the DataBindingComplete handler also
             ' reads as Cells(3).
             Dim dgvcmb = DirectCast(gv_MultiStore.Columns(3), DataGridViewComboBoxColumn)
@@ -475,7 +475,7 @@ Partial Public Class Frm_Products
         Dim ItemGroup As New DA_GroupItems
         Try
             ' Prefer the preloaded DataTable from ParallelData.Take.
-            Dim dt As DataTable = ParallelData.Take(_pre, "groups", Function() ItemGroup.ItemsGroup)
+            Dim dt As DataTable = ParallelData.Take(_pre, "groups", Function() ItemGroup.GetItemsGroupIsActive)
             ' An empty table leaves the combo's previous binding unchanged.
             If dt.Rows.Count > 0 Then
                 Cmb_ProductsGroup.ValueMember = "ID"
@@ -493,7 +493,7 @@ Partial Public Class Frm_Products
     Public Sub FillUnits()
         Dim unit As New DA_Units
         Try
-            Dim dt As DataTable = ParallelData.Take(_pre, "units", Function() unit.UnitsList)
+            Dim dt As DataTable = ParallelData.Take(_pre, "units", Function() unit.SelectAll)
             If dt.Rows.Count > 0 Then
                 Cmb_Units.ValueMember = "ID"
                 Cmb_Units.DisplayMember = "Unit"

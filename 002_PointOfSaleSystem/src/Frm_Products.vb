@@ -196,12 +196,9 @@ Partial Public Class Frm_Products
     ''' <summary>
     ''' Public, so any code holding the form can set it. It is 0 until assigned.
     ''' </summary>
-    Public Property VarCurrencyValue As Double
     ''' <summary>
     ''' Public and 0 until assigned. A value of 0 here means no decimal digits.
     ''' </summary>
-    Public Property VarCurrencyDecimalDigit As Integer
-    Private Property BarcodeV As String
 
     ' Variables for caching product tree data
     Private cachedGroupsData As DataTable

@@ -1,8 +1,6 @@
 Partial Public Class Frm_Purchase
     Inherits PointOfSale_System.Frm_Design
 
-    Public Property PreselectPurchaseOrderID As Integer
-    Public Property PreloadInvoiceID As Integer
 
     Private Sub Procurement_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try

@@ -64,6 +64,5 @@ Partial Public Class Frm_Purchase
 
     Dim IsUpdate As Boolean = False
     Dim DiscountChange As Boolean = False
-    Dim ISChecedCredit As Boolean = False
 
 End Class

@@ -49,7 +49,7 @@ Partial Public Class Frm_Purchase
             Dim frm As New Frm_SearchProducts(True, "-1")
             frm.IsPurcahse = True
             frm.StoreID = ToInt(Cmb_Warehouse.SelectedValue, 0)
-            ShowDialogFit(frm, Me)
+            ScreenChrome.ShowDialogFit(frm, Me)
 
             If frm.DialogResult = Windows.Forms.DialogResult.OK Then
 

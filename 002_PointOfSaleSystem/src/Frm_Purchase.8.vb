@@ -415,7 +415,6 @@ Partial Public Class Frm_Purchase
       Txt_Barcode.Focus()
     End If
   End Sub
-  Public Property ISChecedCredit As Boolean
 
   Private Sub Btn_Payments_Click(sender As Object, e As EventArgs)
 

@@ -16,8 +16,6 @@ Partial Public Class Frm_Purchase
     ''' <summary>
     ''' An Integer property defaults to 0 until the caller sets it before showing the form.
     ''' </summary>
-    Public Property PreselectPurchaseOrderID As Integer
-    Public Property PreloadInvoiceID As Integer
     Private _itemsSplitter As Splitter
     Private _topBar As Panel
     Private _invoiceCaption As Label
@@ -40,7 +38,6 @@ Partial Public Class Frm_Purchase
     ''' The name has a non-ASCII mark after the underscore. Any reference or Handles clause must
     ''' spell it exactly the same way, or it will not bind.
     ''' </summary>
-    Friend WithEvents Lbl_ٍSupplierInvoiceNo As Label
     Friend WithEvents gv_data As MyDataGridView
     Friend WithEvents Label3 As Label
     Friend WithEvents Label18 As Label
@@ -105,9 +102,6 @@ Partial Public Class Frm_Purchase
     ''' <summary>
     ''' Double properties default to 0 until assigned.
     ''' </summary>
-    Public Property Valcash As Double
-    Public Property Valvisa As Double
-    Public Property Valcredit As Double
     Private Obj_BR_MasterPurchase As BR_MasterPurchase
     Private Obj_DA_MasterPurchase As DA_MasterPurchase
     Private Obj_BR_DetailsPurchase As BR_DetailsPurchase
@@ -116,17 +110,13 @@ Partial Public Class Frm_Purchase
     Private Obj_DA_PurchaseHoldInvoice As DA_PurchaseHoldInvoice
     Private Obj_BR_PurchaseDetailsHold As BR_PurchaseDetailsHold
     Private Obj_DA_PurchaseDetailsHold As DA_PurchaseDetailsHold
-    Public Property PaymentType As Integer
     ''' <summary>
     ''' Shared, so every open Frm_Purchase reads and writes this one table. It starts as Nothing
     ''' until something assigns it.
     ''' </summary>
-    Public Shared Property holddt As DataTable
     ''' <summary>
     ''' These default to 0 until assigned.
     ''' </summary>
-    Public Property VarCurrencyValue As Double
-    Public Property VarCurrencyDecimalDigit As Integer
     Private DtTax As DataTable
     Private ColIndex As Integer
     Public Property ISChecedCredit As Boolean

@@ -4,12 +4,7 @@ Partial Public Class Frm_Sales
     Inherits PointOfSale_System.Frm_Design
 
 
-    Public Property Valcash As Double
-    Public Property Valvisa As Double
 
-    Public Property Valcredit As Double
-    Public Property PaymentType As Integer
-    Public Property ISChecedCredit As Boolean
     ''' <summary>
     ''' Saves the master invoice, then each grid row as a detail line with its stock change, commits
     ''' the shared transaction, and then opens the receipt voucher, prints and shows the outcome.

@@ -349,13 +349,8 @@ Partial Public Class Frm_Sales
         End Try
 
     End Sub
-    Public Property Valcash As Double
 
-    Public Property Valvisa As Double
 
-    Public Property Valcredit As Double
 
-    Public Property PaymentType As Integer
 
-    Public Property ISChecedCredit As Boolean
 End Class

@@ -49,9 +49,9 @@ Partial Public Class Frm_Sales
                 If Cmb_Customers.SelectedValue = 1 Then
                     ' Customer 1 is settled against the cash box account. Any other customer is
                     ' settled against the customer account and is named in the description.
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, BoxAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, BoxAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 Else
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, CustomerAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text & vbCrLf & " " & T(" : اسم العميل ") & Cmb_Customers.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, CustomerAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text & vbCrLf & " " & UiText.T(" : اسم العميل ") & Cmb_Customers.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 End If
                 da3.UpdateTransWithGroupBy("UpdateTransWithGroupBy", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay)
                 da3.CommitTransaction()

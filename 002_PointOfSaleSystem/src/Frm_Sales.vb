@@ -34,10 +34,7 @@ Partial Public Class Frm_Sales
     ''' These amounts are Double, so binary rounding applies: 0.1 + 0.2 gives 0.30000000000000004,
     ''' not 0.3, and an equality test between two totals can fail by a tiny margin.
     ''' </summary>
-    Public Property Valcash As Double
     Dim Obj_Frm_CustomerDisplay As Frm_CustomerDisplay
-    Public Property Valvisa As Double
-    Public Property Valcredit As Double
     Dim Obj_BR_MasterInvoice As BR_MasterInvoice
     Dim Obj_DA_MasterInvoice As DA_MasterInvoice
     Dim Obj_BR_DetailsInvoice As BR_DetailsInvoice
@@ -46,15 +43,10 @@ Partial Public Class Frm_Sales
     Dim Obj_DA_HoldInvoice As DA_HoldInvoice
     Dim Obj_BR_DetailsHold As BR_DetailsHold
     Dim Obj_DA_DetailsHold As DA_DetailsHold
-    Public Property PaymentType As Integer
     ''' <summary>
     ''' Shared, so one table serves every Frm_Sales instance and keeps its rows after a form closes;
     ''' a second open cashier screen reads and changes the same held data.
     ''' </summary>
-    Public Shared Property holddt As DataTable
-    Public Property VarCurrencyValue As Double
-    Public Property VarCurrencyDecimalDigit As Integer
-    Public Property VarCurrencySymbol As String
     Dim RowIndex As Integer
     Dim RunPahe As IO.DirectoryInfo
     Dim DtPermissions As DataTable
@@ -102,7 +94,7 @@ Partial Public Class Frm_Sales
     ''' <summary>
     ''' Auto-implemented Boolean, so it reads False until some code sets it.
     ''' </summary>
-    Public Property ISChecedCredit As Boolean
+    Private _ISChecedCredit As Boolean
     Dim CustomerPayType As Integer
     Dim oskProcess As Process
     Dim IsAppointment As Boolean

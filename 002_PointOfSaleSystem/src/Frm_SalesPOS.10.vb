@@ -133,8 +133,6 @@ Partial Public Class Frm_SalesPOS
             FM.ShowDialog()
         End If
     End Sub
-    Dim PosTypeID As Integer
-    Dim PosVoID As Integer
     Sub SaveTransaction()
         Try
             Dim ObjAccConfigrations As New SELNOLOR.BR_AccConfigrations

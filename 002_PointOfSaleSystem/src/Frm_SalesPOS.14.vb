@@ -336,7 +336,7 @@ Partial Public Class Frm_SalesPOS
                 Dim btn As Button = CType(ctrl, Button)
                 btn.Height = newHeight
                 ' The font grows with the zoom: zoom 1.5 gives 10 + 3 = 13 pt.
-                btn.Font = New Font("Tahoma", 10 + (groupZoom * 2), FontStyle.Bold)
+                btn.Font = New Font("Tahoma", CSng(10 + (groupZoom * 2)), FontStyle.Bold)
             End If
         Next
     End Sub

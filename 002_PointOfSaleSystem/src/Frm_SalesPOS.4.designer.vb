@@ -12,10 +12,5 @@ Partial Class Frm_SalesPOS
         Public Phones As String
     End Class
 
-    Public Enum ValidType As Integer
-        Number = 1
-        Srt = 2
-        Dob = 3
-    End Enum
 
 End Class

@@ -1,6 +1,6 @@
 Imports SELNOLOR
 Imports DA_POS
-Imports OfferEngine
+Imports PointOfSale_System.OfferEngine
 
 Partial Public Class Frm_SalesPOS
     Inherits Frm_Design
@@ -84,8 +84,6 @@ Partial Public Class Frm_SalesPOS
     Private _priorReturned As New Dictionary(Of Integer, Double)
 
     Public IsNotClear As Boolean = False
-    Public PosTypeID = 0
-    Public PosVoID = 0
 
     Private IsHoldUsed As Boolean = False  ' للتأكد إذا تم استخدام الهولد أم لا
     Private IsClosing As Boolean
@@ -105,7 +103,7 @@ Partial Public Class Frm_SalesPOS
         .ReshowDelay = 100
     }
 
-    Private ISChecedCredit As Boolean = False
+    Private _ISChecedCredit As Boolean = False
     Private OldSplitterDistance As Integer = EntryNarrowBelow
 
     Public CustomerPayType As Integer = 1  ' 0 كاش , 1 كريدت , 2 فيزا

@@ -45,7 +45,7 @@ Partial Public Class Frm_SalesPOS
                 End Select
             ElseIf TypeOf ctrl Is CheckBox Then
                 Dim chk As CheckBox = CType(ctrl, CheckBox)
-                If chk.Name = "Cb_Discount" Then tooltip.SetToolTip(chk, T("الخصم"))
+                If chk.Name = "Cb_Discount" Then tooltip.SetToolTip(chk, UiText.T("الخصم"))
             End If
             ' Recurse into containers so buttons inside panels and group boxes get tooltips too.
             If ctrl.HasChildren Then SetToolTipsRecursive(ctrl)
@@ -215,7 +215,7 @@ Partial Public Class Frm_SalesPOS
 
     Public Sub GetMaxID()
         Dim Obj_DA_MasterInvoice As New DA_POS.DA_MasterInvoice
-        Lbl_InvoiceNo.Text = Prefetched(_preMaxId, Function() Obj_DA_MasterInvoice.ComputeMaxID())
+        Lbl_InvoiceNo.Text = Prefetched(_preMaxId, Function() Obj_DA_MasterInvoice.GetMaxID())
     End Sub
 
     Public Sub FillPoints()
@@ -248,7 +248,7 @@ Partial Public Class Frm_SalesPOS
     Public Sub FillCustomers()
         Try
             Dim Obj_DA_Customers As New DA_POS.DA_Customers
-            Dt_Customers = Prefetched(_preCustomers, AddressOf Obj_DA_Customers.Select_Customers)
+            Dt_Customers = Prefetched(_preCustomers, AddressOf Obj_DA_Customers.GetCustomerIsActive)
             If Dt_Customers IsNot Nothing AndAlso Dt_Customers.Rows.Count > 0 Then
                 Cmb_Customers.ValueMember = "ID"
                 Cmb_Customers.DisplayMember = "CustName"

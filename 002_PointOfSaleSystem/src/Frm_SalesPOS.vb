@@ -86,12 +86,8 @@ Partial Public Class Frm_SalesPOS
 
     Private Obj_BR_Products As SELNOLOR.BR_Products
     Private Obj_DA_Products As DA_POS.DA_Products
-    Private Property Valcash As Double
-    Private Property Valvisa As Double
-    Private Property NonCashMethodID As Integer
     Private _paymentLinesKnown As Boolean
     Private _paymentLinesAvailable As Boolean
-    Private Property Valcredit As Double
     Private Obj_BR_MasterInvoice As SELNOLOR.BR_MasterInvoice
     Private Obj_DA_MasterInvoice As DA_POS.DA_MasterInvoice
     Private Obj_BR_DetailsInvoice As SELNOLOR.BR_DetailsInvoice
@@ -100,16 +96,11 @@ Partial Public Class Frm_SalesPOS
     Private Obj_DA_HoldInvoice As DA_POS.DA_HoldInvoice
     Private Obj_BR_DetailsHold As SELNOLOR.BR_DetailsHold
     Private Obj_DA_DetailsHold As DA_POS.DA_DetailsHold
-    Private Property PaymentType As Integer
     ''' <summary>
     ''' Shared, so one table serves every instance of this form rather than one per instance.
     ''' </summary>
-    Private Shared Property holddt As DataTable
 
-    Private Property VarCurrencyValue As Double
-    Private Property VarCurrencyDecimalDigit As Integer
 
-    Private Property VarCurrencySymbol As String
 
     Dim DtPermissions As DataTable
 
@@ -191,7 +182,6 @@ Partial Public Class Frm_SalesPOS
     Dim _shownGroup As String
 
 
-    Private Property ISChecedCredit As Boolean
 
 
     ''' <summary>

@@ -470,7 +470,8 @@ Partial Class Frm_SalesRep
         ' of the Reports & print menu.
         _actionButtons = (From actionRow As Button() In actionRows
                           From actionButton As Button In actionRow
-                          Where actionButton IsNot Nothing).ToArray()
+                          Where actionButton IsNot Nothing
+                          Select actionButton).ToArray()
 
         For r As Integer = 0 To actionRows.Length - 1
             For c As Integer = 0 To actionRows(r).Length - 1

@@ -134,7 +134,7 @@ Partial Public Class Frm_SalesRep
 
         Try
             ' Shared cached table under key "Branches", refreshed after the TTL of 300.
-            Dim dt As DataTable = LookupCache.GetTable("Branches", Function() dcBranches.GetBranches(), 300)
+            Dim dt As DataTable = LookupCache.GetTable("Branches", Function() dcBranches.SelectAll(), 300)
 
             ' NEW ROW TO ADD "SELECT"
             Dim nr As DataRow = dt.NewRow
@@ -167,7 +167,7 @@ Partial Public Class Frm_SalesRep
 
 
         Try
-            Dim dt As DataTable = LookupCache.GetTable("Stores", Function() dcStores.GetStores(), 300)
+            Dim dt As DataTable = LookupCache.GetTable("Stores", Function() dcStores.SelectAll(), 300)
             ' NEW ROW TO ADD "SELECT"
             Dim nr As DataRow = dt.NewRow
             If PublicVariables.LanguageID = 1 Then

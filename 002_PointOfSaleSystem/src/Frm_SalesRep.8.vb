@@ -98,7 +98,7 @@ Partial Public Class Frm_SalesRep
         End If
 
         Try
-            PrintInvoice(gv_data.CurrentRow.Cells("Col_InvoiceID").Value, "-1")
+            PublicCls_Sales.PrintInvoice(gv_data.CurrentRow.Cells("Col_InvoiceID").Value, "-1")
         Catch ex As Exception
             Log_Error(Me.Text, "btn_PrintInv_Click", ex)
             MessageBox.Show(UiText.T("تعذّرت طباعة الفاتورة:") & vbCrLf & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, UiText.MsgRtl)

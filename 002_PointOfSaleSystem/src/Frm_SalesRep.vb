@@ -71,7 +71,6 @@ Partial Public Class Frm_SalesRep
     ''' <summary>
     ''' Auto-implemented, so it reads False until a caller sets it.
     ''' </summary>
-    Property IsCashClose As Boolean
 
     ''' <summary>
     ''' Font objects hold GDI resources, so whoever creates these two must also dispose them.
@@ -91,20 +90,15 @@ Partial Public Class Frm_SalesRep
     ''' <summary>
     ''' Auto-implemented, so it reads 0 until a caller sets it.
     ''' </summary>
-    Property CashUserID As Integer
 
     ' ===================== SESSION FILTERS =====================
-    Property SessionPoint As Integer
     ''' <summary>
     ''' Nullable, so an unset bound stays Nothing and can be told apart from any real date,
     ''' including the minimum Date value.
     ''' </summary>
-    Property SessionFrom As Date?
-    Property SessionTo As Date?
     ''' <summary>
     ''' Auto-implemented Integer, so it reads 0 until set, the same as SessionPoint.
     ''' </summary>
-    Property SessionBranch As Integer
     Private _sessionApplied As Boolean
     ' ===================== END SESSION FILTERS =====================
 

@@ -4,11 +4,6 @@ Imports DA_POS
 Partial Public Class Frm_TabletSales
     Inherits PointOfSale_System.Frm_Design
 
-    Public Property Valcash As Double
-    Public Property Valvisa As Double
-    Public Property Valcredit As Double
-    Public Property PaymentType As Integer
-    Public Property ISChecedCredit As Boolean
 
 #Region "IsValid"
     ''' <summary>
@@ -362,7 +357,7 @@ Partial Public Class Frm_TabletSales
                         ' must be set before the call.
                         PublicVariables.CustPhone = lbl_Phone.Text
                         PublicVariables.CustAddress = lbl_adress.Text
-                        PrintInvoice(Lbl_InvoiceNo.Text, holdID)
+                        PublicCls_Sales.PrintInvoice(Lbl_InvoiceNo.Text, holdID)
                     End If
 
                 End If

@@ -3,11 +3,6 @@ Imports DA_POS
 Partial Public Class Frm_TabletSales
     Inherits PointOfSale_System.Frm_Design
 
-    Public Property Valcash As Double
-    Public Property Valvisa As Double
-    Public Property Valcredit As Double
-    Public Property PaymentType As Integer
-    Public Property ISChecedCredit As Boolean
 
     ''' <summary>
     ''' Saves the current grid as a sale or return invoice. It writes the master row, then each

@@ -201,15 +201,6 @@ Partial Public Class Frm_TabletSales
         End If
 
     End Sub
-    Public Property Valcash As Double
-    Public Property Valvisa As Double
-    Public Property Valcredit As Double
-    Public Property PaymentType As Integer
-    Public Enum ValidType
-        Number = 1
-        Srt = 2
-        Dob = 3
-    End Enum
     Public Property ISChecedCredit As Boolean
     Private Sub Btn_Payments_Click(sender As Object, e As EventArgs) Handles Btn_Payments.Click
 

@@ -55,7 +55,7 @@ Partial Public Class Frm_Users
             _pre = ParallelData.Prefetch(New Dictionary(Of String, Func(Of DataTable)) From {
                 {"groups", Function() New DA_POS.DA_UserGroups().SelectVisible()},
                 {"groupsTree", Function() New DA_POS.DA_UserGroups().SelectAll()},
-                {"hold", Function() New DA_POS.DA_HoldInvoice().SelectAllHold()}})
+                {"hold", Function() New DA_POS.DA_HoldInvoice().SelectAll()}})
             ' FillUsersGroup1 must run before FillUsersGroup2, which reuses Cmb_UserGroup's bound
             ' table; in the other order the second list queries the database again.
             FillUsersGroup1()
@@ -119,7 +119,7 @@ Partial Public Class Frm_Users
     Public Sub FillHold()
         Dim dal As New DA_POS.DA_HoldInvoice()
         Try
-            Dim dt As DataTable = ParallelData.Take(_pre, "hold", Function() dal.SelectAllHold())
+            Dim dt As DataTable = ParallelData.Take(_pre, "hold", Function() dal.SelectAll())
             ' A placeholder row is put at index 0 with NO = "-1", so the first entry means no held
             ' invoice.
             Dim newRow As DataRow = dt.NewRow()

@@ -397,7 +397,7 @@ Partial Public Class Frm_Users
                 groupIds.Add(DT_UserGroup.Rows(r)("ID").ToString())
             Next
             Dim usersByGroup As Dictionary(Of String, DataTable) = _
-                ParallelData.FetchAll(groupIds, Function(groupId As String) New DA_Users().SelectAllUsersByGroupID(groupId))
+                ParallelData.FetchAll(groupIds, Function(groupId As String) New DA_Users().GetuserByusergroup(New BR_Users With {.UserGroup = CInt(groupId)}))
 
             Dim Node_UserViewer As TreeNode = New TreeNode(ResManager.GetString("UsersGroup"))
             Node_UserViewer.Tag = 0

@@ -104,10 +104,10 @@ Public Class JordanTaxService
             If rd.TaxStatus = 1 Then Return True
 
             ' restoreCr holds only for a no-reference return whose original is not an explicit
-            ' return, or which is a full refund. It decides whether the lookup below passes no
-            ' exclusion set or one holding just this returnId.
+            ' return, or which is a full refund. It decides the message below when no accepted
+            ' original is found.
             Dim restoreCr As Boolean = (rd.Mode = CInt(enInvoiceTypeTransfer.InvoiceRetrunWithoutInvoiceReference) AndAlso (Not rd.OriginalIsExplicitReturn OrElse rd.FullRefund))
-            Dim orig = TaxSubmissionStore.AcceptedOriginal(rd.OriginalInvoiceID, If(restoreCr, Nothing, New HashSet(Of Integer) From {returnId}))
+            Dim orig = TaxSubmissionStore.AcceptedOriginal(rd.OriginalInvoiceID)
             ' With no accepted original there is nothing to reference, so the credit note is not
             ' sent. The message depends on which case stopped it.
             If orig Is Nothing Then
