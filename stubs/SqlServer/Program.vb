@@ -1,0 +1,62 @@
+' Stand-in for SQL Server (not the real product): command line, settings and the TCP listener.
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+
+Public Class Settings
+    Public Port As Integer = 14330
+    Public DataDir As String = Path.Combine(".data", "sql")
+    Public User As String = "sa"
+    Public Password As String = "StandIn#2024"
+End Class
+
+Module Program
+    Public Config As New Settings
+
+    Function Main(args As String()) As Integer
+        ' Defaults may come from SqlServer.settings (key=value lines) beside the program; the command line wins.
+        Dim file = Path.Combine(AppContext.BaseDirectory, "SqlServer.settings")
+        If IO.File.Exists(file) Then
+            For Each line In IO.File.ReadAllLines(file)
+                Dim i = line.IndexOf("="c)
+                If i > 0 AndAlso Not line.TrimStart().StartsWith("#") Then SetOption(line.Substring(0, i).Trim(), line.Substring(i + 1).Trim())
+            Next
+        End If
+        For i = 0 To args.Length - 2 Step 2
+            SetOption(args(i).TrimStart("-"c), args(i + 1))
+        Next
+        Config.DataDir = Path.GetFullPath(Config.DataDir)
+        Directory.CreateDirectory(Config.DataDir)
+        SQLitePCL.Batteries_V2.Init()
+        Dim listener As New TcpListener(IPAddress.Loopback, Config.Port)
+        listener.Start()
+        Console.WriteLine("listening on 127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port)
+        Console.Out.Flush()
+        Do
+            Dim client = listener.AcceptTcpClient()
+            Dim t As New Thread(Sub() RunClient(client)) With {.IsBackground = True}
+            t.Start()
+        Loop
+    End Function
+
+    Private Sub SetOption(name As String, value As String)
+        Select Case name.ToLowerInvariant()
+            Case "port" : Config.Port = CInt(value)
+            Case "data" : Config.DataDir = value
+            Case "user" : Config.User = value
+            Case "password" : Config.Password = value
+        End Select
+    End Sub
+
+    Private Sub RunClient(client As TcpClient)
+        Try
+            client.NoDelay = True
+            Using client
+                Dim s As New TdsSession(client.GetStream())
+                s.Run()
+            End Using
+        Catch ex As Exception
+            If Environment.GetEnvironmentVariable("SQLSTANDIN_DEBUG") <> "" Then Console.Error.WriteLine("session: " & ex.ToString())
+        End Try
+    End Sub
+End Module
