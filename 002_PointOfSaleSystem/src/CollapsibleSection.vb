@@ -254,6 +254,14 @@ Public Class CollapsibleSection
     ''' selection can reuse it instead of tearing it down and rebuilding.</summary>
     Public Property ContentKey As String
 
+    ''' <summary>The section's fixed key (its Name, e.g. "sec_flavors"), as opposed to the
+    ''' translated Title.</summary>
+    Public ReadOnly Property Key As String
+        Get
+            Return Name
+        End Get
+    End Property
+
     Public Sub ClearContent()
         ContentKey = Nothing
         If _body.Controls.Count = 0 Then Return

@@ -193,7 +193,7 @@ Public NotInheritable Class FieldAssist
 
     Public Shared ReadOnly Property AutoNumPad As Boolean
         Get
-            Return AppOptions.Flag(AppOptions.Ye.AutoNumPad, True)
+            Return AppOptions.Flag(AppOptions.SettingAutoNumPad, True)
         End Get
     End Property
 

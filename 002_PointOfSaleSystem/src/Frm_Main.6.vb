@@ -30,7 +30,7 @@ Partial Public Class Frm_Main
                     mi.ForeColor = Color.FromArgb(190, 50, 50)
                     mi.Text = Licensing.LicenseManager.StatusText
             End Select
-            AddHandler mi.Click, AddressOf ShowSubscription
+            AddHandler mi.Click, Sub() Licensing.LicenseGate.ShowSubscription(Me)
             MenuStrip1.Items.Add(mi)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "AddSubscriptionMenu", ex)

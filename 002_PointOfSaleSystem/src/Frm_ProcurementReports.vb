@@ -7,6 +7,7 @@ Imports System.Windows.Forms
 ''' approval cycle and purchases-by-item.
 ''' </summary>
 Public Class Frm_ProcurementReports
+    Inherits Form
 
     Private ReadOnly _table As New DataTablePanel()
     Private ReadOnly _tabs As New FlowLayoutPanel()

@@ -112,9 +112,9 @@ Partial Public Class Frm_Products
                                      CellNumber(row.Cells("Col_AddQty").Value)
             ' Costs are scaled by PublicVariables.VarCurrencyValue before storing. For example, 5
             ' in the grid with a factor of 2 stores 10.
-            BR_MultiStore.Firstcost = CellNumber(row.Cells("Col_Firstcost").Value) * PublicVariables.VarCurrencyValue
-            BR_MultiStore.Lastcost = CellNumber(row.Cells("Col_Lastcost").Value) * PublicVariables.VarCurrencyValue
-            BR_MultiStore.Cost = CellNumber(row.Cells("Col_Cost").Value) * PublicVariables.VarCurrencyValue
+            BR_MultiStore.Firstcost = CellNumber(row.Cells("Col_Firstcost").Value) * VarCurrencyValue
+            BR_MultiStore.Lastcost = CellNumber(row.Cells("Col_Lastcost").Value) * VarCurrencyValue
+            BR_MultiStore.Cost = CellNumber(row.Cells("Col_Cost").Value) * VarCurrencyValue
 
             ' The baseline is the row's Original Quantity. For a new grid row there is none, so
             ' the baseline is 0 and the whole quantity counts as the change.

@@ -18,7 +18,7 @@ Partial Public Class Frm_Products
 
         ' ParallelData prefetch. يجلب lookup data لـ ComboBoxes
         _pre = ParallelData.Prefetch(New Dictionary(Of String, Func(Of DataTable)) From {
-            {"settings", Function() New DA_Settings().GetSellingSittings()},
+            {"settings", Function() New DA_ProgramSettings().SelectAll(Frm_Login.PointNumber)},
             {"coins", Function() New DA_Coins().GetLocalCoins()},
             {"stores", Function() New DA_Store().SelectAll()},
             {"groups", Function() New DA_GroupItems().GetItemsGroupIsActive()},

@@ -28,7 +28,7 @@ Partial Public Class Frm_Products
     ''' ReadOnly fixes only the reference: only a constructor of this class can assign it, and the
     ''' dictionary's entries can still change.
     ''' </summary>
-    Private ReadOnly _editors As Dictionary(Of CollapsibleSection, Frm_Products.EditorSpec)
+    Private ReadOnly _editors As New Dictionary(Of CollapsibleSection, Frm_Products.EditorSpec)
     ''' <summary>
     ''' Windows Forms timers tick through the UI message loop, so ticks are delayed while the UI
     ''' thread is busy and never overlap a handler already running.
@@ -54,7 +54,7 @@ Partial Public Class Frm_Products
     ''' <summary>
     ''' ReadOnly reference assigned only in a constructor. The list itself can still grow or shrink.
     ''' </summary>
-    Private ReadOnly _extraCells As List(Of Tuple(Of System.Windows.Forms.Control, System.Windows.Forms.Control))
+    Private ReadOnly _extraCells As New List(Of Tuple(Of System.Windows.Forms.Control, System.Windows.Forms.Control))
     Private _extraGrid As System.Windows.Forms.TableLayoutPanel
     Private Const NeedsItemHint As String = "اختر صنفاً أولاً"
     ''' <summary>
@@ -75,11 +75,11 @@ Partial Public Class Frm_Products
     ''' ReadOnly reference assigned only in a constructor. Actions can still be added to or removed
     ''' from the list.
     ''' </summary>
-    Private ReadOnly _availability As List(Of Action)
+    Private ReadOnly _availability As New List(Of Action)
     ''' <summary>
     ''' ReadOnly reference assigned only in a constructor. Its counts can still be changed freely.
     ''' </summary>
-    Private ReadOnly _savedCounts As Dictionary(Of String, Integer)
+    Private ReadOnly _savedCounts As New Dictionary(Of String, Integer)
     Private Const BarcodeContentHeight As Integer = 188
     Private _saveStage As Frm_Products.SaveStage
     Private _deferPosting As Boolean
@@ -87,7 +87,7 @@ Partial Public Class Frm_Products
     ''' ReadOnly reference assigned only in a constructor. The queued integers can still be added
     ''' and cleared.
     ''' </summary>
-    Private ReadOnly _deferredPosts As List(Of Integer)
+    Private ReadOnly _deferredPosts As New List(Of Integer)
     Private _saveClock As System.Diagnostics.Stopwatch
     Private _saveLaps As System.Text.StringBuilder
     Private _cleanSnapshot As String
@@ -95,7 +95,7 @@ Partial Public Class Frm_Products
     ''' ReadOnly reference assigned only in a constructor. Per-section flags can still be set and
     ''' reset.
     ''' </summary>
-    Private ReadOnly _editorDirty As Dictionary(Of CollapsibleSection, Boolean)
+    Private ReadOnly _editorDirty As New Dictionary(Of CollapsibleSection, Boolean)
     Private _confirming As Boolean
     Private _codesPane As System.Windows.Forms.Panel
     Private _qrPicture As System.Windows.Forms.PictureBox
@@ -110,12 +110,12 @@ Partial Public Class Frm_Products
     ''' ReadOnly, so only a constructor can create and assign this control. Its properties can still
     ''' change later.
     ''' </summary>
-    Private ReadOnly _cbQr As System.Windows.Forms.CheckBox
+    Private ReadOnly _cbQr As New System.Windows.Forms.CheckBox With {.Name = "CB_Qr", .Text = "QR"}
     ''' <summary>
     ''' ReadOnly, so only a constructor can create and assign this control. Its Image can still be
     ''' replaced later.
     ''' </summary>
-    Private ReadOnly _labelPreview As System.Windows.Forms.PictureBox
+    Private ReadOnly _labelPreview As New System.Windows.Forms.PictureBox With {.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom, .BackColor = System.Drawing.Color.White, .Visible = False}
     Private Const CodesPaneWidth As Integer = 300
     Private Const QrSide As Integer = 124
     Private Const QrNumberHeight As Integer = 16

@@ -55,7 +55,7 @@ Partial Public Class Frm_Purchase
   End Sub
 
   Private Sub Btn_Opendrawer_Click(sender As Object, e As EventArgs) Handles Btn_Opendrawer.Click
-    OpenCashDrawerFunction("PrinterName")
+    OpenCashdrawer()
   End Sub
   Private Sub Btn_HoldInvoice_Click(sender As Object, e As EventArgs) Handles Btn_HoldInvoice.Click
     TotalAndChangeVisible(False)

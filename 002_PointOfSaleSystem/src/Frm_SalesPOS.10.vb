@@ -360,7 +360,7 @@ Partial Public Class Frm_SalesPOS
             Dim DisplayForm As New Frm_SearchProducts(True, NameOrBarcode)
             ' The search is limited to the selected warehouse, using 0 when none is selected.
             DisplayForm.StoreID = ToInt(Cmb_Warehouse.SelectedValue, 0)
-            DisplayForm.ShowDialogFit(Me)
+            ScreenChrome.ShowDialogFit(DisplayForm, Me)
             If DisplayForm.DialogResult = Windows.Forms.DialogResult.OK Then
                 Dim DtSearchItems As DataTable = DisplayForm.DtSearchItems
                 ' A multi-selection adds each picked barcode in turn. Otherwise the single

@@ -218,12 +218,12 @@ Partial Public Class Frm_SalesPOS
             ReloadOfferRules()
             ' 60000 ms is one minute.
             _offerTimer = New System.Windows.Forms.Timer With {.Interval = 60000}
-            AddHandler _offerTimer.Tick, AddressOf OfferTimer_Tick
+            AddHandler _offerTimer.Tick, AddressOf ShowOfferIndicator
             _offerTimer.Start()
 
             ' Follow warehouse changes.
-            AddHandler Cmb_Warehouse.SelectedValueChanged, AddressOf SelectWarehouse
-            AddHandler Cmb_Warehouse.SelectionChangeCommitted, AddressOf Warehouse_SelectionChangeCommitted
+            AddHandler Cmb_Warehouse.SelectedValueChanged, AddressOf RefreshLineBalance
+            AddHandler Cmb_Warehouse.SelectionChangeCommitted, AddressOf ShowOfferStrip
 
             ' Reload as soon as the offers are changed, and unhook when the
             ' form closes.
@@ -399,8 +399,8 @@ Partial Public Class Frm_SalesPOS
             GroupBox3.Controls.SetChildIndex(pnl, 0)
             Dim tip As New ToolTip()
             tip.SetToolTip(_levelCombo, UiText.T("مستوى السعر للفاتورة — Ctrl+1 / 2 / 3، ولسطر واحد: زرّ الفأرة الأيمن على السطر"))
-            AddHandler _levelCombo.SelectionChangeCommitted, AddressOf LevelCombo_SelectionChangeCommitted
-            AddHandler Cmb_Customers.SelectedValueChanged, AddressOf Customer_SelectedValueChanged
+            AddHandler _levelCombo.SelectionChangeCommitted, AddressOf SelectPriceLevel
+            AddHandler Cmb_Customers.SelectedValueChanged, AddressOf ShowCustomerLevel
             AddHandler Me.KeyDown, AddressOf PriceLevel_KeyDown
 
             ' Right-click menu on a grid line: price level for that line only.
@@ -421,7 +421,7 @@ Partial Public Class Frm_SalesPOS
                     lineMenu.Show(MousePosition)
                 End Sub
             AddHandler gv_data.CellFormatting, AddressOf PriceLevel_CellFormatting
-            AddHandler gv_data.DataBindingComplete, AddressOf Grid_DataBindingComplete
+            AddHandler gv_data.DataBindingComplete, AddressOf HidePriceColumn
             ApplyCustomerLevel()
         Catch ex As Exception
             Log_Error(Me.Text, "SetupPriceLevels", ex)

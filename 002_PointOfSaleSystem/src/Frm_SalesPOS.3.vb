@@ -35,7 +35,7 @@ Partial Public Class Frm_SalesPOS
             Me.ResumeLayout(True)
 
             GB_Items.SplitterDistance = Math.Max(dividerPos, 108)
-            AddHandler Btn_HoldInvoice.Click, AddressOf ArrangeSaleFooter
+            AddHandler Btn_HoldInvoice.Click, AddressOf ShowHoldCount
         Catch ex As Exception
             ' Layout is resumed on failure too, so the form is not left suspended.
             Me.ResumeLayout(True)
@@ -245,7 +245,7 @@ Partial Public Class Frm_SalesPOS
         Cmb_Customers.Visible = False
         AddHandler Cmb_Customers.SelectedValueChanged, AddressOf ShowCurrentCustomer
         ' الخانة تتبع تمكين الكومبو المخفي
-        AddHandler Cmb_Customers.EnabledChanged, AddressOf SyncCustomerEnabled
+        AddHandler Cmb_Customers.EnabledChanged, AddressOf ShowCustomerLedger
         ' The box starts with the combo's current enabled state, since EnabledChanged only covers
         ' later changes.
         _customerBox.Enabled = Cmb_Customers.Enabled

@@ -498,8 +498,8 @@ Partial Public Class Frm_SalesPOS
         Btn_Done.BackgroundImage = Nothing
         Btn_Done.Image = LineIcons.Get_(LineIcons.Kind.Check, 26, Color.White)
         Btn_Done.ImageAlign = ContentAlignment.MiddleCenter
-        AddHandler Gb_Calc.VisibleChanged, AddressOf KeypadPanel_VisibleChanged
-        AddHandler GroupBox2.Resize, AddressOf KeypadPanel_Resize
+        AddHandler Gb_Calc.VisibleChanged, AddressOf RefitKeypad
+        AddHandler GroupBox2.Resize, AddressOf RefitKeypad
     End Sub
 
 End Class

@@ -280,8 +280,8 @@ Partial Public Class Frm_SalesPOS
         Dim loginUser = Frm_Login.SavedUserId
 
         _prePermissions = Task.Run(Function() SaleCatalog.Permissions(loginID))
-        _preSettings = Task.Run(AddressOf DA_Settings.GetSettingsTable)
-        _preMaxId = Task.Run(AddressOf DA_MaxId.GetCurrentID)
+        _preSettings = Task.Run(Function() New DA_POS.DA_ProgramSettings().SelectAll(1))
+        _preMaxId = Task.Run(Function() New DA_POS.DA_MasterInvoice().GetMaxID())
         _preSession = Task.Run(Function() DA_BeginCash.CurrentSession(loginPoint, loginUser))
 
     End Sub
@@ -388,7 +388,7 @@ Partial Public Class Frm_SalesPOS
             FillWarehouses()
             Fillcoins()
             IsClear()
-            Dim appointments As DataTable = Prefetched(_preAppointment, AddressOf DA_Appointments.Find)
+            Dim appointments As DataTable = Prefetched(_preAppointment, Function() New DA_POS.DA_AppointmentSettings().SelectAll())
             IsCheckAppointment = appointments IsNot Nothing AndAlso appointments.Rows.Count > 0
 
             ' start the long-lived workers that refresh the UI in the background

@@ -50,6 +50,13 @@ Public NotInheritable Class LineIcons
         Calendar
         CalendarCheck
         Delivery
+        Reports
+        Branches
+        Purchases
+        Customers
+        Expenses
+        Dashboard
+        People
     End Enum
 
     ''' <summary>
@@ -309,6 +316,45 @@ Public NotInheritable Class LineIcons
                 g.DrawLine(p, 2.5F, 13.5F, 6.5F, 13.5F)
                 g.DrawEllipse(p, 8.5F, 7, 7, 7)
                 g.DrawLine(p, 14.3F, 12.8F, 17.5F, 16)
+            Case Kind.Reports
+                g.DrawRectangle(p, 3.5F, 2.5F, 13, 15)
+                g.DrawLine(p, 7, 14.5F, 7, 11)
+                g.DrawLine(p, 10, 14.5F, 10, 7)
+                g.DrawLine(p, 13, 14.5F, 13, 9.5F)
+
+            Case Kind.Branches
+                g.DrawEllipse(p, 7.5F, 2.5F, 5, 5)
+                g.DrawEllipse(p, 2, 12.5F, 5, 5)
+                g.DrawEllipse(p, 13, 12.5F, 5, 5)
+                g.DrawLines(p, New PointF() {New PointF(4.5F, 12.5F), New PointF(4.5F, 10), New PointF(15.5F, 10), New PointF(15.5F, 12.5F)})
+                g.DrawLine(p, 10, 7.5F, 10, 10)
+
+            Case Kind.Purchases
+                g.DrawLines(p, New PointF() {New PointF(2, 3.5F), New PointF(4.5F, 3.5F), New PointF(6.5F, 13), New PointF(15.5F, 13), New PointF(17.5F, 6), New PointF(5.2F, 6)})
+                g.DrawEllipse(p, 6.5F, 14.8F, 2.4F, 2.4F)
+                g.DrawEllipse(p, 13, 14.8F, 2.4F, 2.4F)
+
+            Case Kind.Customers
+                g.DrawEllipse(p, 6.5F, 2.5F, 7, 7)
+                g.DrawArc(p, 3.5F, 11.5F, 13, 11, 180, 180)
+
+            Case Kind.Expenses
+                g.DrawLines(p, New PointF() {New PointF(4, 2.5F), New PointF(16, 2.5F), New PointF(16, 17.5F), New PointF(14, 16), New PointF(12, 17.5F), _
+                                             New PointF(10, 16), New PointF(8, 17.5F), New PointF(6, 16), New PointF(4, 17.5F), New PointF(4, 2.5F)})
+                g.DrawLine(p, 7, 7, 13, 7)
+                g.DrawLine(p, 7, 11, 13, 11)
+
+            Case Kind.Dashboard
+                g.DrawRectangle(p, 2.5F, 2.5F, 6.5F, 8)
+                g.DrawRectangle(p, 11, 2.5F, 6.5F, 4.5F)
+                g.DrawRectangle(p, 2.5F, 12.5F, 6.5F, 5)
+                g.DrawRectangle(p, 11, 9, 6.5F, 8.5F)
+
+            Case Kind.People
+                g.DrawEllipse(p, 3, 4, 5.5F, 5.5F)
+                g.DrawEllipse(p, 11.5F, 4, 5.5F, 5.5F)
+                g.DrawArc(p, 1, 11.5F, 9.5F, 9, 180, 180)
+                g.DrawArc(p, 9.5F, 11.5F, 9.5F, 9, 180, 180)
         End Select
     End Sub
 End Class

@@ -122,6 +122,13 @@ Public NotInheritable Class ReturnDocumentStore
         Public UUID As String
         Public TaxStatus As Integer
         Public Lines As DataTable
+        ''' <summary>enInvoiceTypeTransfer: InvoiceRetrun when the original has been sent to the tax
+        ''' system (it has a submission row), else InvoiceRetrunWithoutInvoiceReference.</summary>
+        Public Mode As Integer
+        ''' <summary>The original invoice row itself is saved as a return (InvoiceType 2).</summary>
+        Public OriginalIsExplicitReturn As Boolean
+        ''' <summary>Every line of the original is returned in full (ReurnQty reaches Qty).</summary>
+        Public FullRefund As Boolean
     End Class
 
     ''' <summary>
@@ -145,6 +152,23 @@ Public NotInheritable Class ReturnDocumentStore
                         .ReturnDate = reader.GetDateTime(3),
                         .UUID = reader.GetString(4).Trim(),
                         .TaxStatus = CInt(reader.GetByte(5))}
+                End Using
+            End Using
+            Using cmd As New SqlCommand(
+                "DECLARE @sent bit = 0; " &
+                "IF OBJECT_ID(N'dbo.Tbl_TaxSubmissions', N'U') IS NOT NULL " &
+                " SELECT @sent = 1 FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @orig; " &
+                "SELECT @sent, " &
+                " CAST(CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @orig AND InvoiceType = 2) THEN 1 ELSE 0 END AS bit), " &
+                " CAST(CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @orig AND Recycle = 'False') " &
+                "  AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @orig AND Recycle = 'False' AND ISNULL(ReurnQty, 0) < Qty) " &
+                "  THEN 1 ELSE 0 END AS bit);", con)
+                cmd.Parameters.AddWithValue("@orig", head.OriginalInvoiceID)
+                Using reader As SqlDataReader = cmd.ExecuteReader()
+                    reader.Read()
+                    head.Mode = CInt(If(reader.GetBoolean(0), enInvoiceTypeTransfer.InvoiceRetrun, enInvoiceTypeTransfer.InvoiceRetrunWithoutInvoiceReference))
+                    head.OriginalIsExplicitReturn = reader.GetBoolean(1)
+                    head.FullRefund = reader.GetBoolean(2)
                 End Using
             End Using
             ' head cannot be Nothing here. Lines are read only after the first reader is closed,

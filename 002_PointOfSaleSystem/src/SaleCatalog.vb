@@ -72,6 +72,11 @@ Friend NotInheritable Class SaleCatalog
         Return LookupCache.Snapshot("Sale.Appointments", Function() New DA_POS.DA_AppointmentSettings().SelectAll(), False)
     End Function
 
+    ''' <summary>The user's sale permissions (AllowRetrieve, OpenDrawer, PrintBills…), read live, not cached.</summary>
+    Public Shared Function Permissions(ByVal userId As Integer) As DataTable
+        Return New DA_POS.DA_Users().GetUserbyUserPermitionandGroub(New SELNOLOR.BR_Users() With {.ID = userId})
+    End Function
+
     Public Shared Function Branches() As Task(Of DataTable)
         ' These keys have no language part, so one entry serves every language.
         Return LookupCache.Snapshot("Branches", Function() New DA_POS.DA_Branches().SelectAll(), False)
