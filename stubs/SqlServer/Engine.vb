@@ -207,12 +207,16 @@ Public Class Engine
     End Sub
 
     Private Shared Function Translate(ex As SqliteException) As SqlError
-        Dim m = ex.Message
+        Dim m = ex.Message, fe = TsqlFunctions.LastError
+        TsqlFunctions.LastError = Nothing
+        If fe IsNot Nothing AndAlso m.Contains(fe.Message) Then Return fe
         Dim i = m.IndexOf("'"c)
         Dim detail = If(i >= 0, m.Substring(i + 1).TrimEnd("."c, "'"c), m)
         Select Case True
-            Case m.Contains("UNIQUE constraint failed") : Return New SqlError(2627, "Violation of PRIMARY KEY constraint. Cannot insert duplicate key (" & detail & ").", 14)
-            Case m.Contains("NOT NULL constraint failed") : Return New SqlError(515, "Cannot insert the value NULL into column '" & detail & "'; column does not allow nulls.", 16)
+            Case m.Contains("constraint failed: ")
+                Dim tc = detail.Substring(detail.IndexOf(": ") + 2).Split(","c)(0).Trim().Split("."c)
+                If m.Contains("NOT NULL") Then Return New SqlError(515, "Cannot insert the value NULL into column '" & tc.Last() & "', table 'dbo." & tc(0) & "'; column does not allow nulls. INSERT fails.", 16)
+                Return New SqlError(2627, "Violation of PRIMARY KEY or UNIQUE KEY constraint. Cannot insert duplicate key in object 'dbo." & tc(0) & "' (" & detail.Substring(detail.IndexOf(": ") + 2) & ").", 14)
             Case m.Contains("no such table") : Return New SqlError(208, "Invalid object name '" & m.Substring(m.IndexOf("no such table") + 15).TrimEnd("."c, "'"c) & "'.", 16)
             Case m.Contains("no such column") : Return New SqlError(207, "Invalid column name '" & m.Substring(m.IndexOf("no such column") + 16).TrimEnd("."c, "'"c) & "'.", 16)
             Case m.Contains("database is locked") : Return New SqlError(1222, "Lock request time out period exceeded.", 16)
@@ -277,7 +281,7 @@ Public Class Engine
         End If
         If type <> "U" AndAlso type <> "V" Then
             Dim k = Scalar("SELECT kind FROM __procs WHERE name = @n", ps)
-            If Not IsNull(k) AndAlso (type = "" OrElse type = CStr(k) OrElse (type = "P" AndAlso CStr(k) = "P")) Then Return Hash(n)
+            If Not IsNull(k) AndAlso ((type = "" AndAlso CStr(k) <> "TT") OrElse type = CStr(k)) Then Return Hash(n)
         End If
         Return DBNull.Value
     End Function
@@ -1202,7 +1206,7 @@ Public Class Engine
     End Function
 
     Public Sub RunRpc(name As String, ps As List(Of RpcParam))
-        Dim args = ps.Select(Function(p) New ProcArg With {.Name = If(p.Name = "", Nothing, p.Name), .Value = ToDb(p.Value), .IsOutput = p.IsOutput, .IsDefault = p.IsDefault}).ToList()
+        Dim args = ps.Select(Function(p) New ProcArg With {.Name = If(p.Name.Trim() = "", Nothing, p.Name.Trim()), .Value = ToDb(p.Value), .IsOutput = p.IsOutput, .IsDefault = p.IsDefault}).ToList()
         Dim rv As Integer
         Try
             rv = RunProc(name, args)

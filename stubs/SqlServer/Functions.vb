@@ -131,8 +131,10 @@ Public Module Conv
         Dim s = CStr(v).Trim()
         Dim d As DateTime
         Dim fmts = {"yyyy-MM-dd HH:mm:ss.FFFFFFF", "yyyy-MM-dd", "yyyyMMdd", "yyyy-MM-ddTHH:mm:ss.FFFFFFF", "yyyy-MM-dd HH:mm", "yyyyMMdd HH:mm:ss", "HH:mm:ss.FFFFFFF"}
-        If DateTime.TryParseExact(s, fmts, Inv, DateTimeStyles.AllowWhiteSpaces, d) Then Return d
-        If DateTime.TryParse(s, Inv, DateTimeStyles.AllowWhiteSpaces, d) Then Return d
+        Dim dto As DateTimeOffset
+        If Text.RegularExpressions.Regex.IsMatch(s, "\d(Z|[+-]\d\d:?\d\d)$") AndAlso DateTimeOffset.TryParse(s, Inv, DateTimeStyles.AllowWhiteSpaces, dto) Then Return dto.DateTime
+        Dim st = DateTimeStyles.AllowWhiteSpaces Or DateTimeStyles.NoCurrentDateDefault
+        If DateTime.TryParseExact(s, fmts, Inv, st, d) OrElse DateTime.TryParse(s, Inv, st, d) Then Return If(d.Year = 1, New DateTime(1900, 1, 1) + d.TimeOfDay, d)
         Throw New SqlError(241, "Conversion failed when converting date and/or time from character string.")
     End Function
 
@@ -288,16 +290,54 @@ Public Module TsqlFunctions
         Return If(args(i), DBNull.Value)
     End Function
 
+    ''' <summary>A T-SQL error raised inside a function, so that the SQLite error it becomes keeps its number.</summary>
+    <ThreadStatic> Public LastError As SqlError
+
     Private Sub F(c As SqliteConnection, name As String, fn As Func(Of Object(), Object))
         c.CreateFunction(Of Object)(name, Function(args As Object()) As Object
-                                              Dim r = fn(args)
-                                              Return If(r, DBNull.Value)
+                                              Try
+                                                  Return If(fn(args), DBNull.Value)
+                                              Catch ex As SqlError
+                                                  LastError = ex : Throw
+                                              End Try
                                           End Function, False)
     End Sub
 
     Public Sub Register(c As SqliteConnection, eng As Engine)
         F(c, "tsql_add", Function(x) AddValues(A(x, 0), A(x, 1)))
         F(c, "tsql_cast", Function(x) Conv.Coerce(A(x, 0), SqlType.Parse(CStr(x(1))), CLng(A(x, 2)) <> 0, CInt(If(IsNull(A(x, 3)), 0L, A(x, 3)))))
+        F(c, "tsql_div", Function(x)
+                             If IsNull(A(x, 0)) OrElse IsNull(A(x, 1)) Then Return Nothing
+                             If AsDouble(x(1)) = 0 Then Throw New SqlError(8134, "Divide by zero error encountered.")
+                             If TypeOf x(0) Is Long AndAlso TypeOf x(1) Is Long Then Return If(CStr(x(2)) = "/", CLng(x(0)) \ CLng(x(1)), CLng(x(0)) Mod CLng(x(1)))
+                             Return If(CStr(x(2)) = "/", AsDouble(x(0)) / AsDouble(x(1)), AsDouble(x(0)) Mod AsDouble(x(1)))
+                         End Function)
+        F(c, "tsql_xml_nodes", Function(x)
+                                   If IsNull(A(x, 0)) Then Return Nothing
+                                   If Not AsText(x(0)).Contains("<"c) Then Return "[]"
+                                   Dim doc As Xml.Linq.XDocument
+                                   Try
+                                       doc = Xml.Linq.XDocument.Parse(AsText(x(0)))
+                                   Catch ex As Xml.XmlException
+                                       Throw New SqlError(9400, "XML parsing: " & ex.Message)
+                                   End Try
+                                   Return Text.Json.JsonSerializer.Serialize(Xml.XPath.Extensions.XPathSelectElements(doc, AsText(x(1))).Select(Function(e) e.ToString()))
+                               End Function)
+        F(c, "tsql_xml_value", Function(x)
+                                   If IsNull(A(x, 0)) Then Return Nothing
+                                   Dim r = Xml.XPath.Extensions.XPathEvaluate(Xml.Linq.XElement.Parse(AsText(x(0))), AsText(x(1)))
+                                   Dim first = If(TypeOf r Is IEnumerable AndAlso Not TypeOf r Is String, CType(r, IEnumerable).Cast(Of Object)().FirstOrDefault(), r)
+                                   If first Is Nothing Then Return Nothing
+                                   Dim v = If(TypeOf first Is Xml.Linq.XElement, CType(first, Xml.Linq.XElement).Value, If(TypeOf first Is Xml.Linq.XAttribute, CType(first, Xml.Linq.XAttribute).Value, Convert.ToString(first, Inv)))
+                                   Return Coerce(v, SqlType.Parse(AsText(x(2))))
+                               End Function)
+        F(c, "tsql_dtadd", Function(x)
+                               If IsNull(A(x, 0)) OrElse IsNull(A(x, 1)) Then Return Nothing
+                               Dim zero = New DateTime(1900, 1, 1)
+                               Dim b0 = If(CLng(x(3)) = 1, ParseDate(x(0)), zero.AddDays(AsDouble(x(0))))
+                               Dim d = If(CLng(x(4)) = 1, ParseDate(x(1)) - zero, TimeSpan.FromDays(AsDouble(x(1))))
+                               Return DateText(If(CLng(x(2)) > 0, b0 + d, b0 - d))
+                           End Function)
         F(c, "tsql_now", Function(x) DateText(DateTime.Now))
         F(c, "tsql_utcnow", Function(x) DateText(DateTime.UtcNow))
         F(c, "tsql_dateadd", Function(x) If(IsNull(A(x, 1)) OrElse IsNull(A(x, 2)), Nothing, DateText(DateAdd(CStr(x(0)), AsDouble(x(1)), ParseDate(x(2))))))

@@ -234,8 +234,18 @@ Public Class Gen
                 Dim j = CType(t, UnqualifiedJoin)
                 Dim a = TableRef(j.FirstTableReference)
                 If j.UnqualifiedJoinType = UnqualifiedJoinType.CrossJoin Then Return a & " CROSS JOIN " & TableRef(j.SecondTableReference)
+                Dim fx = TryCast(j.SecondTableReference, SchemaObjectFunctionTableReference)
+                If fx IsNot Nothing AndAlso fx.SchemaObject.BaseIdentifier.Value.Equals("nodes", StringComparison.OrdinalIgnoreCase) Then
+                    ' xml.nodes(path) as the rows of json_each over the matching elements; its column reads json_each's value
+                    Dim ids = fx.SchemaObject.Identifiers
+                    Dim target As New ColumnReferenceExpression With {.MultiPartIdentifier = New MultiPartIdentifier}
+                    For Each id In ids.Take(ids.Count - 1) : target.MultiPartIdentifier.Identifiers.Add(id) : Next
+                    Dim src = "json_each(tsql_xml_nodes(" & Expr(target) & ", " & Expr(fx.Parameters(0)) & ")) AS " & Q(fx.Alias.Value)
+                    AddSource(fx.Alias.Value, XmlNodes, New List(Of ColumnInfo) From {New ColumnInfo(fx.Columns(0).Value, SqlType.Of("xml", -1))})
+                    Return a & If(j.UnqualifiedJoinType = UnqualifiedJoinType.CrossApply, " JOIN " & src, " LEFT JOIN " & src & " ON 1")
+                End If
                 Dim d = TryCast(j.SecondTableReference, QueryDerivedTable)
-                If d Is Nothing Then Throw New SqlError(8000, "APPLY of this kind is not supported by the stand-in")
+                If d Is Nothing Then Throw New SqlError(8000, "APPLY of " & j.SecondTableReference.GetType().Name & " is not supported by the stand-in")
                 Dim e = Query(d.QueryExpression, True)
                 Dim cols = Renamed(e.Columns, d.Columns)
                 Dim sql = Realias(e, cols, d.Columns)
@@ -285,6 +295,7 @@ Public Class Gen
                 Dim s = FindColumn(qual, col, t)
                 Types(e) = t
                 If s IsNot Nothing AndAlso s.ApplySql IsNot Nothing Then Return ColumnSql(s, col)
+                If s IsNot Nothing AndAlso s.Table Is XmlNodes Then Return Q(s.Alias) & ".value"
                 If qual Is Nothing Then Return Q(col)
                 Return Q(If(s IsNot Nothing, s.Alias, qual)) & "." & Q(col)
             Case TypeOf e Is IntegerLiteral, TypeOf e Is NumericLiteral, TypeOf e Is RealLiteral, TypeOf e Is MoneyLiteral
@@ -313,16 +324,27 @@ Public Class Gen
             Case TypeOf e Is BinaryExpression
                 Dim b = CType(e, BinaryExpression)
                 Dim l = Expr(b.FirstExpression), r = Expr(b.SecondExpression)
+                Dim lt = TypeOfExpr(b.FirstExpression), rt = TypeOfExpr(b.SecondExpression)
+                Dim ld = lt IsNot Nothing AndAlso lt.Wire = "datetime", rd = rt IsNot Nothing AndAlso rt.Wire = "datetime"
+                If (ld OrElse rd) AndAlso (b.BinaryExpressionType = BinaryExpressionType.Add OrElse b.BinaryExpressionType = BinaryExpressionType.Subtract) Then
+                    Return "tsql_dtadd(" & l & ", " & r & ", " & If(b.BinaryExpressionType = BinaryExpressionType.Add, "1", "-1") & ", " & If(ld, "1", "0") & ", " & If(rd, "1", "0") & ")"
+                End If
                 Select Case b.BinaryExpressionType
                     Case BinaryExpressionType.Add
-                        Dim lt = TypeOfExpr(b.FirstExpression), rt = TypeOfExpr(b.SecondExpression)
                         If (lt IsNot Nothing AndAlso lt.IsString) OrElse (rt IsNot Nothing AndAlso rt.IsString) Then Return "(" & l & " || " & r & ")"
                         If lt IsNot Nothing AndAlso rt IsNot Nothing AndAlso lt.IsNumeric AndAlso rt.IsNumeric Then Return "(" & l & " + " & r & ")"
                         Return "tsql_add(" & l & ", " & r & ")"
                     Case BinaryExpressionType.Subtract : Return "(" & l & " - " & r & ")"
                     Case BinaryExpressionType.Multiply : Return "(" & l & " * " & r & ")"
-                    Case BinaryExpressionType.Divide : Return "(" & l & " / " & r & ")"
-                    Case BinaryExpressionType.Modulo : Return "(" & l & " % " & r & ")"
+                    Case BinaryExpressionType.Divide, BinaryExpressionType.Modulo
+                        Dim op = If(b.BinaryExpressionType = BinaryExpressionType.Divide, "/", "%")
+                        ' decimal values may be stored as SQLite integers: divide them as reals
+                        Dim frac = {lt, rt}.Any(Function(x) x IsNot Nothing AndAlso {"decimal", "money", "float"}.Contains(x.Wire))
+                        If frac Then l = "CAST(" & l & " AS REAL)"
+                        Dim lit = TryCast(b.SecondExpression, Literal)
+                        Dim d As Double
+                        If lit IsNot Nothing AndAlso Double.TryParse(lit.Value, Globalization.NumberStyles.Float, Conv.Inv, d) AndAlso d <> 0 AndAlso Not (frac AndAlso op = "%") Then Return "(" & l & " " & op & " " & r & ")"
+                        Return "tsql_div(" & l & ", " & r & ", '" & op & "')"
                     Case BinaryExpressionType.BitwiseAnd : Return "(" & l & " & " & r & ")"
                     Case BinaryExpressionType.BitwiseOr : Return "(" & l & " | " & r & ")"
                     Case Else : Return "((" & l & " | " & r & ") - (" & l & " & " & r & "))"
@@ -382,13 +404,18 @@ Public Class Gen
     End Function
 
     Private Shared Function PartName(p As ScalarExpression) As String
-        If TypeOf p Is ColumnReferenceExpression Then Return Lit(CType(p, ColumnReferenceExpression).MultiPartIdentifier.Identifiers.Last().Value)
         If TypeOf p Is StringLiteral Then Return Lit(CType(p, StringLiteral).Value)
-        Return "'day'"
+        Return Lit(p.ScriptTokenStream(p.FirstTokenIndex).Text.Trim("["c, "]"c))
     End Function
+
+    Private Const XmlNodes = "json_each"
 
     Private Function Func(f As FunctionCall) As String
         Dim name = f.FunctionName.Value.ToUpperInvariant()
+        If name = "VALUE" AndAlso f.Parameters.Count = 2 AndAlso TypeOf f.CallTarget Is MultiPartIdentifierCallTarget Then
+            Dim target As New ColumnReferenceExpression With {.MultiPartIdentifier = CType(f.CallTarget, MultiPartIdentifierCallTarget).MultiPartIdentifier}
+            Return "tsql_xml_value(" & Expr(target) & ", " & Args(f) & ")"
+        End If
         If f.CallTarget IsNot Nothing Then
             If TypeOf f.CallTarget Is MultiPartIdentifierCallTarget Then
                 Eng.EnsureUdf(f.FunctionName.Value)
@@ -571,6 +598,7 @@ Public Class Gen
                 Dim l = TypeOfExpr(b.FirstExpression), r = TypeOfExpr(b.SecondExpression)
                 If b.BinaryExpressionType = BinaryExpressionType.Add AndAlso ((l IsNot Nothing AndAlso l.IsString) OrElse (r IsNot Nothing AndAlso r.IsString)) Then Return SqlType.Of("nvarchar", 4000)
                 If l IsNot Nothing AndAlso l.Wire = "datetime" Then Return l
+                If r IsNot Nothing AndAlso r.Wire = "datetime" AndAlso b.BinaryExpressionType = BinaryExpressionType.Add Then Return r
                 Dim w = Wider(l, r)
                 If w IsNot Nothing AndAlso w.Name = "bit" Then w = SqlType.Of("int")
                 If w IsNot Nothing AndAlso w.Wire = "decimal" AndAlso b.BinaryExpressionType = BinaryExpressionType.Divide Then w = New SqlType("decimal") With {.Precision = 38, .Scale = Math.Max(6, w.Scale)}
@@ -601,6 +629,7 @@ Public Class Gen
             Case TypeOf e Is FunctionCall
                 Dim f = CType(e, FunctionCall)
                 Dim a0 = If(f.Parameters.Count > 0, TypeOfExpr(f.Parameters(0)), Nothing)
+                If f.CallTarget IsNot Nothing AndAlso f.FunctionName.Value.Equals("value", StringComparison.OrdinalIgnoreCase) AndAlso f.Parameters.Count = 2 AndAlso TypeOf f.Parameters(1) Is StringLiteral Then Return SqlType.Parse(CType(f.Parameters(1), StringLiteral).Value)
                 If f.CallTarget IsNot Nothing Then Return Eng.UdfType(f.FunctionName.Value)
                 Select Case f.FunctionName.Value.ToUpperInvariant()
                     Case "COUNT", "LEN", "DATALENGTH", "CHARINDEX", "DATEDIFF", "DATEPART", "YEAR", "MONTH", "DAY", "OBJECT_ID", "TYPE_ID", "COL_LENGTH", "COLUMNPROPERTY", "DB_ID", "ISNUMERIC", "UNICODE", "ASCII", "SIGN",
@@ -620,7 +649,9 @@ Public Class Gen
                     Case "ISNULL" : Return If(a0, TypeOfExpr(f.Parameters(1)))
                     Case "POWER", "SQRT" : Return SqlType.Of("float")
                     Case "GETDATE", "SYSDATETIME", "GETUTCDATE", "SYSUTCDATETIME", "SYSDATETIMEOFFSET", "CURRENT_TIMESTAMP" : Return SqlType.Of("datetime")
-                    Case "DATEADD" : Return If(TypeOfExpr(f.Parameters(2)), SqlType.Of("datetime"))
+                    Case "DATEADD"
+                        Dim t = TypeOfExpr(f.Parameters(2))
+                        Return If(t IsNot Nothing AndAlso (t.Wire = "datetime" OrElse t.Wire = "time"), t, SqlType.Of("datetime"))
                     Case "EOMONTH" : Return SqlType.Of("date")
                     Case "NEWID" : Return SqlType.Of("uniqueidentifier")
                     Case "HASHBYTES" : Return SqlType.Of("varbinary", 8000)
