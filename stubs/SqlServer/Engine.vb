@@ -1439,6 +1439,13 @@ Public Class Engine
     End Sub
 
     ' ---------- databases, backup ----------
+    ' Creates the database at start-up when it is missing (the --database option).
+    Public Shared Sub EnsureDatabase(name As String)
+        SyncLock FileLock
+            If DbFile(name) Is Nothing Then OpenFile(Path.Combine(Program.Config.DataDir, name & ".db")).Dispose()
+        End SyncLock
+    End Sub
+
     Private Sub CreateDatabase(name As String)
         If DbFile(name) IsNot Nothing OrElse {"master", "msdb", "tempdb"}.Contains(name.ToLowerInvariant()) Then
             Throw New SqlError(1801, "Database '" & name & "' already exists. Choose a different database name.", 16)

@@ -8,6 +8,8 @@ Public Class Settings
     Public DataDir As String = Path.Combine(".data", "sql")
     Public User As String = "sa"
     Public Password As String = "StandIn#2024"
+    ' A database created at start when missing, so a fresh data folder serves the program at once.
+    Public Database As String = ""
 End Class
 
 Module Program
@@ -28,6 +30,7 @@ Module Program
         Config.DataDir = Path.GetFullPath(Config.DataDir)
         Directory.CreateDirectory(Config.DataDir)
         SQLitePCL.Batteries_V2.Init()
+        If Config.Database <> "" Then Engine.EnsureDatabase(Config.Database)
         Dim listener As New TcpListener(IPAddress.Loopback, Config.Port)
         listener.Start()
         Console.WriteLine("listening on 127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port)
@@ -45,6 +48,7 @@ Module Program
             Case "data" : Config.DataDir = value
             Case "user" : Config.User = value
             Case "password" : Config.Password = value
+            Case "database" : Config.Database = value
         End Select
     End Sub
 
