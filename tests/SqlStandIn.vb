@@ -1,7 +1,7 @@
 Imports System.IO
+Imports System.Data.SqlClient
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
-Imports System.Data.SqlClient
 
 ' Starts the SQL Server stand-in of stubs/SqlServer on a free port with a fresh data folder, for
 ' the tests that reach the database through the program's own classes. The program then finds it
