@@ -173,7 +173,7 @@ Partial Public Class Frm_Products
             ProgressBar2.Maximum = 100
 
             Dim dialog As New SaveFileDialog
-            Dim objDataTable As DataTable = Obj_DA_Products.SelectAll("SelectExcel")
+            Dim objDataTable As DataTable = New DA_Products().SelectAll("SelectExcel")
 
             dialog.Filter = "Excel Files(.xls)|*.xls| Excel Files(.xlsx)|*.xlsx| Excel Files(*.xlsm)|*.xlsm"
             Dim result As DialogResult = dialog.ShowDialog

@@ -128,10 +128,13 @@ Public NotInheritable Class ItemCodes
     Private Shared Sub DrawBars(g As Graphics, code As String, area As RectangleF)
         Dim bars As Boolean() = BarModules(code)
         If bars Is Nothing Then Return
+        ' Whole pixels a module where there is room, so every bar and gap keeps its width and scans.
         Dim w As Single = area.Width / bars.Length
+        If w >= 1 Then w = CSng(Math.Floor(w))
+        Dim left As Single = CSng(Math.Round(area.Left + (area.Width - w * bars.Length) / 2))
         Dim rects As New List(Of RectangleF)
         For x As Integer = 0 To bars.Length - 1
-            If bars(x) Then rects.Add(New RectangleF(area.Left + x * w, area.Top, w, area.Height))
+            If bars(x) Then rects.Add(New RectangleF(left + x * w, area.Top, w, area.Height))
         Next
         If rects.Count > 0 Then g.FillRectangles(Brushes.Black, rects.ToArray())
     End Sub
