@@ -114,7 +114,7 @@ Partial Public Class Frm_Main
     Private _sidebarNav As Panel
     Private _btnHome As Button
     Private _dashboard As DashboardPanel
-    Private ReadOnly _navItems As List(Of ModernNavItem)
+    Private ReadOnly _navItems As New List(Of ModernNavItem)
     Private _designApplied As Boolean
     Private _liveTimer As Timer
     Private _companyReloadBusy As Boolean
@@ -140,7 +140,7 @@ Partial Public Class Frm_Main
     Private _sidebarFooter As ModernPanel
     Private _fittingNav As Boolean
     Private _sidebarBrand As SidebarBrand
-    Private _contactLabels As List(Of Control)
+    Private ReadOnly _contactLabels As New List(Of Control)
     ''' <summary>
     ''' Nothing means no sidebar mode has been chosen yet, which keeps that state apart from False,
     ''' the non-compact mode.
