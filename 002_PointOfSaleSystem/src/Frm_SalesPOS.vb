@@ -71,7 +71,7 @@ Partial Public Class Frm_SalesPOS
     ''' Declared Unicode, so the string lParam is marshalled as UTF-16 for SendMessageW. The message
     ''' number comes from the caller.
     ''' </summary>
-    Private Declare Unicode Function SetCueBanner Lib "user32.dll" Alias "SendMessageW" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, ByVal lParam As String) As IntPtr
+    Private Declare Unicode Function SetCueBanner Lib "user32.dll" Alias "SendMessageW" (ByVal hWnd As IntPtr, ByVal msg As Integer, ByVal wParam As IntPtr, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lParam As String) As IntPtr
     ''' <summary>
     ''' WM_SETREDRAW with wParam 0 stops a window from repainting and with 1 lets it repaint again.
     ''' Every stop needs a matching resume, or the control stays frozen on screen.
