@@ -202,7 +202,7 @@ Partial Public Class Frm_Products
 
     ' Variables for caching product tree data
     Private cachedGroupsData As DataTable
-    Private cachedProductsData As Dictionary(Of Integer, DataTable) ' Cache products by groupId
+    Private cachedProductsData As New Dictionary(Of Integer, DataTable) ' Cache products by groupId
     ''' <summary>
     ''' Until it is first assigned, this field holds DateTime.MinValue. Any time elapsed since it is
     ''' therefore far beyond the 300-second window, so the first check finds the cache stale.

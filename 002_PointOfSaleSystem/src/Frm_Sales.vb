@@ -79,18 +79,13 @@ Partial Public Class Frm_Sales
     Dim PosVoID As Integer
     Dim IsHoldUsed As Boolean
     ''' <summary>
-    ''' Starts as Nothing, as RoundCache does; a lookup or Add before the dictionary is created
-    ''' throws NullReferenceException.
+    ''' Item pictures by barcode, filled by the image loader under CacheLock.
     ''' </summary>
-    Dim ImageCache As Dictionary(Of String, Image)
-    ''' <summary>
-    ''' Starts as Nothing; SyncLock on Nothing throws ArgumentNullException, so this must hold an
-    ''' object before any code locks on it.
-    ''' </summary>
-    Dim CacheLock As Object
-    Private RoundCache As Dictionary(Of String, Region)
+    Dim ImageCache As New Dictionary(Of String, Image)
+    Dim CacheLock As New Object
+    Private RoundCache As New Dictionary(Of String, Region)
     Private SelectedItem As Button
-    Private tt As ToolTip
+    Private tt As New ToolTip
     ''' <summary>
     ''' Auto-implemented Boolean, so it reads False until some code sets it.
     ''' </summary>

@@ -116,10 +116,9 @@ Partial Public Class Frm_SalesRep
     Private _methodStrip As FlowLayoutPanel
     Private Const MethodStripHeight As Integer = 34
     ''' <summary>
-    ''' ReadOnly like the tooltip field, so it must be created in a constructor. The dictionary
-    ''' itself can still be filled or changed afterwards; only the reference is fixed.
+    ''' Payment-method columns of the by-method strip and their captions; only the reference is fixed.
     ''' </summary>
-    Private ReadOnly _methodColumns As Dictionary(Of String, String)
+    Private ReadOnly _methodColumns As New Dictionary(Of String, String)
     ' ===================== END BY-METHOD BREAKDOWN STRIP =====================
 
     ' ===================== BEGIN CASH FLOAT =====================
