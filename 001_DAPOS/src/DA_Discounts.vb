@@ -10,12 +10,9 @@ Public NotInheritable Class DA_Discounts
     ''' <summary>Empty when the rules procedure is not installed.</summary>
     Public Shared Function GetAllDiscounts() As DataSet
         Dim ds As New DataSet()
+        If Not DA_MasterInvoice.HasProcedure("SP_Offer_ActiveRules") Then Return ds
         Using cn As New SqlConnection(Connection.ConStr)
-            Using cmd As New SqlCommand("SELECT OBJECT_ID(N'dbo.SP_Offer_ActiveRules', N'P')", cn)
-                cn.Open()
-                If IsDBNull(cmd.ExecuteScalar()) Then Return ds
-                cmd.CommandText = "dbo.SP_Offer_ActiveRules"
-                cmd.CommandType = CommandType.StoredProcedure
+            Using cmd As New SqlCommand("dbo.SP_Offer_ActiveRules", cn) With {.CommandType = CommandType.StoredProcedure}
                 cmd.Parameters.AddWithValue("@BranchID", DBNull.Value)
                 cmd.Parameters.AddWithValue("@StoreID", DBNull.Value)
                 Using da As New SqlDataAdapter(cmd)

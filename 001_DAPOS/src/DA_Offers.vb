@@ -10,12 +10,9 @@ Public NotInheritable Class DA_Offers
     ''' <summary>Empty when the offers procedure is not installed.</summary>
     Public Shared Function GetAllOffers() As DataSet
         Dim ds As New DataSet()
+        If Not DA_MasterInvoice.HasProcedure("SP_Offer_List") Then Return ds
         Using cn As New SqlConnection(Connection.ConStr)
-            Using cmd As New SqlCommand("SELECT OBJECT_ID(N'dbo.SP_Offer_List', N'P')", cn)
-                cn.Open()
-                If IsDBNull(cmd.ExecuteScalar()) Then Return ds
-                cmd.CommandText = "dbo.SP_Offer_List"
-                cmd.CommandType = CommandType.StoredProcedure
+            Using cmd As New SqlCommand("dbo.SP_Offer_List", cn) With {.CommandType = CommandType.StoredProcedure}
                 Using da As New SqlDataAdapter(cmd)
                     da.Fill(ds)
                 End Using
