@@ -1,0 +1,275 @@
+-- Part 6: item movement report, reconcile and integrity check over every stock movement:
+-- the stock ledger (counts, transfers, opening) plus sales and purchases read from their own tables.
+
+-- Every movement: signed quantity per item and store (+ in, - out). Src orders same-time rows.
+CREATE OR ALTER FUNCTION dbo.FN_Stock_Movements()
+RETURNS TABLE
+AS
+RETURN
+    SELECT m.MoveDate, m.Kind, CAST(m.DocID AS nvarchar(30)) AS DocNo, m.StoreID, m.Barcode, CAST(m.Qty AS decimal(18,3)) AS Qty,
+           CAST(m.UnitCost AS decimal(18,4)) AS UnitCost, m.UserID, m.OtherStoreID, m.Note, 0 AS DateApprox, 1 AS Src, m.ID AS SrcID
+    FROM dbo.Tbl_StockMoves m
+    UNION ALL
+    SELECT i.InvoiceDate, 'SALE', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(-d.Qty AS decimal(18,3)),
+           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 0, 2, d.ID
+    FROM dbo.Tbl_DetailsInvoice d
+    JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
+    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND d.Qty <> 0 AND p.ProductType <> 1
+    UNION ALL
+    SELECT i.InvoiceDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(d.ReurnQty AS decimal(18,3)),
+           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 1, 3, d.ID
+    FROM dbo.Tbl_DetailsInvoice d
+    JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
+    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND d.ReurnQty > 0 AND p.ProductType <> 1;
+GO
+
+CREATE OR ALTER FUNCTION dbo.FN_Stock_KindAr(@Kind nvarchar(20))
+RETURNS nvarchar(40)
+AS
+BEGIN
+    RETURN CASE @Kind
+        WHEN 'SALE' THEN N'بيع' WHEN 'SALE_RETURN' THEN N'مرتجع بيع'
+        WHEN 'PURCHASE' THEN N'شراء' WHEN 'PURCHASE_RETURN' THEN N'مرتجع شراء' WHEN 'GOODS_RECEIPT' THEN N'سند استلام'
+        WHEN 'TRANSFER_OUT' THEN N'تحويل صادر' WHEN 'TRANSFER_IN' THEN N'تحويل وارد'
+        WHEN 'COUNT_ADJUST' THEN N'تسوية جرد' WHEN 'OPENING' THEN N'رصيد افتتاحي' ELSE @Kind END;
+END
+GO
+
+-- Item movement report: rs0 the movements of the page with their running balance, rs1 the
+-- totals, rs2 the summary per item and store. @PageSize 0 = every row. @Kind, @DocNo and @UserID
+-- pick the rows shown; balances always count every movement.
+CREATE OR ALTER PROCEDURE dbo.SP_StockMovementReport
+    @FromDate date,
+    @ToDate date,
+    @StoreID int = NULL,
+    @GroupID int = NULL,
+    @Barcodes nvarchar(4000) = NULL,
+    @Search nvarchar(200) = NULL,
+    @Kind nvarchar(200) = NULL,
+    @DocNo nvarchar(30) = NULL,
+    @UserID int = NULL,
+    @Branch int = -1,
+    @Page int = 1,
+    @PageSize int = 100,
+    @RowsOnly bit = 0
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @End datetime = DATEADD(day, 1, CAST(@ToDate AS datetime));
+    DECLARE @Start datetime = CAST(@FromDate AS datetime);
+    DECLARE @Total int, @Pages int;
+    IF @Page IS NULL OR @Page < 1 SET @Page = 1;
+
+    CREATE TABLE #all (Seq int NOT NULL, MoveDate datetime NULL, Kind nvarchar(20) NULL, DocNo nvarchar(30) NULL, StoreID int NULL,
+                       Barcode nvarchar(50) NULL, Qty decimal(18,3) NULL, UnitCost decimal(18,4) NULL, UserID int NULL,
+                       OtherStoreID int NULL, Note nvarchar(400) NULL, DateApprox int NULL, BalAfter decimal(18,3) NULL, Shown int NULL);
+    INSERT INTO #all (Seq, MoveDate, Kind, DocNo, StoreID, Barcode, Qty, UnitCost, UserID, OtherStoreID, Note, DateApprox, Shown)
+    SELECT ROW_NUMBER() OVER (ORDER BY m.MoveDate, m.Src, m.SrcID), m.MoveDate, m.Kind, m.DocNo, m.StoreID, m.Barcode, m.Qty, m.UnitCost,
+           m.UserID, m.OtherStoreID, m.Note, m.DateApprox, 0
+    FROM dbo.FN_Stock_Movements() m
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = m.Barcode
+    WHERE (@StoreID IS NULL OR m.StoreID = @StoreID)
+      AND (@StoreID IS NOT NULL OR @Branch = -1 OR m.StoreID IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL))
+      AND (@GroupID IS NULL OR p.ProductsGroup = @GroupID)
+      AND (@Barcodes IS NULL OR N',' + @Barcodes + N',' LIKE N'%,' + m.Barcode + N',%')
+      AND (@Search IS NULL OR m.Barcode = @Search OR p.ProductNameAr LIKE N'%' + @Search + N'%' OR p.ProductNameEn LIKE N'%' + @Search + N'%');
+
+    UPDATE #all SET BalAfter = (SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = #all.Barcode AND x.StoreID = #all.StoreID AND x.Seq <= #all.Seq);
+    UPDATE #all SET Shown = 1
+    WHERE MoveDate >= @Start AND MoveDate < @End
+      AND (@Kind IS NULL OR N',' + @Kind + N',' LIKE N'%,' + Kind + N',%')
+      AND (@DocNo IS NULL OR DocNo = @DocNo)
+      AND (@UserID IS NULL OR UserID = @UserID);
+
+    SELECT @Total = COUNT(*) FROM #all WHERE Shown = 1;
+    SET @Pages = CASE WHEN ISNULL(@PageSize, 0) <= 0 OR @Total = 0 THEN 1 ELSE (@Total + @PageSize - 1) / @PageSize END;
+
+    -- rs0: movements
+    SELECT a.MoveDate, a.Kind, dbo.FN_Stock_KindAr(a.Kind) AS KindAr, a.DocNo, a.StoreID, s.ArName AS StoreName,
+           CAST(CASE WHEN a.Qty > 0 THEN a.Qty ELSE 0 END AS decimal(18,3)) AS QtyIn,
+           CAST(CASE WHEN a.Qty < 0 THEN -a.Qty ELSE 0 END AS decimal(18,3)) AS QtyOut,
+           CAST(a.BalAfter - a.Qty AS decimal(18,3)) AS BalBefore, a.BalAfter,
+           a.UnitCost, p.ProductNameAr AS ItemName,
+           CAST(ABS(a.Qty) * ISNULL(a.UnitCost, 0) AS decimal(18,3)) AS MoveValue,
+           o.ArName AS OtherStoreName, u.UserName, a.Barcode, g.ArName AS GroupName, a.Note,
+           CAST(a.DateApprox AS bit) AS DateApprox
+    FROM #all a
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = a.Barcode
+    LEFT JOIN dbo.Tbl_Stores s ON s.ID = a.StoreID
+    LEFT JOIN dbo.Tbl_Stores o ON o.ID = a.OtherStoreID
+    LEFT JOIN dbo.Tbl_Gen_Users u ON u.ID = a.UserID
+    LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
+    WHERE a.Shown = 1
+    ORDER BY a.Seq
+    OFFSET CASE WHEN ISNULL(@PageSize, 0) <= 0 THEN 0 ELSE (@Page - 1) * @PageSize END ROWS
+    FETCH NEXT CASE WHEN ISNULL(@PageSize, 0) <= 0 THEN 2000000000 ELSE @PageSize END ROWS ONLY;
+
+    -- per item and store: opening, in, out, closing, book at the end of the period
+    CREATE TABLE #pairs (Barcode nvarchar(50) NULL, StoreID int NULL, Opening decimal(18,3) NULL, PeriodIn decimal(18,3) NULL,
+                         PeriodOut decimal(18,3) NULL, Closing decimal(18,3) NULL, AfterEnd decimal(18,3) NULL, BookQty decimal(18,3) NULL);
+    INSERT INTO #pairs (Barcode, StoreID)
+    SELECT DISTINCT Barcode, StoreID FROM #all;
+    INSERT INTO #pairs (Barcode, StoreID)
+    SELECT ms.BarcodeNo, ms.StoreID
+    FROM dbo.Tbl_MultiStore ms
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = ms.BarcodeNo
+    WHERE ISNULL(ms.Quantity, 0) <> 0
+      AND (@StoreID IS NULL OR ms.StoreID = @StoreID)
+      AND (@StoreID IS NOT NULL OR @Branch = -1 OR ms.StoreID IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL))
+      AND (@GroupID IS NULL OR p.ProductsGroup = @GroupID)
+      AND (@Barcodes IS NULL OR N',' + @Barcodes + N',' LIKE N'%,' + ms.BarcodeNo + N',%')
+      AND (@Search IS NULL OR ms.BarcodeNo = @Search OR p.ProductNameAr LIKE N'%' + @Search + N'%' OR p.ProductNameEn LIKE N'%' + @Search + N'%')
+      AND NOT EXISTS (SELECT 1 FROM #pairs x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID);
+    UPDATE #pairs SET
+        Opening = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate < @Start), 0),
+        PeriodIn = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty > 0), 0),
+        PeriodOut = ISNULL((SELECT -SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty < 0), 0),
+        AfterEnd = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @End), 0),
+        BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #pairs.Barcode AND ms.StoreID = #pairs.StoreID), 0);
+    UPDATE #pairs SET Closing = Opening + PeriodIn - PeriodOut;
+
+    -- rs1: totals
+    SELECT @Total AS TotalRows, @Pages AS TotalPages, @Page AS Page,
+           CAST(ISNULL(SUM(Opening), 0) AS decimal(18,3)) AS Opening,
+           CAST(ISNULL(SUM(PeriodIn), 0) AS decimal(18,3)) AS PeriodIn,
+           CAST(ISNULL(SUM(PeriodOut), 0) AS decimal(18,3)) AS PeriodOut,
+           CAST(ISNULL((SELECT SUM(Qty) FROM #all WHERE Shown = 1 AND Qty > 0), 0) AS decimal(18,3)) AS SumIn,
+           CAST(ISNULL((SELECT -SUM(Qty) FROM #all WHERE Shown = 1 AND Qty < 0), 0) AS decimal(18,3)) AS SumOut,
+           CAST(ISNULL(SUM(PeriodIn), 0) - ISNULL(SUM(PeriodOut), 0) AS decimal(18,3)) AS SumNet,
+           CAST(ISNULL(SUM(Closing), 0) AS decimal(18,3)) AS Closing,
+           CAST(ISNULL(SUM(BookQty - AfterEnd), 0) AS decimal(18,3)) AS BookAtEnd,
+           CAST(ISNULL(SUM(BookQty - AfterEnd - Closing), 0) AS decimal(18,3)) AS ReconDiff,
+           ISNULL(SUM(CASE WHEN ABS(BookQty - AfterEnd - Closing) > 0.0005 THEN 1 ELSE 0 END), 0) AS MismatchedPairs,
+           CAST(CASE WHEN ABS(ISNULL(SUM(Opening), 0) + ISNULL(SUM(PeriodIn), 0) - ISNULL(SUM(PeriodOut), 0) - ISNULL(SUM(Closing), 0)) < 0.0005 THEN 1 ELSE 0 END AS bit) AS EquationHolds
+    FROM #pairs;
+
+    -- rs2: summary per item and store
+    SELECT x.Barcode, p.ProductNameAr AS ItemName, g.ArName AS GroupName, x.StoreID, s.ArName AS StoreName,
+           x.Opening, x.PeriodIn, x.PeriodOut, x.Closing,
+           CAST(x.BookQty - x.AfterEnd AS decimal(18,3)) AS BookAtEnd,
+           CAST(x.BookQty - x.AfterEnd - x.Closing AS decimal(18,3)) AS BookMinusLedger,
+           x.BookQty
+    FROM #pairs x
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = x.Barcode
+    LEFT JOIN dbo.Tbl_Stores s ON s.ID = x.StoreID
+    LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
+    ORDER BY p.ProductNameAr, x.StoreID;
+
+    DROP TABLE #pairs;
+    DROP TABLE #all;
+END
+GO
+
+-- Items and stores whose book balance differs from the sum of their movements. The book balance
+-- at @AsOf is the balance now less the movements after it.
+CREATE OR ALTER PROCEDURE dbo.SP_Stock_Reconcile
+    @AsOf date = NULL,
+    @StoreID int = NULL,
+    @Barcode nvarchar(50) = NULL,
+    @Branch int = -1,
+    @OnlyDiffs bit = 1
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @End datetime = DATEADD(day, 1, CAST(ISNULL(@AsOf, CAST(GETDATE() AS date)) AS datetime));
+    CREATE TABLE #r (Barcode nvarchar(50) NULL, StoreID int NULL, LedgerQty decimal(18,3) NULL, AfterEnd decimal(18,3) NULL,
+                     BookQty decimal(18,3) NULL, Moves int NULL);
+    INSERT INTO #r (Barcode, StoreID)
+    SELECT DISTINCT m.Barcode, m.StoreID FROM dbo.FN_Stock_Movements() m
+    WHERE (@StoreID IS NULL OR m.StoreID = @StoreID) AND (@Barcode IS NULL OR m.Barcode = @Barcode);
+    INSERT INTO #r (Barcode, StoreID)
+    SELECT ms.BarcodeNo, ms.StoreID FROM dbo.Tbl_MultiStore ms
+    WHERE (@StoreID IS NULL OR ms.StoreID = @StoreID) AND (@Barcode IS NULL OR ms.BarcodeNo = @Barcode)
+      AND NOT EXISTS (SELECT 1 FROM #r x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID);
+    IF @StoreID IS NULL AND @Branch <> -1
+        DELETE FROM #r WHERE StoreID NOT IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL);
+    UPDATE #r SET
+        LedgerQty = ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate < @End), 0),
+        AfterEnd = ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate >= @End), 0),
+        Moves = (SELECT COUNT(*) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate < @End),
+        BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #r.Barcode AND ms.StoreID = #r.StoreID), 0);
+    SELECT r.Barcode, p.ProductNameAr AS ItemName, r.StoreID, s.ArName AS StoreName, r.LedgerQty,
+           CAST(r.BookQty - r.AfterEnd AS decimal(18,3)) AS BookAtDate,
+           CAST(r.BookQty - r.AfterEnd - r.LedgerQty AS decimal(18,3)) AS Diff,
+           r.Moves,
+           CASE WHEN ABS(r.BookQty - r.AfterEnd - r.LedgerQty) <= 0.0005 THEN N''
+                WHEN p.ProductBarcode IS NULL THEN N'رصيد لمادة محذوفة'
+                WHEN r.Moves = 0 THEN N'رصيد بلا أي حركة: رصيد افتتاحي أو تعديل مباشر لم يُسجَّل بمستند'
+                ELSE N'تعديل مباشر للرصيد خارج المستندات (أو حركة محذوفة)؛ صحّحه بجرد' END AS Hint
+    FROM #r r
+    LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode
+    LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    WHERE @OnlyDiffs = 0 OR ABS(r.BookQty - r.AfterEnd - r.LedgerQty) > 0.0005
+    ORDER BY r.Barcode, r.StoreID;
+    DROP TABLE #r;
+END
+GO
+
+-- Read-only checks: rs0 one row per check (CheckName, CheckNameAr, Issues), rs1 the findings.
+CREATE OR ALTER PROCEDURE dbo.SP_Stock_IntegrityCheck
+    @Branch int = -1
+AS
+BEGIN
+    SET NOCOUNT ON;
+    CREATE TABLE #f (CheckName nvarchar(40) NULL, Barcode nvarchar(50) NULL, ItemName nvarchar(200) NULL, StoreID int NULL,
+                     StoreName nvarchar(200) NULL, BookQty decimal(18,3) NULL, LedgerQty decimal(18,3) NULL, Diff decimal(18,3) NULL,
+                     Info nvarchar(400) NULL);
+    CREATE TABLE #r (Barcode nvarchar(50) NULL, StoreID int NULL, LedgerQty decimal(18,3) NULL, BookQty decimal(18,3) NULL);
+    INSERT INTO #r (Barcode, StoreID, LedgerQty)
+    SELECT m.Barcode, m.StoreID, SUM(m.Qty) FROM dbo.FN_Stock_Movements() m GROUP BY m.Barcode, m.StoreID;
+    INSERT INTO #r (Barcode, StoreID, LedgerQty)
+    SELECT ms.BarcodeNo, ms.StoreID, 0 FROM dbo.Tbl_MultiStore ms
+    WHERE NOT EXISTS (SELECT 1 FROM #r x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID)
+    GROUP BY ms.BarcodeNo, ms.StoreID;
+    IF @Branch <> -1
+        DELETE FROM #r WHERE StoreID NOT IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL);
+    UPDATE #r SET BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #r.Barcode AND ms.StoreID = #r.StoreID), 0);
+
+    INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
+    SELECT 'BOOK_VS_LEDGER', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, r.BookQty - r.LedgerQty,
+           N'الرصيد الدفتري لا يساوي مجموع الحركات: تعديل مباشر أو رصيد افتتاحي بلا مستند'
+    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    WHERE ABS(r.BookQty - r.LedgerQty) > 0.0005;
+
+    INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
+    SELECT 'NEGATIVE_STOCK', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, NULL,
+           N'رصيد سالب: بيع أو تحويل أكثر من المتاح'
+    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    WHERE r.BookQty < 0;
+
+    INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
+    SELECT 'ORPHAN_ROWS', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, NULL,
+           CASE WHEN p.ProductBarcode IS NULL THEN N'رصيد أو حركة لمادة غير موجودة' ELSE N'رصيد أو حركة في مستودع غير موجود' END
+    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    WHERE p.ProductBarcode IS NULL OR s.ID IS NULL;
+
+    INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
+    SELECT 'DUPLICATE_STORE_ROWS', ms.BarcodeNo, MAX(p.ProductNameAr), ms.StoreID, MAX(s.ArName), SUM(ms.Quantity), NULL, NULL,
+           N'أكثر من سطر رصيد للمادة في المستودع نفسه'
+    FROM dbo.Tbl_MultiStore ms LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = ms.BarcodeNo LEFT JOIN dbo.Tbl_Stores s ON s.ID = ms.StoreID
+    WHERE @Branch = -1 OR s.BranchID = @Branch OR s.BranchID IS NULL
+    GROUP BY ms.BarcodeNo, ms.StoreID
+    HAVING COUNT(*) > 1;
+
+    INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
+    SELECT 'STALE_TRANSIT', l.Barcode, p.ProductNameAr, d.ToStoreID, s.ArName, NULL, l.Qty, NULL,
+           N'تحويل بين الفروع رقم ' + CAST(d.DocID AS nvarchar(20)) + N' قيد النقل منذ أكثر من 7 أيام'
+    FROM dbo.Tbl_StockDocs d JOIN dbo.Tbl_StockDocLines l ON l.DocID = d.DocID
+    LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = l.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = d.ToStoreID
+    WHERE d.TransferState = 1 AND d.PostedAt < DATEADD(day, -7, GETDATE())
+      AND (@Branch = -1 OR d.BranchID = @Branch OR d.ToBranchID = @Branch);
+
+    SELECT c.CheckName, c.CheckNameAr, (SELECT COUNT(*) FROM #f f WHERE f.CheckName = c.CheckName) AS Issues
+    FROM (SELECT 1 AS Ord, 'BOOK_VS_LEDGER' AS CheckName, N'الرصيد الدفتري مقابل مجموع الحركات' AS CheckNameAr
+          UNION ALL SELECT 2, 'NEGATIVE_STOCK', N'أرصدة سالبة'
+          UNION ALL SELECT 3, 'ORPHAN_ROWS', N'أرصدة وحركات بلا مادة أو مستودع'
+          UNION ALL SELECT 4, 'DUPLICATE_STORE_ROWS', N'أسطر رصيد مكرّرة'
+          UNION ALL SELECT 5, 'STALE_TRANSIT', N'تحويلات بين الفروع عالقة قيد النقل') c
+    ORDER BY c.Ord;
+    SELECT CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info FROM #f ORDER BY CheckName, Barcode, StoreID;
+    DROP TABLE #f;
+    DROP TABLE #r;
+END
+GO
