@@ -76,7 +76,6 @@ BEGIN
       AND (@Barcodes IS NULL OR N',' + @Barcodes + N',' LIKE N'%,' + m.Barcode + N',%')
       AND (@Search IS NULL OR m.Barcode = @Search OR p.ProductNameAr LIKE N'%' + @Search + N'%' OR p.ProductNameEn LIKE N'%' + @Search + N'%');
 
-    UPDATE #all SET BalAfter = (SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = #all.Barcode AND x.StoreID = #all.StoreID AND x.Seq <= #all.Seq);
     UPDATE #all SET Shown = 1
     WHERE MoveDate >= @Start AND MoveDate < @End
       AND (@Kind IS NULL OR N',' + @Kind + N',' LIKE N'%,' + Kind + N',%')
@@ -90,7 +89,8 @@ BEGIN
     SELECT a.MoveDate, a.Kind, dbo.FN_Stock_KindAr(a.Kind) AS KindAr, a.DocNo, a.StoreID, s.ArName AS StoreName,
            CAST(CASE WHEN a.Qty > 0 THEN a.Qty ELSE 0 END AS decimal(18,3)) AS QtyIn,
            CAST(CASE WHEN a.Qty < 0 THEN -a.Qty ELSE 0 END AS decimal(18,3)) AS QtyOut,
-           CAST(a.BalAfter - a.Qty AS decimal(18,3)) AS BalBefore, a.BalAfter,
+           CAST((SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = a.Barcode AND x.StoreID = a.StoreID AND x.Seq < a.Seq) AS decimal(18,3)) AS BalBefore,
+           CAST((SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = a.Barcode AND x.StoreID = a.StoreID AND x.Seq <= a.Seq) AS decimal(18,3)) AS BalAfter,
            a.UnitCost, p.ProductNameAr AS ItemName,
            CAST(ABS(a.Qty) * ISNULL(a.UnitCost, 0) AS decimal(18,3)) AS MoveValue,
            o.ArName AS OtherStoreName, u.UserName, a.Barcode, g.ArName AS GroupName, a.Note,
@@ -122,13 +122,17 @@ BEGIN
       AND (@Barcodes IS NULL OR N',' + @Barcodes + N',' LIKE N'%,' + ms.BarcodeNo + N',%')
       AND (@Search IS NULL OR ms.BarcodeNo = @Search OR p.ProductNameAr LIKE N'%' + @Search + N'%' OR p.ProductNameEn LIKE N'%' + @Search + N'%')
       AND NOT EXISTS (SELECT 1 FROM #pairs x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID);
-    UPDATE #pairs SET
-        Opening = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate < @Start), 0),
-        PeriodIn = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty > 0), 0),
-        PeriodOut = ISNULL((SELECT -SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty < 0), 0),
-        AfterEnd = ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = #pairs.Barcode AND a.StoreID = #pairs.StoreID AND a.MoveDate >= @End), 0),
-        BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #pairs.Barcode AND ms.StoreID = #pairs.StoreID), 0);
-    UPDATE #pairs SET Closing = Opening + PeriodIn - PeriodOut;
+    CREATE TABLE #sum (Barcode nvarchar(50) NULL, StoreID int NULL, Opening decimal(18,3) NULL, PeriodIn decimal(18,3) NULL,
+                       PeriodOut decimal(18,3) NULL, Closing decimal(18,3) NULL, AfterEnd decimal(18,3) NULL, BookQty decimal(18,3) NULL);
+    INSERT INTO #sum (Barcode, StoreID, Opening, PeriodIn, PeriodOut, AfterEnd, BookQty)
+    SELECT x.Barcode, x.StoreID,
+        ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate < @Start), 0),
+        ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty > 0), 0),
+        ISNULL((SELECT -SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty < 0), 0),
+        ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @End), 0),
+        ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+    FROM #pairs x;
+    UPDATE #sum SET Closing = Opening + PeriodIn - PeriodOut;
 
     -- rs1: totals
     SELECT @Total AS TotalRows, @Pages AS TotalPages, @Page AS Page,
@@ -143,7 +147,7 @@ BEGIN
            CAST(ISNULL(SUM(BookQty - AfterEnd - Closing), 0) AS decimal(18,3)) AS ReconDiff,
            ISNULL(SUM(CASE WHEN ABS(BookQty - AfterEnd - Closing) > 0.0005 THEN 1 ELSE 0 END), 0) AS MismatchedPairs,
            CAST(CASE WHEN ABS(ISNULL(SUM(Opening), 0) + ISNULL(SUM(PeriodIn), 0) - ISNULL(SUM(PeriodOut), 0) - ISNULL(SUM(Closing), 0)) < 0.0005 THEN 1 ELSE 0 END AS bit) AS EquationHolds
-    FROM #pairs;
+    FROM #sum;
 
     -- rs2: summary per item and store
     SELECT x.Barcode, p.ProductNameAr AS ItemName, g.ArName AS GroupName, x.StoreID, s.ArName AS StoreName,
@@ -151,12 +155,13 @@ BEGIN
            CAST(x.BookQty - x.AfterEnd AS decimal(18,3)) AS BookAtEnd,
            CAST(x.BookQty - x.AfterEnd - x.Closing AS decimal(18,3)) AS BookMinusLedger,
            x.BookQty
-    FROM #pairs x
+    FROM #sum x
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = x.Barcode
     LEFT JOIN dbo.Tbl_Stores s ON s.ID = x.StoreID
     LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
     ORDER BY p.ProductNameAr, x.StoreID;
 
+    DROP TABLE #sum;
     DROP TABLE #pairs;
     DROP TABLE #all;
 END
@@ -185,11 +190,15 @@ BEGIN
       AND NOT EXISTS (SELECT 1 FROM #r x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID);
     IF @StoreID IS NULL AND @Branch <> -1
         DELETE FROM #r WHERE StoreID NOT IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL);
-    UPDATE #r SET
-        LedgerQty = ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate < @End), 0),
-        AfterEnd = ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate >= @End), 0),
-        Moves = (SELECT COUNT(*) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = #r.Barcode AND m.StoreID = #r.StoreID AND m.MoveDate < @End),
-        BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #r.Barcode AND ms.StoreID = #r.StoreID), 0);
+    CREATE TABLE #q (Barcode nvarchar(50) NULL, StoreID int NULL, LedgerQty decimal(18,3) NULL, AfterEnd decimal(18,3) NULL,
+                     BookQty decimal(18,3) NULL, Moves int NULL);
+    INSERT INTO #q (Barcode, StoreID, LedgerQty, AfterEnd, Moves, BookQty)
+    SELECT x.Barcode, x.StoreID,
+        ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate < @End), 0),
+        ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate >= @End), 0),
+        (SELECT COUNT(*) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate < @End),
+        ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+    FROM #r x;
     SELECT r.Barcode, p.ProductNameAr AS ItemName, r.StoreID, s.ArName AS StoreName, r.LedgerQty,
            CAST(r.BookQty - r.AfterEnd AS decimal(18,3)) AS BookAtDate,
            CAST(r.BookQty - r.AfterEnd - r.LedgerQty AS decimal(18,3)) AS Diff,
@@ -198,11 +207,12 @@ BEGIN
                 WHEN p.ProductBarcode IS NULL THEN N'رصيد لمادة محذوفة'
                 WHEN r.Moves = 0 THEN N'رصيد بلا أي حركة: رصيد افتتاحي أو تعديل مباشر لم يُسجَّل بمستند'
                 ELSE N'تعديل مباشر للرصيد خارج المستندات (أو حركة محذوفة)؛ صحّحه بجرد' END AS Hint
-    FROM #r r
+    FROM #q r
     LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode
     LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
     WHERE @OnlyDiffs = 0 OR ABS(r.BookQty - r.AfterEnd - r.LedgerQty) > 0.0005
     ORDER BY r.Barcode, r.StoreID;
+    DROP TABLE #q;
     DROP TABLE #r;
 END
 GO
@@ -225,24 +235,28 @@ BEGIN
     GROUP BY ms.BarcodeNo, ms.StoreID;
     IF @Branch <> -1
         DELETE FROM #r WHERE StoreID NOT IN (SELECT s.ID FROM dbo.Tbl_Stores s WHERE s.BranchID = @Branch OR s.BranchID IS NULL);
-    UPDATE #r SET BookQty = ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = #r.Barcode AND ms.StoreID = #r.StoreID), 0);
+    CREATE TABLE #b (Barcode nvarchar(50) NULL, StoreID int NULL, LedgerQty decimal(18,3) NULL, BookQty decimal(18,3) NULL);
+    INSERT INTO #b (Barcode, StoreID, LedgerQty, BookQty)
+    SELECT x.Barcode, x.StoreID, x.LedgerQty,
+           ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+    FROM #r x;
 
     INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
     SELECT 'BOOK_VS_LEDGER', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, r.BookQty - r.LedgerQty,
            N'الرصيد الدفتري لا يساوي مجموع الحركات: تعديل مباشر أو رصيد افتتاحي بلا مستند'
-    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    FROM #b r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
     WHERE ABS(r.BookQty - r.LedgerQty) > 0.0005;
 
     INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
     SELECT 'NEGATIVE_STOCK', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, NULL,
            N'رصيد سالب: بيع أو تحويل أكثر من المتاح'
-    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    FROM #b r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
     WHERE r.BookQty < 0;
 
     INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
     SELECT 'ORPHAN_ROWS', r.Barcode, p.ProductNameAr, r.StoreID, s.ArName, r.BookQty, r.LedgerQty, NULL,
            CASE WHEN p.ProductBarcode IS NULL THEN N'رصيد أو حركة لمادة غير موجودة' ELSE N'رصيد أو حركة في مستودع غير موجود' END
-    FROM #r r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
+    FROM #b r LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = r.Barcode LEFT JOIN dbo.Tbl_Stores s ON s.ID = r.StoreID
     WHERE p.ProductBarcode IS NULL OR s.ID IS NULL;
 
     INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
@@ -270,6 +284,7 @@ BEGIN
     ORDER BY c.Ord;
     SELECT CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info FROM #f ORDER BY CheckName, Barcode, StoreID;
     DROP TABLE #f;
+    DROP TABLE #b;
     DROP TABLE #r;
 END
 GO
