@@ -84,6 +84,12 @@ Public Class Part16_StockLedgerTests
         ' Pricing edit from the same screen.
         _da.UpdateItemPricing(a, store, 3.25, 6, 2, 1)
         Assert.Equal(3.25, CDbl(Scalar("SELECT Cost FROM dbo.Tbl_Products WHERE ProductBarcode = @p0", a)))
+        ' The cashier's main store keeps its balance in Tbl_Products.Qty, as the stocktake list reads it.
+        Dim main = CInt(Scalar("INSERT INTO dbo.Tbl_Stores (ArName, BranchID, IsMasterCasher) VALUES (N'C' + CAST(NEWID() AS nvarchar(40)), 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Count(main, b, 6, 0)
+        Assert.Equal(6.0, CDbl(Scalar("SELECT Qty FROM dbo.Tbl_Products WHERE ProductBarcode = @p0", b)))
+        Assert.Equal(0D, Book(b, main))
+        Scalar("UPDATE dbo.Tbl_Stores SET IsMasterCasher = 0 WHERE ID = @p0", main)
     End Sub
 
     <Fact>

@@ -5,7 +5,7 @@
 -- TransferState (inter-branch transfers only): 1 in transit, 2 received, 3 rejected.
 -- Tbl_StockMoves holds one signed quantity per item and store per movement (+ in, - out); the
 -- movement report adds the sales (Tbl_MasterInvoice/Tbl_DetailsInvoice) and purchases
--- (Tbl_MasterPurchase/Tbl_DetailsPurchase) to it. The book balance is Tbl_MultiStore.Quantity.
+-- (Tbl_MasterPurchase/Tbl_DetailsPurchase) to it. The book balance: dbo.FN_Stock_BookQty.
 
 IF OBJECT_ID(N'dbo.Tbl_StockSettings', N'U') IS NULL
 CREATE TABLE dbo.Tbl_StockSettings (
@@ -75,25 +75,46 @@ CREATE TYPE dbo.StockLineType AS TABLE (
 );
 GO
 
--- Applies the ledger rows of one document to the book balance (Tbl_MultiStore), adding a
--- store row where an item has none yet. Internal: called by the procedures below.
+-- The book balance of an item in a store: the cashier's main store (IsMasterCasher) keeps it in
+-- Tbl_Products.Qty, as the stocktake list (DA_Products.GetJard) reads it; every other store in
+-- Tbl_MultiStore.
+CREATE OR ALTER FUNCTION dbo.FN_Stock_BookQty(@Barcode nvarchar(50), @StoreID int)
+RETURNS decimal(18,3)
+AS
+BEGIN
+    IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE ID = @StoreID AND IsMasterCasher = 1)
+        RETURN CAST(ISNULL((SELECT SUM(Qty) FROM dbo.Tbl_Products WHERE ProductBarcode = @Barcode), 0) AS decimal(18,3));
+    RETURN CAST(ISNULL((SELECT SUM(Quantity) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = @Barcode AND StoreID = @StoreID), 0) AS decimal(18,3));
+END
+GO
+
+-- Applies the ledger rows of one document (those after @AfterMoveID) to the book balance, adding
+-- a store row where an item has none yet. Internal: called by the procedures below.
 CREATE OR ALTER PROCEDURE dbo.SP_Stock_ApplyDocMoves
-    @DocID int
+    @DocID int,
+    @AfterMoveID int = 0
 AS
 BEGIN
     SET NOCOUNT ON;
-    INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, Lastcost, Cost)
+    UPDATE dbo.Tbl_Products
+    SET Qty = ISNULL(Qty, 0) + (SELECT SUM(m.Qty) FROM dbo.Tbl_StockMoves m JOIN dbo.Tbl_Stores s ON s.ID = m.StoreID
+                                WHERE m.DocID = @DocID AND m.ID > @AfterMoveID AND s.IsMasterCasher = 1 AND m.Barcode = Tbl_Products.ProductBarcode)
+    WHERE EXISTS (SELECT 1 FROM dbo.Tbl_StockMoves m JOIN dbo.Tbl_Stores s ON s.ID = m.StoreID
+                  WHERE m.DocID = @DocID AND m.ID > @AfterMoveID AND s.IsMasterCasher = 1 AND m.Barcode = Tbl_Products.ProductBarcode);
+
+    INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)
     SELECT m.Barcode, m.StoreID, 0, 0, 0, MAX(ISNULL(m.UnitCost, 0))
-    FROM dbo.Tbl_StockMoves m
-    WHERE m.DocID = @DocID
-      AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = m.Barcode AND s.StoreID = m.StoreID)
+    FROM dbo.Tbl_StockMoves m JOIN dbo.Tbl_Stores s ON s.ID = m.StoreID
+    WHERE m.DocID = @DocID AND m.ID > @AfterMoveID AND ISNULL(s.IsMasterCasher, 0) = 0
+      AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore x WHERE x.BarcodeNo = m.Barcode AND x.StoreID = m.StoreID)
     GROUP BY m.Barcode, m.StoreID;
 
     UPDATE dbo.Tbl_MultiStore
     SET Quantity = ISNULL(Quantity, 0) + (SELECT SUM(m.Qty) FROM dbo.Tbl_StockMoves m
-                                          WHERE m.DocID = @DocID AND m.Barcode = Tbl_MultiStore.BarcodeNo AND m.StoreID = Tbl_MultiStore.StoreID)
+                                          WHERE m.DocID = @DocID AND m.ID > @AfterMoveID AND m.Barcode = Tbl_MultiStore.BarcodeNo AND m.StoreID = Tbl_MultiStore.StoreID)
     WHERE EXISTS (SELECT 1 FROM dbo.Tbl_StockMoves m
-                  WHERE m.DocID = @DocID AND m.Barcode = Tbl_MultiStore.BarcodeNo AND m.StoreID = Tbl_MultiStore.StoreID);
+                  WHERE m.DocID = @DocID AND m.ID > @AfterMoveID AND m.Barcode = Tbl_MultiStore.BarcodeNo AND m.StoreID = Tbl_MultiStore.StoreID)
+      AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_Stores s WHERE s.ID = Tbl_MultiStore.StoreID AND s.IsMasterCasher = 1);
 END
 GO
 
@@ -145,9 +166,9 @@ BEGIN
     SELECT p.ProductBarcode AS Barcode, p.ProductNameAr AS ItemName,
            ISNULL((SELECT TOP 1 u.ArName FROM dbo.Tbl_Units u WHERE u.ID = p.Units), N'') AS UnitName,
            CAST(CASE WHEN p.ProductType = 1 THEN 1 ELSE 0 END AS bit) AS IsService,
-           CAST(ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = p.ProductBarcode AND s.StoreID = @StoreID), 0) AS decimal(18,3)) AS Available,
+           CAST(dbo.FN_Stock_BookQty(p.ProductBarcode, @StoreID) AS decimal(18,3)) AS Available,
            CAST(ISNULL((SELECT MAX(s.Cost) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = p.ProductBarcode AND s.StoreID = @StoreID AND s.Cost > 0), p.Cost) AS decimal(18,4)) AS UnitCost,
-           CAST(ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = p.ProductBarcode AND s.StoreID = @ToStoreID), 0) AS decimal(18,3)) AS ToAvailable
+           CAST(dbo.FN_Stock_BookQty(p.ProductBarcode, @ToStoreID) AS decimal(18,3)) AS ToAvailable
     FROM dbo.Tbl_Products p
     WHERE p.ProductBarcode = @Barcode;
     SELECT CAST(N'' AS nvarchar(50)) AS Barcode, CAST(N'' AS nvarchar(200)) AS ItemName,
@@ -163,7 +184,7 @@ AS
 BEGIN
     SET NOCOUNT ON;
     SELECT TOP 200 p.ProductBarcode AS Barcode, p.ProductNameAr AS ItemName, p.Cost, p.SellPrice, p.LimitsDemand,
-           ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = p.ProductBarcode AND s.StoreID = @StoreID), 0) AS Qty
+           dbo.FN_Stock_BookQty(p.ProductBarcode, @StoreID) AS Qty
     FROM dbo.Tbl_Products p
     WHERE @Search IS NULL OR p.ProductBarcode = @Search OR p.ProductNameAr LIKE N'%' + @Search + N'%'
     ORDER BY p.ProductNameAr;
@@ -279,7 +300,7 @@ BEGIN
             -- load the count replaces the current balance.
             INSERT INTO dbo.Tbl_StockMoves (MoveDate, Kind, DocID, Barcode, StoreID, Qty, UnitCost, UserID, BranchID, Note)
             SELECT GETDATE(), 'COUNT_ADJUST', @DocID, l.Barcode, @Src,
-                   l.Qty - ISNULL(l.BookQty, ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = l.Barcode AND s.StoreID = @Src), 0)),
+                   l.Qty - ISNULL(l.BookQty, dbo.FN_Stock_BookQty(l.Barcode, @Src)),
                    l.UnitCost, @UserID, (SELECT BranchID FROM dbo.Tbl_Stores WHERE ID = @Src), N'جرد'
             FROM dbo.Tbl_StockDocLines l
             WHERE l.DocID = @DocID;
@@ -311,7 +332,7 @@ BEGIN
         IF ISNULL((SELECT [Value] FROM dbo.Tbl_StockSettings WHERE [Key] = 'AllowNegativeTransfer'), '0') <> '1'
            AND EXISTS (SELECT 1 FROM dbo.Tbl_StockMoves m
                        WHERE m.DocID = @DocID AND m.Qty > 0
-                         AND m.Qty > ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = m.Barcode AND s.StoreID = m.StoreID), 0))
+                         AND m.Qty > dbo.FN_Stock_BookQty(m.Barcode, m.StoreID))
             THROW 50025, N'لا يكفي الرصيد لعكس المستند: بيع أو حُوِّل جزء من الكمية بعده.', 1;
         BEGIN TRANSACTION;
         INSERT INTO dbo.Tbl_StockDocs (DocType, Status, StoreID, ToStoreID, BranchID, ToBranchID, Note, ReversesDocID, CreatedBy, CreatedAt, ApprovedBy, ApprovedAt, PostedBy, PostedAt)
@@ -371,7 +392,7 @@ BEGIN
         THROW 50035, N'المواد من نوع خدمة لا تُحوَّل.', 1;
     IF ISNULL((SELECT [Value] FROM dbo.Tbl_StockSettings WHERE [Key] = 'AllowNegativeTransfer'), '0') <> '1'
        AND EXISTS (SELECT 1 FROM @Lines l
-                   WHERE l.Qty > ISNULL((SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = l.Barcode AND s.StoreID = @StoreID), 0))
+                   WHERE l.Qty > dbo.FN_Stock_BookQty(l.Barcode, @StoreID))
         THROW 50036, N'الكمية أكبر من المتاح في المستودع المصدر، والرصيد السالب غير مسموح.', 1;
 
     SELECT @FromBranch = BranchID FROM dbo.Tbl_Stores WHERE ID = @StoreID;
@@ -386,7 +407,7 @@ BEGIN
     SET @DocID = CAST(SCOPE_IDENTITY() AS int);
     INSERT INTO dbo.Tbl_StockDocLines (DocID, Barcode, Qty, BookQty, UnitCost)
     SELECT @DocID, l.Barcode, l.Qty,
-           (SELECT SUM(s.Quantity) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = l.Barcode AND s.StoreID = @StoreID),
+           dbo.FN_Stock_BookQty(l.Barcode, @StoreID),
            ISNULL(l.UnitCost, ISNULL((SELECT MAX(s.Cost) FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = l.Barcode AND s.StoreID = @StoreID),
                                      (SELECT p.Cost FROM dbo.Tbl_Products p WHERE p.ProductBarcode = l.Barcode)))
     FROM @Lines l;
@@ -468,6 +489,7 @@ BEGIN
     IF @State <> 1 THROW 50041, N'بُتّ في هذا التحويل من قبل.', 1;
     IF @Branch <> -1 AND ISNULL(@ToBranch, 0) <> @Branch THROW 50042, N'يستلم التحويلَ الفرعُ المرسَل إليه فقط.', 1;
     IF @Accept = 0 AND (@Note IS NULL OR LTRIM(RTRIM(@Note)) = N'') THROW 50043, N'اكتب سبب الرفض.', 1;
+    DECLARE @LastMove int = ISNULL((SELECT MAX(ID) FROM dbo.Tbl_StockMoves), 0);
     BEGIN TRANSACTION;
     INSERT INTO dbo.Tbl_StockMoves (MoveDate, Kind, DocID, Barcode, StoreID, Qty, UnitCost, UserID, BranchID, OtherStoreID, Note)
     SELECT GETDATE(), 'TRANSFER_IN', @DocID, l.Barcode,
@@ -477,16 +499,7 @@ BEGIN
            CASE WHEN @Accept = 1 THEN N'استلام تحويل بين الفروع' ELSE N'رفض: ' + @Note END
     FROM dbo.Tbl_StockDocLines l WHERE l.DocID = @DocID;
     -- Only the new rows are applied: the send was applied when it was posted.
-    INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, Lastcost, Cost)
-    SELECT l.Barcode, CASE WHEN @Accept = 1 THEN @Dst ELSE @Src END, 0, 0, 0, MAX(ISNULL(l.UnitCost, 0))
-    FROM dbo.Tbl_StockDocLines l
-    WHERE l.DocID = @DocID
-      AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = l.Barcode AND s.StoreID = CASE WHEN @Accept = 1 THEN @Dst ELSE @Src END)
-    GROUP BY l.Barcode;
-    UPDATE dbo.Tbl_MultiStore
-    SET Quantity = ISNULL(Quantity, 0) + (SELECT SUM(l.Qty) FROM dbo.Tbl_StockDocLines l WHERE l.DocID = @DocID AND l.Barcode = Tbl_MultiStore.BarcodeNo)
-    WHERE StoreID = CASE WHEN @Accept = 1 THEN @Dst ELSE @Src END
-      AND EXISTS (SELECT 1 FROM dbo.Tbl_StockDocLines l WHERE l.DocID = @DocID AND l.Barcode = Tbl_MultiStore.BarcodeNo);
+    EXEC dbo.SP_Stock_ApplyDocMoves @DocID, @LastMove;
     UPDATE dbo.Tbl_StockDocs
     SET TransferState = CASE WHEN @Accept = 1 THEN 2 ELSE 3 END, ClosedBy = @UserID, ClosedAt = GETDATE(), CloseNote = @Note
     WHERE DocID = @DocID;

@@ -113,7 +113,8 @@ BEGIN
     SELECT DISTINCT Barcode, StoreID FROM #all;
     INSERT INTO #pairs (Barcode, StoreID)
     SELECT ms.BarcodeNo, ms.StoreID
-    FROM dbo.Tbl_MultiStore ms
+    FROM (SELECT b.BarcodeNo, b.StoreID, b.Quantity FROM dbo.Tbl_MultiStore b JOIN dbo.Tbl_Stores bs ON bs.ID = b.StoreID WHERE ISNULL(bs.IsMasterCasher, 0) = 0
+          UNION ALL SELECT bp.ProductBarcode, bs.ID, bp.Qty FROM dbo.Tbl_Products bp CROSS JOIN dbo.Tbl_Stores bs WHERE bs.IsMasterCasher = 1 AND ISNULL(bp.Qty, 0) <> 0) ms
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = ms.BarcodeNo
     WHERE ISNULL(ms.Quantity, 0) <> 0
       AND (@StoreID IS NULL OR ms.StoreID = @StoreID)
@@ -130,7 +131,7 @@ BEGIN
         ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty > 0), 0),
         ISNULL((SELECT -SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @Start AND a.MoveDate < @End AND a.Qty < 0), 0),
         ISNULL((SELECT SUM(a.Qty) FROM #all a WHERE a.Barcode = x.Barcode AND a.StoreID = x.StoreID AND a.MoveDate >= @End), 0),
-        ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+        dbo.FN_Stock_BookQty(x.Barcode, x.StoreID)
     FROM #pairs x;
     UPDATE #sum SET Closing = Opening + PeriodIn - PeriodOut;
 
@@ -185,7 +186,8 @@ BEGIN
     SELECT DISTINCT m.Barcode, m.StoreID FROM dbo.FN_Stock_Movements() m
     WHERE (@StoreID IS NULL OR m.StoreID = @StoreID) AND (@Barcode IS NULL OR m.Barcode = @Barcode);
     INSERT INTO #r (Barcode, StoreID)
-    SELECT ms.BarcodeNo, ms.StoreID FROM dbo.Tbl_MultiStore ms
+    SELECT ms.BarcodeNo, ms.StoreID FROM (SELECT b.BarcodeNo, b.StoreID, b.Quantity FROM dbo.Tbl_MultiStore b JOIN dbo.Tbl_Stores bs ON bs.ID = b.StoreID WHERE ISNULL(bs.IsMasterCasher, 0) = 0
+          UNION ALL SELECT bp.ProductBarcode, bs.ID, bp.Qty FROM dbo.Tbl_Products bp CROSS JOIN dbo.Tbl_Stores bs WHERE bs.IsMasterCasher = 1 AND ISNULL(bp.Qty, 0) <> 0) ms
     WHERE (@StoreID IS NULL OR ms.StoreID = @StoreID) AND (@Barcode IS NULL OR ms.BarcodeNo = @Barcode)
       AND NOT EXISTS (SELECT 1 FROM #r x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID);
     IF @StoreID IS NULL AND @Branch <> -1
@@ -197,7 +199,7 @@ BEGIN
         ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate < @End), 0),
         ISNULL((SELECT SUM(m.Qty) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate >= @End), 0),
         (SELECT COUNT(*) FROM dbo.FN_Stock_Movements() m WHERE m.Barcode = x.Barcode AND m.StoreID = x.StoreID AND m.MoveDate < @End),
-        ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+        dbo.FN_Stock_BookQty(x.Barcode, x.StoreID)
     FROM #r x;
     SELECT r.Barcode, p.ProductNameAr AS ItemName, r.StoreID, s.ArName AS StoreName, r.LedgerQty,
            CAST(r.BookQty - r.AfterEnd AS decimal(18,3)) AS BookAtDate,
@@ -230,7 +232,8 @@ BEGIN
     INSERT INTO #r (Barcode, StoreID, LedgerQty)
     SELECT m.Barcode, m.StoreID, SUM(m.Qty) FROM dbo.FN_Stock_Movements() m GROUP BY m.Barcode, m.StoreID;
     INSERT INTO #r (Barcode, StoreID, LedgerQty)
-    SELECT ms.BarcodeNo, ms.StoreID, 0 FROM dbo.Tbl_MultiStore ms
+    SELECT ms.BarcodeNo, ms.StoreID, 0 FROM (SELECT b.BarcodeNo, b.StoreID, b.Quantity FROM dbo.Tbl_MultiStore b JOIN dbo.Tbl_Stores bs ON bs.ID = b.StoreID WHERE ISNULL(bs.IsMasterCasher, 0) = 0
+          UNION ALL SELECT bp.ProductBarcode, bs.ID, bp.Qty FROM dbo.Tbl_Products bp CROSS JOIN dbo.Tbl_Stores bs WHERE bs.IsMasterCasher = 1 AND ISNULL(bp.Qty, 0) <> 0) ms
     WHERE NOT EXISTS (SELECT 1 FROM #r x WHERE x.Barcode = ms.BarcodeNo AND x.StoreID = ms.StoreID)
     GROUP BY ms.BarcodeNo, ms.StoreID;
     IF @Branch <> -1
@@ -238,7 +241,7 @@ BEGIN
     CREATE TABLE #b (Barcode nvarchar(50) NULL, StoreID int NULL, LedgerQty decimal(18,3) NULL, BookQty decimal(18,3) NULL);
     INSERT INTO #b (Barcode, StoreID, LedgerQty, BookQty)
     SELECT x.Barcode, x.StoreID, x.LedgerQty,
-           ISNULL((SELECT SUM(ms.Quantity) FROM dbo.Tbl_MultiStore ms WHERE ms.BarcodeNo = x.Barcode AND ms.StoreID = x.StoreID), 0)
+           dbo.FN_Stock_BookQty(x.Barcode, x.StoreID)
     FROM #r x;
 
     INSERT INTO #f (CheckName, Barcode, ItemName, StoreID, StoreName, BookQty, LedgerQty, Diff, Info)
