@@ -1,0 +1,373 @@
+-- Part 3: the sale invoice and its lines (Frm_SalesPOS.SaveInvoice, the invoice search, printing, delete, clean).
+
+-- Next number of a document type's counter in a branch: after the last number the counter gave,
+-- never below the type's StartNo. NULL when the type is not numbered.
+CREATE OR ALTER FUNCTION dbo.FN_Doc_NextFor(@DocType nvarchar(30), @BranchID int)
+RETURNS int
+AS
+BEGIN
+    DECLARE @start int, @last int;
+    SELECT @start = StartNo FROM dbo.Tbl_DocNumbering WHERE DocType = @DocType AND Enabled = 1;
+    IF @start IS NULL RETURN NULL;
+    SELECT @last = MAX(DocNo) FROM dbo.Tbl_DocNumbers WHERE DocType = @DocType AND CounterBranch = ISNULL(@BranchID, 0);
+    IF @last IS NULL OR @last < @start RETURN @start;
+    RETURN @last + 1;
+END
+GO
+CREATE OR ALTER PROCEDURE dbo.SP_MasterInvoice
+    @Type nvarchar(50),
+    @InvoiceID int = NULL,
+    @InvoiceDate datetime = NULL,
+    @InvoiceTime datetime = NULL,
+    @PrintNo int = NULL,
+    @UserID int = NULL,
+    @PointNo int = NULL,
+    @CompanyID int = NULL,
+    @BranchID int = NULL,
+    @StoreID int = NULL,
+    @CustomerID int = NULL,
+    @Year int = NULL,
+    @PayTypeID int = NULL,
+    @TotalValue float = NULL,
+    @PayValue float = NULL,
+    @PointValue float = NULL,
+    @TotalTax float = NULL,
+    @TotalDiscount float = NULL,
+    @InvoiceType int = NULL,
+    @Cash float = NULL,
+    @Visa float = NULL,
+    @Credit float = NULL,
+    @CurrancyID int = NULL,
+    @Delivery_Man_No int = NULL,
+    @OrderNo int = NULL,
+    @VisaRefNo nvarchar(100) = NULL,
+    @VisaStatus nvarchar(100) = NULL,
+    @QR_Code nvarchar(max) = NULL,
+    @TypeID int = NULL,
+    @VoID int = NULL,
+    @Language int = 0,
+    @FromDate datetime = NULL,
+    @ToDate datetime = NULL,
+    @Like1 nvarchar(200) = NULL,
+    @isReturn bit = 0,
+    @Branch int = NULL,
+    @SalePoint int = -1,
+    @CustomerName int = -1,
+    @Store int = -1,
+    @CasherName int = -1,
+    @ProductBarcode nvarchar(100) = N'',
+    @ProductName nvarchar(200) = N'',
+    @PayType int = -1,
+    @FromInvoice nvarchar(20) = N'',
+    @ToInvoice nvarchar(20) = N'',
+    @GroupItem int = -1,
+    @GroupID int = -1,
+    @IsDeleviry bit = 0,
+    @Users nvarchar(max) = N'',
+    @Customers nvarchar(max) = N'',
+    @Stores nvarchar(max) = N'',
+    @Branches nvarchar(max) = N''
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @id int, @dt nvarchar(30), @no int, @prefix nvarchar(10), @f datetime, @t datetime, @store int, @isMaster bit;
+
+    IF @Type = N'GetMaxID'
+    BEGIN
+        SELECT ISNULL(MAX(InvoiceID), 0) + 1 FROM dbo.Tbl_MasterInvoice;
+        RETURN;
+    END
+    -- The kitchen/order number: a counter that starts again each day.
+    IF @Type = N'GetOrderNo'
+    BEGIN
+        SELECT ISNULL(MAX(OrderNo), 0) + 1 AS OrderNo FROM dbo.Tbl_MasterInvoice
+        WHERE InvoiceDate >= CAST(CAST(GETDATE() AS date) AS datetime);
+        RETURN;
+    END
+    IF @Type = N'SelectByInvoiceID'
+    BEGIN
+        SELECT * FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @InvoiceID;
+        RETURN;
+    END
+    IF @Type = N'Insert' OR @Type = N'Update'
+    BEGIN
+        IF @Type = N'Insert'
+        BEGIN
+            INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, InvoiceTime, PrintNo, UserID, PointNo, CompanyID, BranchID, StoreID,
+                CustomerID, [Year], PayTypeID, TotalValue, PayValue, PointValue, TotalTax, TotalDiscount, Recycle, InvoiceType,
+                Cash, Visa, Credit, CurrancyID, Delivery_Man_No, OrderNo, VisaRefNo, VisaStatus, DocKind)
+            VALUES (ISNULL(@InvoiceDate, GETDATE()), @InvoiceTime, @PrintNo, @UserID, @PointNo, @CompanyID, @BranchID, @StoreID,
+                @CustomerID, @Year, @PayTypeID, ISNULL(@TotalValue, 0), ISNULL(@PayValue, 0), ISNULL(@PointValue, 0),
+                ISNULL(@TotalTax, 0), ISNULL(@TotalDiscount, 0), 0, ISNULL(@InvoiceType, 1),
+                ISNULL(@Cash, 0), ISNULL(@Visa, 0), ISNULL(@Credit, 0), @CurrancyID, @Delivery_Man_No, @OrderNo, @VisaRefNo, @VisaStatus,
+                CASE WHEN ISNULL(@InvoiceType, 1) = 2 THEN 2 ELSE 1 END);
+            SET @id = CAST(SCOPE_IDENTITY() AS int);
+        END
+        ELSE
+        BEGIN
+            IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @InvoiceID)
+                THROW 50000, N'الفاتورة غير موجودة', 1;
+            UPDATE dbo.Tbl_MasterInvoice SET InvoiceDate = ISNULL(@InvoiceDate, InvoiceDate), InvoiceTime = @InvoiceTime,
+                PrintNo = @PrintNo, UserID = @UserID, PointNo = @PointNo, CompanyID = @CompanyID, BranchID = @BranchID,
+                StoreID = @StoreID, CustomerID = @CustomerID, [Year] = @Year, PayTypeID = @PayTypeID,
+                TotalValue = ISNULL(@TotalValue, 0), PayValue = ISNULL(@PayValue, 0), PointValue = ISNULL(@PointValue, 0),
+                TotalTax = ISNULL(@TotalTax, 0), TotalDiscount = ISNULL(@TotalDiscount, 0), InvoiceType = ISNULL(@InvoiceType, 1),
+                Cash = ISNULL(@Cash, 0), Visa = ISNULL(@Visa, 0), Credit = ISNULL(@Credit, 0), CurrancyID = @CurrancyID,
+                Delivery_Man_No = @Delivery_Man_No, OrderNo = @OrderNo, VisaStatus = @VisaStatus
+            WHERE InvoiceID = @InvoiceID;
+            SET @id = @InvoiceID;
+        END
+        -- Per-branch numbering of sales and returns: the branch's counter gives the shown number.
+        SET @dt = CASE WHEN ISNULL(@InvoiceType, 1) = 2 THEN N'Return' ELSE N'Sale' END;
+        IF EXISTS (SELECT 1 FROM dbo.Tbl_DocNumbering WHERE DocType = @dt AND PerBranch = 1 AND Enabled = 1)
+           AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_DocNumbers WHERE DocType = @dt AND SourceID = @id)
+        BEGIN
+            SET @no = dbo.FN_Doc_NextFor(@dt, ISNULL(@BranchID, 0));
+            SELECT @prefix = Prefix FROM dbo.Tbl_DocNumberPrefix WHERE DocType = @dt AND BranchID = ISNULL(@BranchID, 0);
+            IF @prefix IS NULL SELECT @prefix = DefaultPrefix FROM dbo.Tbl_DocNumbering WHERE DocType = @dt;
+            INSERT INTO dbo.Tbl_DocNumbers (DocType, SourceID, CounterBranch, DocNo, DocPrefix)
+            VALUES (@dt, @id, ISNULL(@BranchID, 0), @no, @prefix);
+            UPDATE dbo.Tbl_MasterInvoice SET DocNo = @no, DocPrefix = @prefix, DocKind = CASE WHEN @dt = N'Return' THEN 2 ELSE 1 END
+            WHERE InvoiceID = @id;
+        END
+        SELECT @id;
+        RETURN;
+    END
+    IF @Type = N'UpdateStatus'
+    BEGIN
+        UPDATE dbo.Tbl_MasterInvoice SET VisaStatus = @VisaStatus WHERE InvoiceID = @InvoiceID;
+        SELECT @@ROWCOUNT;
+        RETURN;
+    END
+    IF @Type = N'UpdateQRCode'
+    BEGIN
+        UPDATE dbo.Tbl_MasterInvoice SET QR_Code = @QR_Code WHERE InvoiceID = @InvoiceID;
+        SELECT @@ROWCOUNT;
+        RETURN;
+    END
+    IF @Type = N'UpdateMasterInvoice'
+    BEGIN
+        UPDATE dbo.Tbl_MasterInvoice SET TypeID = @TypeID, VoID = @VoID WHERE InvoiceID = @InvoiceID;
+        SELECT @@ROWCOUNT;
+        RETURN;
+    END
+    -- Deleting a saved invoice puts back the stock its lines still hold (sold less returned),
+    -- into the items' own quantity when its store is the cashier store, else into the store's row.
+    IF @Type = N'Delete'
+    BEGIN
+        SELECT @store = StoreID FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @InvoiceID;
+        IF @store IS NULL AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @InvoiceID)
+        BEGIN
+            SELECT 0;
+            RETURN;
+        END
+        SELECT @isMaster = IsMasterCasher FROM dbo.Tbl_Stores WHERE ID = @store;
+        IF ISNULL(@isMaster, 0) = 1
+            UPDATE dbo.Tbl_Products SET Qty = Qty + (SELECT SUM(d.Qty - ISNULL(d.ReurnQty, 0)) FROM dbo.Tbl_DetailsInvoice d
+                                                     WHERE d.SInvoiceID = @InvoiceID AND d.ProductBarcode = Tbl_Products.ProductBarcode)
+            WHERE ProductBarcode IN (SELECT ProductBarcode FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @InvoiceID);
+        ELSE
+            UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity + (SELECT SUM(d.Qty - ISNULL(d.ReurnQty, 0)) FROM dbo.Tbl_DetailsInvoice d
+                                                                 WHERE d.SInvoiceID = @InvoiceID AND d.ProductBarcode = Tbl_MultiStore.BarcodeNo)
+            WHERE StoreID = @store AND BarcodeNo IN (SELECT ProductBarcode FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @InvoiceID);
+        DELETE FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @InvoiceID;
+        DELETE FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @InvoiceID;
+        DELETE FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @InvoiceID;
+        SELECT 1;
+        RETURN;
+    END
+    -- The hidden clean (Frm_SalesRep): removes the sales data of a branch (all branches for -1/0).
+    IF @Type = N'Clean'
+    BEGIN
+        DELETE FROM dbo.Tbl_InvoicePayments WHERE InvoiceID IN
+            (SELECT InvoiceID FROM dbo.Tbl_MasterInvoice WHERE ISNULL(@BranchID, -1) <= 0 OR BranchID = @BranchID);
+        DELETE FROM dbo.Tbl_ReturnDocumentLines WHERE ReturnID IN (SELECT ReturnID FROM dbo.Tbl_ReturnDocuments WHERE OriginalInvoiceID IN
+            (SELECT InvoiceID FROM dbo.Tbl_MasterInvoice WHERE ISNULL(@BranchID, -1) <= 0 OR BranchID = @BranchID));
+        DELETE FROM dbo.Tbl_ReturnDocuments WHERE OriginalInvoiceID IN
+            (SELECT InvoiceID FROM dbo.Tbl_MasterInvoice WHERE ISNULL(@BranchID, -1) <= 0 OR BranchID = @BranchID);
+        DELETE FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID IN
+            (SELECT InvoiceID FROM dbo.Tbl_MasterInvoice WHERE ISNULL(@BranchID, -1) <= 0 OR BranchID = @BranchID);
+        DELETE FROM dbo.Tbl_DocNumbers WHERE DocType IN (N'Sale', N'Return')
+            AND (ISNULL(@BranchID, -1) <= 0 OR CounterBranch = @BranchID);
+        DELETE FROM dbo.Tbl_MasterInvoice WHERE ISNULL(@BranchID, -1) <= 0 OR BranchID = @BranchID;
+        SELECT 1;
+        RETURN;
+    END
+    -- The receipt: the header (with its user, customer and pay-type names) and the lines
+    -- (with the printer of each line's group).
+    IF @Type = N'PrintInvoice'
+    BEGIN
+        SELECT m.*, u.UserName, c.CustName,
+            CASE m.PayTypeID WHEN 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                             WHEN 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                             WHEN 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                             WHEN 4 THEN CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END
+                             ELSE N'' END AS PayName
+        FROM dbo.Tbl_MasterInvoice m
+        LEFT JOIN dbo.Tbl_Gen_Users u ON u.ID = m.UserID
+        LEFT JOIN dbo.Tbl_Customers c ON c.ID = m.CustomerID
+        WHERE m.InvoiceID = @InvoiceID;
+        SELECT d.*, g.PrinterName
+        FROM dbo.Tbl_DetailsInvoice d
+        LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = d.GroupID
+        WHERE d.SInvoiceID = @InvoiceID
+        ORDER BY d.IndexRow;
+        RETURN;
+    END
+    -- The invoice search (F2): by date, by number or customer text, by customer, returns only.
+    IF @Type = N'GetInvoiceByInvoiceSearch'
+    BEGIN
+        SET @f = CAST(CAST(ISNULL(@FromDate, GETDATE()) AS date) AS datetime);
+        SET @t = DATEADD(DAY, 1, CAST(CAST(ISNULL(@ToDate, GETDATE()) AS date) AS datetime));
+        SET @Like1 = LTRIM(RTRIM(ISNULL(@Like1, N'')));
+        SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, u.UserName, m.PointNo, m.CompanyID,
+            m.BranchID, m.StoreID, m.CustomerID, c.CustName AS CustomerName, c.Phone1 AS CNo, m.[Year], m.PayTypeID,
+            CASE m.PayTypeID WHEN 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                             WHEN 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                             WHEN 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                             WHEN 4 THEN CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END
+                             ELSE N'' END AS PayName,
+            m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle, m.InvoiceType,
+            m.CurrancyID, k.ArEnCurrencyName AS CoinType, m.VisaRefNo, m.VisaStatus, m.TypeID, m.VoID
+        FROM dbo.Tbl_MasterInvoice m
+        LEFT JOIN dbo.Tbl_Gen_Users u ON u.ID = m.UserID
+        LEFT JOIN dbo.Tbl_Customers c ON c.ID = m.CustomerID
+        LEFT JOIN dbo.Tbl_Coins k ON k.ID = m.CurrancyID
+        WHERE m.Recycle = 0 AND m.InvoiceDate >= @f AND m.InvoiceDate < @t
+            AND (@Like1 = N'' OR CAST(m.InvoiceID AS nvarchar(20)) = @Like1 OR c.CustName LIKE N'%' + @Like1 + N'%'
+                 OR c.Phone1 LIKE N'%' + @Like1 + N'%')
+            AND (ISNULL(@isReturn, 0) = 0 OR m.InvoiceType = 2
+                 OR EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = m.InvoiceID AND d.IsReturnCheck = 1))
+            AND (ISNULL(@CustomerID, -1) <= 0 OR m.CustomerID = @CustomerID)
+            AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
+        ORDER BY m.InvoiceID DESC;
+        RETURN;
+    END
+    THROW 50000, N'SP_MasterInvoice: unknown @Type', 1;
+END
+GO
+CREATE OR ALTER PROCEDURE dbo.SP_DetailsInvoice
+    @Type nvarchar(50),
+    @SInvoiceID int = NULL,
+    @SPrintNo int = NULL,
+    @SBranchID int = NULL,
+    @ProductBarcode nvarchar(100) = N'',
+    @Price float = 0,
+    @Qty float = 0,
+    @ProductCost float = 0,
+    @DiscountPer float = 0,
+    @TaxPer float = 0,
+    @TaxValue float = 0,
+    @serial float = NULL,
+    @PtoductsDesc nvarchar(400) = N'',
+    @ServicePer float = 0,
+    @GroupID int = -1,
+    @SellPrice float = 0,
+    @IndexRow int = NULL,
+    @OfferQty float = 0,
+    @OfferPrice float = 0,
+    @Total float = 0,
+    @Cost float = 0,
+    @ReurnQty float = 0,
+    @IsReturnCheck bit = 0,
+    @DisVal float = 0
+AS
+BEGIN
+    SET NOCOUNT ON;
+    IF @Type = N'Insert'
+    BEGIN
+        INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, SPrintNo, SBranchID, ProductBarcode, Price, Qty, ProductCost, DiscountPer,
+            DisVal, TaxPer, TaxValue, serial, PtoductsDesc, ServicePer, GroupID, SellPrice, IndexRow, OfferQty, OfferPrice,
+            Total, Cost, ReurnQty, IsReturnCheck, Recycle)
+        VALUES (@SInvoiceID, @SPrintNo, @SBranchID, @ProductBarcode, ISNULL(@Price, 0), ISNULL(@Qty, 0), ISNULL(@ProductCost, 0),
+            ISNULL(@DiscountPer, 0), ISNULL(@DisVal, 0), ISNULL(@TaxPer, 0), ISNULL(@TaxValue, 0), @serial, @PtoductsDesc,
+            ISNULL(@ServicePer, 0), @GroupID, ISNULL(@SellPrice, 0), @IndexRow, ISNULL(@OfferQty, 0), ISNULL(@OfferPrice, 0),
+            ISNULL(@Total, 0), ISNULL(@Cost, 0), ISNULL(@ReurnQty, 0), ISNULL(@IsReturnCheck, 0), 0);
+        SELECT 1;
+        RETURN;
+    END
+    -- A re-save of a loaded invoice (edit or return): the line with this IndexRow, else a new line.
+    IF @Type = N'Update'
+    BEGIN
+        UPDATE dbo.Tbl_DetailsInvoice SET SPrintNo = @SPrintNo, SBranchID = @SBranchID, ProductBarcode = @ProductBarcode,
+            Price = ISNULL(@Price, 0), Qty = ISNULL(@Qty, 0), ProductCost = ISNULL(@ProductCost, 0), DiscountPer = ISNULL(@DiscountPer, 0),
+            DisVal = ISNULL(@DisVal, 0), TaxPer = ISNULL(@TaxPer, 0), TaxValue = ISNULL(@TaxValue, 0), serial = @serial,
+            PtoductsDesc = @PtoductsDesc, ServicePer = ISNULL(@ServicePer, 0), GroupID = @GroupID, SellPrice = ISNULL(@SellPrice, 0),
+            OfferQty = ISNULL(@OfferQty, 0), OfferPrice = ISNULL(@OfferPrice, 0), Total = ISNULL(@Total, 0), Cost = ISNULL(@Cost, 0),
+            ReurnQty = ISNULL(@ReurnQty, 0), IsReturnCheck = ISNULL(@IsReturnCheck, 0)
+        WHERE SInvoiceID = @SInvoiceID AND IndexRow = @IndexRow;
+        IF @@ROWCOUNT = 0
+            INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, SPrintNo, SBranchID, ProductBarcode, Price, Qty, ProductCost, DiscountPer,
+                DisVal, TaxPer, TaxValue, serial, PtoductsDesc, ServicePer, GroupID, SellPrice, IndexRow, OfferQty, OfferPrice,
+                Total, Cost, ReurnQty, IsReturnCheck, Recycle)
+            VALUES (@SInvoiceID, @SPrintNo, @SBranchID, @ProductBarcode, ISNULL(@Price, 0), ISNULL(@Qty, 0), ISNULL(@ProductCost, 0),
+                ISNULL(@DiscountPer, 0), ISNULL(@DisVal, 0), ISNULL(@TaxPer, 0), ISNULL(@TaxValue, 0), @serial, @PtoductsDesc,
+                ISNULL(@ServicePer, 0), @GroupID, ISNULL(@SellPrice, 0), @IndexRow, ISNULL(@OfferQty, 0), ISNULL(@OfferPrice, 0),
+                ISNULL(@Total, 0), ISNULL(@Cost, 0), ISNULL(@ReurnQty, 0), ISNULL(@IsReturnCheck, 0), 0);
+        SELECT 1;
+        RETURN;
+    END
+    IF @Type = N'Delete'
+    BEGIN
+        DELETE FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SInvoiceID AND IndexRow = @IndexRow;
+        SELECT @@ROWCOUNT;
+        RETURN;
+    END
+    -- The lines of an invoice, as the sales grid, the invoice details and the reports bind them.
+    IF @Type = N'SelectBySInvoiceID'
+    BEGIN
+        SELECT d.ID, d.SInvoiceID, d.SPrintNo, d.SBranchID, d.ProductBarcode, d.Price, d.Qty, d.ProductCost, d.DiscountPer,
+            d.DisVal, d.TaxPer, d.TaxPer AS Tax, d.TaxValue, d.serial, d.PtoductsDesc,
+            ISNULL(NULLIF(d.PtoductsDesc, N''), p.ProductNameAr) AS ItemName, d.ServicePer, d.GroupID, d.SellPrice,
+            d.IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck, d.Recycle,
+            p.Items AS Item, p.TaxMode,
+            d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty AS Profit,
+            CASE WHEN d.Cost * d.Qty = 0 THEN 0 ELSE (d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty) * 100.0 / (d.Cost * d.Qty) END AS ProfitPer
+        FROM dbo.Tbl_DetailsInvoice d
+        LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
+        WHERE d.SInvoiceID = @SInvoiceID
+            AND (ISNULL(@GroupID, -1) <= 0 OR d.GroupID = @GroupID)
+            AND (ISNULL(@ProductBarcode, N'') = N'' OR d.ProductBarcode = @ProductBarcode)
+            AND (ISNULL(@PtoductsDesc, N'') = N'' OR d.PtoductsDesc LIKE N'%' + @PtoductsDesc + N'%')
+        ORDER BY d.IndexRow;
+        RETURN;
+    END
+    -- Appointment lines (Frm_Appointment) are kept in part 4's Tbl_AppointmentDetails.
+    IF @Type = N'InsertAppointment'
+    BEGIN
+        INSERT INTO dbo.Tbl_AppointmentDetails (SInvoiceID, SPrintNo, SBranchID, ProductBarcode, Price, Qty, ProductCost, DiscountPer,
+            TaxPer, TaxValue, serial, PtoductsDesc, ServicePer, GroupID, SellPrice, IndexRow, OfferQty, OfferPrice, Total, Recycle,
+            Cost, ReurnQty, IsReturnCheck, DisVal)
+        VALUES (@SInvoiceID, @SPrintNo, @SBranchID, @ProductBarcode, @Price, @Qty, @ProductCost, @DiscountPer, @TaxPer, @TaxValue,
+            @serial, @PtoductsDesc, @ServicePer, @GroupID, @SellPrice, @IndexRow, @OfferQty, @OfferPrice, @Total, 0,
+            @Cost, @ReurnQty, ISNULL(@IsReturnCheck, 0), @DisVal);
+        SELECT 1;
+        RETURN;
+    END
+    IF @Type = N'UpdateAppointment'
+    BEGIN
+        UPDATE dbo.Tbl_AppointmentDetails SET SPrintNo = @SPrintNo, SBranchID = @SBranchID, ProductBarcode = @ProductBarcode,
+            Price = @Price, Qty = @Qty, ProductCost = @ProductCost, DiscountPer = @DiscountPer, TaxPer = @TaxPer, TaxValue = @TaxValue,
+            serial = @serial, PtoductsDesc = @PtoductsDesc, ServicePer = @ServicePer, GroupID = @GroupID, SellPrice = @SellPrice,
+            OfferQty = @OfferQty, OfferPrice = @OfferPrice, Total = @Total, Cost = @Cost, ReurnQty = @ReurnQty,
+            IsReturnCheck = ISNULL(@IsReturnCheck, 0), DisVal = @DisVal
+        WHERE SInvoiceID = @SInvoiceID AND IndexRow = @IndexRow;
+        IF @@ROWCOUNT = 0
+            INSERT INTO dbo.Tbl_AppointmentDetails (SInvoiceID, SPrintNo, SBranchID, ProductBarcode, Price, Qty, ProductCost, DiscountPer,
+                TaxPer, TaxValue, serial, PtoductsDesc, ServicePer, GroupID, SellPrice, IndexRow, OfferQty, OfferPrice, Total, Recycle,
+                Cost, ReurnQty, IsReturnCheck, DisVal)
+            VALUES (@SInvoiceID, @SPrintNo, @SBranchID, @ProductBarcode, @Price, @Qty, @ProductCost, @DiscountPer, @TaxPer, @TaxValue,
+                @serial, @PtoductsDesc, @ServicePer, @GroupID, @SellPrice, @IndexRow, @OfferQty, @OfferPrice, @Total, 0,
+                @Cost, @ReurnQty, ISNULL(@IsReturnCheck, 0), @DisVal);
+        SELECT 1;
+        RETURN;
+    END
+    IF @Type = N'DeleteAppointment'
+    BEGIN
+        DELETE FROM dbo.Tbl_AppointmentDetails WHERE SInvoiceID = @SInvoiceID;
+        SELECT 1;
+        RETURN;
+    END
+    THROW 50000, N'SP_DetailsInvoice: unknown @Type', 1;
+END
+GO
