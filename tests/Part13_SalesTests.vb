@@ -81,6 +81,10 @@ Public Class Part13_SalesTests
             .FromDate = Date.Today, .ToDate = Date.Today, .Like1 = CStr(id), .isReturn = False, .CustomerID = -1, .BranchID = -1})
         Assert.Equal(1, found.Rows.Count)
         Assert.Equal(5, DA_PaymentMethods.List(True).Rows.Count)
+        Dim z = New DA_MasterInvoice().ToltaSales(New BR_MasterInvoice With {.FromDate = Date.Today, .ToDate = Date.Today.AddDays(1),
+            .IsDeleviry = False, .Delivery_Man_No = -1, .InvoiceType = -1, .UserID = -1, .PointNo = -1, .BranchID = -1})
+        Assert.True(CDbl(z.Tables(0).Compute("SUM(Total)", "")) >= 11.5)
+        Assert.Equal(1, z.Tables(1).Rows.Count)
     End Sub
 
     <Fact>

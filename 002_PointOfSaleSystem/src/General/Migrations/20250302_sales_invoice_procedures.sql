@@ -243,6 +243,33 @@ BEGIN
         ORDER BY m.InvoiceID DESC;
         RETURN;
     END
+    -- The shift's total-sales report (the cash close prints it): count and total per pay type,
+    -- returns as their own line; then the company's names and logo.
+    IF @Type = N'TotalSales'
+    BEGIN
+        SELECT CASE WHEN m.InvoiceType = 2 THEN CASE WHEN @Language = 0 THEN N'مرتجع' ELSE N'Returns' END
+                    WHEN m.PayTypeID = 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                    WHEN m.PayTypeID = 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                    WHEN m.PayTypeID = 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                    ELSE CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END END AS PayType,
+            COUNT(*) AS CountID, SUM(m.TotalValue) AS Total
+        FROM dbo.Tbl_MasterInvoice m
+        WHERE m.Recycle = 0 AND m.InvoiceDate >= CAST(CAST(@FromDate AS date) AS datetime)
+            AND ISNULL(m.InvoiceTime, m.InvoiceDate) >= @FromDate AND ISNULL(m.InvoiceTime, m.InvoiceDate) <= @ToDate
+            AND (ISNULL(@InvoiceType, -1) < 0 OR m.InvoiceType = @InvoiceType)
+            AND (ISNULL(@UserID, -1) <= 0 OR m.UserID = @UserID)
+            AND (ISNULL(@IsDeleviry, 0) = 0 OR ISNULL(m.Delivery_Man_No, 0) > 0)
+            AND (ISNULL(@Delivery_Man_No, -1) <= 0 OR m.Delivery_Man_No = @Delivery_Man_No)
+        GROUP BY CASE WHEN m.InvoiceType = 2 THEN 0 ELSE ISNULL(m.PayTypeID, 4) END,
+            CASE WHEN m.InvoiceType = 2 THEN CASE WHEN @Language = 0 THEN N'مرتجع' ELSE N'Returns' END
+                    WHEN m.PayTypeID = 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                    WHEN m.PayTypeID = 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                    WHEN m.PayTypeID = 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                    ELSE CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END END
+        ORDER BY CASE WHEN m.InvoiceType = 2 THEN 0 ELSE ISNULL(m.PayTypeID, 4) END;
+        SELECT TOP (1) ArName, EnName, Logo FROM dbo.Tbl_CompanyInformations ORDER BY ID;
+        RETURN;
+    END
     THROW 50000, N'SP_MasterInvoice: unknown @Type', 1;
 END
 GO
