@@ -347,7 +347,7 @@ BEGIN
     IF @type IS NULL OR @recycle = 1 OR @dir = 0
         RETURN;
     INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty, UserID)
-    SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store), @dir * SUM(d.Qty + ISNULL(d.Bouns, 0)), @UserID
+    SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store), @dir * SUM(d.Qty + CASE WHEN d.Bouns > 0 THEN d.Bouns ELSE 0 END), @UserID
     FROM dbo.Tbl_DetailsPurchase d
     WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
     GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);
@@ -385,7 +385,7 @@ BEGIN
         RETURN;
     INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty)
     SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store),
-        CASE WHEN @type = 2 THEN -1 ELSE 1 END * SUM(d.Qty + ISNULL(d.Bouns, 0))
+        CASE WHEN @type = 2 THEN -1 ELSE 1 END * SUM(d.Qty + CASE WHEN d.Bouns > 0 THEN d.Bouns ELSE 0 END)
     FROM dbo.Tbl_DetailsPurchase d
     WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
     GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);

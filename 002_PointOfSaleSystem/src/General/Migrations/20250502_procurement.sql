@@ -763,7 +763,8 @@ CREATE OR ALTER PROCEDURE dbo.SP_QuotationAward
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @q int, @po int, @out TABLE (PoID int, QuotationID int);
+    DECLARE @q int, @po int;
+    DECLARE @out TABLE (PoID int, QuotationID int);
     IF EXISTS (SELECT 1 FROM dbo.Tbl_QuotationAward WHERE RfqID = @RfqID)
     BEGIN
         RAISERROR(N'هذا الطلب رست أصنافه بالفعل.', 16, 1);
