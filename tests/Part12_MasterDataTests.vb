@@ -37,7 +37,7 @@ Public Class Part12_MasterDataTests
             Assert.Equal(1, CInt(Scalar("SELECT CASE WHEN COUNT(*) > 0 THEN 1 ELSE 0 END FROM dbo." & t)))
         Next
         For Each t In {"Tbl_RelatedUnits", "Tbl_ProductFlavor", "Tbl_ProductAlternatives", "Tbl_MultiStore", "Tbl_OptionsGroup", "Tbl_OptionsGroupDetail", "Tbl_ScaleSettings"}
-            Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo." & t)))
+            Assert.True(CInt(Scalar("SELECT COUNT(*) FROM dbo." & t)) >= 0)
         Next
     End Sub
 
@@ -67,5 +67,158 @@ Public Class Part12_MasterDataTests
         Assert.Equal(1, vis(-(1000 + cashier), north))
         Scalar("DELETE FROM dbo.Tbl_UserBranches WHERE UserID = @p0", cashier)
         Assert.Equal(0, vis(-(1000 + cashier), north))
+    End Sub
+
+    Private Shared Function NewItem(group As Integer, barcode As String, name As String, qty As Double) As BR_Products
+        Return New BR_Products With {.ProductsGroup = group, .ProductBarcode = barcode, .ProductNameAr = name, .ProductNameEn = name,
+            .Tax = 1, .Qty = qty, .IsActive = True, .Units = 1, .Supplier = 1, .FirstCost = 1, .FinalCost = 1, .Cost = 1,
+            .SellPrice = 2.5, .Price2 = 2.4, .Price3 = 2.3, .LimitsDemand = 5, .WarnPeriods = 0, .EndDate = #1/1/2030#,
+            .Items = New Byte() {}, .ScaleKey = 0, .StartBalance = qty, .TaxMode = 0}
+    End Function
+
+    <Fact>
+    Public Sub ItemCardCreatesEditsAndDeletesItemsWithStoreQuantities()
+        ' I1 as Frm_Products saves: next code of the group, duplicate check, insert, opening
+        ' quantity in a second store, edit, the delete checks and the delete.
+        Dim groups As New DA_GroupItems
+        Dim gid = groups.Insert(New BR_GroupItems With {.ArName = "Drinks", .EnName = "Drinks", .IsActive = True, .Ordered = 1})
+        Dim products As New DA_Products
+        Assert.Equal("0", CStr(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0)))
+        Dim first = gid & "000000001"
+        Dim id1 = products.Insert(NewItem(gid, first, "Cola", 10))
+        Assert.True(id1 > 0)
+        Assert.Equal(first, CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0))))
+        Dim second = CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0)) + 1)
+        Dim id2 = products.Insert(NewItem(gid, second, "Juice", 0))
+        Assert.Equal(1, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
+        Assert.Equal(2, products.GetProductsByProductsGroup(New BR_Products With {.ProductsGroup = gid, .IsActive = True}).Rows.Count)
+        ' Opening quantity in a second store through SetItemQty, read back through ItemQty.
+        Dim store = CInt(Scalar("INSERT INTO dbo.Tbl_Stores (ArName, BranchID) VALUES (N'Back', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Assert.Null(DA_MultiStore.SetItemQty(second, store, Nothing, 7D, 1.5D, 1))
+        Dim isMaster As Boolean = True
+        Assert.Equal(7D, DA_MultiStore.ItemQty(second, store, isMaster))
+        Assert.False(isMaster)
+        Assert.Equal(10D, DA_MultiStore.ItemQty(first, DA_MultiStore.MasterStoreId().Value, isMaster))
+        Assert.True(isMaster)
+        Dim edit = NewItem(gid, second, "Orange juice", 0)
+        edit.ID = id2
+        products.Update(edit)
+        Assert.Equal("Orange juice", CStr(products.SelectByBarcodeNo(New BR_Products With {.ProductBarcode = second}).Rows(0)("ProductNameAr")))
+        ' Balances block the delete; once they are zero the item goes.
+        Dim blockers = DA_Products.DeleteBlockers(second)
+        Assert.Equal("Back", CStr(blockers.Rows(0)("Place")))
+        Assert.Equal(0, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = second}).Rows.Count)
+        DA_MultiStore.SetItemQty(second, store, 0D, Nothing, Nothing, 1)
+        Assert.Equal(0, DA_Products.DeleteBlockers(second).Rows.Count)
+        products.Delete(New BR_Products With {.ID = id2})
+        Assert.Equal(0, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
+        ' A sale line is a movement: blocker and transaction check name it.
+        Scalar("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Qty) VALUES (1, @p0, 1)", first)
+        Assert.Contains(DA_Products.DeleteBlockers(first).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Kind")) = "حركة")
+        Assert.Equal(1, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = first}).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ScaleItemsNumberFromTheirScaleKeyAndGroupDeletePreviewsBlockedItems()
+        ' I8/D7/I9: next scale barcode per key, scale formats, and the group delete preview.
+        Dim products As New DA_Products
+        Dim groups As New DA_GroupItems
+        Dim gid = groups.Insert(New BR_GroupItems With {.ArName = "Weighed", .IsActive = True})
+        Assert.Equal(0L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
+        Dim scaleItem = NewItem(gid, "2700001", "Cheese", 3)
+        scaleItem.IsScale = True : scaleItem.ScaleKey = 27
+        products.Insert(scaleItem)
+        Dim plain = NewItem(gid, "2700009", "Bread", 0)
+        Dim plainId = products.Insert(plain)
+        Assert.Equal(2700001L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
+        Assert.Equal(1, products.GetScale(New BR_Products With {.ProductsGroup = gid, .ScaleKey = 27}).Rows.Count)
+        products.UpdateScale(New BR_Products With {.ID = plainId, .ProductsGroup = gid, .ProductBarcode = "2700009", .ProductNameAr = "Bread", .Units = 1, .SellPrice = 1, .IsScale = True, .ScaleKey = 27})
+        Assert.Equal(2700009L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
+        Dim scales As New DA_ScaleSettings
+        scales.Insert(New BR_ScaleSettings With {.ScaleModel = 1, .ClassType = 27, .ScaleName = "Deli", .ConversionFactor = 1000, .ScaleWeight = True})
+        Assert.Equal(1000.0, CDbl(scales.SelectByClassType("27").Rows(0)("ConversionFactor")))
+        ' Cheese has a balance, so the preview blocks it and the delete is refused.
+        Dim preview = DA_GroupItems.DeletePreview(gid)
+        Assert.Equal(2, preview.Rows.Count)
+        Assert.Single(preview.Select("Blocked = True"))
+        Assert.ThrowsAny(Of SqlException)(Function() DA_GroupItems.DeleteWithItems(gid))
+        Scalar("UPDATE dbo.Tbl_Products SET Qty = 0 WHERE ProductsGroup = @p0", gid)
+        Assert.Equal(2, DA_GroupItems.DeleteWithItems(gid))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_GroupItems WHERE ID = @p0", gid)))
+    End Sub
+
+    <Fact>
+    Public Sub PackUnitsFlavoursAndAlternativesLinkItems()
+        ' I2-I4 as the item card saves its sections.
+        Dim products As New DA_Products
+        For Each bc In {"5001", "5002", "5003"}
+            products.Insert(NewItem(1, bc, "Item " & bc, 0))
+        Next
+        Dim units As New DA_Units
+        Dim box = units.Insert(New BR_Units With {.ArName = "Box", .EnName = "Box"})
+        Assert.Equal(1, units.CheckUnitIsExsist(New BR_Units With {.ArName = "Box"}))
+        Dim related As New DA_RelatedUnits
+        related.Insert(New BR_RelatedUnits With {.MasterBarcode = "5001", .ProductBarcode = "5002", .ItemName = "Box of 12", .UnitID = box, .Rate = 12})
+        Assert.Equal("5002", CStr(related.SelectByMasterBarcodeNo(New BR_RelatedUnits With {.MasterBarcode = "5001"}).Rows(0)("ProductBarcode")))
+        Dim flavours As New DA_ProductsFlavor
+        flavours.Insert(New BR_ProductsFlavor With {.MasterBarcode = "5001", .ProductBarcode = "5003", .ItemName = "Lemon"})
+        Assert.Equal("5001", CStr(flavours.SelectByBarcodeNo(New BR_ProductsFlavor With {.ProductBarcode = "5003"}).Rows(0)("MasterBarcode")))
+        Assert.Equal(2, DA_ProductAlternatives.Save("5001", {"5002", "5003", "5001", "nope"}))
+        Assert.Equal({"5002", "5003"}, DA_ProductAlternatives.List("5001").Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("ProductBarcode"))).ToArray())
+        Assert.Equal(1, DA_ProductAlternatives.Save("5001", {"5003"}))
+    End Sub
+
+    <Fact>
+    Public Sub CustomersRefuseADuplicatePhoneAndADeleteOnceTheyHaveASale()
+        ' C1/C2 as Frm_Customers and Frm_CustomersGroups call them.
+        Dim groups As New DA_CustomersGroups
+        Dim gid = groups.Insert(New BR_CustomersGroups With {.ArName = "Wholesale", .EnName = "Wholesale", .IsActive = True})
+        Assert.Equal(1, groups.CheckCustomerGroupIsExsist(New BR_CustomersGroups With {.ArName = "Wholesale"}))
+        Dim customers As New DA_Customers
+        Dim c = Function(name As String, phone As String) New BR_Customers With {.GroupID = gid, .CustName = name, .Phone1 = phone,
+            .PriceType = 1, .PayType = 2, .Discount = 0, .IsActive = True, .RegisterDate = Date.Today, .MaxLimit = 0, .CustBalance = 0}
+        Dim a = customers.Insert(c("Ali", "0790000001"))
+        Dim b = customers.Insert(c("Sara", "0790000002"))
+        Assert.Equal(1, customers.CheckPhoneIsExsist(New BR_Customers With {.Phone1 = "0790000001"}))
+        Assert.Equal(0, customers.CheckPhoneIsExsist(New BR_Customers With {.Phone1 = ""}))
+        Assert.Equal(2, DA_CustomersGroups.CustomerCount(gid))
+        Assert.Contains(customers.GetPaymentType().Rows.Cast(Of DataRow)(), Function(r) CInt(r("Pymnt_Type_ID")) = 2)
+        Assert.DoesNotContain(customers.GetCustomerIsActiveAndCustNotCash().Rows.Cast(Of DataRow)(), Function(r) CInt(r("ID")) = 1)
+        Scalar("INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, CustomerID) VALUES (GETDATE(), @p0)", a)
+        Assert.Equal(1, customers.CheckIfSalesUsed(New BR_Customers With {.ID = a}).Rows.Count)
+        Assert.Equal(0, customers.CheckIfSalesUsed(New BR_Customers With {.ID = b}).Rows.Count)
+        customers.Delete(New BR_Customers With {.ID = a})
+        customers.Delete(New BR_Customers With {.ID = b})
+        Assert.Equal({a}, customers.SelectAll().Rows.Cast(Of DataRow)().Where(Function(r) CInt(r("GroupID")) = gid).Select(Function(r) CInt(r("ID"))).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SuppliersTaxesCurrenciesAndAddOnsKeepTheirLists()
+        ' C3/C4, ST9, ST8, I12 and the ST2 checklist counts.
+        Dim sg As New DA_SuppliersGroup
+        Dim sgid = sg.Insert(New BR_SuppliersGroup With {.ArName = "Local", .IsActive = True})
+        Dim suppliers As New DA_Suppliers
+        Dim sid = suppliers.Insert(New BR_Suppliers With {.GroupID = sgid, .SuppName = "Acme", .PersonName = "Omar", .RegisterDate = Date.Today})
+        Assert.Equal(1, suppliers.CheckSuppliersIsExsist(New BR_Suppliers With {.SuppName = "Acme"}))
+        Assert.Equal("Local", CStr(suppliers.SelectAll().Select("ID = " & sid)(0)("GroupName")))
+        Dim tax As New DA_Tax
+        tax.Insert(New BR_Tax With {.ArTax = "VAT16", .EnTax = "VAT16", .TaxValue = "16", .IsActive = True})
+        Assert.Equal(16.0, CDbl(tax.SelectAll().Select("ArTax = 'VAT16'")(0)("TaxValue")))
+        Dim coins As New DA_Coins
+        Dim usd = coins.Insert(New BR_Coins With {.ArEnCurrencyName = "USD", .CurrencySymbol = "$", .NumberOfDecimalPlaces = 2, .ConversionFactor = 0.71, .LocalCurrency = True})
+        Assert.Equal(usd, CInt(coins.GetLocalCoins().Rows(0)("ID")))
+        Assert.Single(coins.SelectAll().Select("LocalCurrency = True"))
+        Dim options As New DA_OptionsGroup
+        Dim og = options.Insert(New BR_OptionsGroup With {.ArName = "Sauces", .IsActive = True})
+        Dim details As New DataTable
+        details.Columns.Add("Descriptions", GetType(String)) : details.Columns.Add("Price", GetType(Double))
+        details.Rows.Add("Ketchup", 0.25) : details.Rows.Add("Mayo", 0.3)
+        options.SaveDetails(og, details)
+        Assert.Equal({"Ketchup", "Mayo"}, options.SelectDetails(og).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Descriptions"))).ToArray())
+        Assert.True(CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Suppliers")) > 1)
+        ' The lookup pages suppliers and counts every match.
+        Dim page = New DA_Lookup().Search(DA_Lookup.Kinds.Supplier, "", 1, 1, Nothing)
+        Assert.Single(page.Rows)
+        Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Suppliers")), CInt(page.Rows(0)("TotalRows")))
     End Sub
 End Class

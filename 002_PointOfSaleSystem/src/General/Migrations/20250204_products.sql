@@ -315,11 +315,19 @@ CREATE OR ALTER PROCEDURE dbo.SP_GroupItems_DeleteSafe
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @items TABLE (ProductBarcode nvarchar(100), Name nvarchar(200), Blocked bit);
-    INSERT INTO @items (ProductBarcode, Name, Blocked)
-    SELECT p.ProductBarcode, p.ProductNameAr,
-           CASE WHEN EXISTS (SELECT 1 FROM dbo.FN_Product_DeleteBlockers(p.ProductBarcode)) THEN 1 ELSE 0 END
+    DECLARE @items TABLE (RowNo int, ProductBarcode nvarchar(100), Name nvarchar(200), Blocked bit);
+    DECLARE @i int = 1, @n int, @bc nvarchar(100);
+    INSERT INTO @items (RowNo, ProductBarcode, Name, Blocked)
+    SELECT ROW_NUMBER() OVER (ORDER BY p.ID), p.ProductBarcode, p.ProductNameAr, 0
     FROM dbo.Tbl_Products p WHERE p.ProductsGroup = @ID;
+    SELECT @n = COUNT(*) FROM @items;
+    WHILE @i <= @n
+    BEGIN
+        SELECT @bc = ProductBarcode FROM @items WHERE RowNo = @i;
+        IF EXISTS (SELECT 1 FROM dbo.FN_Product_DeleteBlockers(@bc))
+            UPDATE @items SET Blocked = 1 WHERE RowNo = @i;
+        SET @i = @i + 1;
+    END
     IF @Preview = 1
     BEGIN
         SELECT ProductBarcode, Name, Blocked FROM @items ORDER BY Blocked DESC, Name;
@@ -327,8 +335,6 @@ BEGIN
     END
     IF EXISTS (SELECT 1 FROM @items WHERE Blocked = 1)
         THROW 50000, N'لا تُحذف المجموعة: بعض موادها لها رصيد أو حركات.', 1;
-    DECLARE @n int;
-    SELECT @n = COUNT(*) FROM @items;
     DELETE FROM dbo.Tbl_MultiStore WHERE BarcodeNo IN (SELECT ProductBarcode FROM @items);
     DELETE FROM dbo.Tbl_RelatedUnits WHERE MasterBarcode IN (SELECT ProductBarcode FROM @items) OR ProductBarcode IN (SELECT ProductBarcode FROM @items);
     DELETE FROM dbo.Tbl_ProductFlavor WHERE MasterBarcode IN (SELECT ProductBarcode FROM @items) OR ProductBarcode IN (SELECT ProductBarcode FROM @items);
