@@ -38,8 +38,7 @@ Public Class Part15_PurchaseTests
     End Function
 
     Private Shared Function Stock(barcode As String, store As Integer) As Double
-        Dim v = Scalar("SELECT SUM(Quantity) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = N'" & barcode & "' AND StoreID = " & store)
-        Return If(IsDBNull(v), 0, CDbl(v))
+        Return CDbl(Scalar("SELECT dbo.FN_Stock_BookQty(N'" & barcode & "', " & store & ")"))
     End Function
 
     Private Shared Function Owner() As Integer
@@ -189,7 +188,9 @@ Public Class Part15_PurchaseTests
         Assert.Equal(5.0, CDbl(doc.Progress(po, 6).Rows(0)("ReceivedQty")))
 
         ' The purchase invoice of the order is linked to it and bills it.
+        Dim other = Stock("P1", _store2)
         Dim inv = SavePurchase(1, _store2, {("P1", 5, 1.9)})
+        Assert.Equal(other + 5, Stock("P1", _store2))
         Assert.Equal(1, CInt(doc.LinkInvoice(inv, po, Owner()).Rows(0)("Linked")))
         Assert.Equal(0.0, CDbl(doc.Progress(po, 6).Rows(0)("Remaining")))
         Assert.Equal(8, Status(po, 6))

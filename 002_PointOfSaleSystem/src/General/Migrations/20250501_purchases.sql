@@ -326,50 +326,64 @@ END
 GO
 -- Takes back the stock a document applied before (Tbl_PurchaseStock) and applies its live lines
 -- again: invoices and posted goods receipts add to the line's store, returns take out of it.
--- A deleted (Recycle) document applies nothing. Tbl_MultiStore and the item's total Qty follow.
+-- A deleted (Recycle) document applies nothing. As everywhere, the cashier's main store
+-- (Tbl_Stores.IsMasterCasher) keeps its stock in Tbl_Products.Qty, every other store in Tbl_MultiStore.
 CREATE OR ALTER PROCEDURE dbo.SP_Purchase_StockApply
     @InvoiceID int,
     @UserID int = NULL
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @type int, @store int, @recycle bit, @dir int;
+    DECLARE @type int, @store int, @recycle bit, @dir int, @pass int;
     SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = Recycle FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID;
-    UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity - ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
-            WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID), 0)
-    WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a WHERE a.InvoiceID = @InvoiceID
-            AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID);
-    UPDATE dbo.Tbl_Products SET Qty = Qty - ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
-            WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode), 0)
-    WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode);
-    DELETE FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID;
-    SET @dir = CASE WHEN @type IN (1, 7) THEN 1 WHEN @type = 2 THEN -1 ELSE 0 END;
-    IF @type IS NULL OR @recycle = 1 OR @dir = 0
-        RETURN;
-    INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty, UserID)
-    SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store), @dir * SUM(d.Qty + CASE WHEN d.Bouns > 0 THEN d.Bouns ELSE 0 END), @UserID
-    FROM dbo.Tbl_DetailsPurchase d
-    WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
-    GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);
-    INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)
-    SELECT a.BarcodeNo, a.StoreID, 0, 0, 0, 0 FROM dbo.Tbl_PurchaseStock a
-    WHERE a.InvoiceID = @InvoiceID
-        AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore m WHERE m.BarcodeNo = a.BarcodeNo AND m.StoreID = a.StoreID);
-    UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity + ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
-            WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID), 0)
-    WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a WHERE a.InvoiceID = @InvoiceID
-            AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID);
-    UPDATE dbo.Tbl_Products SET Qty = Qty + ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
-            WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode), 0)
-    WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode);
-    -- An invoice's unit cost becomes the item's last cost in that store.
+    -- Pass 1 takes back what was applied (sign -1), pass 2 applies the document as it is now.
+    SET @pass = 1;
+    WHILE @pass <= 2
+    BEGIN
+        IF @pass = 2
+        BEGIN
+            DELETE FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID;
+            SET @dir = CASE WHEN @type IN (1, 7) THEN 1 WHEN @type = 2 THEN -1 ELSE 0 END;
+            IF @type IS NULL OR @recycle = 1 OR @dir = 0
+                RETURN;
+            INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty, UserID)
+            SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store), @dir * SUM(d.Qty + CASE WHEN d.Bouns > 0 THEN d.Bouns ELSE 0 END), @UserID
+            FROM dbo.Tbl_DetailsPurchase d
+            WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
+            GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);
+            INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)
+            SELECT a.BarcodeNo, a.StoreID, 0, 0, 0, 0 FROM dbo.Tbl_PurchaseStock a
+            WHERE a.InvoiceID = @InvoiceID
+                AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_Stores s WHERE s.ID = a.StoreID AND s.IsMasterCasher = 1)
+                AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore m WHERE m.BarcodeNo = a.BarcodeNo AND m.StoreID = a.StoreID);
+        END
+        UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity + CASE WHEN @pass = 1 THEN -1 ELSE 1 END * ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
+                WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID), 0)
+        WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a WHERE a.InvoiceID = @InvoiceID
+                AND a.BarcodeNo = dbo.Tbl_MultiStore.BarcodeNo AND a.StoreID = dbo.Tbl_MultiStore.StoreID)
+            AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_Stores s WHERE s.ID = dbo.Tbl_MultiStore.StoreID AND s.IsMasterCasher = 1);
+        UPDATE dbo.Tbl_Products SET Qty = Qty + CASE WHEN @pass = 1 THEN -1 ELSE 1 END * ISNULL((SELECT SUM(a.Qty) FROM dbo.Tbl_PurchaseStock a
+                JOIN dbo.Tbl_Stores s ON s.ID = a.StoreID AND s.IsMasterCasher = 1
+                WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode), 0)
+        WHERE EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock a JOIN dbo.Tbl_Stores s ON s.ID = a.StoreID AND s.IsMasterCasher = 1
+                WHERE a.InvoiceID = @InvoiceID AND a.BarcodeNo = dbo.Tbl_Products.ProductBarcode);
+        SET @pass = @pass + 1;
+    END
+    -- An invoice's unit cost becomes the item's last cost: in the store, and the item's final cost.
     IF @type = 1
+    BEGIN
         UPDATE dbo.Tbl_MultiStore SET LastCost = (SELECT TOP 1 d.ItemCost FROM dbo.Tbl_DetailsPurchase d
                 WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND d.ProductBarcode = dbo.Tbl_MultiStore.BarcodeNo AND d.ItemCost > 0
                 ORDER BY d.IndexRow DESC)
         WHERE EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase d WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0
                 AND d.ProductBarcode = dbo.Tbl_MultiStore.BarcodeNo AND d.ItemCost > 0
                 AND ISNULL(d.LineStoreID, @store) = dbo.Tbl_MultiStore.StoreID);
+        UPDATE dbo.Tbl_Products SET FinalCost = (SELECT TOP 1 d.ItemCost FROM dbo.Tbl_DetailsPurchase d
+                WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND d.ProductBarcode = dbo.Tbl_Products.ProductBarcode AND d.ItemCost > 0
+                ORDER BY d.IndexRow DESC)
+        WHERE EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase d WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0
+                AND d.ProductBarcode = dbo.Tbl_Products.ProductBarcode AND d.ItemCost > 0);
+    END
 END
 GO
 -- Before an edit: a document whose applied stock was never recorded gets its current lines

@@ -822,7 +822,7 @@ BEGIN
     SELECT PoID, QuotationID FROM @out ORDER BY PoID;
 END
 GO
--- The procurement workspace's figures for a period (default: this month): KPIs, a six-month
+-- The procurement workspace's figures for a period (default: this month): KPIs, a twelve-month
 -- trend of purchases and the top suppliers of the period.
 CREATE OR ALTER PROCEDURE dbo.SP_ProcurementDashboard
     @FromDate datetime = NULL,
@@ -869,7 +869,7 @@ BEGIN
     SELECT CONVERT(nvarchar(7), InvoiceDate, 120) AS MonthLabel,
         SUM(CASE WHEN PurchaseTypeID = 2 THEN -TotalValue ELSE TotalValue END) AS Amount
     FROM dbo.Tbl_MasterPurchase
-    WHERE Recycle = 0 AND PurchaseTypeID IN (1, 2) AND InvoiceDate >= DATEADD(MONTH, -5, DATEADD(DAY, 1 - DAY(@f), @f)) AND InvoiceDate < @t
+    WHERE Recycle = 0 AND PurchaseTypeID IN (1, 2) AND InvoiceDate >= DATEADD(MONTH, -11, DATEADD(DAY, 1 - DAY(@f), @f)) AND InvoiceDate < @t
         AND (ISNULL(@Branch, -1) <= 0 OR BranchID = @Branch)
     GROUP BY CONVERT(nvarchar(7), InvoiceDate, 120)
     ORDER BY CONVERT(nvarchar(7), InvoiceDate, 120);
