@@ -506,6 +506,8 @@ Public Class Engine
 
     Public Sub RunBatch(text As String)
         Dim sc As New Scope
+        ' CommandBehavior.KeyInfo (SqlCommandBuilder) sends SET NO_BROWSETABLE ON before its query.
+        BrowseMode = Regex.IsMatch(text, "\bSET\s+NO_BROWSETABLE\s+ON\b", RegexOptions.IgnoreCase)
         RunText(text, sc)
         Out.Done(&HFD, 0, 0)
     End Sub
@@ -591,6 +593,7 @@ Public Class Engine
         RowCount = rs.Rows.Count
         If Capture IsNot Nothing Then Capture.Add(rs) : Return
         Out.ColMetadata(rs.Columns)
+        If rs.BrowseTable IsNot Nothing Then Out.BrowseInfo(rs.BrowseTable, rs.Columns)
         For Each r In rs.Rows
             Out.Row(rs.Columns, r)
         Next
@@ -817,7 +820,28 @@ Public Class Engine
             DoneFor(sc, rs.Rows.Count, &HC3)
             Return
         End If
+        If BrowseMode Then SetBrowseInfo(s, rs)
         Send(rs, sc)
+    End Sub
+
+    ' Browse-mode info of a SELECT from one table (what SqlCommandBuilder reads): the base table,
+    ' its primary-key and identity columns.
+    Private BrowseMode As Boolean
+    Private Sub SetBrowseInfo(s As SelectStatement, rs As ResultSet)
+        Dim q = TryCast(s.QueryExpression, QuerySpecification)
+        If q Is Nothing OrElse q.FromClause Is Nothing OrElse q.FromClause.TableReferences.Count <> 1 Then Return
+        Dim t = TryCast(q.FromClause.TableReferences(0), NamedTableReference)
+        If t Is Nothing OrElse t.SchemaObject.BaseIdentifier.Value.StartsWith("#") Then Return
+        Dim name = t.SchemaObject.BaseIdentifier.Value
+        Dim keys = Rows("SELECT name FROM pragma_table_info(@t) WHERE pk > 0", New Dictionary(Of String, Object) From {{"@t", name}}).Select(Function(r) CStr(r(0))).ToList()
+        Dim defs = ColDefs(name)
+        rs.BrowseTable = name
+        For Each c In rs.Columns
+            Dim d = defs.FirstOrDefault(Function(x) x.Name.Equals(c.Name, StringComparison.OrdinalIgnoreCase))
+            If d Is Nothing Then Continue For
+            c.BaseColumn = d.Name : c.Identity = d.Identity
+            c.IsKey = keys.Any(Function(k) k.Equals(d.Name, StringComparison.OrdinalIgnoreCase))
+        Next
     End Sub
 
     Private Sub InsertRows(table As String, rs As ResultSet, Optional cols As List(Of String) = Nothing)

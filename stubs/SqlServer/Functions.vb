@@ -103,6 +103,8 @@ End Class
 
 Public Class ColumnInfo
     Public Name As String, Type As SqlType
+    ' Browse mode only (SET NO_BROWSETABLE ON): the base column, key and identity flags.
+    Public BaseColumn As String, IsKey As Boolean, Identity As Boolean
     Public Sub New(name As String, type As SqlType)
         Me.Name = name : Me.Type = type
     End Sub
@@ -110,6 +112,7 @@ End Class
 
 Public Class ResultSet
     Public Columns As New List(Of ColumnInfo)
+    Public BrowseTable As String
     Public Rows As New List(Of Object())
 End Class
 

@@ -81,8 +81,22 @@ Public Class TdsWriter
     Public Sub ColMetadata(cols As List(Of ColumnInfo))
         B(&H81) : U16(cols.Count)
         For Each c In cols
-            I32(0) : U16(1 Or &H8) : TypeInfo(c.Type) : BVarChar(c.Name)
+            I32(0) : U16(1 Or &H8 Or If(c.Identity, &H10, 0)) : TypeInfo(c.Type) : BVarChar(c.Name)
         Next
+    End Sub
+
+    ' TABNAME (one two-part table name) and COLINFO tokens of browse mode; columns without a base
+    ' column are expressions.
+    Public Sub BrowseInfo(table As String, cols As List(Of ColumnInfo))
+        Dim t As New TdsWriter
+        t.B(2) : t.U16(3) : t.Bytes(Text.Encoding.Unicode.GetBytes("dbo")) : t.U16(table.Length) : t.Bytes(Text.Encoding.Unicode.GetBytes(table))
+        B(&HA4) : U16(CInt(t.Buf.Length)) : Bytes(t.Buf.ToArray())
+        Dim ci As New TdsWriter
+        For i = 0 To cols.Count - 1
+            ci.B(i + 1) : ci.B(If(cols(i).BaseColumn Is Nothing, 0, 1))
+            ci.B(If(cols(i).BaseColumn Is Nothing, &H4, If(cols(i).IsKey, &H8, 0)))
+        Next
+        B(&HA5) : U16(CInt(ci.Buf.Length)) : Bytes(ci.Buf.ToArray())
     End Sub
 
     Public Sub ReturnValue(ordinal As Integer, name As String, type As SqlType, value As Object)
