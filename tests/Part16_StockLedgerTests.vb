@@ -178,6 +178,12 @@ Public Class Part16_StockLedgerTests
     Public Sub MovementReportRunsTheBalanceAndReconcileFindsADirectEdit()
         Dim s1 = NewStore(1), s2 = NewStore(1), a = NewItem()
         Count(s1, a, 10, 0)
+        ' A purchase of 5, its stock applied by the procedure the purchase save calls (SP_Purchase_StockApply).
+        Dim pur = CInt(Scalar("DECLARE @id int = ISNULL((SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterPurchase), 0) + 1; " &
+            "INSERT INTO dbo.Tbl_MasterPurchase (InvoiceID, InvoiceDate, StoreID, UserID, BranchID, PurchaseTypeID) VALUES (@id, GETDATE(), @p0, 1, 1, 1); " &
+            "INSERT INTO dbo.Tbl_DetailsPurchase (SInvoiceID, ProductBarcode, Qty, Cost, ItemCost, IndexRow) VALUES (@id, @p1, 5, 2.5, 2.5, 1); SELECT @id", s1, a))
+        Scalar("EXEC dbo.SP_Purchase_StockApply @InvoiceID = @p0, @UserID = 1", pur)
+        Assert.Equal(15D, Book(a, s1))
         Transfer(s1, s2, a, 3)
         ' A sale of 2 through the sales tables.
         Dim inv = CInt(Scalar("INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, StoreID, UserID, BranchID) VALUES (GETDATE(), @p0, 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", s1))
@@ -185,15 +191,15 @@ Public Class Part16_StockLedgerTests
         Scalar("UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity - 2 WHERE BarcodeNo = @p0 AND StoreID = @p1", a, s1)
         Dim ds = _da.Report(Date.Today.AddDays(-1), Date.Today, s1, Nothing, a, Nothing, Nothing, Nothing, Nothing, -1, 1, 100)
         Dim moves = ds.Tables(0)
-        Assert.Equal({"COUNT_ADJUST", "TRANSFER_OUT", "SALE"}, moves.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Kind"))).ToArray())
-        Assert.Equal({10D, 7D, 5D}, moves.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("BalAfter"))).ToArray())
+        Assert.Equal({"COUNT_ADJUST", "PURCHASE", "TRANSFER_OUT", "SALE"}, moves.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Kind"))).ToArray())
+        Assert.Equal({10D, 15D, 12D, 10D}, moves.Rows.Cast(Of DataRow).Select(Function(r) CDec(r("BalAfter"))).ToArray())
         Dim totals = ds.Tables(1).Rows(0)
-        Assert.Equal(5D, CDec(totals("Closing")))
+        Assert.Equal(10D, CDec(totals("Closing")))
         Assert.Equal(0, CInt(totals("MismatchedPairs")))
         Assert.True(CBool(totals("EquationHolds")))
         ' Kind filter and paging: one row a page, the balance still counts every movement.
         ds = _da.Report(Date.Today, Date.Today, s1, Nothing, a, Nothing, "SALE", Nothing, Nothing, -1, 1, 1)
-        Assert.Equal(5D, CDec(ds.Tables(0).Rows(0)("BalAfter")))
+        Assert.Equal(10D, CDec(ds.Tables(0).Rows(0)("BalAfter")))
         Assert.Equal(1, CInt(ds.Tables(1).Rows(0)("TotalRows")))
         Assert.Empty(_da.Reconcile(Date.Today, s1, a, -1, True).Rows)
         ' A direct edit of the balance shows in the reconcile and the integrity check.

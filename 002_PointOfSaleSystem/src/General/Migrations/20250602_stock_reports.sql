@@ -17,12 +17,38 @@ RETURN
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
     WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND d.Qty <> 0 AND p.ProductType <> 1
     UNION ALL
-    SELECT i.InvoiceDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(d.ReurnQty AS decimal(18,3)),
-           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 1, 3, d.ID
+    -- Returns with a return document of their own date (Tbl_ReturnDocuments).
+    SELECT r.ReturnDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, rl.Barcode, CAST(rl.Qty AS decimal(18,3)),
+           CAST((SELECT MAX(d.ProductCost) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = i.InvoiceID AND d.ProductBarcode = rl.Barcode) AS decimal(18,4)),
+           ISNULL(r.UserID, i.UserID), NULL, N'مستند مرتجع ' + CAST(r.ReturnID AS nvarchar(20)), 0, 3, r.ReturnID * 1000 + rl.IndexRow
+    FROM dbo.Tbl_ReturnDocumentLines rl
+    JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
+    JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = r.OriginalInvoiceID
+    JOIN dbo.Tbl_Products p ON p.ProductBarcode = rl.Barcode
+    WHERE ISNULL(i.Recycle, 0) = 0 AND rl.Qty > 0 AND p.ProductType <> 1
+    UNION ALL
+    -- Older returns only marked on the sale line (ReurnQty beyond the return documents): shown at
+    -- the date of their invoice (DateApprox).
+    SELECT i.InvoiceDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode,
+           CAST(d.ReurnQty - ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
+                                     WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0) AS decimal(18,3)),
+           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 1, 4, d.ID
     FROM dbo.Tbl_DetailsInvoice d
     JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
-    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND d.ReurnQty > 0 AND p.ProductType <> 1;
+    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND p.ProductType <> 1
+      AND d.ReurnQty > ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
+                               WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0)
+    UNION ALL
+    -- Purchases, purchase returns and goods receipts as their stock was applied (Tbl_PurchaseStock).
+    SELECT CASE WHEN CAST(m.InvoiceDate AS date) = CAST(a.AppliedAt AS date) THEN a.AppliedAt ELSE m.InvoiceDate END,
+           CASE WHEN m.PurchaseTypeID = 2 THEN 'PURCHASE_RETURN' WHEN m.PurchaseTypeID = 7 THEN 'GOODS_RECEIPT' ELSE 'PURCHASE' END,
+           CAST(m.InvoiceID AS nvarchar(30)), a.StoreID, a.BarcodeNo, CAST(a.Qty AS decimal(18,3)),
+           CAST((SELECT MAX(d.ItemCost) FROM dbo.Tbl_DetailsPurchase d WHERE d.SInvoiceID = m.InvoiceID AND d.ProductBarcode = a.BarcodeNo AND d.Recycle = 0) AS decimal(18,4)),
+           ISNULL(a.UserID, m.UserID), NULL, m.Note, 0, 5, a.ID
+    FROM dbo.Tbl_PurchaseStock a
+    JOIN dbo.Tbl_MasterPurchase m ON m.InvoiceID = a.InvoiceID
+    WHERE a.Qty <> 0;
 GO
 
 CREATE OR ALTER FUNCTION dbo.FN_Stock_KindAr(@Kind nvarchar(20))
