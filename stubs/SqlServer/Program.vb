@@ -31,6 +31,7 @@ Module Program
         Directory.CreateDirectory(Config.DataDir)
         SQLitePCL.Batteries_V2.Init()
         If Config.Database <> "" Then Engine.EnsureDatabase(Config.Database)
+        SeedDatabases()
         Dim listener As New TcpListener(IPAddress.Loopback, Config.Port)
         listener.Start()
         Console.WriteLine("listening on 127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port)
@@ -41,6 +42,22 @@ Module Program
             t.Start()
         Loop
     End Function
+
+    ' Each seed/NAME.sql beside the program makes database NAME when it is missing (stubs/AccountingDb: the
+    ' outside accounting program's database that the POS reaches through ConnectionStrAcc).
+    Private Sub SeedDatabases()
+        Dim dir = Path.Combine(AppContext.BaseDirectory, "seed")
+        If Not Directory.Exists(dir) Then Return
+        For Each file In Directory.GetFiles(dir, "*.sql")
+            Dim name = Path.GetFileNameWithoutExtension(file)
+            If Engine.DatabaseNames().Contains(name, StringComparer.OrdinalIgnoreCase) Then Continue For
+            Engine.EnsureDatabase(name)
+            Dim eng As New Engine(Config.User, "seed") With {.Out = New TdsWriter()}
+            eng.UseDatabase(name)
+            eng.RunBatch(IO.File.ReadAllText(file))
+            eng.Close()
+        Next
+    End Sub
 
     Private Sub SetOption(name As String, value As String)
         Select Case name.ToLowerInvariant()
