@@ -121,4 +121,175 @@ Public Class Part17_AccountingTests
         Dim led = _da.Ledger(Acc("3101"), New Date(Date.Today.Year, 1, 1), Date.Today, AppSession.UserID, "")
         Assert.Equal(0D, CDec(led.Tables(0).Rows(led.Tables(0).Rows.Count - 1)("Balance")))
     End Sub
+    Private Function JournalsOf(source As String, id As Long) As DataRow()
+        Return _da.Journals(Date.Today.AddYears(-1), Date.Today.AddDays(1), source, id, AppSession.UserID, "").Tables(0).Select("", "JournalID")
+    End Function
+
+    ' A1, A2, A4 and A12: a receipt, a payment and an expense post on save (cash or cheque side by
+    ' voucher type) and are reversed on delete; the expense report and list read the expense back.
+    <Fact>
+    Public Sub VouchersAndExpensesPostOnSaveAndReverseOnDelete()
+        Dim rv As New DA_ReceiptVouchers
+        Dim no = CInt(rv.GetMaxID())
+        Dim rid = rv.Insert(New BR_ReceiptVouchers With {.RDate = Date.Today, .JD = 120, .Fils = 500, .Total = 120.5, .CustomerID = 2,
+            .TextValue = "مئة وعشرون ديناراً", .VoucherType = 1, .Statment = "دفعة", .InvoiceID = 0, .UserID = AppSession.UserID})
+        Assert.Equal(no, rid)
+        AccountingPosting.Post("RECEIPT", rid, 0)
+        Dim j = JournalsOf("RECEIPT", rid)
+        Assert.Equal(1, j.Length)
+        Assert.Equal(120.5D, CDec(j(0)("TotalAmount")))
+        Assert.Equal("دفعة", CStr(rv.SelectAllByID(New BR_ReceiptVouchers With {.ID = rid}).Rows(0)("Statment")))
+        Assert.Throws(Of SqlException)(Sub() rv.Insert(New BR_ReceiptVouchers With {.RDate = Date.Today, .Total = 0, .CustomerID = 2, .VoucherType = 1}))
+
+        Dim pv As New DA_PaymentVouchers
+        Dim pid = pv.Insert(New BR_PaymentVouchers With {.RDate = Date.Today, .JD = 80, .Fils = 0, .Total = 80, .SupplierID = 1,
+            .TextValue = "ثمانون ديناراً", .VoucherType = 2, .CheckNumber = "445", .Bank = "الأردن", .Statment = "دفعة مورد", .InvoiceID = 0, .UserID = AppSession.UserID})
+        AccountingPosting.Post("PAYMENT", pid, 0)
+        Dim bank = _da.Ledger(Acc("1102"), Date.Today, Date.Today, AppSession.UserID, "").Tables(0)
+        Assert.Equal(80D, CDec(bank.Select("SourceType = 'PAYMENT' AND SourceID = " & pid)(0)("Credit")))
+
+        Dim types As New DA_Expenses
+        types.Insert(New BR_Expenses With {.ArExpense = "كهرباء", .EnExpense = "Power", .IsActive = True})
+        Assert.Equal(1, CInt(types.CheckExpenseIsExsist(New BR_Expenses With {.ArExpense = "كهرباء"})))
+        Dim typeId = CInt(types.GetExpenseIsActive().Select("Expense = 'كهرباء'")(0)("ID"))
+        Dim ex As New DA_AddExpense
+        Dim before = _da.AccountBalance(Acc("5102"), AppSession.UserID)
+        Dim eid = CInt(ex.Insert(New BR_AddExpense With {.ExpenseID = typeId, .ExpenseValue = 35, .DateExpense = Date.Today, .Note = "فاتورة"}))
+        AccountingPosting.Post("EXPENSE", eid, 0)
+        Assert.Equal(1, JournalsOf("EXPENSE", eid).Length)
+        Dim rep = ex.GetReport(Date.Today, Date.Today, -1, Nothing)
+        Assert.Equal("كهرباء", CStr(rep.Tables(0).Select("ID = '" & eid & "'")(0)("ExpenseType")))
+        Assert.Equal(1, rep.Tables(1).Rows.Count)
+        Assert.Throws(Of SqlException)(Sub() ex.Insert(New BR_AddExpense With {.ExpenseID = typeId, .ExpenseValue = 0}))
+
+        ex.Delete(New BR_AddExpense With {.ID = eid})
+        AccountingPosting.ReverseSource("EXPENSE", eid, 0)
+        rv.Delete(New BR_ReceiptVouchers With {.ID = rid})
+        AccountingPosting.ReverseSource("RECEIPT", rid, 0)
+        For Each src In {New KeyValuePair(Of String, Long)("EXPENSE", eid), New KeyValuePair(Of String, Long)("RECEIPT", rid)}
+            Dim rows = JournalsOf(src.Key, src.Value)
+            Assert.Equal(3, CInt(rows(0)("Status")))
+        Next
+        Assert.Equal(before, _da.AccountBalance(Acc("5102"), AppSession.UserID))
+        ' A used expense type is switched off, not deleted.
+        types.Delete(New BR_Expenses With {.ID = typeId})
+        Assert.Equal(0, types.GetExpenseIsActive().Select("ID = " & typeId).Length)
+    End Sub
+
+    ' A9: with a posting key unlinked the expense's posting is queued; once linked the retry posts it.
+    <Fact>
+    Public Sub QueuedPostingIsRetried()
+        Dim types As New DA_Expenses
+        types.Insert(New BR_Expenses With {.ArExpense = "إيجار", .EnExpense = "Rent", .IsActive = True})
+        Dim typeId = CInt(types.GetExpenseIsActive().Select("Expense = 'إيجار'")(0)("ID"))
+        Dim eid = CInt(New DA_AddExpense().Insert(New BR_AddExpense With {.ExpenseID = typeId, .ExpenseValue = 250, .DateExpense = Date.Today}))
+        _da.SetMap("EXPENSES", Nothing, AppSession.UserID)
+        Dim r = _da.PostDocument("EXPENSE", eid, 0, AppSession.UserID)
+        Assert.Equal("QUEUED", CStr(r("Result")))
+        Assert.Contains("EXPENSES", CStr(r("Message")))
+        Dim q = _da.Overview().Tables(4)
+        Assert.Equal(1, q.Select("SourceType = 'EXPENSE' AND SourceID = " & eid).Length)
+        Assert.Equal(1, CInt(_da.RetryPending(AppSession.UserID)("StillPending")))
+        _da.SetMap("EXPENSES", Acc("5102"), AppSession.UserID)
+        Dim again = _da.RetryPending(AppSession.UserID)
+        Assert.Equal(1, CInt(again("Posted")))
+        Assert.Equal(0, CInt(again("StillPending")))
+        Assert.Equal(1, JournalsOf("EXPENSE", eid).Length)
+        ' Posting the same document again replaces its journal: the first is reversed.
+        _da.PostDocument("EXPENSE", eid, 0, AppSession.UserID)
+        Assert.Equal(3, CInt(JournalsOf("EXPENSE", eid)(0)("Status")))
+    End Sub
+
+    ' The posting map per document type: each source debits and credits the keys it should.
+    <Fact>
+    Public Sub PostingMapPerDocumentType()
+        Using con As New SqlConnection(_cs)
+            con.Open()
+            Dim exec = Sub(sql As String) Call New SqlCommand(sql, con).ExecuteNonQuery()
+            exec("INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, BranchID, CustomerID, TotalValue, TotalTax, Cash, Visa, Credit, InvoiceType) VALUES (GETDATE(), 1, 1, 116, 16, 50, 30, 36, 1)")
+            Dim inv = CLng(New SqlCommand("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice", con).ExecuteScalar())
+            exec("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Price, Qty, ProductCost) VALUES (" & inv & ", N'A1', 50, 2, 30)")
+            Assert.Equal("POSTED", CStr(_da.PostDocument("SALE", inv, 1, AppSession.UserID)("Result")))
+        End Using
+        Dim inv2 = CLng(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
+        Dim lines = _da.Journals(Date.Today, Date.Today, "SALE", inv2, AppSession.UserID, "").Tables(1)
+        Dim side = Function(code As String, col As String) CDec(lines.Compute("SUM(" & col & ")", "Code = '" & code & "'"))
+        Assert.Equal(50D, side("1101", "Debit"))
+        Assert.Equal(30D, side("1102", "Debit"))
+        Assert.Equal(36D, side("1103", "Debit"))
+        Assert.Equal(100D, side("4101", "Credit"))
+        Assert.Equal(16D, side("2102", "Credit"))
+        Assert.Equal(60D, side("5101", "Debit"))
+        Assert.Equal(60D, side("1104", "Credit"))
+        Assert.Equal("REVERSED", _da.ReverseSource("SALE", inv2, 1, AppSession.UserID))
+        Assert.Equal("NONE", _da.ReverseSource("SALE", inv2, 1, AppSession.UserID))
+        Assert.Equal("QUEUED", CStr(_da.PostDocument("SALE", 99999, 1, AppSession.UserID)("Result")))
+        _da.RetryPending(AppSession.UserID)   ' a missing document leaves the queue
+        Assert.Equal(0, _da.Overview().Tables(4).Select("SourceID = 99999").Length)
+    End Sub
+
+    ' A10: a restricted group sees only the accounts under its rules (and the path to them), may not
+    ' post elsewhere; its rules copy to a user.
+    <Fact>
+    Public Sub AccountPermissionsRestrictAndCopy()
+        Dim user = AppSession.UserID
+        Dim gid = CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = " & user))
+        Assert.Equal(1, _da.PermPrincipals().Select("PrincipalType = 'G' AND PrincipalID = " & gid).Length)
+        Dim rows = DA_Accounting.CreatePermRowsTable()
+        rows.Rows.Add(Acc("11"), True, True, False, False, True)
+        Try
+            _da.PermSave("G", gid, "RESTRICTED", rows, user)
+            Dim got = _da.PermGet("G", gid)
+            Assert.Equal("RESTRICTED", CStr(got.Tables(0).Rows(0)("State")))
+            Assert.Equal(1, got.Tables(1).Rows.Count)
+            Dim tree = _da.Tree(user)
+            Assert.Equal(1, tree.Select("Code = '1101' AND PathOnly = false").Length)
+            Assert.Equal(1, tree.Select("Code = '1' AND PathOnly = true").Length)
+            Assert.Equal(0, tree.Select("Code = '4101'").Length)
+            Assert.True(CBool(_da.TrialBalance(Date.Today, Date.Today, user, "").Tables(1).Rows(0)("Restricted")))
+            Assert.Throws(Of SqlException)(Sub() _da.ManualSave(Nothing, Nothing, Guid.NewGuid(), Date.Today, "x",
+                                                                 Lines({Acc("1101"), 5D, 0D}, {Acc("3101"), 0D, 5D}), user))
+            _da.PermCopy("G", gid, "U", user, user)
+            Dim mine = _da.PermGet("U", user)
+            Assert.Equal("RESTRICTED", CStr(mine.Tables(0).Rows(0)("State")))
+            Assert.Equal(1, mine.Tables(1).Rows.Count)
+        Finally
+            _da.PermSave("U", user, "INHERIT", DA_Accounting.CreatePermRowsTable(), user)
+            _da.PermSave("G", gid, "OPEN", DA_Accounting.CreatePermRowsTable(), user)
+        End Try
+        Assert.Equal(_da.Tree().Rows.Count, _da.Tree(user).Rows.Count)
+    End Sub
+
+    ' A11: the outside accounting database (AccDB, made by the stand-in) lists voucher types and
+    ' accounts, and takes a sale's balanced voucher the way the sales screen writes it.
+    <Fact>
+    Public Sub OutsideAccountingDatabaseTakesASaleVoucher()
+        GeneralApp.Connection.AddToMySettingsAcc(_sql.ConnectionString("AccDB"))
+        Try
+            Dim link As New DA_AccConfigrations
+            Assert.True(link.GetVoucherTypeInvSys("1").Select("ID = 1").Length = 1)
+            Assert.True(link.SearchAccount(2, "SearchName", "*", False).Select("AccNo = '4101'").Length = 1)
+            link.Insert(New BR_AccConfigrations With {.BranchNo = 1, .SalesTypeNo = 1, .SalesAccNo = "4101", .BoxAccNo = "1101", .CustomerAccNo = "1102",
+                        .TaxAccNo = "2102", .DiscountAccNo = "4103", .ServerName = "127.0.0.1," & _sql.Port, .DatabaseName = "AccDB", .UserName = "sa"})
+            Dim cfg = link.SelectByID(New BR_AccConfigrations With {.BranchNo = 1}).Rows(0)
+            Assert.Equal("4101", CStr(cfg("SalesAccNo")))
+            Dim voId = link.GetTransdayByTypeID(1, Date.Today)
+            link.BeginTransaction()
+            link.DeleteWithTransaction(-1, "SP_Transday", "Delete", {"ddl_TypeID", "txt_Void"}, {1, voId})
+            link.SaveWithTransactionOtherSystem("Insert", 1, voId, 1, Date.Today, "4101", 0, 100, 0, "فاتورة 1", 0, 0, 0, Now, "", 0, False, "", 0, 1, 1)
+            link.SaveWithTransactionOtherSystem("Insert", 1, voId, 3, Date.Today, "2102", 0, 16, 0, "فاتورة 1", 0, 0, 0, Now, "", 0, False, "", 0, 1, 1)
+            link.SaveWithTransactionOtherSystem("Insert", 1, voId, 4, Date.Today, "1101", 116, 0, 0, "فاتورة 1", 0, 0, 0, Now, "", 0, False, "", 0, 1, 1)
+            link.UpdateTransWithGroupBy("UpdateTransWithGroupBy", 1, voId)
+            link.CommitTransaction()
+            Using con As New SqlConnection(_sql.ConnectionString("AccDB"))
+                con.Open()
+                Dim q = Function(sql As String) New SqlCommand(sql & " FROM dbo.Transday WHERE TypeID = 1 AND VoID = " & voId, con).ExecuteScalar()
+                Assert.Equal(3, CInt(q("SELECT COUNT(*)")))
+                Assert.Equal(CDec(q("SELECT SUM(Debit)")), CDec(q("SELECT SUM(Credit)")))
+            End Using
+            Assert.Equal(voId + 1, link.GetTransdayByTypeID(1, Date.Today))
+        Finally
+            GeneralApp.Connection.AddToMySettingsAcc("")
+        End Try
+    End Sub
 End Class
