@@ -1,0 +1,183 @@
+Imports System.Configuration
+Imports System.Data.SqlClient
+Imports System.IO
+Imports PointOfSale_System
+Imports DA_POS
+Imports SELNOLOR
+
+' E-invoicing against the tax gateway stand-in (stubs/TaxGateway), through the program's own classes:
+' a sale submitted as the sales screen submits it (JordanTaxService.TransferInvoicesToTax), its return
+' as a credit note, a submission that fails and is re-posted (TaxRepost), a refused one, and the
+' manual "send tax" button (JordanTax.SaveUBLXml).
+Public Class TaxGatewayStandIn
+    Implements IDisposable
+    Public Port As Integer
+    Private _process As Process
+
+    Public Sub New()
+        Start(0)
+        ' The JoFotaraApiUrl setting, as the program's config carries it.
+        Dim map As New ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}
+        Dim config = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None)
+        config.AppSettings.Settings.Remove("JoFotaraApiUrl")
+        config.AppSettings.Settings.Add("JoFotaraApiUrl", "http://127.0.0.1:" & Port & "/core/invoices/")
+        config.Save(ConfigurationSaveMode.Modified)
+        ConfigurationManager.RefreshSection("appSettings")
+    End Sub
+
+    Public Sub Start(onPort As Integer)
+        Dim dll = {"Release", "Debug"}.Select(Function(c) Path.Combine(SqlStandIn.RepoRoot, "stubs", "TaxGateway", "bin", c, "net10.0", "TaxGateway.dll")).
+                  Where(AddressOf File.Exists).OrderByDescending(Function(f) File.GetLastWriteTimeUtc(f)).First()
+        _process = Process.Start(New ProcessStartInfo("dotnet", """" & dll & """ --port " & onPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim line = _process.StandardOutput.ReadLine()
+        Port = CInt(line.Substring(line.LastIndexOf(":"c) + 1))
+    End Sub
+
+    Public Sub [Stop]() Implements IDisposable.Dispose
+        If Not _process.HasExited Then _process.Kill()
+        _process.WaitForExit(5000)
+    End Sub
+End Class
+
+<Collection("Database")>
+Public Class Part21_TaxTests
+    Implements IClassFixture(Of TaxGatewayStandIn)
+
+    Private Shared _cs As String
+    Private ReadOnly _gateway As TaxGatewayStandIn
+
+    Public Sub New(sql As SqlStandIn, gateway As TaxGatewayStandIn)
+        _gateway = gateway
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part21Tax")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+            Exec("INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue) VALUES (N'ضريبة 16', N'VAT 16', 16)")
+            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2001', N'Soap', 1, 5, 3, 50, (SELECT MAX(ID) FROM dbo.Tbl_Tax))")
+            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2002', N'Bread', 1, 1, 1, 50, 1)")
+            Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'Corner Shop', TaxNumber = N'11223344', Fax = N'4455', UnderTax = 1")
+            Exec("UPDATE dbo.Tbl_Points SET ClientId = N'client-1', ClientSecret = N'secret-1'")
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+    End Sub
+
+    Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
+            For i = 0 To args.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+
+    Private Shared Sub Exec(sql As String, ParamArray args() As Object)
+        Scalar(sql, args)
+    End Sub
+
+    ' A sale of two lines saved as the sales screen saves it; returns the master it submits.
+    Private Shared Function SaveSale() As BR_MasterInvoice
+        Dim da As New DA_MasterInvoice
+        Dim master As New BR_MasterInvoice With {.InvoiceDate = Date.Today, .InvoiceTime = Date.Now, .UserID = 1, .PointNo = 1, .CompanyID = 1,
+            .BranchID = 1, .StoreID = 1, .CustomerID = 1, .Year = Date.Today.Year, .PayTypeID = 1, .TotalValue = 12.6, .PayValue = 12.6,
+            .TotalTax = 1.6, .InvoiceType = 1, .Cash = 12.6, .CurrancyID = 1, .OrderNo = da.GetOrderNo(), .VisaRefNo = "", .VisaStatus = ""}
+        master.InvoiceID = da.GetMaxID()
+        Assert.Equal(1, da.Insert(master))
+        Dim details As New DA_DetailsInvoice
+        details.Insert(New BR_DetailsInvoice With {.SInvoiceID = master.InvoiceID, .SBranchID = 1, .ProductBarcode = "2001", .Price = 5, .SellPrice = 5,
+            .Qty = 2, .TaxPer = 16, .TaxValue = 1.6, .PtoductsDesc = "Soap", .GroupID = 1, .IndexRow = 1, .Total = 10, .Cost = 3, .serial = 1})
+        details.Insert(New BR_DetailsInvoice With {.SInvoiceID = master.InvoiceID, .SBranchID = 1, .ProductBarcode = "2002", .Price = 1, .SellPrice = 1,
+            .Qty = 1, .TaxPer = 0, .TaxValue = 0, .PtoductsDesc = "Bread", .GroupID = 1, .IndexRow = 2, .Total = 1, .Cost = 1, .serial = 2})
+        DA_MasterInvoice.tra.Commit()
+        DA_MasterInvoice.Con.Close()
+        Return master
+    End Function
+
+    Private Shared Function SaleLines() As DataTable
+        Dim dt = TaxRepost.NewDetailsTable()
+        dt.Rows.Add(1, "2001", 2, 5, 16, 1.6, 0, "Soap", 10)
+        dt.Rows.Add(2, "2002", 1, 1, 0, 0, 0, "Bread", 1)
+        Return dt
+    End Function
+
+    Private Shared Function Points() As DataTable
+        Return New DA_Points().SelectByID(New BR_Points With {.ID = 1})
+    End Function
+
+    Private Shared Function Submit(master As BR_MasterInvoice) As Boolean
+        Return JordanTaxService.TransferInvoicesToTax(enInvoiceTypeTransfer.InvoiceNew, master, SaleLines(), Points(), New DA_Customers().GetCustomerIsActive(), 1, 1)
+    End Function
+
+    <Fact>
+    Public Sub SaleIsSubmittedAndItsReturnGoesAsACreditNote()
+        Dim sale = SaveSale()
+        Assert.True(Submit(sale), JordanTaxService.Messages)
+        Dim qr = CStr(Scalar("SELECT QR_Code FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", sale.InvoiceID))
+        Dim fields = Text.Encoding.UTF8.GetString(Convert.FromBase64String(qr))
+        Assert.Contains("11223344", fields)
+        Assert.Contains("12.6", fields)
+        Assert.Contains("Corner Shop", fields)
+        Assert.Equal(1, CInt(Scalar("SELECT Status FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+        Assert.False(TaxRepost.IsUnposted(sale.InvoiceID))
+
+        Dim lines = TaxRepost.NewDetailsTable()
+        lines.Rows.Add(1, "2001", 1, 5, 16, 0.8, 0, "Soap", 5)
+        Dim returnId = ReturnDocumentStore.Create(sale.InvoiceID, 1, 1, Date.Today, lines)
+        Assert.True(JordanTaxService.TransferCreditNote(returnId, 1, Points(), New DA_Customers().GetCustomerIsActive()), JordanTaxService.Messages)
+        Assert.Equal(1, ReturnDocumentStore.Load(returnId).TaxStatus)
+        Assert.Empty(ReturnDocumentStore.PendingFor(sale.InvoiceID))
+    End Sub
+
+    <Fact>
+    Public Sub CreditNoteWaitsWhileTheOriginalIsNotAccepted()
+        Dim sale = SaveSale()
+        Dim lines = TaxRepost.NewDetailsTable()
+        lines.Rows.Add(2, "2002", 1, 1, 0, 0, 0, "Bread", 1)
+        Dim returnId = ReturnDocumentStore.Create(sale.InvoiceID, 1, 1, Date.Today, lines)
+        Assert.False(JordanTaxService.TransferCreditNote(returnId, 1, Points(), New DA_Customers().GetCustomerIsActive()))
+        Assert.Contains(CStr(sale.InvoiceID), JordanTaxService.Messages)
+        Assert.Contains(returnId, ReturnDocumentStore.PendingFor(sale.InvoiceID))
+    End Sub
+
+    <Fact>
+    Public Sub FailedSubmissionStaysUnpostedAndIsRepostedLater()
+        Dim sale = SaveSale()
+        _gateway.Stop()
+        Try
+            Assert.False(Submit(sale))
+        Finally
+            _gateway.Start(_gateway.Port)
+        End Try
+        Assert.Equal(2, CInt(Scalar("SELECT Status FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+        Assert.Contains(sale.InvoiceID, TaxRepost.UnpostedIds(Date.Today, Date.Today.AddDays(1)))
+        Dim message As String = Nothing
+        Assert.True(TaxRepost.RepostInvoice(sale.InvoiceID, message), message)
+        Assert.False(TaxRepost.IsUnposted(sale.InvoiceID))
+        Assert.Equal(2, CInt(Scalar("SELECT Attempts FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+    End Sub
+
+    <Fact>
+    Public Sub RefusedSubmissionIsRecordedWithTheGatewaysError()
+        Dim sale = SaveSale()
+        Exec("UPDATE dbo.Tbl_Points SET ClientSecret = N''")
+        Try
+            Assert.False(Submit(sale))
+        Finally
+            Exec("UPDATE dbo.Tbl_Points SET ClientSecret = N'secret-1'")
+        End Try
+        Assert.Equal(401, CInt(Scalar("SELECT LastHttpStatus FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+        Assert.Contains("Secret-Key", CStr(Scalar("SELECT LastError FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+        Assert.True(TaxRepost.IsUnposted(sale.InvoiceID))
+    End Sub
+
+    <Fact>
+    Public Sub SendTaxButtonSubmitsTheSavedInvoice()
+        Dim sale = SaveSale()
+        Dim ok As Boolean
+        Dim shown = DialogRunner.Run(Sub() ok = New JordanTax().SaveUBLXml(CStr(sale.InvoiceID), 1, 1))
+        Assert.True(ok, String.Join(";", shown))
+        Assert.False(TaxRepost.IsUnposted(sale.InvoiceID))
+    End Sub
+End Class
