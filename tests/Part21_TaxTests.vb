@@ -14,15 +14,9 @@ Public Class TaxGatewayStandIn
     Public Port As Integer
     Private _process As Process
 
+    ' Listens where the tests' JoFotaraApiUrl setting (tests/App.config) points the program.
     Public Sub New()
-        Start(0)
-        ' The JoFotaraApiUrl setting, as the program's config carries it.
-        Dim map As New ExeConfigurationFileMap With {.ExeConfigFilename = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile}
-        Dim config = ConfigurationManager.OpenMappedExeConfiguration(map, ConfigurationUserLevel.None)
-        config.AppSettings.Settings.Remove("JoFotaraApiUrl")
-        config.AppSettings.Settings.Add("JoFotaraApiUrl", "http://127.0.0.1:" & Port & "/core/invoices/")
-        config.Save(ConfigurationSaveMode.Modified)
-        ConfigurationManager.RefreshSection("appSettings")
+        Start(New Uri(ConfigurationManager.AppSettings("JoFotaraApiUrl")).Port)
     End Sub
 
     Public Sub Start(onPort As Integer)
