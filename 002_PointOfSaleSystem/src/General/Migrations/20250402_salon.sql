@@ -283,6 +283,8 @@ BEGIN
     END
     IF (@Type = N'Insert' OR @Type = N'Update') AND ISNULL(LTRIM(RTRIM(@ArDescription)), N'') = N''
         THROW 54004, N'أدخل اسم المهمة.', 1;
+    -- The screen sends an empty array when the step has no picture; it is kept as no picture.
+    IF DATALENGTH(@StandardImage) = 0 SET @StandardImage = NULL;
     IF @Type = N'Insert'
     BEGIN
         INSERT INTO dbo.Tbl_DefStandardOperations (ArDescription, EnDescription, Ordered, IsActive, StandardImage, ServiceID,
@@ -310,7 +312,7 @@ BEGIN
     -- All steps, one step, or the active steps of the given services ("3,7,9" product IDs) in order.
     SELECT s.ID, s.ArDescription, s.EnDescription,
         CASE WHEN @Language = 1 AND ISNULL(s.EnDescription, N'') <> N'' THEN s.EnDescription ELSE s.ArDescription END AS Descrip,
-        s.Ordered, s.IsActive, s.StandardImage, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
+        s.Ordered, s.IsActive, CASE WHEN DATALENGTH(s.StandardImage) > 0 THEN s.StandardImage END AS StandardImage, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
         p.ProductNameAr, p.ProductNameEn
     FROM dbo.Tbl_DefStandardOperations s
     LEFT JOIN dbo.Tbl_Products p ON p.ID = s.ServiceID
