@@ -23,11 +23,20 @@ Public Class Part15_PurchaseTests
             _supplier = CInt(Scalar("INSERT INTO dbo.Tbl_Suppliers (SuppName) VALUES (N'Acme'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
             _supplier2 = CInt(Scalar("INSERT INTO dbo.Tbl_Suppliers (SuppName) VALUES (N'Beta'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
             _clerk = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserGroup) VALUES (N'clerk', (SELECT ID FROM dbo.UserGroups WHERE TypeGroupID = 3)); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            AdminRules()
             For Each b In {"P1", "P2", "P3"}
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr) VALUES (N'" & b & "', N'Item " & b & "'); SELECT 1")
             Next
         End If
         GeneralApp.Connection.AddToMySettings(_cs)
+    End Sub
+
+    ' Requests and orders of any amount are approved by the owner's group (without a rule nobody may).
+    Private Shared Sub AdminRules()
+        Dim grp = CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = " & Owner()))
+        For Each t In {3, 6}
+            Call New DA_ApprovalRules().Save(0, t, Nothing, 0, Nothing, 1, Nothing, grp, True)
+        Next
     End Sub
 
     Private Shared Function Scalar(sql As String) As Object
@@ -221,12 +230,17 @@ Public Class Part15_PurchaseTests
         Assert.Equal("", Act(pr, 3, PurchaseAction.Reopen))
         Assert.Equal(pr, SaveDoc(3, Nothing, {("P3", 3, 10)}, pr))
 
-        ' Two levels by rule: the clerk first, then the owner; a total below the rule's minimum is not theirs.
+        ' Two levels by rule: the clerk first, then the owner; an invalid range is refused.
         Dim rules As New DA_ApprovalRules
+        For Each r In rules.List().Select("TypeID = 3")
+            rules.Delete(CInt(r("ID")))
+        Next
         rules.Save(0, 3, Nothing, 20, Nothing, 1, _clerk, Nothing, True)
         rules.Save(0, 3, Nothing, 20, Nothing, 2, Owner(), Nothing, True)
         Assert.Throws(Of SqlException)(Sub() rules.Save(0, 3, Nothing, 50, 10.0, 1, Nothing, Nothing, True))
-        Assert.Equal(2, CInt(rules.Coverage().Select("TypeID = 3")(0)("ActiveRules")))
+        Dim cov = rules.Coverage().Select("TypeID = 3")(0)
+        Assert.Equal(2, CInt(cov("ActiveRules")))
+        Assert.Equal(20.0, CDbl(cov("LowestMin")))
         Assert.Equal("", Act(pr, 3, PurchaseAction.Submit))
         Assert.NotEqual("", Act(pr, 3, PurchaseAction.Approve))
         Assert.Equal(1, New DA_PurchaseWorkflow().GetPending(_clerk, -1).Select("InvoiceID = " & pr).Length)
@@ -238,6 +252,7 @@ Public Class Part15_PurchaseTests
             rules.Delete(CInt(r("ID")))
         Next
         Assert.Equal(0, rules.List().Rows.Count)
+        AdminRules()
     End Sub
 
     <Fact>

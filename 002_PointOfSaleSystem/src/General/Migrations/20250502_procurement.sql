@@ -94,7 +94,8 @@ BEGIN
 END
 GO
 -- 1 when the user may approve or reject the pending document now: a rule of the level it waits on
--- names the user (or the user's group, or anyone); with no rule for it, the owner, admins and managers.
+-- names the user (or the user's group, or anyone). With no rule for it nobody may, as the approval
+-- rules screen warns ("no active rule - nobody can approve").
 CREATE OR ALTER FUNCTION dbo.FN_Purchase_CanApprove(@InvoiceID int, @UserID int)
 RETURNS bit
 AS
@@ -106,7 +107,7 @@ BEGIN
         RETURN 0;
     SET @lvl = dbo.FN_Purchase_PendingLevel(@InvoiceID);
     IF @lvl = 0
-        RETURN CASE WHEN dbo.FN_User_Rank(@UserID) <= 2 THEN 1 ELSE 0 END;
+        RETURN 0;
     SELECT @grp = UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = @UserID;
     IF EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseApprovalRule r
                WHERE r.IsActive = 1 AND r.TypeID = @type AND r.LevelNo = @lvl AND (r.BranchID IS NULL OR r.BranchID = @branch)
