@@ -93,6 +93,15 @@ Public Class Part16_StockLedgerTests
     End Sub
 
     <Fact>
+    Public Sub QuantityTypedElsewherePostsAnOpeningDocument()
+        Dim store = NewStore(1), a = NewItem()
+        Dim doc = CInt(Scalar("DECLARE @d int; EXEC dbo.SP_Stock_PostQty @Barcode = @p0, @StoreID = @p1, @NewQty = 12, @UnitCost = 2.5, @UserID = 1, @DocID = @d OUTPUT; SELECT @d", a, store))
+        Assert.Equal(12D, Book(a, store))
+        Assert.Equal("OPENING", CStr(Scalar("SELECT Kind FROM dbo.Tbl_StockMoves WHERE DocID = @p0", doc)))
+        Assert.Empty(_da.Reconcile(Nothing, store, a, -1, True).Rows)
+    End Sub
+
+    <Fact>
     Public Sub DocumentRulesRefuseOutOfOrderSteps()
         Dim store = NewStore(1), a = NewItem()
         Dim doc = _da.CreateDoc(CByte(DocType.StockCount), store, Nothing, Nothing, 1, -1)

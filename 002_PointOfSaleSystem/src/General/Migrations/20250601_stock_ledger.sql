@@ -118,6 +118,37 @@ BEGIN
 END
 GO
 
+-- Sets an item's quantity in a store through a posted stock-count document (one line, counted
+-- = @NewQty), so that a quantity typed on the item card is a movement like any other. For the
+-- procedures of other areas: no result set; the document number comes back in @DocID (NULL when
+-- the quantity is unchanged).
+CREATE OR ALTER PROCEDURE dbo.SP_Stock_PostQty
+    @Barcode nvarchar(50),
+    @StoreID int,
+    @NewQty decimal(18,3),
+    @UnitCost decimal(18,4) = NULL,
+    @UserID int = NULL,
+    @Note nvarchar(400) = NULL,
+    @DocID int = NULL OUTPUT
+AS
+BEGIN
+    SET NOCOUNT ON;
+    DECLARE @book decimal(18,3) = dbo.FN_Stock_BookQty(@Barcode, @StoreID);
+    SET @DocID = NULL;
+    IF @NewQty IS NULL OR ABS(@NewQty - @book) < 0.0005 RETURN;
+    INSERT INTO dbo.Tbl_StockDocs (DocType, Status, StoreID, BranchID, Note, CreatedBy, CreatedAt, ApprovedBy, ApprovedAt, PostedBy, PostedAt)
+    VALUES (1, 10, @StoreID, (SELECT BranchID FROM dbo.Tbl_Stores WHERE ID = @StoreID), ISNULL(@Note, N'رصيد من كرت المادة'),
+            @UserID, GETDATE(), @UserID, GETDATE(), @UserID, GETDATE());
+    SET @DocID = CAST(SCOPE_IDENTITY() AS int);
+    INSERT INTO dbo.Tbl_StockDocLines (DocID, Barcode, Qty, BookQty, UnitCost) VALUES (@DocID, @Barcode, @NewQty, @book, @UnitCost);
+    INSERT INTO dbo.Tbl_StockMoves (MoveDate, Kind, DocID, Barcode, StoreID, Qty, UnitCost, UserID, BranchID, Note)
+    VALUES (GETDATE(), CASE WHEN @book = 0 AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_StockMoves WHERE Barcode = @Barcode AND StoreID = @StoreID)
+                            THEN 'OPENING' ELSE 'COUNT_ADJUST' END,
+            @DocID, @Barcode, @StoreID, @NewQty - @book, @UnitCost, @UserID, (SELECT BranchID FROM dbo.Tbl_Stores WHERE ID = @StoreID), @Note);
+    EXEC dbo.SP_Stock_ApplyDocMoves @DocID;
+END
+GO
+
 CREATE OR ALTER PROCEDURE dbo.SP_Stock_Settings
     @Key nvarchar(100) = NULL,
     @Value nvarchar(400) = NULL,
