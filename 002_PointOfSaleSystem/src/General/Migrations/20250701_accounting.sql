@@ -107,7 +107,14 @@ BEGIN
         (N'SALES_RETURN', N'مردودات المبيعات', N'4102'),
         (N'STOCK_DIFF', N'فروقات الجرد', N'4103'),
         (N'COGS', N'تكلفة البضاعة المباعة', N'5101'),
-        (N'EXPENSES', N'المصاريف العامة', N'5102');
+        (N'EXPENSES', N'المصاريف العامة', N'5102'),
+        (N'HR_SALARY_EXPENSE', N'مصروف الرواتب والأجور', N'5103'),
+        (N'HR_SS_EXPENSE', N'مصروف حصة الشركة في الضمان', N'5104'),
+        (N'HR_SALARIES_PAYABLE', N'رواتب مستحقة الدفع', N'2103'),
+        (N'HR_SS_PAYABLE', N'الضمان الاجتماعي مستحق الدفع', N'2104'),
+        (N'HR_ADVANCES', N'سلف الموظفين', N'1106'),
+        (N'HR_CASH', N'الصندوق (صرف الرواتب والسلف)', N'1101'),
+        (N'HR_BANK', N'البنك (تحويل الرواتب)', N'1102');
     INSERT INTO dbo.Acc_AccountMap (MapKey, AccountID, Description, DefaultCode)
     SELECT k.MapKey, NULL, k.Description, k.DefaultCode FROM @k k
     WHERE NOT EXISTS (SELECT 1 FROM dbo.Acc_AccountMap m WHERE m.MapKey = k.MapKey);
@@ -189,6 +196,7 @@ BEGIN
         (N'2101', N'21', N'الموردون', N'Suppliers', 2, 1),
         (N'2102', N'21', N'ضريبة المبيعات', N'Output tax', 2, 1),
         (N'2103', N'21', N'رواتب مستحقة', N'Salaries payable', 2, 1),
+        (N'2104', N'21', N'الضمان الاجتماعي المستحق', N'Social security payable', 2, 1),
         (N'3', NULL, N'حقوق الملكية', N'Equity', 3, 0),
         (N'3101', N'3', N'رأس المال', N'Capital', 3, 1),
         (N'4', NULL, N'الإيرادات', N'Revenue', 4, 0),
@@ -198,7 +206,8 @@ BEGIN
         (N'5', NULL, N'المصروفات', N'Expenses', 5, 0),
         (N'5101', N'5', N'تكلفة البضاعة المباعة', N'Cost of goods sold', 5, 1),
         (N'5102', N'5', N'مصاريف عامة', N'General expenses', 5, 1),
-        (N'5103', N'5', N'الرواتب والأجور', N'Salaries', 5, 1);
+        (N'5103', N'5', N'الرواتب والأجور', N'Salaries', 5, 1),
+        (N'5104', N'5', N'حصة الشركة في الضمان', N'Social security (company share)', 5, 1);
     DECLARE @i int = 1, @n int = (SELECT COUNT(*) FROM @t);
     WHILE @i <= @n
     BEGIN

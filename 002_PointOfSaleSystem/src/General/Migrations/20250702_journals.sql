@@ -424,6 +424,12 @@ CREATE OR ALTER PROCEDURE dbo.SP_Acc_PostLines
 AS
 BEGIN
     SET NOCOUNT ON;
+    -- As with documents, nothing is posted unless the books are kept here (internal mode).
+    IF dbo.FN_Acc_Mode() <> N'Internal'
+    BEGIN
+        SELECT N'SKIPPED' AS Result, CAST(NULL AS bigint) AS JournalID, N'الوضع ليس داخلياً' AS Message;
+        RETURN;
+    END
     DECLARE @jid bigint, @total decimal(19,3) = (SELECT SUM(Debit) FROM #AccLines WHERE Debit > 0);
     EXEC dbo.SP_Acc_PostJournal @SourceType = @SourceType, @SourceID = @SourceID, @BranchID = @BranchID, @JournalDate = @JournalDate,
         @Description = @Description, @UserID = @UserID, @DocValue = @total, @JournalID = @jid OUTPUT;
