@@ -55,7 +55,7 @@ Partial Public Class Frm_Products
             ' selection.
             Obj_BR_Products.IsRelatedUnit = dtRelated2 IsNot Nothing AndAlso dtRelated2.Rows.Count > 0
 
-            Obj_BR_Products.Discount = Txt_Discount.Text
+            Obj_BR_Products.Discount = Val(Txt_Discount.Text)
             Obj_BR_Products.ProductType = Cmb_ProductType.SelectedIndex
             Obj_BR_Products.TaxMode = Cmb_TaxMode.SelectedIndex
 

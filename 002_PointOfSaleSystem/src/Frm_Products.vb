@@ -220,7 +220,7 @@ Partial Public Class Frm_Products
     Private searchTimer As System.Windows.Forms.Timer
     Private lastSearchQuery As String
     Private cachedProductsList As DataTable
-    Private searchDebounceMs As Integer
+    Private searchDebounceMs As Integer = 300
     Private isSearching As Boolean
     ''' <summary>
     ''' DoWork runs on a thread-pool thread, so it must not touch controls. ProgressChanged and
