@@ -342,12 +342,12 @@ Partial Public Class Frm_SalesPOS
                 ' ItemsPassword. A mismatch or cancel does nothing and shows no message.
                 If DtPermissions.Rows(0)("ItemsPassword") = Permission.ReturnVlue Then
                     IsClear()
-                    My.Computer.Audio.Play(Application.StartupPath & "\sounds\Clear.wav", AudioPlayMode.Background)
+                    If IO.File.Exists(Application.StartupPath & "\sounds\Clear.wav") Then My.Computer.Audio.Play(Application.StartupPath & "\sounds\Clear.wav", AudioPlayMode.Background)
                 End If
             Else
                 If MessageBox.Show(MessageHandler.ResManager.GetString("SureOfTheDeleteAll"), MessageHandler.ResManager.GetString("ConfirmDeletion"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
                     IsClear()
-                    My.Computer.Audio.Play(Application.StartupPath & "\sounds\Clear.wav", AudioPlayMode.Background)
+                    If IO.File.Exists(Application.StartupPath & "\sounds\Clear.wav") Then My.Computer.Audio.Play(Application.StartupPath & "\sounds\Clear.wav", AudioPlayMode.Background)
                 End If
             End If
 

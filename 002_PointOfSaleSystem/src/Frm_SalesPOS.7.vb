@@ -411,7 +411,7 @@ Partial Public Class Frm_SalesPOS
                         If gv_data.Rows.Count = 0 Then
                             IsClear()
                         End If
-                        My.Computer.Audio.Play(Application.StartupPath & "\sounds\removeitem.wav", AudioPlayMode.Background)
+                        If IO.File.Exists(Application.StartupPath & "\sounds\removeitem.wav") Then My.Computer.Audio.Play(Application.StartupPath & "\sounds\removeitem.wav", AudioPlayMode.Background)
                     Case 1
                         If gv_data.Rows(e.RowIndex).Cells("Col_Check").Value = True Then
                             gv_data.Rows(e.RowIndex).Cells("Col_Check").Value = False

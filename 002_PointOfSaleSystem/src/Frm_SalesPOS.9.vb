@@ -563,7 +563,8 @@ Partial Public Class Frm_SalesPOS
                 Try
                     ' A missing or unplayable sound file is logged and does not affect the saved
                     ' invoice.
-                    My.Computer.Audio.Play(Application.StartupPath & "\sounds\" & "Pay.wav", AudioPlayMode.Background)
+                    ' A missing file is skipped: Mono plays in the background and its failure would end the process.
+                    If IO.File.Exists(Application.StartupPath & "\sounds\" & "Pay.wav") Then My.Computer.Audio.Play(Application.StartupPath & "\sounds\" & "Pay.wav", AudioPlayMode.Background)
                 Catch ex As Exception
                     Log_Error(Text, "SaveInvoice.Sound", ex)
                 End Try
