@@ -747,13 +747,13 @@ Public Class Frm_HoldInvoiceRestaurantsNew
 
             If IsUsed = False Then
 
-                ' When AllowHold is set, the keypad entry must equal the stored Hold value (no
-                ' stored value = empty, as Frm_HoldInvoice compares). A mismatch leaves the table untouched.
+                ' When AllowHold is set, the keypad entry must equal the stored Hold value. A
+                ' mismatch leaves the table untouched.
                 If DtPermissions.Rows(0).Item("AllowHold") = True Then
                     Dim KeyPad As New Frm_KeyPad
                     KeyPad.IsPass = True
                     KeyPad.ShowDialog()
-                    If Convert.ToString(DtPermissions.Rows(0).Item("Hold")) <> Convert.ToString(KeyPad.ReturnVlue) Then
+                    If DtPermissions.Rows(0).Item("Hold") <> KeyPad.ReturnVlue Then
                         Exit Sub
                     End If
                 End If

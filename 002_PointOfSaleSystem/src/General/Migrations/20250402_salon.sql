@@ -285,8 +285,6 @@ BEGIN
         THROW 54004, N'أدخل اسم المهمة.', 1;
     -- The screen sends an empty array when the step has no picture; it is kept as no picture.
     IF DATALENGTH(@StandardImage) = 0 SET @StandardImage = NULL;
-    -- The screen sends an empty array when the step has no picture; it is kept as no picture.
-    IF DATALENGTH(@StandardImage) = 0 SET @StandardImage = NULL;
     IF @Type = N'Insert'
     BEGIN
         INSERT INTO dbo.Tbl_DefStandardOperations (ArDescription, EnDescription, Ordered, IsActive, StandardImage, ServiceID,
