@@ -323,7 +323,13 @@ Partial Public Class Frm_Products
                 ' Captured before the update so the same trimmed barcode is used to reload the
                 ' item afterwards.
                 Dim ReloadBarcode = Txt_ProductBarcode.Text.Trim
-                success = RunSave(Sub() Obj_DA_Products.Update(Obj_BR_Products))
+                ' The item's stores, flavours and pack units are written with it, as on an add.
+                success = RunSave(Sub()
+                                      Obj_DA_Products.Update(Obj_BR_Products)
+                                      SaveMultiStore(False)
+                                      SaveFlavors()
+                                      SaveRelatedUnits()
+                                  End Sub)
                 SaveLap("write")
                 ' A failed write returns without a message or reload.
                 If Not success Then Return False

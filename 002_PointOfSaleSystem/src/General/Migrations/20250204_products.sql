@@ -182,7 +182,7 @@ BEGIN
     END
     IF @Type = N'Select' OR @Type = N'SelectByID' OR @Type = N'SelectByBarcodeNo'
     BEGIN
-        SELECT p.*, p.Units AS UnitID,
+        SELECT p.*,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ProductName
         FROM dbo.Tbl_Products p
         WHERE @Type = N'Select' OR (@Type = N'SelectByID' AND p.ID = @ID) OR (@Type = N'SelectByBarcodeNo' AND p.ProductBarcode = LTRIM(RTRIM(@ProductBarcode)))
@@ -359,10 +359,21 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'Insert'
     BEGIN
-        INSERT INTO dbo.Tbl_RelatedUnits (MasterBarcode, ItemName, ProductBarcode, UnitID, Rate, [Min], [Max])
-        VALUES (LTRIM(RTRIM(@MasterBarcode)), @ItemName, LTRIM(RTRIM(@ProductBarcode)), @UnitID, ISNULL(@Rate, 1), ISNULL(@Min, 0), ISNULL(@Max, 0));
+        -- A pair saved again (the item card writes all its links on each save) is updated.
+        SELECT @ID = ID FROM dbo.Tbl_RelatedUnits
+        WHERE MasterBarcode = LTRIM(RTRIM(@MasterBarcode)) AND ProductBarcode = LTRIM(RTRIM(@ProductBarcode));
+        IF @ID IS NOT NULL
+            UPDATE dbo.Tbl_RelatedUnits SET ItemName = @ItemName, UnitID = @UnitID, Rate = ISNULL(@Rate, 1), [Min] = ISNULL(@Min, 0),
+                [Max] = ISNULL(@Max, 0)
+            WHERE ID = @ID;
+        ELSE
+        BEGIN
+            INSERT INTO dbo.Tbl_RelatedUnits (MasterBarcode, ItemName, ProductBarcode, UnitID, Rate, [Min], [Max])
+            VALUES (LTRIM(RTRIM(@MasterBarcode)), @ItemName, LTRIM(RTRIM(@ProductBarcode)), @UnitID, ISNULL(@Rate, 1), ISNULL(@Min, 0), ISNULL(@Max, 0));
+            SET @ID = CAST(SCOPE_IDENTITY() AS int);
+        END
         UPDATE dbo.Tbl_Products SET IsRelatedUnit = 1 WHERE ProductBarcode = LTRIM(RTRIM(@MasterBarcode));
-        SELECT CAST(SCOPE_IDENTITY() AS int);
+        SELECT @ID;
         RETURN;
     END
     IF @Type = N'Delete'
