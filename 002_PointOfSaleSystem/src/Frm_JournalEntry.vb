@@ -514,6 +514,9 @@ Partial Public Class Frm_JournalEntry
         _desc.Text = If(IsDBNull(h("Description")), "", Convert.ToString(h("Description")))
         ' With the flag set, loaded amounts go into the table as stored, without the per-cell
         ' clearing or a posted total for every cell.
+        ' The current cell is let go first: clearing the rows under a current cell past the first row
+        ' (after a save from the second line) made Mono's grid fail with an index out of range.
+        _grid.CurrentCell = Nothing
         _syncing = True : _lines.Rows.Clear()
         For Each l As DataRow In ds.Tables(1).Rows
             Dim row = _lines.NewRow()

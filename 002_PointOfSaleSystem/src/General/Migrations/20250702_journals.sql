@@ -323,6 +323,10 @@ BEGIN
         END
     END
     UPDATE dbo.Acc_Accounts SET ParentID = @NewParentID WHERE AccountID = @AccountID;
+    -- Under a parent of another type the account takes the parent's type, if it has no entries.
+    UPDATE dbo.Acc_Accounts SET AccType = (SELECT p.AccType FROM dbo.Acc_Accounts p WHERE p.AccountID = @NewParentID)
+    WHERE AccountID = @AccountID AND @NewParentID IS NOT NULL
+      AND NOT EXISTS (SELECT 1 FROM dbo.Acc_JournalLines WHERE AccountID = @AccountID);
     SELECT @converted AS ParentConverted;
 END
 GO
