@@ -544,7 +544,9 @@ Public Class TdsSession
                 End If
                 If data Is Nothing Then Return Nothing
                 If t = &HA5 OrElse t = &HAD Then Return data
-                Return If(t = &HE7 OrElse t = &HEF OrElse t = &HF1, Encoding.Unicode.GetString(data), Encoding.Latin1.GetString(data))
+                ' xml arrives as UTF-16 that may start with a byte-order mark, which SQL Server drops.
+                If t = &HF1 Then Return Encoding.Unicode.GetString(data).TrimStart(ChrW(&HFEFF))
+                Return If(t = &HE7 OrElse t = &HEF, Encoding.Unicode.GetString(data), Encoding.Latin1.GetString(data))
             Case &H22, &H23, &H63
                 Dim len = r.ReadInt32()
                 If len < 0 Then Return Nothing
