@@ -35,8 +35,10 @@ Public NotInheritable Class EnterNavigation
     ''' Returns the static keys Control uses to store its key-event handlers in Events.
     ''' </summary>
     Private Shared Function KeyField(name As String) As Object
-        Return GetType(Control).GetField(name, BindingFlags.Static Or BindingFlags.NonPublic).
-               GetValue(Nothing)
+        ' .NET names them EventKeyDown...; Mono's Control names the same keys KeyDownEvent...
+        Const Flags = BindingFlags.Static Or BindingFlags.NonPublic
+        Return If(GetType(Control).GetField(name, Flags),
+                  GetType(Control).GetField(name.Substring(5) & "Event", Flags)).GetValue(Nothing)
     End Function
 
     ''' <summary>Screens call this in their Private Sub functions() to

@@ -48,7 +48,8 @@ Public Class Frm_Login
             .Region = New Region(RoundedRectangle(.ClientRectangle, 50))
             rect = New Rectangle(3, 3, Me.Width - 4, Me.Height - 4)
             .Region.Exclude(RoundedRectangle(rect, 48))
-            .Show(Me)
+            ' Opacity 0 keeps it unseen only where Opacity works; on Mono (X11) it is a grey block over the login window.
+            If Type.GetType("Mono.Runtime") Is Nothing Then .Show(Me)
         End With
     End Sub
 #Region "Language"
