@@ -92,9 +92,12 @@ Public Class Part12_MasterDataTests
         Dim id2 = products.Insert(NewItem(gid, second, "Juice", 0))
         Assert.Equal(1, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
         Assert.Equal(2, products.GetProductsByProductsGroup(New BR_Products With {.ProductsGroup = gid, .IsActive = True}).Rows.Count)
-        ' Opening quantity in a second store through SetItemQty, read back through ItemQty.
+        ' Opening quantity in a second store through SetItemQty: a count document, read back
+        ' through ItemQty.
         Dim store = CInt(Scalar("INSERT INTO dbo.Tbl_Stores (ArName, BranchID) VALUES (N'Back', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
-        Assert.Null(DA_MultiStore.SetItemQty(second, store, Nothing, 7D, 1.5D, 1))
+        Dim doc = DA_MultiStore.SetItemQty(second, store, Nothing, 7D, 1.5D, 1)
+        Assert.True(doc.HasValue)
+        Assert.Null(DA_MultiStore.SetItemQty(second, store, 7D, Nothing, Nothing, 1))
         Dim isMaster As Boolean = True
         Assert.Equal(7D, DA_MultiStore.ItemQty(second, store, isMaster))
         Assert.False(isMaster)
@@ -104,14 +107,15 @@ Public Class Part12_MasterDataTests
         edit.ID = id2
         products.Update(edit)
         Assert.Equal("Orange juice", CStr(products.SelectByBarcodeNo(New BR_Products With {.ProductBarcode = second}).Rows(0)("ProductNameAr")))
-        ' Balances block the delete; once they are zero the item goes.
-        Dim blockers = DA_Products.DeleteBlockers(second)
-        Assert.Equal("Back", CStr(blockers.Rows(0)("Place")))
-        Assert.Equal(0, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = second}).Rows.Count)
-        DA_MultiStore.SetItemQty(second, store, 0D, Nothing, Nothing, 1)
-        Assert.Equal(0, DA_Products.DeleteBlockers(second).Rows.Count)
-        products.Delete(New BR_Products With {.ID = id2})
-        Assert.Equal(0, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
+        ' The balance and the count document block its delete; an item without either goes.
+        Dim places = DA_Products.DeleteBlockers(second).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Place"))).ToArray()
+        Assert.Contains("Back", places)
+        Assert.Single(products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = second}).Rows)
+        Dim third = CStr(CLng(second) + 1)
+        Dim id3 = products.Insert(NewItem(gid, third, "Water", 0))
+        Assert.Equal(0, DA_Products.DeleteBlockers(third).Rows.Count)
+        products.Delete(New BR_Products With {.ID = id3})
+        Assert.Equal(0, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = third}))
         ' A sale line is a movement: blocker and transaction check name it.
         Scalar("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Qty) VALUES (1, @p0, 1)", first)
         Assert.Contains(DA_Products.DeleteBlockers(first).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Kind")) = "حركة")

@@ -124,7 +124,9 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'GetTaxIsActive'
     BEGIN
-        SELECT ID, CASE WHEN @Language = 1 AND ISNULL(EnTax, N'') <> N'' THEN EnTax ELSE ArTax END AS TaxName, TaxValue
+        -- TaxName is the rate: the purchase screen and the item combos show it and compute with it.
+        SELECT ID, TaxValue AS TaxName, TaxValue,
+               CASE WHEN @Language = 1 AND ISNULL(EnTax, N'') <> N'' THEN EnTax ELSE ArTax END AS Tax
         FROM dbo.Tbl_Tax WHERE IsActive = 1 ORDER BY ID;
         RETURN;
     END

@@ -218,14 +218,14 @@ BEGIN
     END
     IF @Type = N'GetProductsByBarcode'
     BEGIN
-        -- Tax and P_Tax are fractions (16 % gives 0.16) as the sale screens use them; TaxID is the
-        -- rate in percent.
+        -- Tax is the rate in percent (16), P_Tax the fraction (0.16) the scale labels divide by,
+        -- TaxID the Tbl_Tax row the purchase screen's tax combo selects.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
-               p.SellPrice, ISNULL(t.TaxValue, 0) / 100.0 AS Tax, p.Cost, p.ProductsGroup, p.Units, ISNULL(t.TaxValue, 0) AS TaxID,
+               p.SellPrice, ISNULL(t.TaxValue, 0) AS Tax, p.Cost, p.ProductsGroup, p.Units, p.Tax AS TaxID,
                p.EndDate, p.FirstCost, p.FinalCost, p.IsActive, p.Qty, p.IsScale, p.SellPrice AS P_Price1,
                ISNULL(t.TaxValue, 0) / 100.0 AS P_Tax, p.TaxMode, p.LimitsDemand, p.Price2, p.Price3, p.Discount, p.ProductType,
-               p.ProductNameAr, p.ProductNameEn, p.Tax AS TaxRef
+               p.ProductNameAr, p.ProductNameEn
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_Tax t ON t.ID = p.Tax
         WHERE p.ProductBarcode = LTRIM(RTRIM(@ProductBarcode));
         RETURN;
@@ -290,7 +290,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
+    SELECT p.ID, p.ProductBarcode, p.ProductBarcode AS Barcode, p.ProductNameAr, p.ProductNameEn,
            CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ProductName,
            p.ProductsGroup,
            ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
@@ -542,8 +542,8 @@ BEGIN
 END
 GO
 -- Sets an item's quantity in a store (@NewQty) or moves it by @Delta, and returns DocID, the
--- stock count document of the change when the stock ledger is installed (NULL otherwise or
--- when nothing changed).
+-- stock count document of the change when the stock ledger (SP_Stock_PostQty) is installed
+-- (NULL otherwise or when nothing changed).
 CREATE OR ALTER PROCEDURE dbo.SP_Stock_SetItemQty
     @Barcode nvarchar(100),
     @StoreID int,
@@ -564,6 +564,15 @@ BEGIN
     IF @diff = 0
     BEGIN
         SELECT CAST(NULL AS int) AS DocID, CAST(@book AS decimal(19, 3)) AS BookQty;
+        RETURN;
+    END
+    IF OBJECT_ID(N'dbo.SP_Stock_PostQty', N'P') IS NOT NULL
+    BEGIN
+        -- The stock ledger posts the change as a one-line count document and applies it.
+        EXEC dbo.SP_Stock_PostQty @bc, @StoreID, @new, @UnitCost, @UserID, NULL, @docID OUTPUT;
+        IF @UnitCost IS NOT NULL
+            UPDATE dbo.Tbl_MultiStore SET Cost = @UnitCost WHERE BarcodeNo = @bc AND StoreID = @StoreID;
+        SELECT @docID AS DocID, CAST(@new AS decimal(19, 3)) AS BookQty;
         RETURN;
     END
     IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE ID = @StoreID AND IsMasterCasher = 1)
@@ -614,9 +623,10 @@ BEGIN
     BEGIN
         IF OBJECT_ID(N'dbo.Acc_Accounts', N'U') IS NOT NULL
             INSERT INTO @rows
-            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, NULL, CAST(a.AccType AS nvarchar(20)), NULL, NULL
+            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, ISNULL(a.NameEn, N''), CAST(a.AccType AS nvarchar(20)), NULL, NULL
             FROM dbo.Acc_Accounts a
             WHERE (@IncludeInactive = 1 OR a.IsActive = 1) AND (@PostableOnly = 0 OR a.IsPostable = 1)
+              AND (@GroupID IS NULL OR a.ParentID = @GroupID)
               AND (@q = N'' OR a.Code LIKE @q + N'%' OR a.NameAr LIKE N'%' + @q + N'%');
     END
     ELSE
