@@ -162,6 +162,8 @@ Public Class Frm_Scale
     End Sub
 
     Private Sub gv_data_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellEndEdit
+        ' This grid has no count columns (Col_Diff, Col_ActualQty, Col_Qty): without them an edited cell is left as typed.
+        If Not gv_data.Columns.Contains("Col_Diff") Then Return
         gv_data.Rows(e.RowIndex).Cells("Col_Diff").Value = Val(gv_data.Rows(e.RowIndex).Cells("Col_ActualQty").Value) - Val(gv_data.Rows(e.RowIndex).Cells("Col_Qty").Value)
     End Sub
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click

@@ -123,8 +123,10 @@ BEGIN
     END
     IF @Type = N'UpdateScale'
     BEGIN
+        -- The weighable-items screen sends the name of the screen's language only; the other stays.
         UPDATE dbo.Tbl_Products SET ProductsGroup = @ProductsGroup, ProductBarcode = LTRIM(RTRIM(@ProductBarcode)),
-            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
+            ProductNameAr = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameAr)), N''), ProductNameAr),
+            ProductNameEn = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameEn)), N''), ProductNameEn), Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
             IsScale = ISNULL(@IsScale, 0), ScaleKey = @ScaleKey
         WHERE ID = @ID;
         SELECT @ID;
@@ -245,7 +247,7 @@ BEGIN
         -- Items for the weighable-items screen: -1 for either filter takes all.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
-               p.ProductNameAr, p.ProductNameEn, p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
+               p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
         FROM dbo.Tbl_Products p
         WHERE (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (ISNULL(@ScaleKey, -1) < 0 OR p.ScaleKey = @ScaleKey)
