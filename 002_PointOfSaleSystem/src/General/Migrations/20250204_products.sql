@@ -258,13 +258,15 @@ BEGIN
     BEGIN
         -- The lists of the alert, flavour, alternative, scale and stocktake screens: items whose
         -- barcode or name contains the text, the company row as a second result for the report.
+        -- No pictures: the grids' picture column stays empty (a NULL or empty picture fails to draw).
+        -- Low stock, as the sale screens warn of it: a demand limit above 0 that the quantity reached.
         SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
                p.ProductsGroup,
                ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
                p.Tax, p.Qty, p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.StartBalance, p.IsScale, p.ScaleKey,
+               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.StartBalance, p.IsScale, p.ScaleKey,
                p.ProductBarcode AS MasterBarcode, CAST(0 AS float) AS ActualQty, CAST(0 AS float) AS Diff,
                ROUND(p.Qty * p.Cost, 4) AS TotalCost
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
@@ -272,7 +274,7 @@ BEGIN
                OR p.ProductNameEn LIKE N'%' + @Like1 + N'%')
           AND (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (@Type = N'GetProductsByLimitDemand' OR ISNULL(@IsActive, 0) = 0 OR p.IsActive = 1)
-          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR p.Qty <= p.LimitsDemand)
+          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR (p.LimitsDemand > 0 AND p.Qty <= p.LimitsDemand))
         ORDER BY p.ProductsGroup, p.ID;
         SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
         FROM dbo.Tbl_CompanyInformations ORDER BY ID;
@@ -281,7 +283,7 @@ BEGIN
 END
 GO
 -- The item search screen: text in barcode or names, a group (<= 0 all), only services for
--- @ProductType 1, quantities of one store when @StoreID is given.
+-- @ProductType 1, quantities of one store when @StoreID is given; no pictures (as above).
 CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
     @Language int = 0,
     @Search nvarchar(200) = N'',
@@ -298,7 +300,7 @@ BEGIN
            ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
            p.Tax, CASE WHEN @StoreID IS NULL THEN p.Qty ELSE dbo.FN_Stock_StoreQty(p.ProductBarcode, @StoreID) END AS Qty,
            p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.ProductType, p.IsScale
+           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.ProductType, p.IsScale
     FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
     WHERE (ISNULL(@Search, N'') = N'' OR p.ProductBarcode LIKE N'%' + @Search + N'%' OR p.ProductNameAr LIKE N'%' + @Search + N'%'
            OR p.ProductNameEn LIKE N'%' + @Search + N'%')
