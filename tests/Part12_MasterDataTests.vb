@@ -136,8 +136,15 @@ Public Class Part12_MasterDataTests
         Dim plainId = products.Insert(plain)
         Assert.Equal(2700001L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
         Assert.Equal(1, products.GetScale(New BR_Products With {.ProductsGroup = gid, .ScaleKey = 27}).Rows.Count)
+        ' The weighable-items screen sends one language's name: the other stays.
         products.UpdateScale(New BR_Products With {.ID = plainId, .ProductsGroup = gid, .ProductBarcode = "2700009", .ProductNameAr = "Bread", .Units = 1, .SellPrice = 1, .IsScale = True, .ScaleKey = 27})
         Assert.Equal(2700009L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
+        Assert.Equal("Bread", CStr(products.SelectByBarcodeNo(New BR_Products With {.ProductBarcode = "2700009"}).Rows(0)("ProductNameEn")))
+        ' Low stock: a limit above 0 that the quantity reached (Cheese 3 of 5), not items without a limit.
+        Scalar("UPDATE dbo.Tbl_Products SET LimitsDemand = 0 WHERE ProductBarcode = N'2700009'")
+        Dim low = products.GetProductsByLimitDemand(New BR_Products With {.Search = "", .Like1 = ""}).Tables(0)
+        Assert.Contains(low.Rows.Cast(Of DataRow)(), Function(r) CStr(r("ProductBarcode")) = "2700001")
+        Assert.DoesNotContain(low.Rows.Cast(Of DataRow)(), Function(r) CStr(r("ProductBarcode")) = "2700009")
         Dim scales As New DA_ScaleSettings
         scales.Insert(New BR_ScaleSettings With {.ScaleModel = 1, .ClassType = 27, .ScaleName = "Deli", .ConversionFactor = 1000, .ScaleWeight = True})
         Assert.Equal(1000.0, CDbl(scales.SelectByClassType("27").Rows(0)("ConversionFactor")))
@@ -163,7 +170,9 @@ Public Class Part12_MasterDataTests
         Assert.Equal(1, units.CheckUnitIsExsist(New BR_Units With {.ArName = "Box"}))
         Dim related As New DA_RelatedUnits
         related.Insert(New BR_RelatedUnits With {.MasterBarcode = "5001", .ProductBarcode = "5002", .ItemName = "Box of 12", .UnitID = box, .Rate = 12})
-        Assert.Equal("5002", CStr(related.SelectByMasterBarcodeNo(New BR_RelatedUnits With {.MasterBarcode = "5001"}).Rows(0)("ProductBarcode")))
+        ' Saving the pair again (the item card writes all its links on each save) keeps one row.
+        related.Insert(New BR_RelatedUnits With {.MasterBarcode = "5001", .ProductBarcode = "5002", .ItemName = "Box of 12", .UnitID = box, .Rate = 12})
+        Assert.Equal("5002", CStr(related.SelectByMasterBarcodeNo(New BR_RelatedUnits With {.MasterBarcode = "5001"}).Rows.Cast(Of DataRow)().Single()("ProductBarcode")))
         Dim flavours As New DA_ProductsFlavor
         flavours.Insert(New BR_ProductsFlavor With {.MasterBarcode = "5001", .ProductBarcode = "5003", .ItemName = "Lemon"})
         Assert.Equal("5001", CStr(flavours.SelectByBarcodeNo(New BR_ProductsFlavor With {.ProductBarcode = "5003"}).Rows(0)("MasterBarcode")))
@@ -208,6 +217,8 @@ Public Class Part12_MasterDataTests
         Dim tax As New DA_Tax
         tax.Insert(New BR_Tax With {.ArTax = "VAT16", .EnTax = "VAT16", .TaxValue = "16", .IsActive = True})
         Assert.Equal(16.0, CDbl(tax.SelectAll().Select("ArTax = 'VAT16'")(0)("TaxValue")))
+        ' The tax combos show the rate, which the purchase screen computes with.
+        Assert.Contains(tax.GetTaxIsActive().Rows.Cast(Of DataRow)(), Function(r) CDbl(r("TaxName")) = 16.0)
         Dim coins As New DA_Coins
         Dim usd = coins.Insert(New BR_Coins With {.ArEnCurrencyName = "USD", .CurrencySymbol = "$", .NumberOfDecimalPlaces = 2, .ConversionFactor = 0.71, .LocalCurrency = True})
         Assert.Equal(usd, CInt(coins.GetLocalCoins().Rows(0)("ID")))
