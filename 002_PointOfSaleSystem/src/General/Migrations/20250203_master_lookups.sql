@@ -486,7 +486,8 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'GetCustomerIsActive' OR @Type = N'GetCustomerIsActiveAndCustNotCash'
     BEGIN
-        SELECT ID, CustName, Phone1, CardNo, GroupID, PriceType, PayType, Discount, MaxLimit, CustBalance
+        SELECT ID, GroupID, CustName, Phone1, Phone2, Fax, Address1, Email, Notes, PriceType, PayType, Discount, IsActive,
+               RegisterDate, CardNo, MaxLimit, CustBalance
         FROM dbo.Tbl_Customers
         WHERE IsActive = 1 AND (@Type = N'GetCustomerIsActive' OR ID > 1)
         ORDER BY ID;
