@@ -87,6 +87,8 @@ Public Class Part12_MasterDataTests
         Dim first = gid & "000000001"
         Dim id1 = products.Insert(NewItem(gid, first, "Cola", 10))
         Assert.True(id1 > 0)
+        ' The opening quantity in the cashier store is a posted count of the stock ledger.
+        Assert.Equal("OPENING", CStr(Scalar("SELECT Kind FROM dbo.Tbl_StockMoves WHERE Barcode = @p0", first)))
         Assert.Equal(first, CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0))))
         Dim second = CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0)) + 1)
         Dim id2 = products.Insert(NewItem(gid, second, "Juice", 0))
@@ -119,7 +121,8 @@ Public Class Part12_MasterDataTests
         ' A sale line is a movement: blocker and transaction check name it.
         Scalar("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Qty) VALUES (1, @p0, 1)", first)
         Assert.Contains(DA_Products.DeleteBlockers(first).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Kind")) = "حركة")
-        Assert.Equal(1, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = first}).Rows.Count)
+        Assert.Contains(products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = first}).Rows.Cast(Of DataRow)(),
+                        Function(r) CStr(r("operation")) = "فواتير مبيعات")
     End Sub
 
     <Fact>
@@ -148,14 +151,18 @@ Public Class Part12_MasterDataTests
         Dim scales As New DA_ScaleSettings
         scales.Insert(New BR_ScaleSettings With {.ScaleModel = 1, .ClassType = 27, .ScaleName = "Deli", .ConversionFactor = 1000, .ScaleWeight = True})
         Assert.Equal(1000.0, CDbl(scales.SelectByClassType("27").Rows(0)("ConversionFactor")))
-        ' Cheese has a balance, so the preview blocks it and the delete is refused.
+        ' Cheese has a balance (and its opening count), so the preview blocks it and the delete is
+        ' refused; a group whose items have neither goes with them.
         Dim preview = DA_GroupItems.DeletePreview(gid)
         Assert.Equal(2, preview.Rows.Count)
         Assert.Single(preview.Select("Blocked = True"))
         Assert.ThrowsAny(Of SqlException)(Function() DA_GroupItems.DeleteWithItems(gid))
-        Scalar("UPDATE dbo.Tbl_Products SET Qty = 0 WHERE ProductsGroup = @p0", gid)
-        Assert.Equal(2, DA_GroupItems.DeleteWithItems(gid))
-        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_GroupItems WHERE ID = @p0", gid)))
+        Dim spare = groups.Insert(New BR_GroupItems With {.ArName = "Spare", .IsActive = True})
+        products.Insert(NewItem(spare, "2800001", "Salt", 0))
+        products.Insert(NewItem(spare, "2800002", "Pepper", 0))
+        Assert.Empty(DA_GroupItems.DeletePreview(spare).Select("Blocked = True"))
+        Assert.Equal(2, DA_GroupItems.DeleteWithItems(spare))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Products WHERE ProductsGroup = @p0", spare)))
     End Sub
 
     <Fact>

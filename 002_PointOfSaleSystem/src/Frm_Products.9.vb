@@ -267,6 +267,12 @@ Partial Public Class Frm_Products
             Obj_BR_Products.ProductNameEn = Txt_ProductNameEn.Text
             Obj_BR_Products.Tax = Cmb_Tax.SelectedValue
             Obj_BR_Products.Qty = Val(txt_Qty.Text)
+            ' When the branch's main store is not the cashier store the box shows that store's balance
+            ' (ShowDisplayQty): the item's own quantity is then sent unchanged.
+            Dim shownStore = DisplayStoreId(), cashierStore = DA_POS.DA_MultiStore.MasterStoreId()
+            If shownStore.HasValue AndAlso cashierStore.HasValue AndAlso shownStore.Value <> cashierStore.Value Then
+                Obj_BR_Products.Qty = CDbl(DA_POS.DA_MultiStore.ItemQty(Txt_ProductBarcode.Text.Trim(), cashierStore.Value, False))
+            End If
             Obj_BR_Products.IsActive = CB_IsActive.Checked
             Obj_BR_Products.Units = Cmb_Units.SelectedValue
             Obj_BR_Products.Supplier = Cmb_Supplier.SelectedValue

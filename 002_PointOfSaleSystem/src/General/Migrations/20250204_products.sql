@@ -94,6 +94,10 @@ CREATE OR ALTER PROCEDURE dbo.SP_Products
 AS
 BEGIN
     SET NOCOUNT ON;
+    -- @ledger: the stock ledger (SP_Stock_PostQty) is installed and there is a cashier store @ms.
+    DECLARE @ms int, @doc int, @q decimal(18, 3), @cost4 decimal(18, 4), @newBc nvarchar(100), @ledger bit = 0;
+    SELECT @ms = MIN(ID) FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1;
+    IF @ms IS NOT NULL AND OBJECT_ID(N'dbo.SP_Stock_PostQty', N'P') IS NOT NULL SET @ledger = 1;
     IF @Type = N'Insert'
     BEGIN
         INSERT INTO dbo.Tbl_Products (ProductsGroup, ProductBarcode, ProductNameAr, ProductNameEn, Tax, Qty, IsActive, Units, Supplier,
@@ -104,13 +108,22 @@ BEGIN
             ISNULL(@Price2, 0), ISNULL(@Price3, 0), ISNULL(@LimitsDemand, 0), @WarnPeriods, @EndDate, @Items, ISNULL(@IsScale, 0), @ScaleKey,
             @AlternatName, ISNULL(@OpAlternateName, 0), ISNULL(@StartBalance, 0), ISNULL(@IsRelatedUnit, 0), ISNULL(@Discount, 0),
             ISNULL(@ProductType, 0), ISNULL(@TaxMode, 0));
-        SELECT CAST(SCOPE_IDENTITY() AS int);
+        SET @ID = CAST(SCOPE_IDENTITY() AS int);
+        -- With the stock ledger, the opening quantity in the cashier store is a posted count.
+        IF @ledger = 1 AND ISNULL(@Qty, 0) <> 0
+        BEGIN
+            UPDATE dbo.Tbl_Products SET Qty = 0 WHERE ID = @ID;
+            SELECT @q = @Qty, @cost4 = @Cost, @newBc = LTRIM(RTRIM(@ProductBarcode));
+            EXEC dbo.SP_Stock_PostQty @newBc, @ms, @q, @cost4, NULL, NULL, @doc OUTPUT;
+        END
+        SELECT @ID;
         RETURN;
     END
     IF @Type = N'Update'
     BEGIN
         UPDATE dbo.Tbl_Products SET ProductsGroup = @ProductsGroup, ProductBarcode = LTRIM(RTRIM(@ProductBarcode)),
-            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Tax = @Tax, Qty = ISNULL(@Qty, Qty),
+            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Tax = @Tax,
+            Qty = CASE WHEN @ledger = 1 THEN Qty ELSE ISNULL(@Qty, Qty) END,
             IsActive = ISNULL(@IsActive, 1), Units = @Units, Supplier = @Supplier, FirstCost = ISNULL(@FirstCost, 0),
             FinalCost = ISNULL(@FinalCost, 0), Cost = ISNULL(@Cost, 0), SellPrice = ISNULL(@SellPrice, 0), Price2 = ISNULL(@Price2, 0),
             Price3 = ISNULL(@Price3, 0), LimitsDemand = ISNULL(@LimitsDemand, 0), WarnPeriods = @WarnPeriods, EndDate = @EndDate,
@@ -118,6 +131,12 @@ BEGIN
             OpAlternateName = ISNULL(@OpAlternateName, 0), StartBalance = ISNULL(@StartBalance, 0), IsRelatedUnit = ISNULL(@IsRelatedUnit, 0),
             Discount = ISNULL(@Discount, 0), ProductType = ISNULL(@ProductType, 0), TaxMode = ISNULL(@TaxMode, 0)
         WHERE ID = @ID;
+        -- With the stock ledger, a changed quantity is posted as a count in the cashier store.
+        IF @ledger = 1 AND @Qty IS NOT NULL AND EXISTS (SELECT 1 FROM dbo.Tbl_Products WHERE ID = @ID AND ROUND(Qty, 3) <> ROUND(@Qty, 3))
+        BEGIN
+            SELECT @q = @Qty, @cost4 = @Cost, @newBc = LTRIM(RTRIM(@ProductBarcode));
+            EXEC dbo.SP_Stock_PostQty @newBc, @ms, @q, @cost4, NULL, NULL, @doc OUTPUT;
+        END
         SELECT @ID;
         RETURN;
     END
