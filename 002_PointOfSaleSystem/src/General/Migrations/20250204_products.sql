@@ -545,9 +545,8 @@ BEGIN
         SELECT COUNT(*) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = @Barcodeno;
         RETURN;
     END
-    SELECT m.ID, m.BarcodeNo, m.StoreID, m.Quantity, m.FirstCost, m.LastCost, m.Cost, CAST(0 AS float) AS AddQty,
-           ISNULL(s.ArName, N'') AS StoreName
-    FROM dbo.Tbl_MultiStore m LEFT JOIN dbo.Tbl_Stores s ON s.ID = m.StoreID
+    SELECT m.ID, m.BarcodeNo, m.StoreID, m.Quantity, m.FirstCost, m.LastCost, m.Cost, CAST(0 AS float) AS AddQty
+    FROM dbo.Tbl_MultiStore m
     WHERE @Type = N'Select' OR (@Type = N'SelectByBarcode' AND m.BarcodeNo = @Barcodeno)
        OR (@Type = N'CheckStorQtyLessThanOREqualQty' AND m.BarcodeNo = @Barcodeno AND m.StoreID = @Storeid)
     ORDER BY m.StoreID, m.ID;
