@@ -208,6 +208,8 @@ Partial Public Class Frm_SalesPOS
         End If
 
         SetupPriceLevels()  ' اكتشاف المستويات والتهيئة
+        ' The quantity offers were never loaded: nothing called their setup, so no offer reached a sale.
+        SetupQuantityOffers()
         ' rearrange the grid buttons to the screen size
         ArrangeSalesPanels()
 

@@ -347,7 +347,7 @@ BEGIN
             d.DisVal, d.TaxPer, d.TaxPer AS Tax, d.TaxValue, d.serial, d.PtoductsDesc,
             ISNULL(NULLIF(d.PtoductsDesc, N''), p.ProductNameAr) AS ItemName, d.ServicePer, d.GroupID, d.SellPrice,
             d.IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck, d.Recycle,
-            p.Items AS Item, p.TaxMode,
+            p.TaxMode,
             d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty AS Profit,
             CASE WHEN d.Cost * d.Qty = 0 THEN 0 ELSE (d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty) * 100.0 / (d.Cost * d.Qty) END AS ProfitPer
         FROM dbo.Tbl_DetailsInvoice d
