@@ -191,6 +191,8 @@ Public Class Frm_SaleSettings
         frm.ShowDialog()
         If frm.DialogResult = System.Windows.Forms.DialogResult.OK Then
             IsAppointment = -1
+            ' The booking's ID, so the sales screen attaches the cart's services to it.
+            AppointmentMasterID = frm.MasterID
         End If
     End Sub
 
