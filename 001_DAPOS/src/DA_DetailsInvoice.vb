@@ -131,7 +131,9 @@ Public Class DA_DetailsInvoice
         Dim cmd As New SqlClient.SqlCommand
         Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
-            cmd.Connection = DA_MasterInvoice.Con
+            ' Its own connection (con1, opened below), like InsertAppointment: the shared invoice
+            ' connection is closed here, so the loaded lines of an edited booking were lost.
+            cmd.Connection = con1
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 

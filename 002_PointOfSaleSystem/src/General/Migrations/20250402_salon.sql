@@ -245,7 +245,7 @@ BEGIN
         SELECT a.ID, a.CustomerID, a.AppointmentDate, a.barberID, a.AvalableTimeID, a.TheStatus, a.FromTime, a.ToTime,
             a.TotalAppointmentMinute
         FROM dbo.Tbl_Appointment a WHERE a.ID = @ID;
-        SELECT CAST(NULL AS varbinary(max)) AS Item, d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
+        SELECT d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
             COALESCE(CASE WHEN @Language = 1 THEN NULLIF(p.ProductNameEn, N'') END, NULLIF(d.PtoductsDesc, N''), p.ProductNameAr, d.ProductBarcode) AS ItemName,
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost, d.DiscountPer,
             d.DisVal, d.GroupID, d.SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
