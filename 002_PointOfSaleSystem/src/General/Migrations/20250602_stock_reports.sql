@@ -2,6 +2,7 @@
 -- the stock ledger (counts, transfers, opening) plus sales and purchases read from their own tables.
 
 -- Every movement: signed quantity per item and store (+ in, - out). Src orders same-time rows.
+-- A sale's time is its InvoiceTime when that falls on its InvoiceDate (the date alone is midnight).
 CREATE OR ALTER FUNCTION dbo.FN_Stock_Movements()
 RETURNS TABLE
 AS
@@ -10,7 +11,7 @@ RETURN
            CAST(m.UnitCost AS decimal(18,4)) AS UnitCost, m.UserID, m.OtherStoreID, m.Note, 0 AS DateApprox, 1 AS Src, m.ID AS SrcID
     FROM dbo.Tbl_StockMoves m
     UNION ALL
-    SELECT i.InvoiceDate, 'SALE', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(-d.Qty AS decimal(18,3)),
+    SELECT CASE WHEN CAST(i.InvoiceTime AS date) = CAST(i.InvoiceDate AS date) THEN i.InvoiceTime ELSE i.InvoiceDate END, 'SALE', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(-d.Qty AS decimal(18,3)),
            CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 0, 2, d.ID
     FROM dbo.Tbl_DetailsInvoice d
     JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
@@ -29,7 +30,7 @@ RETURN
     UNION ALL
     -- Older returns only marked on the sale line (ReurnQty beyond the return documents): shown at
     -- the date of their invoice (DateApprox).
-    SELECT i.InvoiceDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode,
+    SELECT CASE WHEN CAST(i.InvoiceTime AS date) = CAST(i.InvoiceDate AS date) THEN i.InvoiceTime ELSE i.InvoiceDate END, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode,
            CAST(d.ReurnQty - ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
                                      WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0) AS decimal(18,3)),
            CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 1, 4, d.ID
@@ -115,7 +116,7 @@ BEGIN
     SELECT a.MoveDate, a.Kind, dbo.FN_Stock_KindAr(a.Kind) AS KindAr, a.DocNo, a.StoreID, s.ArName AS StoreName,
            CAST(CASE WHEN a.Qty > 0 THEN a.Qty ELSE 0 END AS decimal(18,3)) AS QtyIn,
            CAST(CASE WHEN a.Qty < 0 THEN -a.Qty ELSE 0 END AS decimal(18,3)) AS QtyOut,
-           CAST((SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = a.Barcode AND x.StoreID = a.StoreID AND x.Seq < a.Seq) AS decimal(18,3)) AS BalBefore,
+           CAST(ISNULL((SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = a.Barcode AND x.StoreID = a.StoreID AND x.Seq < a.Seq), 0) AS decimal(18,3)) AS BalBefore,
            CAST((SELECT SUM(x.Qty) FROM #all x WHERE x.Barcode = a.Barcode AND x.StoreID = a.StoreID AND x.Seq <= a.Seq) AS decimal(18,3)) AS BalAfter,
            a.UnitCost, p.ProductNameAr AS ItemName,
            CAST(ABS(a.Qty) * ISNULL(a.UnitCost, 0) AS decimal(18,3)) AS MoveValue,
