@@ -93,9 +93,10 @@ Public Class Part16_StockLedgerTests
     End Sub
 
     <Fact>
-    Public Sub QuantityTypedElsewherePostsAnOpeningDocument()
+    Public Sub ItemCardQuantityPostsAnOpeningDocument()
         Dim store = NewStore(1), a = NewItem()
-        Dim doc = CInt(Scalar("DECLARE @d int; EXEC dbo.SP_Stock_PostQty @Barcode = @p0, @StoreID = @p1, @NewQty = 12, @UnitCost = 2.5, @UserID = 1, @DocID = @d OUTPUT; SELECT @d", a, store))
+        ' The item card sets a store quantity through DA_MultiStore.SetItemQty (SP_Stock_SetItemQty).
+        Dim doc = DA_MultiStore.SetItemQty(a, store, 12D, Nothing, 2.5D, 1).Value
         Assert.Equal(12D, Book(a, store))
         Assert.Equal("OPENING", CStr(Scalar("SELECT Kind FROM dbo.Tbl_StockMoves WHERE DocID = @p0", doc)))
         Assert.Empty(_da.Reconcile(Nothing, store, a, -1, True).Rows)
