@@ -208,7 +208,7 @@ Public Class Part17_AccountingTests
             Dim exec = Sub(sql As String) Call New SqlCommand(sql, con).ExecuteNonQuery()
             exec("INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, BranchID, CustomerID, TotalValue, TotalTax, Cash, Visa, Credit, InvoiceType) VALUES (GETDATE(), 1, 1, 116, 16, 50, 30, 36, 1)")
             Dim inv = CLng(New SqlCommand("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice", con).ExecuteScalar())
-            exec("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Price, Qty, ProductCost) VALUES (" & inv & ", N'A1', 50, 2, 30)")
+            exec("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Price, Qty, Cost) VALUES (" & inv & ", N'A1', 50, 2, 30)")
             Assert.Equal("POSTED", CStr(_da.PostDocument("SALE", inv, 1, AppSession.UserID)("Result")))
         End Using
         Dim inv2 = CLng(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))

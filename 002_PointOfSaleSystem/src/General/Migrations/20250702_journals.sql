@@ -517,7 +517,7 @@ BEGIN
         SELECT @found = 1, @date = CAST(InvoiceDate AS date), @br = BranchID, @total = TotalValue, @tax = TotalTax,
                @visa = Visa, @credit = Credit
         FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @SourceID AND Recycle = 0;
-        SET @cost = ISNULL((SELECT SUM(Qty * ProductCost) FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SourceID AND Recycle = 0), 0);
+        SET @cost = ISNULL((SELECT SUM(Qty * ISNULL(NULLIF(Cost, 0), ProductCost)) FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SourceID AND Recycle = 0), 0);
         SET @desc = N'فاتورة بيع ' + CAST(@SourceID AS nvarchar(20));
     END
     ELSE IF @SourceType = N'SALE_RETURN'

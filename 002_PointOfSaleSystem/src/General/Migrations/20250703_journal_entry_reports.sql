@@ -283,7 +283,7 @@ BEGIN
                      Problem nvarchar(200) NULL, Result nvarchar(20) NULL);
     INSERT INTO #a (JournalID, JournalNo, JournalDate, SourceType, SourceID, PostedValue, ExpectedValue, PostedCost, ExpectedCost, Problem)
     SELECT j.JournalID, j.JournalNo, j.JournalDate, j.SourceType, j.SourceID, j.DocValue, CAST(m.TotalValue AS decimal(19,3)), j.CostValue,
-           CAST(ISNULL((SELECT SUM(d.Qty * d.ProductCost) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = m.InvoiceID AND d.Recycle = 0), 0) AS decimal(19,3)),
+           CAST(ISNULL((SELECT SUM(d.Qty * ISNULL(NULLIF(d.Cost, 0), d.ProductCost)) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = m.InvoiceID AND d.Recycle = 0), 0) AS decimal(19,3)),
            CASE WHEN m.InvoiceID IS NULL OR m.Recycle = 1 THEN N'المستند محذوف والقيد قائم' ELSE N'قيمة القيد لا تطابق المستند' END
     FROM dbo.Acc_Journals j LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = j.SourceID
     WHERE j.SourceType = N'SALE' AND j.Status = 1 AND j.ReversesJournalID IS NULL AND j.JournalDate BETWEEN @FromDate AND @ToDate;
