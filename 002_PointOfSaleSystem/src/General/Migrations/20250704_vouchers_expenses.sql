@@ -362,8 +362,9 @@ BEGIN
     SELECT CAST(e.ID AS nvarchar(20)) AS ID, e.ExpenseValue, e.DateExpense, ISNULL(e.Note, N'') AS Note,
            CAST(e.ExpenseID AS nvarchar(20)) AS ExpenseID,
            CASE WHEN @Language = 1 THEN ISNULL(NULLIF(t.EnExpense, N''), t.ArExpense) ELSE t.ArExpense END AS ExpenseType,
-           CAST(@FromDate AS datetime) AS FDate, CAST(@ToDate AS datetime) AS TDate
+           CAST(@FromDate AS datetime) AS FDate, CAST(@ToDate AS datetime) AS TDate, ISNULL(b.ArName, N'') AS BranchName
     FROM dbo.Tbl_EnterExpense e LEFT JOIN dbo.Tbl_Expenses t ON t.ID = e.ExpenseID
+    LEFT JOIN dbo.Tbl_Branches b ON b.ID = dbo.FN_Expense_Branch(e.ID)
     WHERE CAST(e.DateExpense AS date) BETWEEN CAST(@FromDate AS date) AND CAST(@ToDate AS date)
       AND (ISNULL(@Expense, 0) <= 0 OR e.ExpenseID = @Expense)
       AND dbo.FN_Expense_Visible(@ViewerID, e.ID) = 1
