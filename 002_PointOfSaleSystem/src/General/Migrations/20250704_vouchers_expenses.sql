@@ -431,9 +431,14 @@ BEGIN
         SELECT 1;
     END
     ELSE IF @Type IN (N'Select', N'GetUserbyUserPermitionandGroub')
-        SELECT ID, BranchNo, SalesTypeNo, SalesAccNo, CustomerAccNo, BoxAccNo, SalesRetTypeNo, SalesRetAccNo, ReciptTypeNo, PaymentTypeNo,
-               PurchTypeNo, PurchAccNo, SupplierAccNo, PurchRetTypeNo, PurchRetAccNo, TaxAccNo, DiscountAccNo,
-               SqlAuth, ServerName, DatabaseName, UserName, PasswordSql
+        -- The screen reads every column as text or number, so an unset one comes back as '' or 0.
+        SELECT ID, BranchNo, ISNULL(SalesTypeNo, 0) AS SalesTypeNo, ISNULL(SalesAccNo, N'') AS SalesAccNo,
+               ISNULL(CustomerAccNo, N'') AS CustomerAccNo, ISNULL(BoxAccNo, N'') AS BoxAccNo, ISNULL(SalesRetTypeNo, 0) AS SalesRetTypeNo,
+               ISNULL(SalesRetAccNo, N'') AS SalesRetAccNo, ISNULL(ReciptTypeNo, 0) AS ReciptTypeNo, ISNULL(PaymentTypeNo, 0) AS PaymentTypeNo,
+               ISNULL(PurchTypeNo, 0) AS PurchTypeNo, ISNULL(PurchAccNo, N'') AS PurchAccNo, ISNULL(SupplierAccNo, N'') AS SupplierAccNo,
+               ISNULL(PurchRetTypeNo, 0) AS PurchRetTypeNo, ISNULL(PurchRetAccNo, N'') AS PurchRetAccNo, ISNULL(TaxAccNo, N'') AS TaxAccNo,
+               ISNULL(DiscountAccNo, N'') AS DiscountAccNo, ISNULL(SqlAuth, 1) AS SqlAuth, ISNULL(ServerName, N'') AS ServerName,
+               ISNULL(DatabaseName, N'') AS DatabaseName, ISNULL(UserName, N'') AS UserName, ISNULL(PasswordSql, N'') AS PasswordSql
         FROM dbo.Tbl_AccConfigrations
         WHERE (@Type = N'Select' AND BranchNo = @BranchNo) OR (@Type <> N'Select' AND ID = @ID);
 END
