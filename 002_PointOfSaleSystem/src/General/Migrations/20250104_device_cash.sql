@@ -36,7 +36,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_Device_Branches
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT ID, ArName, EnName, ArName AS BranchName, IsMaster
+    SELECT ID, ArName, EnName, ArName AS BranchName, Address1 AS Address, IsMaster
     FROM dbo.Tbl_Branches WHERE IsArchived = 0 ORDER BY ID;
 END
 GO
