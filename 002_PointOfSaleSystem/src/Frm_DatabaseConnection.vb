@@ -14,6 +14,7 @@ Public Class Frm_DatabaseConnection
 
 
     Private Sub Btn_GetServer_Click(sender As Object, e As EventArgs) Handles Btn_GetServer.Click
+        Dim typed As String = Cmb_GetServer.Text.Trim()
         Cmb_GetServer.Items.Clear()
         Dim dTable As DataTable
 
@@ -21,6 +22,8 @@ Public Class Frm_DatabaseConnection
             dTable = SqlDataSourceEnumerator.Instance.GetDataSources()
             DisplayData(dTable)
         Catch ex As Exception
+            ' No server browsing (Mono has no enumerator): the server typed in is listed and its databases read.
+            If typed <> "" Then Cmb_GetServer.Items.Add(typed) : Cmb_GetServer.SelectedIndex = 0
             Exit Sub
         End Try
 
