@@ -238,6 +238,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_StockDoc
 AS
 BEGIN
     SET NOCOUNT ON;
+    SET XACT_ABORT ON;
     DECLARE @Status int, @Type int, @Src int, @Dst int, @NewID int, @Reversed int, @Reverses int, @State int;
 
     IF @Action = 'List'
@@ -405,6 +406,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_Stock_TransferPost
 AS
 BEGIN
     SET NOCOUNT ON;
+    SET XACT_ABORT ON;
     DECLARE @DocID int, @FromBranch int, @ToBranch int, @Inter bit;
     SELECT @DocID = DocID FROM dbo.Tbl_StockDocs WHERE ClientToken = @ClientToken;
     IF @DocID IS NOT NULL
@@ -513,6 +515,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_Stock_BranchTransferClose
 AS
 BEGIN
     SET NOCOUNT ON;
+    SET XACT_ABORT ON;
     DECLARE @State int, @ToBranch int, @Src int, @Dst int, @SrcBranch int;
     SELECT @State = TransferState, @ToBranch = ToBranchID, @Src = StoreID, @Dst = ToStoreID, @SrcBranch = BranchID
     FROM dbo.Tbl_StockDocs WHERE DocID = @DocID;
