@@ -362,8 +362,9 @@ BEGIN
     SELECT CAST(e.ID AS nvarchar(20)) AS ID, e.ExpenseValue, e.DateExpense, ISNULL(e.Note, N'') AS Note,
            CAST(e.ExpenseID AS nvarchar(20)) AS ExpenseID,
            CASE WHEN @Language = 1 THEN ISNULL(NULLIF(t.EnExpense, N''), t.ArExpense) ELSE t.ArExpense END AS ExpenseType,
-           CAST(@FromDate AS datetime) AS FDate, CAST(@ToDate AS datetime) AS TDate
+           CAST(@FromDate AS datetime) AS FDate, CAST(@ToDate AS datetime) AS TDate, ISNULL(b.ArName, N'') AS BranchName
     FROM dbo.Tbl_EnterExpense e LEFT JOIN dbo.Tbl_Expenses t ON t.ID = e.ExpenseID
+    LEFT JOIN dbo.Tbl_Branches b ON b.ID = dbo.FN_Expense_Branch(e.ID)
     WHERE CAST(e.DateExpense AS date) BETWEEN CAST(@FromDate AS date) AND CAST(@ToDate AS date)
       AND (ISNULL(@Expense, 0) <= 0 OR e.ExpenseID = @Expense)
       AND dbo.FN_Expense_Visible(@ViewerID, e.ID) = 1
@@ -430,9 +431,14 @@ BEGIN
         SELECT 1;
     END
     ELSE IF @Type IN (N'Select', N'GetUserbyUserPermitionandGroub')
-        SELECT ID, BranchNo, SalesTypeNo, SalesAccNo, CustomerAccNo, BoxAccNo, SalesRetTypeNo, SalesRetAccNo, ReciptTypeNo, PaymentTypeNo,
-               PurchTypeNo, PurchAccNo, SupplierAccNo, PurchRetTypeNo, PurchRetAccNo, TaxAccNo, DiscountAccNo,
-               SqlAuth, ServerName, DatabaseName, UserName, PasswordSql
+        -- The screen reads every column as text or number, so an unset one comes back as '' or 0.
+        SELECT ID, BranchNo, ISNULL(SalesTypeNo, 0) AS SalesTypeNo, ISNULL(SalesAccNo, N'') AS SalesAccNo,
+               ISNULL(CustomerAccNo, N'') AS CustomerAccNo, ISNULL(BoxAccNo, N'') AS BoxAccNo, ISNULL(SalesRetTypeNo, 0) AS SalesRetTypeNo,
+               ISNULL(SalesRetAccNo, N'') AS SalesRetAccNo, ISNULL(ReciptTypeNo, 0) AS ReciptTypeNo, ISNULL(PaymentTypeNo, 0) AS PaymentTypeNo,
+               ISNULL(PurchTypeNo, 0) AS PurchTypeNo, ISNULL(PurchAccNo, N'') AS PurchAccNo, ISNULL(SupplierAccNo, N'') AS SupplierAccNo,
+               ISNULL(PurchRetTypeNo, 0) AS PurchRetTypeNo, ISNULL(PurchRetAccNo, N'') AS PurchRetAccNo, ISNULL(TaxAccNo, N'') AS TaxAccNo,
+               ISNULL(DiscountAccNo, N'') AS DiscountAccNo, ISNULL(SqlAuth, 1) AS SqlAuth, ISNULL(ServerName, N'') AS ServerName,
+               ISNULL(DatabaseName, N'') AS DatabaseName, ISNULL(UserName, N'') AS UserName, ISNULL(PasswordSql, N'') AS PasswordSql
         FROM dbo.Tbl_AccConfigrations
         WHERE (@Type = N'Select' AND BranchNo = @BranchNo) OR (@Type <> N'Select' AND ID = @ID);
 END
