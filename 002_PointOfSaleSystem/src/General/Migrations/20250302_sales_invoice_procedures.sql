@@ -270,6 +270,46 @@ BEGIN
         SELECT TOP (1) ArName, EnName, Logo FROM dbo.Tbl_CompanyInformations ORDER BY ID;
         RETURN;
     END
+    -- The sales report's (and the cash close's) returned value and cost of the period.
+    IF @Type = N'GetReturnValue' OR @Type = N'GetCostValue'
+    BEGIN
+        DECLARE @sel TABLE (InvoiceID int, InvoiceType int, TotalValue float);
+        INSERT INTO @sel (InvoiceID, InvoiceType, TotalValue)
+        SELECT m.InvoiceID, m.InvoiceType, m.TotalValue FROM dbo.Tbl_MasterInvoice m
+        WHERE m.Recycle = 0 AND m.InvoiceDate >= CAST(CAST(@FromDate AS date) AS datetime)
+            AND m.InvoiceDate < DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime))
+            AND (ISNULL(@SalePoint, -1) <= 0 OR m.PointNo = @SalePoint)
+            AND (ISNULL(@CustomerName, -1) <= 0 OR m.CustomerID = @CustomerName)
+            AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
+            AND (ISNULL(@Store, -1) <= 0 OR m.StoreID = @Store)
+            AND (ISNULL(@CasherName, -1) <= 0 OR m.UserID = @CasherName)
+            AND (ISNULL(@PayType, -1) < 0 OR m.PayTypeID = @PayType)
+            AND (ISNULL(@InvoiceType, -1) < 0 OR m.InvoiceType = @InvoiceType)
+            AND (ISNULL(@FromInvoice, N'') = N'' OR m.InvoiceID >= CAST(@FromInvoice AS int))
+            AND (ISNULL(@ToInvoice, N'') = N'' OR m.InvoiceID <= CAST(@ToInvoice AS int))
+            AND ((ISNULL(@ProductBarcode, N'') = N'' AND ISNULL(@ProductName, N'') = N'' AND ISNULL(@GroupItem, -1) <= 0)
+                 OR EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice d LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
+                            WHERE d.SInvoiceID = m.InvoiceID
+                              AND (ISNULL(@ProductBarcode, N'') = N'' OR d.ProductBarcode = @ProductBarcode)
+                              AND (ISNULL(@ProductName, N'') = N'' OR p.ProductNameAr = @ProductName OR p.ProductNameEn = @ProductName)
+                              AND (ISNULL(@GroupItem, -1) <= 0 OR p.ProductsGroup = @GroupItem)));
+        IF @Type = N'GetReturnValue'
+            SELECT CAST(ISNULL(SUM(TotalValue), 0) AS float) AS ReturnValue FROM @sel WHERE InvoiceType = 2;
+        ELSE
+            SELECT CAST(ISNULL(SUM(d.Cost * (d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN ISNULL(d.ReurnQty, 0) ELSE 0 END)), 0) AS float) AS CostVaue
+            FROM dbo.Tbl_DetailsInvoice d JOIN @sel s ON s.InvoiceID = d.SInvoiceID
+            WHERE (ISNULL(@ProductBarcode, N'') = N'' OR d.ProductBarcode = @ProductBarcode);
+        RETURN;
+    END
+    -- Opening cash of the period (the report's fallback when SP_Report_BeginCash fails).
+    IF @Type = N'GetBeginCash'
+    BEGIN
+        SELECT CAST(ISNULL(SUM(CashValue), 0) AS float) AS BeginCash FROM dbo.Tbl_BeginCash
+        WHERE OnDate >= @FromDate AND OnDate <= @ToDate
+            AND (ISNULL(@SalePoint, -1) <= 0 OR PointID = @SalePoint)
+            AND (ISNULL(@UserID, -1) <= 0 OR UserID = @UserID);
+        RETURN;
+    END
     THROW 50000, N'SP_MasterInvoice: unknown @Type', 1;
 END
 GO
