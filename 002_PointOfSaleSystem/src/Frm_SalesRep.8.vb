@@ -244,7 +244,8 @@ Partial Public Class Frm_SalesRep
             KeyString = ""
         End If
         ' Btn_Clean only appears once the typed keys match this text.
-        If KeyString.Trim = "clean" Then
+        ' KeyValue gives the capital letter of a key, so the typed word is compared case-insensitively.
+        If String.Equals(KeyString.Trim, "clean", StringComparison.OrdinalIgnoreCase) Then
             Btn_Clean.Visible = True
         End If
     End Sub
