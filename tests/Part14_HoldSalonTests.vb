@@ -213,15 +213,21 @@ Public Class Part14_HoldSalonTests
         Assert.Equal({"Wash", "Rinse"}, steps.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ArDescription"))))
         Assert.Equal("قص شعر", CStr(steps.Rows(0)("ProductNameAr")))
 
+        ' The sales screen sends the invoice and the chair only; the barber and times come from the chair.
+        DA_HoldTables.Add("Chair 1")
+        Dim hold As New DA_HoldInvoice
+        hold.UpdateStandardOperation(New BR_HoldInvoice With {.ID = "Chair 1", .UserID = 1, .StartDate = Now.AddMinutes(-25)})
+        hold.UpdateStandardOperationEndDate(New BR_HoldInvoice With {.ID = "Chair 1", .EndDate = Now})
         Dim da As New DA_DetailsInvoice
         DA_MasterInvoice.Con = New SqlConnection(_cs)
         DA_MasterInvoice.Con.Open()
         DA_MasterInvoice.tra = DA_MasterInvoice.Con.BeginTransaction()
-        Assert.Equal(1, da.Insert_BarberHistory(New BR_BarberHistory With {.InvoiceID = 9, .UserID = 1, .FDate = Now.AddMinutes(-25), .TDate = Now, .HoldID = "Chair 1"}))
+        Assert.Equal(1, da.Insert_BarberHistory(New BR_BarberHistory With {.InvoiceID = 9, .HoldID = "Chair 1"}))
         DA_MasterInvoice.tra.Commit()
         DA_MasterInvoice.Con.Close()
         Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Today, .TDate = Today, .UserID = -1})
         Assert.Equal("25 min", CStr(found.Tables(0).Rows(0)("TimeDifference")))
+        Assert.Equal(1, CInt(found.Tables(0).Rows(0)("UserID")))
         Assert.Equal(1, found.Tables(1).Rows.Count)
         Assert.Empty(da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "Chair 2", .FDate = Today, .TDate = Today, .UserID = -1}).Tables(0).Rows)
     End Sub

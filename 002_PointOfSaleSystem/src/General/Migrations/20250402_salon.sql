@@ -239,7 +239,7 @@ BEGIN
         ORDER BY a.AppointmentDate, dbo.FN_Appt_Minutes(a.FromTime), a.ID;
         RETURN;
     END
-    -- The booking, then its service lines in the sales grid's shape.
+    -- The booking, then its service lines in the sales grid's shape (SInvoiceID -1: lines of a sale not yet saved).
     IF @Type = N'FillAppointmentMasterDetails'
     BEGIN
         SELECT a.ID, a.CustomerID, a.AppointmentDate, a.barberID, a.AvalableTimeID, a.TheStatus, a.FromTime, a.ToTime,
@@ -248,7 +248,7 @@ BEGIN
         SELECT d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
             COALESCE(CASE WHEN @Language = 1 THEN NULLIF(p.ProductNameEn, N'') END, NULLIF(d.PtoductsDesc, N''), p.ProductNameAr, d.ProductBarcode) AS ItemName,
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost, d.DiscountPer,
-            d.DisVal, d.GroupID, d.SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
+            d.DisVal, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SInvoiceID AS AppointmentID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
             CAST(d.serial AS int) AS serial, d.PtoductsDesc, d.ServicePer, d.IndexRow, d.OfferQty, d.OfferPrice, d.Recycle
         FROM dbo.Tbl_AppointmentDetails d
         OUTER APPLY (SELECT TOP (1) pp.ID, pp.ProductNameAr, pp.ProductNameEn FROM dbo.Tbl_Products pp WHERE pp.ProductBarcode = d.ProductBarcode) p
@@ -335,7 +335,13 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'Insert_BarberHistory'
     BEGIN
-        INSERT INTO dbo.Tbl_BarberHistory (InvoiceID, UserID, FDate, TDate, HoldID) VALUES (@InvoiceID, @UserID, @FDate, @TDate, @HoldID);
+        -- The sales screen sends only the invoice and the chair: the barber and the service's
+        -- start and end come from the chair's hold (Frm_StandardOperations / Frm_Disposables).
+        INSERT INTO dbo.Tbl_BarberHistory (InvoiceID, UserID, FDate, TDate, HoldID)
+        SELECT @InvoiceID, COALESCE(NULLIF(@UserID, 0), h.UserID),
+            CASE WHEN @FDate > '19000101' THEN @FDate ELSE ISNULL(h.StartDate, GETDATE()) END,
+            CASE WHEN @TDate > '19000101' THEN @TDate ELSE ISNULL(h.EndDate, GETDATE()) END, @HoldID
+        FROM (SELECT 1 AS One) o LEFT JOIN dbo.Tbl_HoldInvoice h ON h.ID = @HoldID;
         SELECT CAST(SCOPE_IDENTITY() AS int);
         RETURN;
     END
