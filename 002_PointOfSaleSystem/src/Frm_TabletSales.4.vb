@@ -252,7 +252,9 @@ Partial Public Class Frm_TabletSales
                                 ' for this barcode and invoice number. Example: grid 5 and old 3
                                 ' posts 2.
                                 Obj_BR_Products.SaleQty = CDbl(gv_data.Rows(i).Cells("Col_Qty").Value - Obj_DA_Products.GetOldQtyFromSale(Obj_BR_Products))
-                                Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, False)
+                                ' Stock moves join the invoice's transaction (True), as on the sales screen: on a second
+                                ' connection they waited on that open transaction until the save timed out.
+                                Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                             Else 'multi store
                                 Dim objBRMluti As New BR_MultiStore
                                 Dim objDAMulti As New DA_MultiStore
@@ -266,13 +268,13 @@ Partial Public Class Frm_TabletSales
                                 ' gives quantity -4.
                                 dt = objDAMulti.CheckStorQtyLessThanOREqualQty(objBRMluti, False)
                                 If dt.Rows.Count > 0 Then
-                                    objDAMulti.UpdateSaleQty(objBRMluti, False)
+                                    objDAMulti.UpdateSaleQty(objBRMluti, True)
                                 Else
                                     objBRMluti.Quantity = CDbl(gv_data.Rows(i).Cells("Col_Qty").Value * -1)
                                     objBRMluti.Firstcost = 0
                                     objBRMluti.Lastcost = 0
                                     objBRMluti.Cost = 0
-                                    objDAMulti.Insert(objBRMluti, False)
+                                    objDAMulti.Insert(objBRMluti, True)
                                 End If
                             End If
                         End If
@@ -292,7 +294,7 @@ Partial Public Class Frm_TabletSales
                                     ' A return posts the negated difference. Example: return
                                     ' quantity 2 and old 0 gives SaleQty -2.
                                     Obj_BR_Products.SaleQty = CDbl(((gv_data.Rows(i).Cells("Col_ReurnQty").Value) - Obj_DA_Products.GetOldQtyFromRSale(Obj_BR_Products)) * -1)
-                                    Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, False)
+                                    Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                                 End If
 
                             Else 'multi store
@@ -304,7 +306,7 @@ Partial Public Class Frm_TabletSales
                                     objBRMluti.SaleQty = CDbl((gv_data.Rows(i).Cells("Col_ReurnQty").Value) * -1)
                                     objBRMluti.Barcodeno = CStr(gv_data.Rows(i).Cells("Col_Barcode").Value)
                                     objBRMluti.Storeid = CInt(Cmb_Warehouse.SelectedValue)
-                                    objDAMulti.UpdateSaleQty(objBRMluti, False)
+                                    objDAMulti.UpdateSaleQty(objBRMluti, True)
                                 End If
 
                             End If

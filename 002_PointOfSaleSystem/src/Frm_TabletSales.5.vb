@@ -144,7 +144,9 @@ Partial Public Class Frm_TabletSales
                                 ' example, grid 5 and earlier 3 gives a SaleQty of 2, so re-saving
                                 ' an invoice does not count its lines twice.
                                 Obj_BR_Products.SaleQty = (gv_data.Rows(i).Cells("Col_Qty").Value - Obj_DA_Products.GetOldQtyFromSale(Obj_BR_Products))
-                                Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, False)
+                                ' Stock moves join the invoice's transaction (True), as on the sales screen: on a second
+                                ' connection they waited on that open transaction until the save timed out.
+                                Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                             Else
                                 Dim Obj_BR_MultiStore As New BR_MultiStore
                                 Dim Obj_DA_MultiStore As New DA_MultiStore
@@ -155,7 +157,7 @@ Partial Public Class Frm_TabletSales
                                 dtCheckStore = Obj_DA_MultiStore.CheckStorQtyLessThanOREqualQty(Obj_BR_MultiStore, False)
                                 'here If Qty in Store greater Qty
                                 If dtCheckStore.Rows.Count > 0 Then
-                                    Obj_DA_MultiStore.UpdateSaleQty(Obj_BR_MultiStore, False)
+                                    Obj_DA_MultiStore.UpdateSaleQty(Obj_BR_MultiStore, True)
                                 Else
                                     ' With no matching store row, a new row is inserted with
                                     ' negative stock and zero costs. For example, selling 3 units
@@ -164,7 +166,7 @@ Partial Public Class Frm_TabletSales
                                     Obj_BR_MultiStore.Firstcost = 0
                                     Obj_BR_MultiStore.Lastcost = 0
                                     Obj_BR_MultiStore.Cost = 0
-                                    Obj_DA_MultiStore.Insert(Obj_BR_MultiStore, False)
+                                    Obj_DA_MultiStore.Insert(Obj_BR_MultiStore, True)
                                 End If
                             End If
                         End If
@@ -184,7 +186,7 @@ Partial Public Class Frm_TabletSales
                                     ' For returns the difference is negated. For example, return
                                     ' quantity 4 and earlier 1 gives a SaleQty of -3.
                                     Obj_BR_Products.SaleQty = (gv_data.Rows(i).Cells("Col_ReurnQty").Value - Obj_DA_Products.GetOldQtyFromRSale(Obj_BR_Products)) * -1
-                                    Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, False)
+                                    Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                                 End If
                             Else
                                 If gv_data.Rows(i).Cells("Col_Check").Value Then
@@ -193,7 +195,7 @@ Partial Public Class Frm_TabletSales
                                     Obj_BR_MultiStore.SaleQty = gv_data.Rows(i).Cells("Col_ReurnQty").Value * -1
                                     Obj_BR_MultiStore.Barcodeno = gv_data.Rows(i).Cells("Col_Barcode").Value
                                     Obj_BR_MultiStore.Storeid = Cmb_Warehouse.SelectedValue
-                                    Obj_DA_MultiStore.UpdateSaleQty(Obj_BR_MultiStore, False)
+                                    Obj_DA_MultiStore.UpdateSaleQty(Obj_BR_MultiStore, True)
                                 End If
                             End If
                         End If
