@@ -337,7 +337,8 @@ HereInCaseNO:
         For i As Integer = 0 To gv_data.Rows.Count - 1
 
 
-            If DtOffer.Rows.Count > 0 Then
+            ' Nothing fills DtOffer on this screen; a missing table means no offers (it stopped every total).
+            If DtOffer IsNot Nothing AndAlso DtOffer.Rows.Count > 0 Then
                 Dim Rs() As DataRow = DtOffer.Select("Barcode='" & gv_data.Rows(i).Cells("Col_Barcode").Value.ToString & "'")
                 If Rs.Length > 0 Then
                     If Rs(0)("IsActive") = True Then
