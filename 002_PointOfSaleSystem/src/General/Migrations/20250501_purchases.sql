@@ -589,7 +589,7 @@ BEGIN
     ORDER BY m.InvoiceID;
 END
 GO
--- The cost of the same invoices: invoices add their value, returns take it off.
+-- The cost (total value) of the same invoices, as the report's grid total sums them.
 CREATE OR ALTER PROCEDURE dbo.SP_Rpt_PurchaseCost
     @fromDate datetime,
     @ToDate datetime,
@@ -620,6 +620,6 @@ BEGIN
     INSERT INTO @t EXEC dbo.SP_Rpt_PurchaseInvoices @fromDate, @ToDate, @ProductBarcode, @SalePoint, @SupplierName, @Branch,
         @Store, @CasherName, @ProductName, @SuppInvoiceNumber, @Transaction, @InvoiceWithTax, @FromInvoice, @ToInvoice,
         @GroupItem, -1, 0, @Users, @Suppliers, @Stores, @Branches;
-    SELECT ISNULL(SUM(CASE WHEN PurchaseTypeID = 2 THEN -TotalValue ELSE TotalValue END), 0) AS CostVaue FROM @t;
+    SELECT ISNULL(SUM(TotalValue), 0) AS CostVaue FROM @t;
 END
 GO
