@@ -127,6 +127,8 @@ Public Class Frm_AccConfigrations
             ' nothing to delete.
             If Not _ID = -1 Then
                 MyBR.ID = _ID
+                ' The link is deleted by its branch (DA_AccConfigrations.Delete sends only BranchNo).
+                MyBR.BranchNo = ddl_Branch.SelectedValue
                 MyDB.Delete(MyBR)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("DeleteDone")
