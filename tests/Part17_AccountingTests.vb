@@ -221,6 +221,16 @@ Public Class Part17_AccountingTests
         Assert.Equal(16D, side("2102", "Credit"))
         Assert.Equal(60D, side("5101", "Debit"))
         Assert.Equal(60D, side("1104", "Credit"))
+        Using con As New SqlConnection(_cs)
+            con.Open()
+            Call New SqlCommand("INSERT INTO dbo.Tbl_MasterPurchase (InvoiceID, InvoiceDate, BranchID, SupplierID, TotalValue) VALUES (7001, GETDATE(), 1, 2, 58); " &
+                                "INSERT INTO dbo.Tbl_DetailsPurchase (SInvoiceID, ProductBarcode, Qty, Cost, TaxValue) VALUES (7001, N'A1', 10, 5, 8)", con).ExecuteNonQuery()
+        End Using
+        Assert.Equal("POSTED", CStr(_da.PostDocument("PURCHASE", 7001, 1, AppSession.UserID)("Result")))
+        Dim pl = _da.Journals(Date.Today, Date.Today, "PURCHASE", 7001, AppSession.UserID, "").Tables(1)
+        Assert.Equal(50D, CDec(pl.Compute("SUM(Debit)", "Code = '1104'")))
+        Assert.Equal(8D, CDec(pl.Compute("SUM(Debit)", "Code = '1105'")))
+        Assert.Equal(58D, CDec(pl.Compute("SUM(Credit)", "Code = '2101'")))
         Assert.Equal("REVERSED", _da.ReverseSource("SALE", inv2, 1, AppSession.UserID))
         Assert.Equal("NONE", _da.ReverseSource("SALE", inv2, 1, AppSession.UserID))
         Assert.Equal("QUEUED", CStr(_da.PostDocument("SALE", 99999, 1, AppSession.UserID)("Result")))
@@ -291,5 +301,22 @@ Public Class Part17_AccountingTests
         Finally
             GeneralApp.Connection.AddToMySettingsAcc("")
         End Try
+    End Sub
+    ' The lines HR hands over (#AccLines by map key) post only when debit equals credit.
+    <Fact>
+    Public Sub PostedLinesMustBalance()
+        Dim post = Function(credit As Integer) As Object
+                       Using con As New SqlConnection(_cs), cmd As New SqlCommand(
+                           "CREATE TABLE #AccLines (MapKey nvarchar(50) NULL, AccountID int NULL, Debit decimal(19,3) NOT NULL DEFAULT 0, Credit decimal(19,3) NOT NULL DEFAULT 0, Note nvarchar(400) NULL); " &
+                           "INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'HR_SALARY_EXPENSE', 300, 0), (N'HR_SALARIES_PAYABLE', 0, " & credit & "); " &
+                           "DECLARE @d date = CAST(GETDATE() AS date); EXEC dbo.SP_Acc_PostLines @SourceType = N'HR_PAYROLL', @SourceID = 9, @BranchID = 1, @JournalDate = @d, @Description = N'رواتب', @UserID = 1; " &
+                           "DROP TABLE #AccLines;", con)
+                           con.Open()
+                           Return cmd.ExecuteScalar()
+                       End Using
+                   End Function
+        Assert.Contains("غير متوازن", Assert.Throws(Of SqlException)(Function() post(250)).Message)
+        Assert.Equal("POSTED", CStr(post(300)))
+        Assert.Equal(300D, _da.AccountBalance(Acc("5103"), AppSession.UserID))
     End Sub
 End Class
