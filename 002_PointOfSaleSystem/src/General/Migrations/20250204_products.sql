@@ -123,8 +123,10 @@ BEGIN
     END
     IF @Type = N'UpdateScale'
     BEGIN
+        -- The weighable-items screen sends the name of the screen's language only; the other stays.
         UPDATE dbo.Tbl_Products SET ProductsGroup = @ProductsGroup, ProductBarcode = LTRIM(RTRIM(@ProductBarcode)),
-            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
+            ProductNameAr = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameAr)), N''), ProductNameAr),
+            ProductNameEn = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameEn)), N''), ProductNameEn), Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
             IsScale = ISNULL(@IsScale, 0), ScaleKey = @ScaleKey
         WHERE ID = @ID;
         SELECT @ID;
@@ -218,14 +220,14 @@ BEGIN
     END
     IF @Type = N'GetProductsByBarcode'
     BEGIN
-        -- Tax and P_Tax are fractions (16 % gives 0.16) as the sale screens use them; TaxID is the
-        -- rate in percent.
+        -- Tax is the rate in percent (16), P_Tax the fraction (0.16) the scale labels divide by,
+        -- TaxID the Tbl_Tax row the purchase screen's tax combo selects.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
-               p.SellPrice, ISNULL(t.TaxValue, 0) / 100.0 AS Tax, p.Cost, p.ProductsGroup, p.Units, ISNULL(t.TaxValue, 0) AS TaxID,
+               p.SellPrice, ISNULL(t.TaxValue, 0) AS Tax, p.Cost, p.ProductsGroup, p.Units, p.Tax AS TaxID,
                p.EndDate, p.FirstCost, p.FinalCost, p.IsActive, p.Qty, p.IsScale, p.SellPrice AS P_Price1,
                ISNULL(t.TaxValue, 0) / 100.0 AS P_Tax, p.TaxMode, p.LimitsDemand, p.Price2, p.Price3, p.Discount, p.ProductType,
-               p.ProductNameAr, p.ProductNameEn, p.Tax AS TaxRef
+               p.ProductNameAr, p.ProductNameEn
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_Tax t ON t.ID = p.Tax
         WHERE p.ProductBarcode = LTRIM(RTRIM(@ProductBarcode));
         RETURN;
@@ -245,7 +247,7 @@ BEGIN
         -- Items for the weighable-items screen: -1 for either filter takes all.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
-               p.ProductNameAr, p.ProductNameEn, p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
+               p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
         FROM dbo.Tbl_Products p
         WHERE (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (ISNULL(@ScaleKey, -1) < 0 OR p.ScaleKey = @ScaleKey)
@@ -256,13 +258,15 @@ BEGIN
     BEGIN
         -- The lists of the alert, flavour, alternative, scale and stocktake screens: items whose
         -- barcode or name contains the text, the company row as a second result for the report.
+        -- No pictures: the grids' picture column stays empty (a NULL or empty picture fails to draw).
+        -- Low stock, as the sale screens warn of it: a demand limit above 0 that the quantity reached.
         SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
                p.ProductsGroup,
                ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
                p.Tax, p.Qty, p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.StartBalance, p.IsScale, p.ScaleKey,
+               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.StartBalance, p.IsScale, p.ScaleKey,
                p.ProductBarcode AS MasterBarcode, CAST(0 AS float) AS ActualQty, CAST(0 AS float) AS Diff,
                ROUND(p.Qty * p.Cost, 4) AS TotalCost
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
@@ -270,7 +274,7 @@ BEGIN
                OR p.ProductNameEn LIKE N'%' + @Like1 + N'%')
           AND (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (@Type = N'GetProductsByLimitDemand' OR ISNULL(@IsActive, 0) = 0 OR p.IsActive = 1)
-          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR p.Qty <= p.LimitsDemand)
+          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR (p.LimitsDemand > 0 AND p.Qty <= p.LimitsDemand))
         ORDER BY p.ProductsGroup, p.ID;
         SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
         FROM dbo.Tbl_CompanyInformations ORDER BY ID;
@@ -279,7 +283,7 @@ BEGIN
 END
 GO
 -- The item search screen: text in barcode or names, a group (<= 0 all), only services for
--- @ProductType 1, quantities of one store when @StoreID is given.
+-- @ProductType 1, quantities of one store when @StoreID is given; no pictures (as above).
 CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
     @Language int = 0,
     @Search nvarchar(200) = N'',
@@ -290,13 +294,13 @@ CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
+    SELECT p.ID, p.ProductBarcode, p.ProductBarcode AS Barcode, p.ProductNameAr, p.ProductNameEn,
            CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ProductName,
            p.ProductsGroup,
            ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
            p.Tax, CASE WHEN @StoreID IS NULL THEN p.Qty ELSE dbo.FN_Stock_StoreQty(p.ProductBarcode, @StoreID) END AS Qty,
            p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.ProductType, p.IsScale
+           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.ProductType, p.IsScale
     FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
     WHERE (ISNULL(@Search, N'') = N'' OR p.ProductBarcode LIKE N'%' + @Search + N'%' OR p.ProductNameAr LIKE N'%' + @Search + N'%'
            OR p.ProductNameEn LIKE N'%' + @Search + N'%')
@@ -542,8 +546,8 @@ BEGIN
 END
 GO
 -- Sets an item's quantity in a store (@NewQty) or moves it by @Delta, and returns DocID, the
--- stock count document of the change when the stock ledger is installed (NULL otherwise or
--- when nothing changed).
+-- stock count document of the change when the stock ledger (SP_Stock_PostQty) is installed
+-- (NULL otherwise or when nothing changed).
 CREATE OR ALTER PROCEDURE dbo.SP_Stock_SetItemQty
     @Barcode nvarchar(100),
     @StoreID int,
@@ -564,6 +568,15 @@ BEGIN
     IF @diff = 0
     BEGIN
         SELECT CAST(NULL AS int) AS DocID, CAST(@book AS decimal(19, 3)) AS BookQty;
+        RETURN;
+    END
+    IF OBJECT_ID(N'dbo.SP_Stock_PostQty', N'P') IS NOT NULL
+    BEGIN
+        -- The stock ledger posts the change as a one-line count document and applies it.
+        EXEC dbo.SP_Stock_PostQty @bc, @StoreID, @new, @UnitCost, @UserID, NULL, @docID OUTPUT;
+        IF @UnitCost IS NOT NULL
+            UPDATE dbo.Tbl_MultiStore SET Cost = @UnitCost WHERE BarcodeNo = @bc AND StoreID = @StoreID;
+        SELECT @docID AS DocID, CAST(@new AS decimal(19, 3)) AS BookQty;
         RETURN;
     END
     IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE ID = @StoreID AND IsMasterCasher = 1)
@@ -614,9 +627,10 @@ BEGIN
     BEGIN
         IF OBJECT_ID(N'dbo.Acc_Accounts', N'U') IS NOT NULL
             INSERT INTO @rows
-            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, NULL, CAST(a.AccType AS nvarchar(20)), NULL, NULL
+            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, ISNULL(a.NameEn, N''), CAST(a.AccType AS nvarchar(20)), NULL, NULL
             FROM dbo.Acc_Accounts a
             WHERE (@IncludeInactive = 1 OR a.IsActive = 1) AND (@PostableOnly = 0 OR a.IsPostable = 1)
+              AND (@GroupID IS NULL OR a.ParentID = @GroupID)
               AND (@q = N'' OR a.Code LIKE @q + N'%' OR a.NameAr LIKE N'%' + @q + N'%');
     END
     ELSE
