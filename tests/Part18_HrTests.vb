@@ -107,7 +107,7 @@ Public Class Part18_HrTests
         Dim day = #4/7/2025#
         DA_HR.SaveAttendance(a, day, New TimeSpan(9, 30, 0), New TimeSpan(18, 30, 0), False, "traffic", 1, True)
         Dim log As New DA_EmployeesWork
-        log.Insert(New BR_EmployeesWork With {.UserId = u, .TodayDate = day, .ActionDate = day, .ActionTime = day.AddHours(8).AddMinutes(55), .InOrOut = 1})
+        log.Insert(New BR_EmployeesWork With {.UserId = u, .TodayDate = day, .ActionDate = day, .ActionTime = day.AddHours(8).AddMinutes(55).AddSeconds(42), .InOrOut = 1})
         log.Insert(New BR_EmployeesWork With {.UserId = u, .TodayDate = day, .ActionDate = day, .ActionTime = day.AddHours(16).AddMinutes(5), .InOrOut = 0})
         DA_HR.SyncAttendance(day, day, 1)
         Dim t = DA_HR.AttendanceDay(day, -1)

@@ -110,7 +110,7 @@ BEGIN
 END
 GO
 -- Pulls the POS check-ins (Tbl_UserInOut: first check-in and last check-out of each day) into the
--- attendance of the employees linked to those users. Days entered by hand are left alone, and so
+-- attendance of the employees linked to those users, to the minute. Days entered by hand are left alone, and so
 -- are the months whose payroll is posted.
 CREATE OR ALTER PROCEDURE dbo.SP_HR_AttendanceSync
     @FromDate date,
@@ -129,7 +129,7 @@ BEGIN
     FETCH NEXT FROM cs INTO @e, @d, @in, @out;
     WHILE @@FETCH_STATUS = 0
     BEGIN
-        SELECT @tin = CAST(@in AS time), @tout = CAST(@out AS time);
+        SELECT @tin = CAST(CONVERT(varchar(5), @in, 108) AS time), @tout = CAST(CONVERT(varchar(5), @out, 108) AS time);
         IF @tout IS NOT NULL AND @tin IS NOT NULL AND @tout < @tin SET @tout = NULL;
         IF NOT EXISTS (SELECT 1 FROM dbo.HR_Attendance WHERE EmployeeID = @e AND WorkDate = @d AND (IsManual = 1 OR IsAbsent = 1))
            AND NOT EXISTS (SELECT 1 FROM dbo.HR_Payrolls p JOIN dbo.HR_PayrollLines l ON l.PayrollID = p.ID
