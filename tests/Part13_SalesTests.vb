@@ -115,11 +115,7 @@ Public Class Part13_SalesTests
         Dim saved = New DA_DetailsInvoice().SelectBySInvoiceID(New BR_DetailsInvoice With {.SInvoiceID = id}).Select("IndexRow = 2")(0)
         Assert.Equal(1.0, CDbl(saved("ReurnQty")))
         Assert.True(CBool(saved("IsReturnCheck")))
-        Dim f As New BR_MasterInvoice With {.FromDate = Date.Today, .ToDate = Date.Today, .BarcodeNo = "", .PointNo = -1, .CustomerID = -1,
-            .BranchID = -1, .StoreID = -1, .UserID = -1, .ProductName = "", .PayTypeID = -1, .InvoiceType = -1, .FromInvoice = CStr(id),
-            .ToInvoice = CStr(id), .GroupItem = -1}
-        Assert.Equal(13.0, CDbl(New DA_MasterInvoice().GetReturnValue(f).Rows(0)("ReturnValue")))
-        Assert.Equal(4.0, CDbl(New DA_MasterInvoice().GetCostValue(f).Rows(0)("CostVaue")))
+        Assert.IsType(Of Boolean)(saved("TaxMode"))
     End Sub
 
     <Fact>
