@@ -218,4 +218,31 @@ Public Class Part13_SalesTests
         Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @p0", gone)))
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", keep)))
     End Sub
+    ' The stock steps SaveInvoice takes for the cashier store, in the invoice transaction: a sale takes the
+    ' quantity off, a return puts back only what was not returned before, a second save of it changes nothing.
+    <Fact>
+    Public Sub StockGoesDownOnSaleAndBackOnlyOnceOnReturn()
+        Dim qty = Function() CDbl(Scalar("SELECT Qty FROM dbo.Tbl_Products WHERE ProductBarcode = N'1002'"))
+        Dim before = qty()
+        Dim id = SaveSale(1, 1, 9, 9, 0, Function(i)
+                                             Dim p As New DA_Products
+                                             p.UpdateSaleQty(New BR_Products With {.ProductBarcode = "1002", .InvoiceNo = i, .SaleQty = 3}, True)
+                                             Return {Line(i, 1, "1002", 3, 3, 0)}
+                                         End Function)
+        Assert.Equal(before - 3, qty())
+        For attempt = 1 To 2
+            Dim da As New DA_MasterInvoice
+            da.Update(New BR_MasterInvoice With {.InvoiceID = id, .InvoiceDate = Date.Today, .InvoiceTime = Date.Now, .UserID = 1, .PointNo = 1,
+                .BranchID = 1, .StoreID = 1, .CustomerID = 1, .PayTypeID = 1, .TotalValue = 3, .InvoiceType = 2, .VisaStatus = ""})
+            Dim p As New DA_Products
+            Dim back = (1 - p.GetOldQtyFromRSale(New BR_Products With {.ProductBarcode = "1002", .InvoiceNo = id})) * -1
+            p.UpdateSaleQty(New BR_Products With {.ProductBarcode = "1002", .InvoiceNo = id, .SaleQty = back}, True)
+            Dim l = Line(id, 1, "1002", 3, 3, 0)
+            l.ReurnQty = 1 : l.IsReturnCheck = True
+            Call New DA_DetailsInvoice().Update(l)
+            DA_MasterInvoice.tra.Commit()
+            DA_MasterInvoice.Con.Close()
+            Assert.Equal(before - 2, qty())
+        Next
+    End Sub
 End Class
