@@ -95,6 +95,13 @@ Public Class Part14_HoldSalonTests
         Assert.Contains("T-C", da.SelectByStatus(False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))))
         Assert.Equal(53002, SqlNumber(Sub() DA_HoldTables.Delete("T-A")))
         Assert.Equal(53002, SqlNumber(Sub() DA_HoldTables.Rename("T-A", "T-Z")))
+        ' System settings rename numbered free tables to the new prefix; named and busy ones stay.
+        DA_HoldTables.Add("tmp")
+        Dim no = CInt(da.SelectAll().Select("ID = 'tmp'")(0)("No"))
+        DA_HoldTables.Rename("tmp", "Table " & no)
+        Assert.Equal(1, New DA_ProgramSettings().UpdateHold("Salle"))
+        Assert.Single(da.SelectAll().Select("ID = 'Salle " & no & "'"))
+        Assert.Single(da.SelectAll().Select("ID = 'T-A'"))
         ' Recalled and paid: the table is free again and can go.
         DA_HoldTables.Discard("T-A")
         Assert.False(DA_HoldTables.IsBusy("T-A"))

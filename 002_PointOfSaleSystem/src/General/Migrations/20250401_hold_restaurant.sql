@@ -185,15 +185,23 @@ BEGIN
         FROM dbo.Tbl_DetailsHold d WHERE d.SInvoiceID = @ID ORDER BY d.IndexRow, d.ID;
         RETURN;
     END
-    -- System settings: the tables' name prefix ("Table 3" -> "@ID 3") for free tables.
+    -- System settings: the tables' name prefix. Free numbered tables ("Table 3", No 3) take the
+    -- new prefix ("@ID 3"); named ones ("VIP") and busy ones stay; points and users follow.
     IF @Type = N'UpdateSetting'
     BEGIN
-        IF ISNULL(LTRIM(RTRIM(@ID)), N'') = N'' BEGIN SELECT 0; RETURN; END
-        UPDATE h SET ID = CONCAT(LTRIM(RTRIM(@ID)), N' ', h.No)
-        FROM dbo.Tbl_HoldInvoice h
-        WHERE h.HoldStatus = 0 AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_HoldInfo i WHERE i.HoldID = h.ID)
-          AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_HoldInvoice o WHERE o.ID = CONCAT(LTRIM(RTRIM(@ID)), N' ', h.No));
-        SELECT @@ROWCOUNT;
+        DECLARE @p nvarchar(100) = LTRIM(RTRIM(@ID));
+        IF ISNULL(@p, N'') = N'' BEGIN SELECT 0; RETURN; END
+        DECLARE @map TABLE (OldID nvarchar(100), NewID nvarchar(100));
+        INSERT INTO @map (OldID, NewID)
+        SELECT h.ID, CONCAT(@p, N' ', h.No) FROM dbo.Tbl_HoldInvoice h
+        WHERE h.HoldStatus = 0 AND h.ID LIKE CONCAT(N'% ', h.No) AND h.ID <> CONCAT(@p, N' ', h.No)
+          AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_HoldInfo i WHERE i.HoldID = h.ID)
+          AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_HoldInvoice o WHERE o.ID = CONCAT(@p, N' ', h.No));
+        UPDATE h SET ID = m.NewID FROM dbo.Tbl_HoldInvoice h JOIN @map m ON m.OldID = h.ID;
+        UPDATE t SET HoldID = m.NewID FROM dbo.Tbl_HoldTableImages t JOIN @map m ON m.OldID = t.HoldID;
+        UPDATE t SET HoldID = m.NewID FROM dbo.Tbl_Points t JOIN @map m ON m.OldID = t.HoldID;
+        UPDATE t SET HoldID = m.NewID FROM dbo.Tbl_Gen_Users t JOIN @map m ON m.OldID = t.HoldID;
+        SELECT COUNT(*) FROM @map;
         RETURN;
     END
 END
