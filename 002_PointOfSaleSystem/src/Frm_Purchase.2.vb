@@ -287,15 +287,18 @@ Partial Public Class Frm_Purchase
                 ' invoice row.
                 If remaining <= 0 Then Continue For
 
-                Dim rowIdx As Integer = gv_data.Rows.Add()
-                gv_data.Rows(rowIdx).Cells("Col_ProductBarcode").Value = Convert.ToString(r("ProductBarcode"))
-                gv_data.Rows(rowIdx).Cells("Col_PtoductsDesc").Value = Convert.ToString(r("ProductName"))
+                ' The line is added as a scanned item is (its tax, group, line number and expiry, which
+                ' the save needs), then takes the order's remaining quantity and price.
+                FillData(Convert.ToString(r("ProductBarcode")), False)
+                If gv_data.Rows.Count = 0 OrElse Convert.ToString(gv_data.Rows(0).Cells("Col_ProductBarcode").Value) <> Convert.ToString(r("ProductBarcode")) Then Continue For
+                Dim rowIdx As Integer = 0
                 gv_data.Rows(rowIdx).Cells("Col_Qty").Value = remaining
                 gv_data.Rows(rowIdx).Cells("Col_ItemCost").Value = SafeDouble(r("UnitPrice"))
                 ' Rounded to two places. 3 × 0.3333 = 0.9999 gives 1.00. Math.Round defaults to
                 ' round-half-to-even.
                 gv_data.Rows(rowIdx).Cells("Col_Total").Value = Math.Round(remaining * SafeDouble(r("UnitPrice")), 2)
             Next
+            SumTotal()
 
             _poHint.ForeColor = ModernTheme.Success
             _poHint.Text = UiText.T("تمّت تعبئة ") & gv_data.Rows.Count.ToString() & UiText.T(" صنفاً بالكميات المتبقّية")

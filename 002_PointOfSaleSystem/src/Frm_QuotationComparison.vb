@@ -699,7 +699,9 @@ Public Class Frm_QuotationComparison
             MessageBox.Show(UiText.T("تمّت الترسية وأُنشئت أوامر الشراء:") & vbCrLf & vbCrLf _
                             & String.Join(vbCrLf, numbers.ToArray()), UiText.T("تمّت الترسية"),
                             MessageBoxButtons.OK, MessageBoxIcon.Information)
-            ' An OK result tells the caller that orders were issued.
+            ' An OK result tells the caller that orders were issued; the request is now settled, so
+            ' closing does not ask about awards that were just issued.
+            _isSettled = True
             DialogResult = DialogResult.OK
             Close()
         Catch ex As Exception

@@ -318,8 +318,6 @@ BEGIN
         IF @SourceTypeID = 6
             EXEC dbo.SP_Purchase_StockApply @id, @UserID;
     END
-    INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-    VALUES (@id, @TargetTypeID, 1, @UserID, N'#' + CAST(@SourceInvoiceID AS nvarchar(20)), NULL, 0);
     COMMIT;
     SELECT @id AS InvoiceID;
 END
@@ -366,8 +364,6 @@ BEGIN
     WHERE SInvoiceID = @PoID AND Recycle = 0;
     IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @PoID AND Recycle = 0 AND InvoicedQty < Qty)
         UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 8 WHERE InvoiceID = @PoID;
-    INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-    VALUES (@PoID, 6, 6, @UserID, N'PI-' + RIGHT(N'000000' + CAST(@InvoiceID AS nvarchar(20)), 6), NULL, NULL);
     SELECT 1 AS Linked;
 END
 GO
@@ -812,8 +808,6 @@ BEGIN
         INSERT INTO dbo.Tbl_QuotationAward (RfqID, ProductBarcode, QuotationID, PoID, UserID)
         SELECT @RfqID, ProductBarcode, QuotationID, @po, @UserID FROM @Awards WHERE QuotationID = @q;
         INSERT INTO @out (PoID, QuotationID) VALUES (@po, @q);
-        INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-        VALUES (@po, 6, 1, @UserID, N'RFQ-' + RIGHT(N'000000' + CAST(@RfqID AS nvarchar(20)), 6), NULL, 0);
     END
     UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN EXISTS (SELECT 1 FROM @out o WHERE o.QuotationID = dbo.Tbl_MasterPurchase.InvoiceID) THEN 9 ELSE 3 END,
         RejectReason = CASE WHEN EXISTS (SELECT 1 FROM @out o WHERE o.QuotationID = dbo.Tbl_MasterPurchase.InvoiceID) THEN RejectReason ELSE N'لم يرسُ عليه أي صنف' END
