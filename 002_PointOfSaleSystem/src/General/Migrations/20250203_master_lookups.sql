@@ -124,7 +124,9 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'GetTaxIsActive'
     BEGIN
-        SELECT ID, CASE WHEN @Language = 1 AND ISNULL(EnTax, N'') <> N'' THEN EnTax ELSE ArTax END AS TaxName, TaxValue
+        -- TaxName is the rate: the purchase screen and the item combos show it and compute with it.
+        SELECT ID, TaxValue AS TaxName, TaxValue,
+               CASE WHEN @Language = 1 AND ISNULL(EnTax, N'') <> N'' THEN EnTax ELSE ArTax END AS Tax
         FROM dbo.Tbl_Tax WHERE IsActive = 1 ORDER BY ID;
         RETURN;
     END
@@ -484,7 +486,8 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'GetCustomerIsActive' OR @Type = N'GetCustomerIsActiveAndCustNotCash'
     BEGIN
-        SELECT ID, CustName, Phone1, CardNo, GroupID, PriceType, PayType, Discount, MaxLimit, CustBalance
+        SELECT ID, GroupID, CustName, Phone1, Phone2, Fax, Address1, Email, Notes, PriceType, PayType, Discount, IsActive,
+               RegisterDate, CardNo, MaxLimit, CustBalance
         FROM dbo.Tbl_Customers
         WHERE IsActive = 1 AND (@Type = N'GetCustomerIsActive' OR ID > 1)
         ORDER BY ID;

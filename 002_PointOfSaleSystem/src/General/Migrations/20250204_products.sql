@@ -94,6 +94,10 @@ CREATE OR ALTER PROCEDURE dbo.SP_Products
 AS
 BEGIN
     SET NOCOUNT ON;
+    -- @ledger: the stock ledger (SP_Stock_PostQty) is installed and there is a cashier store @ms.
+    DECLARE @ms int, @doc int, @q decimal(18, 3), @cost4 decimal(18, 4), @newBc nvarchar(100), @ledger bit = 0;
+    SELECT @ms = MIN(ID) FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1;
+    IF @ms IS NOT NULL AND OBJECT_ID(N'dbo.SP_Stock_PostQty', N'P') IS NOT NULL SET @ledger = 1;
     IF @Type = N'Insert'
     BEGIN
         INSERT INTO dbo.Tbl_Products (ProductsGroup, ProductBarcode, ProductNameAr, ProductNameEn, Tax, Qty, IsActive, Units, Supplier,
@@ -104,13 +108,22 @@ BEGIN
             ISNULL(@Price2, 0), ISNULL(@Price3, 0), ISNULL(@LimitsDemand, 0), @WarnPeriods, @EndDate, @Items, ISNULL(@IsScale, 0), @ScaleKey,
             @AlternatName, ISNULL(@OpAlternateName, 0), ISNULL(@StartBalance, 0), ISNULL(@IsRelatedUnit, 0), ISNULL(@Discount, 0),
             ISNULL(@ProductType, 0), ISNULL(@TaxMode, 0));
-        SELECT CAST(SCOPE_IDENTITY() AS int);
+        SET @ID = CAST(SCOPE_IDENTITY() AS int);
+        -- With the stock ledger, the opening quantity in the cashier store is a posted count.
+        IF @ledger = 1 AND ISNULL(@Qty, 0) <> 0
+        BEGIN
+            UPDATE dbo.Tbl_Products SET Qty = 0 WHERE ID = @ID;
+            SELECT @q = @Qty, @cost4 = @Cost, @newBc = LTRIM(RTRIM(@ProductBarcode));
+            EXEC dbo.SP_Stock_PostQty @newBc, @ms, @q, @cost4, NULL, NULL, @doc OUTPUT;
+        END
+        SELECT @ID;
         RETURN;
     END
     IF @Type = N'Update'
     BEGIN
         UPDATE dbo.Tbl_Products SET ProductsGroup = @ProductsGroup, ProductBarcode = LTRIM(RTRIM(@ProductBarcode)),
-            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Tax = @Tax, Qty = ISNULL(@Qty, Qty),
+            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Tax = @Tax,
+            Qty = CASE WHEN @ledger = 1 THEN Qty ELSE ISNULL(@Qty, Qty) END,
             IsActive = ISNULL(@IsActive, 1), Units = @Units, Supplier = @Supplier, FirstCost = ISNULL(@FirstCost, 0),
             FinalCost = ISNULL(@FinalCost, 0), Cost = ISNULL(@Cost, 0), SellPrice = ISNULL(@SellPrice, 0), Price2 = ISNULL(@Price2, 0),
             Price3 = ISNULL(@Price3, 0), LimitsDemand = ISNULL(@LimitsDemand, 0), WarnPeriods = @WarnPeriods, EndDate = @EndDate,
@@ -118,13 +131,21 @@ BEGIN
             OpAlternateName = ISNULL(@OpAlternateName, 0), StartBalance = ISNULL(@StartBalance, 0), IsRelatedUnit = ISNULL(@IsRelatedUnit, 0),
             Discount = ISNULL(@Discount, 0), ProductType = ISNULL(@ProductType, 0), TaxMode = ISNULL(@TaxMode, 0)
         WHERE ID = @ID;
+        -- With the stock ledger, a changed quantity is posted as a count in the cashier store.
+        IF @ledger = 1 AND @Qty IS NOT NULL AND EXISTS (SELECT 1 FROM dbo.Tbl_Products WHERE ID = @ID AND ROUND(Qty, 3) <> ROUND(@Qty, 3))
+        BEGIN
+            SELECT @q = @Qty, @cost4 = @Cost, @newBc = LTRIM(RTRIM(@ProductBarcode));
+            EXEC dbo.SP_Stock_PostQty @newBc, @ms, @q, @cost4, NULL, NULL, @doc OUTPUT;
+        END
         SELECT @ID;
         RETURN;
     END
     IF @Type = N'UpdateScale'
     BEGIN
+        -- The weighable-items screen sends the name of the screen's language only; the other stays.
         UPDATE dbo.Tbl_Products SET ProductsGroup = @ProductsGroup, ProductBarcode = LTRIM(RTRIM(@ProductBarcode)),
-            ProductNameAr = LTRIM(RTRIM(@ProductNameAr)), ProductNameEn = @ProductNameEn, Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
+            ProductNameAr = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameAr)), N''), ProductNameAr),
+            ProductNameEn = ISNULL(NULLIF(LTRIM(RTRIM(@ProductNameEn)), N''), ProductNameEn), Units = @Units, SellPrice = ISNULL(@SellPrice, 0),
             IsScale = ISNULL(@IsScale, 0), ScaleKey = @ScaleKey
         WHERE ID = @ID;
         SELECT @ID;
@@ -182,7 +203,7 @@ BEGIN
     END
     IF @Type = N'Select' OR @Type = N'SelectByID' OR @Type = N'SelectByBarcodeNo'
     BEGIN
-        SELECT p.*, p.Units AS UnitID,
+        SELECT p.*,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ProductName
         FROM dbo.Tbl_Products p
         WHERE @Type = N'Select' OR (@Type = N'SelectByID' AND p.ID = @ID) OR (@Type = N'SelectByBarcodeNo' AND p.ProductBarcode = LTRIM(RTRIM(@ProductBarcode)))
@@ -218,14 +239,14 @@ BEGIN
     END
     IF @Type = N'GetProductsByBarcode'
     BEGIN
-        -- Tax and P_Tax are fractions (16 % gives 0.16) as the sale screens use them; TaxID is the
-        -- rate in percent.
+        -- Tax is the rate in percent (16), P_Tax the fraction (0.16) the scale labels divide by,
+        -- TaxID the Tbl_Tax row the purchase screen's tax combo selects.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
-               p.SellPrice, ISNULL(t.TaxValue, 0) / 100.0 AS Tax, p.Cost, p.ProductsGroup, p.Units, ISNULL(t.TaxValue, 0) AS TaxID,
+               p.SellPrice, ISNULL(t.TaxValue, 0) AS Tax, p.Cost, p.ProductsGroup, p.Units, p.Tax AS TaxID,
                p.EndDate, p.FirstCost, p.FinalCost, p.IsActive, p.Qty, p.IsScale, p.SellPrice AS P_Price1,
                ISNULL(t.TaxValue, 0) / 100.0 AS P_Tax, p.TaxMode, p.LimitsDemand, p.Price2, p.Price3, p.Discount, p.ProductType,
-               p.ProductNameAr, p.ProductNameEn, p.Tax AS TaxRef
+               p.ProductNameAr, p.ProductNameEn
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_Tax t ON t.ID = p.Tax
         WHERE p.ProductBarcode = LTRIM(RTRIM(@ProductBarcode));
         RETURN;
@@ -245,7 +266,7 @@ BEGIN
         -- Items for the weighable-items screen: -1 for either filter takes all.
         SELECT p.ID, p.ProductBarcode,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
-               p.ProductNameAr, p.ProductNameEn, p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
+               p.ProductsGroup, p.Units, p.SellPrice, p.IsScale, p.ScaleKey
         FROM dbo.Tbl_Products p
         WHERE (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (ISNULL(@ScaleKey, -1) < 0 OR p.ScaleKey = @ScaleKey)
@@ -256,13 +277,15 @@ BEGIN
     BEGIN
         -- The lists of the alert, flavour, alternative, scale and stocktake screens: items whose
         -- barcode or name contains the text, the company row as a second result for the report.
+        -- No pictures: the grids' picture column stays empty (a NULL or empty picture fails to draw).
+        -- Low stock, as the sale screens warn of it: a demand limit above 0 that the quantity reached.
         SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ItemName,
                CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS Name,
                p.ProductsGroup,
                ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
                p.Tax, p.Qty, p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.StartBalance, p.IsScale, p.ScaleKey,
+               p.LimitsDemand, p.WarnPeriods, p.EndDate, p.StartBalance, p.IsScale, p.ScaleKey,
                p.ProductBarcode AS MasterBarcode, CAST(0 AS float) AS ActualQty, CAST(0 AS float) AS Diff,
                ROUND(p.Qty * p.Cost, 4) AS TotalCost
         FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
@@ -270,7 +293,7 @@ BEGIN
                OR p.ProductNameEn LIKE N'%' + @Like1 + N'%')
           AND (ISNULL(@ProductsGroup, -1) <= 0 OR p.ProductsGroup = @ProductsGroup)
           AND (@Type = N'GetProductsByLimitDemand' OR ISNULL(@IsActive, 0) = 0 OR p.IsActive = 1)
-          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR p.Qty <= p.LimitsDemand)
+          AND ((@Type = N'GetProductsByProductsSearch' AND ISNULL(@WithLimit, 0) = 0) OR (p.LimitsDemand > 0 AND p.Qty <= p.LimitsDemand))
         ORDER BY p.ProductsGroup, p.ID;
         SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
         FROM dbo.Tbl_CompanyInformations ORDER BY ID;
@@ -279,7 +302,7 @@ BEGIN
 END
 GO
 -- The item search screen: text in barcode or names, a group (<= 0 all), only services for
--- @ProductType 1, quantities of one store when @StoreID is given.
+-- @ProductType 1, quantities of one store when @StoreID is given; no pictures (as above).
 CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
     @Language int = 0,
     @Search nvarchar(200) = N'',
@@ -290,13 +313,13 @@ CREATE OR ALTER PROCEDURE dbo.SP_Products_Search
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT p.ID, p.ProductBarcode, p.ProductNameAr, p.ProductNameEn,
+    SELECT p.ID, p.ProductBarcode, p.ProductBarcode AS Barcode, p.ProductNameAr, p.ProductNameEn,
            CASE WHEN @Language = 1 AND ISNULL(p.ProductNameEn, N'') <> N'' THEN p.ProductNameEn ELSE p.ProductNameAr END AS ProductName,
            p.ProductsGroup,
            ISNULL(CASE WHEN @Language = 1 AND ISNULL(g.EnName, N'') <> N'' THEN g.EnName ELSE g.ArName END, N'') AS GroupName,
            p.Tax, CASE WHEN @StoreID IS NULL THEN p.Qty ELSE dbo.FN_Stock_StoreQty(p.ProductBarcode, @StoreID) END AS Qty,
            p.IsActive, p.Units, p.Supplier, p.FirstCost, p.FinalCost, p.Cost, p.SellPrice, p.Price2, p.Price3,
-           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.Items, p.ProductType, p.IsScale
+           p.LimitsDemand, p.WarnPeriods, p.EndDate, p.ProductType, p.IsScale
     FROM dbo.Tbl_Products p LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = p.ProductsGroup
     WHERE (ISNULL(@Search, N'') = N'' OR p.ProductBarcode LIKE N'%' + @Search + N'%' OR p.ProductNameAr LIKE N'%' + @Search + N'%'
            OR p.ProductNameEn LIKE N'%' + @Search + N'%')
@@ -315,11 +338,19 @@ CREATE OR ALTER PROCEDURE dbo.SP_GroupItems_DeleteSafe
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @items TABLE (ProductBarcode nvarchar(100), Name nvarchar(200), Blocked bit);
-    INSERT INTO @items (ProductBarcode, Name, Blocked)
-    SELECT p.ProductBarcode, p.ProductNameAr,
-           CASE WHEN EXISTS (SELECT 1 FROM dbo.FN_Product_DeleteBlockers(p.ProductBarcode)) THEN 1 ELSE 0 END
+    DECLARE @items TABLE (RowNo int, ProductBarcode nvarchar(100), Name nvarchar(200), Blocked bit);
+    DECLARE @i int = 1, @n int, @bc nvarchar(100);
+    INSERT INTO @items (RowNo, ProductBarcode, Name, Blocked)
+    SELECT ROW_NUMBER() OVER (ORDER BY p.ID), p.ProductBarcode, p.ProductNameAr, 0
     FROM dbo.Tbl_Products p WHERE p.ProductsGroup = @ID;
+    SELECT @n = COUNT(*) FROM @items;
+    WHILE @i <= @n
+    BEGIN
+        SELECT @bc = ProductBarcode FROM @items WHERE RowNo = @i;
+        IF EXISTS (SELECT 1 FROM dbo.FN_Product_DeleteBlockers(@bc))
+            UPDATE @items SET Blocked = 1 WHERE RowNo = @i;
+        SET @i = @i + 1;
+    END
     IF @Preview = 1
     BEGIN
         SELECT ProductBarcode, Name, Blocked FROM @items ORDER BY Blocked DESC, Name;
@@ -327,8 +358,6 @@ BEGIN
     END
     IF EXISTS (SELECT 1 FROM @items WHERE Blocked = 1)
         THROW 50000, N'لا تُحذف المجموعة: بعض موادها لها رصيد أو حركات.', 1;
-    DECLARE @n int;
-    SELECT @n = COUNT(*) FROM @items;
     DELETE FROM dbo.Tbl_MultiStore WHERE BarcodeNo IN (SELECT ProductBarcode FROM @items);
     DELETE FROM dbo.Tbl_RelatedUnits WHERE MasterBarcode IN (SELECT ProductBarcode FROM @items) OR ProductBarcode IN (SELECT ProductBarcode FROM @items);
     DELETE FROM dbo.Tbl_ProductFlavor WHERE MasterBarcode IN (SELECT ProductBarcode FROM @items) OR ProductBarcode IN (SELECT ProductBarcode FROM @items);
@@ -353,10 +382,21 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'Insert'
     BEGIN
-        INSERT INTO dbo.Tbl_RelatedUnits (MasterBarcode, ItemName, ProductBarcode, UnitID, Rate, [Min], [Max])
-        VALUES (LTRIM(RTRIM(@MasterBarcode)), @ItemName, LTRIM(RTRIM(@ProductBarcode)), @UnitID, ISNULL(@Rate, 1), ISNULL(@Min, 0), ISNULL(@Max, 0));
+        -- A pair saved again (the item card writes all its links on each save) is updated.
+        SELECT @ID = ID FROM dbo.Tbl_RelatedUnits
+        WHERE MasterBarcode = LTRIM(RTRIM(@MasterBarcode)) AND ProductBarcode = LTRIM(RTRIM(@ProductBarcode));
+        IF @ID IS NOT NULL
+            UPDATE dbo.Tbl_RelatedUnits SET ItemName = @ItemName, UnitID = @UnitID, Rate = ISNULL(@Rate, 1), [Min] = ISNULL(@Min, 0),
+                [Max] = ISNULL(@Max, 0)
+            WHERE ID = @ID;
+        ELSE
+        BEGIN
+            INSERT INTO dbo.Tbl_RelatedUnits (MasterBarcode, ItemName, ProductBarcode, UnitID, Rate, [Min], [Max])
+            VALUES (LTRIM(RTRIM(@MasterBarcode)), @ItemName, LTRIM(RTRIM(@ProductBarcode)), @UnitID, ISNULL(@Rate, 1), ISNULL(@Min, 0), ISNULL(@Max, 0));
+            SET @ID = CAST(SCOPE_IDENTITY() AS int);
+        END
         UPDATE dbo.Tbl_Products SET IsRelatedUnit = 1 WHERE ProductBarcode = LTRIM(RTRIM(@MasterBarcode));
-        SELECT CAST(SCOPE_IDENTITY() AS int);
+        SELECT @ID;
         RETURN;
     END
     IF @Type = N'Delete'
@@ -505,9 +545,8 @@ BEGIN
         SELECT COUNT(*) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = @Barcodeno;
         RETURN;
     END
-    SELECT m.ID, m.BarcodeNo, m.StoreID, m.Quantity, m.FirstCost, m.LastCost, m.Cost, CAST(0 AS float) AS AddQty,
-           ISNULL(s.ArName, N'') AS StoreName
-    FROM dbo.Tbl_MultiStore m LEFT JOIN dbo.Tbl_Stores s ON s.ID = m.StoreID
+    SELECT m.ID, m.BarcodeNo, m.StoreID, m.Quantity, m.FirstCost, m.LastCost, m.Cost, CAST(0 AS float) AS AddQty
+    FROM dbo.Tbl_MultiStore m
     WHERE @Type = N'Select' OR (@Type = N'SelectByBarcode' AND m.BarcodeNo = @Barcodeno)
        OR (@Type = N'CheckStorQtyLessThanOREqualQty' AND m.BarcodeNo = @Barcodeno AND m.StoreID = @Storeid)
     ORDER BY m.StoreID, m.ID;
@@ -525,8 +564,8 @@ BEGIN
 END
 GO
 -- Sets an item's quantity in a store (@NewQty) or moves it by @Delta, and returns DocID, the
--- stock count document of the change when the stock ledger is installed (NULL otherwise or
--- when nothing changed).
+-- stock count document of the change when the stock ledger (SP_Stock_PostQty) is installed
+-- (NULL otherwise or when nothing changed).
 CREATE OR ALTER PROCEDURE dbo.SP_Stock_SetItemQty
     @Barcode nvarchar(100),
     @StoreID int,
@@ -547,6 +586,15 @@ BEGIN
     IF @diff = 0
     BEGIN
         SELECT CAST(NULL AS int) AS DocID, CAST(@book AS decimal(19, 3)) AS BookQty;
+        RETURN;
+    END
+    IF OBJECT_ID(N'dbo.SP_Stock_PostQty', N'P') IS NOT NULL
+    BEGIN
+        -- The stock ledger posts the change as a one-line count document and applies it.
+        EXEC dbo.SP_Stock_PostQty @bc, @StoreID, @new, @UnitCost, @UserID, NULL, @docID OUTPUT;
+        IF @UnitCost IS NOT NULL
+            UPDATE dbo.Tbl_MultiStore SET Cost = @UnitCost WHERE BarcodeNo = @bc AND StoreID = @StoreID;
+        SELECT @docID AS DocID, CAST(@new AS decimal(19, 3)) AS BookQty;
         RETURN;
     END
     IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE ID = @StoreID AND IsMasterCasher = 1)
@@ -597,9 +645,10 @@ BEGIN
     BEGIN
         IF OBJECT_ID(N'dbo.Acc_Accounts', N'U') IS NOT NULL
             INSERT INTO @rows
-            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, NULL, CAST(a.AccType AS nvarchar(20)), NULL, NULL
+            SELECT ROW_NUMBER() OVER (ORDER BY a.Code), a.AccountID, a.Code, a.NameAr, ISNULL(a.NameEn, N''), CAST(a.AccType AS nvarchar(20)), NULL, NULL
             FROM dbo.Acc_Accounts a
             WHERE (@IncludeInactive = 1 OR a.IsActive = 1) AND (@PostableOnly = 0 OR a.IsPostable = 1)
+              AND (@GroupID IS NULL OR a.ParentID = @GroupID)
               AND (@q = N'' OR a.Code LIKE @q + N'%' OR a.NameAr LIKE N'%' + @q + N'%');
     END
     ELSE

@@ -239,16 +239,16 @@ BEGIN
         ORDER BY a.AppointmentDate, dbo.FN_Appt_Minutes(a.FromTime), a.ID;
         RETURN;
     END
-    -- The booking, then its service lines in the sales grid's shape.
+    -- The booking, then its service lines in the sales grid's shape (SInvoiceID -1: lines of a sale not yet saved).
     IF @Type = N'FillAppointmentMasterDetails'
     BEGIN
         SELECT a.ID, a.CustomerID, a.AppointmentDate, a.barberID, a.AvalableTimeID, a.TheStatus, a.FromTime, a.ToTime,
             a.TotalAppointmentMinute
         FROM dbo.Tbl_Appointment a WHERE a.ID = @ID;
-        SELECT CAST(NULL AS varbinary(max)) AS Item, d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
+        SELECT d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
             COALESCE(CASE WHEN @Language = 1 THEN NULLIF(p.ProductNameEn, N'') END, NULLIF(d.PtoductsDesc, N''), p.ProductNameAr, d.ProductBarcode) AS ItemName,
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost, d.DiscountPer,
-            d.DisVal, d.GroupID, d.SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
+            d.DisVal, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SInvoiceID AS AppointmentID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
             CAST(d.serial AS int) AS serial, d.PtoductsDesc, d.ServicePer, d.IndexRow, d.OfferQty, d.OfferPrice, d.Recycle
         FROM dbo.Tbl_AppointmentDetails d
         OUTER APPLY (SELECT TOP (1) pp.ID, pp.ProductNameAr, pp.ProductNameEn FROM dbo.Tbl_Products pp WHERE pp.ProductBarcode = d.ProductBarcode) p
@@ -283,6 +283,8 @@ BEGIN
     END
     IF (@Type = N'Insert' OR @Type = N'Update') AND ISNULL(LTRIM(RTRIM(@ArDescription)), N'') = N''
         THROW 54004, N'أدخل اسم المهمة.', 1;
+    -- The screen sends an empty array when the step has no picture; it is kept as no picture.
+    IF DATALENGTH(@StandardImage) = 0 SET @StandardImage = NULL;
     IF @Type = N'Insert'
     BEGIN
         INSERT INTO dbo.Tbl_DefStandardOperations (ArDescription, EnDescription, Ordered, IsActive, StandardImage, ServiceID,
@@ -310,7 +312,7 @@ BEGIN
     -- All steps, one step, or the active steps of the given services ("3,7,9" product IDs) in order.
     SELECT s.ID, s.ArDescription, s.EnDescription,
         CASE WHEN @Language = 1 AND ISNULL(s.EnDescription, N'') <> N'' THEN s.EnDescription ELSE s.ArDescription END AS Descrip,
-        s.Ordered, s.IsActive, s.StandardImage, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
+        s.Ordered, s.IsActive, CASE WHEN DATALENGTH(s.StandardImage) > 0 THEN s.StandardImage END AS StandardImage, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
         p.ProductNameAr, p.ProductNameEn
     FROM dbo.Tbl_DefStandardOperations s
     LEFT JOIN dbo.Tbl_Products p ON p.ID = s.ServiceID
@@ -333,7 +335,13 @@ BEGIN
     SET NOCOUNT ON;
     IF @Type = N'Insert_BarberHistory'
     BEGIN
-        INSERT INTO dbo.Tbl_BarberHistory (InvoiceID, UserID, FDate, TDate, HoldID) VALUES (@InvoiceID, @UserID, @FDate, @TDate, @HoldID);
+        -- The sales screen sends only the invoice and the chair: the barber and the service's
+        -- start and end come from the chair's hold (Frm_StandardOperations / Frm_Disposables).
+        INSERT INTO dbo.Tbl_BarberHistory (InvoiceID, UserID, FDate, TDate, HoldID)
+        SELECT @InvoiceID, COALESCE(NULLIF(@UserID, 0), h.UserID),
+            CASE WHEN @FDate > '19000101' THEN @FDate ELSE ISNULL(h.StartDate, GETDATE()) END,
+            CASE WHEN @TDate > '19000101' THEN @TDate ELSE ISNULL(h.EndDate, GETDATE()) END, @HoldID
+        FROM (SELECT 1 AS One) o LEFT JOIN dbo.Tbl_HoldInvoice h ON h.ID = @HoldID;
         SELECT CAST(SCOPE_IDENTITY() AS int);
         RETURN;
     END
