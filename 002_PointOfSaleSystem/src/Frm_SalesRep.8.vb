@@ -135,10 +135,10 @@ Partial Public Class Frm_SalesRep
             rw.DefaultCellStyle.BackColor = Color.FromArgb(245, 235, 250)
         Else
             ' Row styles persist on the row object, so plain rows must be reset explicitly or they
-            ' keep an earlier highlight.
+            ' keep an earlier highlight; an invoice not yet posted to the tax keeps its tint.
             rw.DefaultCellStyle.Font = regularFont
             rw.DefaultCellStyle.ForeColor = Color.Black
-            rw.DefaultCellStyle.BackColor = Color.White
+            rw.DefaultCellStyle.BackColor = If(_unpostedIds IsNot Nothing AndAlso _unpostedIds.Contains(ToInt(rw.Cells("Col_InvoiceID").Value, 0)), Color.FromArgb(255, 243, 205), Color.White)
         End If
     End Sub
 

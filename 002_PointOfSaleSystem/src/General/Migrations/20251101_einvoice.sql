@@ -24,3 +24,21 @@ FROM dbo.Tbl_Products p
 CROSS JOIN dbo.Tbl_Branches b
 LEFT JOIN dbo.Tbl_Tax t ON t.ID = p.Tax;
 GO
+-- A saved sale with its lines, as the e-invoice reads it (DA_JordanTax.GetInvoiceJordan).
+CREATE OR ALTER PROCEDURE dbo.SP_EInvoiceFatora
+    @Type nvarchar(50) = N'GetInvoiceJordan',
+    @InvoiceID int,
+    @CompanyID int = 1,
+    @BranchID int = 1
+AS
+BEGIN
+    SET NOCOUNT ON;
+    IF @Type = N'GetInvoiceJordan'
+        SELECT m.InvoiceID, m.InvoiceDate, m.PayTypeID, m.CustomerID, m.TotalValue, m.TotalTax, m.TotalDiscount, m.QR_Code,
+               d.IndexRow, d.ProductBarcode, d.PtoductsDesc, d.Qty, d.SellPrice, d.TaxPer, d.TaxValue, d.DisVal, d.Total
+        FROM dbo.Tbl_MasterInvoice m
+        JOIN dbo.Tbl_DetailsInvoice d ON d.SInvoiceID = m.InvoiceID
+        WHERE m.InvoiceID = @InvoiceID AND ISNULL(m.BranchID, @BranchID) = @BranchID
+        ORDER BY d.IndexRow;
+END
+GO
