@@ -218,8 +218,9 @@ Partial Public Class Frm_Main
             End If
         Catch ex As SqlClient.SqlException
             ' An SqlException whose number is in this list counts as offline. Any other SQL error
-            ' is treated as online, because the server still answered.
-            Return Not New Integer() {-2, 2, 40, 53, 121, 258, 1231, 10053, 10054, 10060, 10061, 11001, 11004}.Contains(ex.Number)
+            ' is treated as online, because the server still answered. Mono's client gives 0 when
+            ' it cannot reach the server at all.
+            Return Not New Integer() {0, -2, 2, 40, 53, 121, 258, 1231, 10053, 10054, 10060, 10061, 11001, 11004}.Contains(ex.Number)
         Catch
         End Try
 

@@ -83,7 +83,8 @@ Namespace My
             ' Headless one-shot backup. Must return before any UI.
             If e.CommandLine IsNot Nothing AndAlso e.CommandLine.Any(Function(a) String.Equals(a, "/backup", StringComparison.OrdinalIgnoreCase)) Then
                 Try
-                    DailyBackup.RunHeadless()
+                    ' The run's result is the process exit code (0 done, 1 failed) the scheduled task reads.
+                    Environment.ExitCode = DailyBackup.RunHeadless()
                 Catch ex As Exception
                     PublicFunctions.Log_Error("Startup", "BackupTask", ex)
                 End Try
