@@ -1768,7 +1768,9 @@ Public Class Frm_Login
 
         server = strConnectionString.DataSource
         mydb = strConnectionString.InitialCatalog
-        con = New SqlConnection("Data Source=" & Trim(server) & ";Database=Master;integrated security=SSPI;")
+        ' master with the saved connection's own login; a fixed Windows login fails on a SQL-login server.
+        strConnectionString.InitialCatalog = "master"
+        con = New SqlConnection(strConnectionString.ConnectionString)
         con.Open()
         If server = "" Or mydb = "" Then
             MsgBox("Server Name & Database Blank Field")

@@ -381,9 +381,10 @@ Partial Public Class Frm_Main
         Dim OSsl As New SqlConnectionStringBuilder(st)
         SerName = OSsl.DataSource
         DB = OSsl.InitialCatalog
-        ' Only the server name comes from the saved connection string. The connection goes to
-        ' master with Windows authentication and does not use the saved credentials.
-        con = New SqlConnection("Data Source=" + Trim(SerName) + ";Database=Master;integrated security=SSPI;")
+        ' The connection goes to master with the saved connection's own login (Windows or SQL);
+        ' a fixed Windows login fails on a server that only knows SQL logins.
+        OSsl.InitialCatalog = "master"
+        con = New SqlConnection(OSsl.ConnectionString)
         con.Open()
 
         If SerName = "" Or DB = "" Then
