@@ -28,7 +28,8 @@ Partial Public Class Frm_SalesPOS
             ScreenChrome.ShowDialogFit(Obj, Me)
             If Obj.DialogResult = Windows.Forms.DialogResult.OK Then
                 Cmb_PointNo.SelectedValue = Obj.PointNo
-                Cmb_Customers.SelectedValue = Obj.CustomerID
+                ' The search keeps the customer as text; the list's IDs are numbers, which Mono's combo does not match to text.
+                Cmb_Customers.SelectedValue = ToInt(Obj.CustomerID, 0)
                 Cmb_Users.SelectedValue = Obj.UserID
                 Cmb_Branch.SelectedValue = Obj.BranchID
                 Cmb_Warehouse.SelectedValue = Obj.StoreID

@@ -384,13 +384,14 @@ BEGIN
     IF @Type = N'SelectBySInvoiceID'
     BEGIN
         -- TaxMode is the line's tax-inclusive flag as the sales grid keeps it: the item's mode
-        -- (1 inclusive, 2 exclusive), else the point's setting 17 "Is Tax Inclusive".
+        -- (1 inclusive, 2 exclusive), else setting 17 "Is Tax Inclusive" of the point (else of the first point).
         SELECT d.ID, d.SInvoiceID, ISNULL(d.SPrintNo, 0) AS SPrintNo, ISNULL(d.SBranchID, 0) AS SBranchID, d.ProductBarcode, d.Price,
             d.Qty, d.ProductCost, d.DiscountPer, d.DisVal, d.TaxPer, d.TaxPer AS Tax, d.TaxValue, ISNULL(d.serial, 0) AS serial, d.PtoductsDesc,
             ISNULL(NULLIF(d.PtoductsDesc, N''), p.ProductNameAr) AS ItemName, d.ServicePer, ISNULL(d.GroupID, 0) AS GroupID, d.SellPrice,
             ISNULL(d.IndexRow, 0) AS IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck, d.Recycle,
             CAST(CASE ISNULL(p.TaxMode, 0) WHEN 1 THEN 1 WHEN 2 THEN 0
-                 ELSE CASE WHEN (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 AND s.PointNumber = m.PointNo)
+                 ELSE CASE WHEN ISNULL((SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 AND s.PointNumber = m.PointNo),
+                                       (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 ORDER BY s.PointNumber))
                                 IN (N'1', N'True') THEN 1 ELSE 0 END END AS bit) AS TaxMode,
             d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty AS Profit,
             CASE WHEN d.Cost * d.Qty = 0 THEN 0 ELSE (d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty) * 100.0 / (d.Cost * d.Qty) END AS ProfitPer
