@@ -310,6 +310,160 @@ BEGIN
             AND (ISNULL(@UserID, -1) <= 0 OR UserID = @UserID);
         RETURN;
     END
+    -- (p19) Report operations of the sales report (Frm_SalesRep.7/.8, Frm_CustAccountStatement): each result set is
+    -- renamed to a DS_Sales table for a Crystal report, so it carries that table's columns. They use
+    -- dbo.FN_Rpt_SalesDocs() (p19, 20250901_reports.sql: what each invoice sold/returned; resolves at run time).
+    -- Sales and returns in the period's days (by InvoiceDate / the return's day), one row per invoice: DS_Sales.MasterInvoice.
+    IF @Type = N'RepSalesInv'
+    BEGIN
+        SET @f = CAST(CAST(@FromDate AS date) AS datetime);
+        SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+        SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
+            m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
+            m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,
+            CASE m.PayTypeID WHEN 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                             WHEN 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                             WHEN 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                             WHEN 4 THEN CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END
+                             ELSE N'' END AS PayName,
+            c.Phone1 AS CustPhone, c.Address1 AS CustAddress, m.TotalDiscount AS Discount, CAST(NULL AS varbinary(max)) AS QrCode
+        FROM dbo.Tbl_MasterInvoice m
+        JOIN dbo.FN_Rpt_SalesDocs() s ON s.InvoiceID = m.InvoiceID
+        LEFT JOIN dbo.Tbl_Gen_Users u ON u.ID = m.UserID
+        LEFT JOIN dbo.Tbl_Customers c ON c.ID = m.CustomerID
+        WHERE ((s.SaleAt >= @f AND s.SaleAt < @t) OR (s.ReturnAt >= @f AND s.ReturnAt < @t))
+            AND (ISNULL(@CustomerName, -1) <= 0 OR m.CustomerID = @CustomerName)
+            AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
+            AND (ISNULL(@Store, -1) <= 0 OR m.StoreID = @Store)
+            AND (ISNULL(@CasherName, -1) <= 0 OR m.UserID = @CasherName)
+            AND (ISNULL(@InvoiceType, -1) < 0 OR m.InvoiceType = @InvoiceType)
+            AND (ISNULL(@IsDeleviry, 0) = 0 OR ISNULL(m.Delivery_Man_No, 0) > 0)
+            AND (ISNULL(@Delivery_Man_No, -1) <= 0 OR m.Delivery_Man_No = @Delivery_Man_No)
+        ORDER BY m.InvoiceID;
+        SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
+        FROM dbo.Tbl_CompanyInformations ORDER BY ID;
+        RETURN;
+    END
+    -- Invoice lines of the period with their invoice, customer and groups: DS_Sales.TotalDetails (the caller adds
+    -- fromDate/ToDate itself, so they are not returned).
+    IF @Type = N'TotalSalesDetails'
+    BEGIN
+        SET @f = CAST(CAST(@FromDate AS date) AS datetime);
+        SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+        SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
+            m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
+            m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,
+            CASE m.PayTypeID WHEN 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
+                             WHEN 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
+                             WHEN 3 THEN CASE WHEN @Language = 0 THEN N'فيزا' ELSE N'Card' END
+                             WHEN 4 THEN CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END
+                             ELSE N'' END AS PayName,
+            d.SBranchID, d.ProductBarcode, d.Price, d.Qty, d.ProductCost, d.DiscountPer, d.DisVal, d.TaxPer, d.TaxValue,
+            CAST(CASE WHEN ISNULL(d.serial, 0) <> 0 THEN 1 ELSE 0 END AS bit) AS serial, d.PtoductsDesc, d.ServicePer, d.GroupID,
+            d.SellPrice, d.IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck,
+            u.UserFullName, u.PhoneNo, c.CustName AS CustomerName, k.ArEnCurrencyName AS CoinType,
+            CASE m.PayTypeID WHEN 1 THEN N'نقدي' WHEN 2 THEN N'آجل' WHEN 3 THEN N'فيزا' WHEN 4 THEN N'متعدد' ELSE N'' END AS ADesc,
+            CASE m.PayTypeID WHEN 1 THEN N'Cash' WHEN 2 THEN N'Credit' WHEN 3 THEN N'Card' WHEN 4 THEN N'Split' ELSE N'' END AS EDesc,
+            g.ArName AS ARGroupName, g.EnName AS EnGroupName, cg.ArName AS ARCustGroupName, cg.EnName AS EnCustGroupName
+        FROM dbo.Tbl_MasterInvoice m
+        JOIN dbo.FN_Rpt_SalesDocs() s ON s.InvoiceID = m.InvoiceID
+        JOIN dbo.Tbl_DetailsInvoice d ON d.SInvoiceID = m.InvoiceID AND d.Recycle = 0
+        LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
+        LEFT JOIN dbo.Tbl_GroupItems g ON g.ID = d.GroupID
+        LEFT JOIN dbo.Tbl_Gen_Users u ON u.ID = m.UserID
+        LEFT JOIN dbo.Tbl_Customers c ON c.ID = m.CustomerID
+        LEFT JOIN dbo.Tbl_CustomersGroups cg ON cg.ID = c.GroupID
+        LEFT JOIN dbo.Tbl_Coins k ON k.ID = m.CurrancyID
+        WHERE ((s.SaleAt >= @f AND s.SaleAt < @t) OR (s.ReturnAt >= @f AND s.ReturnAt < @t))
+            AND (ISNULL(@SalePoint, -1) <= 0 OR m.PointNo = @SalePoint)
+            AND (ISNULL(@CustomerName, -1) <= 0 OR m.CustomerID = @CustomerName)
+            AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
+            AND (ISNULL(@Store, -1) <= 0 OR m.StoreID = @Store)
+            AND (ISNULL(@CasherName, -1) <= 0 OR m.UserID = @CasherName)
+            AND (ISNULL(@PayType, -1) < 0 OR m.PayTypeID = @PayType)
+            AND (ISNULL(@InvoiceType, -1) < 0 OR m.InvoiceType = @InvoiceType
+                 OR (@InvoiceType = 1 AND s.SaleAt >= @f AND s.SaleAt < @t))
+            AND (ISNULL(@FromInvoice, N'') = N'' OR m.InvoiceID >= CAST(@FromInvoice AS int))
+            AND (ISNULL(@ToInvoice, N'') = N'' OR m.InvoiceID <= CAST(@ToInvoice AS int))
+            AND (ISNULL(@ProductBarcode, N'') = N'' OR d.ProductBarcode = @ProductBarcode)
+            AND (ISNULL(@ProductName, N'') = N'' OR p.ProductNameAr = @ProductName OR p.ProductNameEn = @ProductName)
+            AND (ISNULL(@GroupItem, -1) <= 0 OR p.ProductsGroup = @GroupItem)
+            AND (ISNULL(@GroupID, -1) <= 0 OR c.GroupID = @GroupID)
+            AND (ISNULL(@IsDeleviry, 0) = 0 OR ISNULL(m.Delivery_Man_No, 0) > 0)
+            AND (ISNULL(@Delivery_Man_No, -1) <= 0 OR m.Delivery_Man_No = @Delivery_Man_No)
+        ORDER BY m.InvoiceID, d.IndexRow;
+        SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
+        FROM dbo.Tbl_CompanyInformations ORDER BY ID;
+        RETURN;
+    END
+    -- The sales-tax return of the period (DS_Sales.TaxSalesRep): net values (after discount, before tax) of what was
+    -- sold less what was returned, by tax rate, split into dinars (J) and fils (F); purchases by rate the same way
+    -- (Tbl_DetailsPurchase of purchase invoices less purchase returns). Fields the program has no documents for stay 0.
+    IF @Type = N'SalesTax'
+    BEGIN
+        DECLARE @tax TABLE (K nvarchar(40), V decimal(19,3));
+        INSERT INTO @tax (K, V)
+        SELECT CASE WHEN d.TaxPer = 16 THEN N'SalesTax16Per' WHEN d.TaxPer = 10 THEN N'SalesTax10Per' WHEN d.TaxPer = 4 THEN N'SalesTax4Per'
+                    WHEN d.TaxPer = 0 THEN N'SalesTaxZero' ELSE N'SalesTaxElsePer' END,
+            SUM((d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) * d.Price)
+        FROM dbo.Tbl_DetailsInvoice d
+        JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = d.SInvoiceID
+        WHERE m.Recycle = 0 AND d.Recycle = 0 AND m.InvoiceDate >= @FromDate AND m.InvoiceDate <= @ToDate
+        GROUP BY CASE WHEN d.TaxPer = 16 THEN N'SalesTax16Per' WHEN d.TaxPer = 10 THEN N'SalesTax10Per' WHEN d.TaxPer = 4 THEN N'SalesTax4Per'
+                    WHEN d.TaxPer = 0 THEN N'SalesTaxZero' ELSE N'SalesTaxElsePer' END;
+        IF OBJECT_ID(N'dbo.Tbl_DetailsPurchase', N'U') IS NOT NULL
+            INSERT INTO @tax (K, V)
+            SELECT CASE WHEN d.TaxPer = 16 THEN N'PurchaseLocalTax16' WHEN d.TaxPer = 10 THEN N'PurchaseLocalTax10'
+                        WHEN d.TaxPer = 4 THEN N'PurchaseLocalTax4' ELSE N'PurchaseLocalTaxElse' END,
+                SUM(CASE WHEN mp.PurchaseTypeID = 2 THEN -1 ELSE 1 END * d.Qty * d.ItemCost)
+            FROM dbo.Tbl_DetailsPurchase d
+            JOIN dbo.Tbl_MasterPurchase mp ON mp.InvoiceID = d.SInvoiceID
+            WHERE mp.Recycle = 0 AND d.Recycle = 0 AND mp.PurchaseTypeID IN (1, 2)
+                AND mp.InvoiceDate >= @FromDate AND mp.InvoiceDate <= @ToDate
+            GROUP BY CASE WHEN d.TaxPer = 16 THEN N'PurchaseLocalTax16' WHEN d.TaxPer = 10 THEN N'PurchaseLocalTax10'
+                        WHEN d.TaxPer = 4 THEN N'PurchaseLocalTax4' ELSE N'PurchaseLocalTaxElse' END;
+        DECLARE @v TABLE (K nvarchar(40) PRIMARY KEY, J nvarchar(20), F nvarchar(20));
+        INSERT INTO @v (K, J, F)
+        SELECT K, CAST(CAST(FLOOR(ABS(SUM(V))) AS bigint) * SIGN(SUM(V)) AS nvarchar(20)),
+            RIGHT(N'000' + CAST(CAST(ROUND((ABS(SUM(V)) - FLOOR(ABS(SUM(V)))) * 1000, 0) AS int) AS nvarchar(3)), 3)
+        FROM @tax GROUP BY K;
+        SELECT N'0' AS RoundedLeadF, N'0' AS RoundedLeadJ,
+            ISNULL((SELECT J FROM @v WHERE K = N'PurchaseLocalTax16'), N'0') AS PurchaseLocalTax16J,
+            ISNULL((SELECT F FROM @v WHERE K = N'PurchaseLocalTax16'), N'000') AS PurchaseLocalTax16F,
+            ISNULL((SELECT J FROM @v WHERE K = N'PurchaseLocalTax4'), N'0') AS PurchaseLocalTax4J,
+            ISNULL((SELECT F FROM @v WHERE K = N'PurchaseLocalTax4'), N'000') AS PurchaseLocalTax4F,
+            ISNULL((SELECT J FROM @v WHERE K = N'PurchaseLocalTax10'), N'0') AS PurchaseLocalTax10J,
+            ISNULL((SELECT F FROM @v WHERE K = N'PurchaseLocalTax10'), N'000') AS PurchaseLocalTax10F,
+            ISNULL((SELECT J FROM @v WHERE K = N'PurchaseLocalTaxElse'), N'0') AS PurchaseLocalTaxElseJ,
+            ISNULL((SELECT F FROM @v WHERE K = N'PurchaseLocalTaxElse'), N'000') AS PurchaseLocalTaxElseF,
+            N'0' AS ImportsTax16PerJ, N'000' AS ImportsTax16PerF, N'0' AS ImportsTax10PerJ, N'000' AS ImportsTax10PerF,
+            N'0' AS ImportsTax4PerJ, N'000' AS ImportsTax4PerF, N'0' AS ImportsTaxElsePerJ, N'000' AS ImportsTaxElsePerF,
+            N'0' AS ImportsDefrredperJ, N'000' AS ImportsDefrredperF, N'0' AS ImportPurchaseExemptJ, N'000' AS ImportPurchaseExemptF,
+            ISNULL((SELECT F FROM @v WHERE K = N'SalesTax16Per'), N'000') AS SalesTax16PerF,
+            ISNULL((SELECT J FROM @v WHERE K = N'SalesTax16Per'), N'0') AS SalesTax16PerJ,
+            ISNULL((SELECT J FROM @v WHERE K = N'SalesTax10Per'), N'0') AS SalesTax10PerJ,
+            ISNULL((SELECT F FROM @v WHERE K = N'SalesTax10Per'), N'000') AS SalesTax10PerF,
+            ISNULL((SELECT J FROM @v WHERE K = N'SalesTax4Per'), N'0') AS SalesTax4PerJ,
+            ISNULL((SELECT F FROM @v WHERE K = N'SalesTax4Per'), N'000') AS SalesTax4PerF,
+            ISNULL((SELECT J FROM @v WHERE K = N'SalesTaxElsePer'), N'0') AS SalesTaxElsePerJ,
+            ISNULL((SELECT F FROM @v WHERE K = N'SalesTaxElsePer'), N'000') AS SalesTaxElsePerF,
+            ISNULL((SELECT J FROM @v WHERE K = N'SalesTaxZero'), N'0') AS SalesTaxZeroJ,
+            ISNULL((SELECT F FROM @v WHERE K = N'SalesTaxZero'), N'000') AS SalesTaxZeroF,
+            N'0' AS SalesExportedJ, N'000' AS SalesExportedF, N'0' AS SalesNotTaxableJ, N'000' AS SalesNotTaxableF,
+            N'0' AS SalesDefrredTaxJ, N'000' AS SalesDefrredTaxF, N'0' AS NotDeductibleTaxJ, N'000' AS NotDeductibleTaxF,
+            N'' AS RegestrintMovementJ, N'' AS RegestrintMovementF, N'' AS CompanyMovementJ, N'' AS CompanyMovementF,
+            @FromDate AS FDate, @ToDate AS TDate;
+        SELECT TOP (1) ID, ArName, EnName, CompAddress, Phone, Fax, Website, Email, Logo, UnderTax, TaxNumber, TaxDate, StartWorkDate
+        FROM dbo.Tbl_CompanyInformations ORDER BY ID;
+        RETURN;
+    END
+    -- A customer's invoices for the credit statement print (DA_MasterInvoice.GetInvoiceBySearchCustIDRpt; the caller
+    -- copies them into DS_Sales.InvByCust): the same rows as dbo.SP_Rpt_CustomerInvoices.
+    IF @Type = N'GetInvoiceBySearchCustID'
+    BEGIN
+        EXEC dbo.SP_Rpt_CustomerInvoices @FromDate, @ToDate, @CustomerName, -1, @Language;
+        RETURN;
+    END
     THROW 50000, N'SP_MasterInvoice: unknown @Type', 1;
 END
 GO
