@@ -83,6 +83,12 @@ Public Class Part14_HoldSalonTests
         DA_HoldTables.Add("T-B")
         Assert.Equal(53001, SqlNumber(Sub() DA_HoldTables.Add("T-A")))
         DA_HoldTables.Rename("T-B", "T-C")
+        ' Table pictures: one of its own, replaced, then one shared picture for all.
+        DA_HoldTables.SetImage("T-C", {1, 2})
+        DA_HoldTables.SetImage("T-C", {3})
+        Assert.Equal({CByte(3)}, DA_HoldTables.Images()("T-C"))
+        DA_HoldTables.SetSharedImage({7})
+        Assert.Equal({DA_HoldTables.SharedImageKey}, DA_HoldTables.Images().Keys.ToArray())
         Dim da As New DA_HoldInvoice
         Assert.False(DA_HoldTables.IsBusy("T-A"))
         AddLine("T-A", "1001", 3, 1.5, 1)
