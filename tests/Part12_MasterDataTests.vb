@@ -87,14 +87,19 @@ Public Class Part12_MasterDataTests
         Dim first = gid & "000000001"
         Dim id1 = products.Insert(NewItem(gid, first, "Cola", 10))
         Assert.True(id1 > 0)
+        ' The opening quantity in the cashier store is a posted count of the stock ledger.
+        Assert.Equal("OPENING", CStr(Scalar("SELECT Kind FROM dbo.Tbl_StockMoves WHERE Barcode = @p0", first)))
         Assert.Equal(first, CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0))))
         Dim second = CStr(CLng(products.GetMaxBarcodeByGroup(New BR_Products With {.ProductsGroup = gid}).Rows(0)(0)) + 1)
         Dim id2 = products.Insert(NewItem(gid, second, "Juice", 0))
         Assert.Equal(1, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
         Assert.Equal(2, products.GetProductsByProductsGroup(New BR_Products With {.ProductsGroup = gid, .IsActive = True}).Rows.Count)
-        ' Opening quantity in a second store through SetItemQty, read back through ItemQty.
+        ' Opening quantity in a second store through SetItemQty: a count document, read back
+        ' through ItemQty.
         Dim store = CInt(Scalar("INSERT INTO dbo.Tbl_Stores (ArName, BranchID) VALUES (N'Back', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
-        Assert.Null(DA_MultiStore.SetItemQty(second, store, Nothing, 7D, 1.5D, 1))
+        Dim doc = DA_MultiStore.SetItemQty(second, store, Nothing, 7D, 1.5D, 1)
+        Assert.True(doc.HasValue)
+        Assert.Null(DA_MultiStore.SetItemQty(second, store, 7D, Nothing, Nothing, 1))
         Dim isMaster As Boolean = True
         Assert.Equal(7D, DA_MultiStore.ItemQty(second, store, isMaster))
         Assert.False(isMaster)
@@ -104,18 +109,20 @@ Public Class Part12_MasterDataTests
         edit.ID = id2
         products.Update(edit)
         Assert.Equal("Orange juice", CStr(products.SelectByBarcodeNo(New BR_Products With {.ProductBarcode = second}).Rows(0)("ProductNameAr")))
-        ' Balances block the delete; once they are zero the item goes.
-        Dim blockers = DA_Products.DeleteBlockers(second)
-        Assert.Equal("Back", CStr(blockers.Rows(0)("Place")))
-        Assert.Equal(0, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = second}).Rows.Count)
-        DA_MultiStore.SetItemQty(second, store, 0D, Nothing, Nothing, 1)
-        Assert.Equal(0, DA_Products.DeleteBlockers(second).Rows.Count)
-        products.Delete(New BR_Products With {.ID = id2})
-        Assert.Equal(0, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = second}))
+        ' The balance and the count document block its delete; an item without either goes.
+        Dim places = DA_Products.DeleteBlockers(second).Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Place"))).ToArray()
+        Assert.Contains("Back", places)
+        Assert.Single(products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = second}).Rows)
+        Dim third = CStr(CLng(second) + 1)
+        Dim id3 = products.Insert(NewItem(gid, third, "Water", 0))
+        Assert.Equal(0, DA_Products.DeleteBlockers(third).Rows.Count)
+        products.Delete(New BR_Products With {.ID = id3})
+        Assert.Equal(0, products.CheckItemsIsExsist(New BR_Products With {.ProductBarcode = third}))
         ' A sale line is a movement: blocker and transaction check name it.
         Scalar("INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Qty) VALUES (1, @p0, 1)", first)
         Assert.Contains(DA_Products.DeleteBlockers(first).Rows.Cast(Of DataRow)(), Function(r) CStr(r("Kind")) = "حركة")
-        Assert.Equal(1, products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = first}).Rows.Count)
+        Assert.Contains(products.CheckBarcodeTransaction(New BR_Products With {.ProductBarcode = first}).Rows.Cast(Of DataRow)(),
+                        Function(r) CStr(r("operation")) = "فواتير مبيعات")
     End Sub
 
     <Fact>
@@ -132,19 +139,30 @@ Public Class Part12_MasterDataTests
         Dim plainId = products.Insert(plain)
         Assert.Equal(2700001L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
         Assert.Equal(1, products.GetScale(New BR_Products With {.ProductsGroup = gid, .ScaleKey = 27}).Rows.Count)
+        ' The weighable-items screen sends one language's name: the other stays.
         products.UpdateScale(New BR_Products With {.ID = plainId, .ProductsGroup = gid, .ProductBarcode = "2700009", .ProductNameAr = "Bread", .Units = 1, .SellPrice = 1, .IsScale = True, .ScaleKey = 27})
         Assert.Equal(2700009L, CLng(products.GetMaxBarcodeByGroupAndIsScale(New BR_Products With {.ScaleKey = 27}).Rows(0)(0)))
+        Assert.Equal("Bread", CStr(products.SelectByBarcodeNo(New BR_Products With {.ProductBarcode = "2700009"}).Rows(0)("ProductNameEn")))
+        ' Low stock: a limit above 0 that the quantity reached (Cheese 3 of 5), not items without a limit.
+        Scalar("UPDATE dbo.Tbl_Products SET LimitsDemand = 0 WHERE ProductBarcode = N'2700009'")
+        Dim low = products.GetProductsByLimitDemand(New BR_Products With {.Search = "", .Like1 = ""}).Tables(0)
+        Assert.Contains(low.Rows.Cast(Of DataRow)(), Function(r) CStr(r("ProductBarcode")) = "2700001")
+        Assert.DoesNotContain(low.Rows.Cast(Of DataRow)(), Function(r) CStr(r("ProductBarcode")) = "2700009")
         Dim scales As New DA_ScaleSettings
         scales.Insert(New BR_ScaleSettings With {.ScaleModel = 1, .ClassType = 27, .ScaleName = "Deli", .ConversionFactor = 1000, .ScaleWeight = True})
         Assert.Equal(1000.0, CDbl(scales.SelectByClassType("27").Rows(0)("ConversionFactor")))
-        ' Cheese has a balance, so the preview blocks it and the delete is refused.
+        ' Cheese has a balance (and its opening count), so the preview blocks it and the delete is
+        ' refused; a group whose items have neither goes with them.
         Dim preview = DA_GroupItems.DeletePreview(gid)
         Assert.Equal(2, preview.Rows.Count)
         Assert.Single(preview.Select("Blocked = True"))
         Assert.ThrowsAny(Of SqlException)(Function() DA_GroupItems.DeleteWithItems(gid))
-        Scalar("UPDATE dbo.Tbl_Products SET Qty = 0 WHERE ProductsGroup = @p0", gid)
-        Assert.Equal(2, DA_GroupItems.DeleteWithItems(gid))
-        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_GroupItems WHERE ID = @p0", gid)))
+        Dim spare = groups.Insert(New BR_GroupItems With {.ArName = "Spare", .IsActive = True})
+        products.Insert(NewItem(spare, "2800001", "Salt", 0))
+        products.Insert(NewItem(spare, "2800002", "Pepper", 0))
+        Assert.Empty(DA_GroupItems.DeletePreview(spare).Select("Blocked = True"))
+        Assert.Equal(2, DA_GroupItems.DeleteWithItems(spare))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Products WHERE ProductsGroup = @p0", spare)))
     End Sub
 
     <Fact>
@@ -159,7 +177,9 @@ Public Class Part12_MasterDataTests
         Assert.Equal(1, units.CheckUnitIsExsist(New BR_Units With {.ArName = "Box"}))
         Dim related As New DA_RelatedUnits
         related.Insert(New BR_RelatedUnits With {.MasterBarcode = "5001", .ProductBarcode = "5002", .ItemName = "Box of 12", .UnitID = box, .Rate = 12})
-        Assert.Equal("5002", CStr(related.SelectByMasterBarcodeNo(New BR_RelatedUnits With {.MasterBarcode = "5001"}).Rows(0)("ProductBarcode")))
+        ' Saving the pair again (the item card writes all its links on each save) keeps one row.
+        related.Insert(New BR_RelatedUnits With {.MasterBarcode = "5001", .ProductBarcode = "5002", .ItemName = "Box of 12", .UnitID = box, .Rate = 12})
+        Assert.Equal("5002", CStr(related.SelectByMasterBarcodeNo(New BR_RelatedUnits With {.MasterBarcode = "5001"}).Rows.Cast(Of DataRow)().Single()("ProductBarcode")))
         Dim flavours As New DA_ProductsFlavor
         flavours.Insert(New BR_ProductsFlavor With {.MasterBarcode = "5001", .ProductBarcode = "5003", .ItemName = "Lemon"})
         Assert.Equal("5001", CStr(flavours.SelectByBarcodeNo(New BR_ProductsFlavor With {.ProductBarcode = "5003"}).Rows(0)("MasterBarcode")))
@@ -204,6 +224,8 @@ Public Class Part12_MasterDataTests
         Dim tax As New DA_Tax
         tax.Insert(New BR_Tax With {.ArTax = "VAT16", .EnTax = "VAT16", .TaxValue = "16", .IsActive = True})
         Assert.Equal(16.0, CDbl(tax.SelectAll().Select("ArTax = 'VAT16'")(0)("TaxValue")))
+        ' The tax combos show the rate, which the purchase screen computes with.
+        Assert.Contains(tax.GetTaxIsActive().Rows.Cast(Of DataRow)(), Function(r) CDbl(r("TaxName")) = 16.0)
         Dim coins As New DA_Coins
         Dim usd = coins.Insert(New BR_Coins With {.ArEnCurrencyName = "USD", .CurrencySymbol = "$", .NumberOfDecimalPlaces = 2, .ConversionFactor = 0.71, .LocalCurrency = True})
         Assert.Equal(usd, CInt(coins.GetLocalCoins().Rows(0)("ID")))

@@ -48,7 +48,8 @@ Public Class Frm_Login
             .Region = New Region(RoundedRectangle(.ClientRectangle, 50))
             rect = New Rectangle(3, 3, Me.Width - 4, Me.Height - 4)
             .Region.Exclude(RoundedRectangle(rect, 48))
-            .Show(Me)
+            ' Opacity 0 keeps it unseen only where Opacity works; on Mono (X11) it is a grey block over the login window.
+            If Type.GetType("Mono.Runtime") Is Nothing Then .Show(Me)
         End With
     End Sub
 #Region "Language"
@@ -1767,7 +1768,9 @@ Public Class Frm_Login
 
         server = strConnectionString.DataSource
         mydb = strConnectionString.InitialCatalog
-        con = New SqlConnection("Data Source=" & Trim(server) & ";Database=Master;integrated security=SSPI;")
+        ' master with the saved connection's own login; a fixed Windows login fails on a SQL-login server.
+        strConnectionString.InitialCatalog = "master"
+        con = New SqlConnection(strConnectionString.ConnectionString)
         con.Open()
         If server = "" Or mydb = "" Then
             MsgBox("Server Name & Database Blank Field")

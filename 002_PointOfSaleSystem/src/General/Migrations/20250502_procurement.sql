@@ -94,7 +94,8 @@ BEGIN
 END
 GO
 -- 1 when the user may approve or reject the pending document now: a rule of the level it waits on
--- names the user (or the user's group, or anyone); with no rule for it, the owner, admins and managers.
+-- names the user (or the user's group, or anyone). With no rule for it nobody may, as the approval
+-- rules screen warns ("no active rule - nobody can approve").
 CREATE OR ALTER FUNCTION dbo.FN_Purchase_CanApprove(@InvoiceID int, @UserID int)
 RETURNS bit
 AS
@@ -106,7 +107,7 @@ BEGIN
         RETURN 0;
     SET @lvl = dbo.FN_Purchase_PendingLevel(@InvoiceID);
     IF @lvl = 0
-        RETURN CASE WHEN dbo.FN_User_Rank(@UserID) <= 2 THEN 1 ELSE 0 END;
+        RETURN 0;
     SELECT @grp = UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = @UserID;
     IF EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseApprovalRule r
                WHERE r.IsActive = 1 AND r.TypeID = @type AND r.LevelNo = @lvl AND (r.BranchID IS NULL OR r.BranchID = @branch)
@@ -317,8 +318,6 @@ BEGIN
         IF @SourceTypeID = 6
             EXEC dbo.SP_Purchase_StockApply @id, @UserID;
     END
-    INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-    VALUES (@id, @TargetTypeID, 1, @UserID, N'#' + CAST(@SourceInvoiceID AS nvarchar(20)), NULL, 0);
     COMMIT;
     SELECT @id AS InvoiceID;
 END
@@ -365,8 +364,6 @@ BEGIN
     WHERE SInvoiceID = @PoID AND Recycle = 0;
     IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @PoID AND Recycle = 0 AND InvoicedQty < Qty)
         UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 8 WHERE InvoiceID = @PoID;
-    INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-    VALUES (@PoID, 6, 6, @UserID, N'PI-' + RIGHT(N'000000' + CAST(@InvoiceID AS nvarchar(20)), 6), NULL, NULL);
     SELECT 1 AS Linked;
 END
 GO
@@ -811,8 +808,6 @@ BEGIN
         INSERT INTO dbo.Tbl_QuotationAward (RfqID, ProductBarcode, QuotationID, PoID, UserID)
         SELECT @RfqID, ProductBarcode, QuotationID, @po, @UserID FROM @Awards WHERE QuotationID = @q;
         INSERT INTO @out (PoID, QuotationID) VALUES (@po, @q);
-        INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-        VALUES (@po, 6, 1, @UserID, N'RFQ-' + RIGHT(N'000000' + CAST(@RfqID AS nvarchar(20)), 6), NULL, 0);
     END
     UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN EXISTS (SELECT 1 FROM @out o WHERE o.QuotationID = dbo.Tbl_MasterPurchase.InvoiceID) THEN 9 ELSE 3 END,
         RejectReason = CASE WHEN EXISTS (SELECT 1 FROM @out o WHERE o.QuotationID = dbo.Tbl_MasterPurchase.InvoiceID) THEN RejectReason ELSE N'لم يرسُ عليه أي صنف' END
