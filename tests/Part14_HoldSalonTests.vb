@@ -240,7 +240,7 @@ Public Class Part14_HoldSalonTests
         DA_MasterInvoice.Con.Close()
         Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Today, .TDate = Today, .UserID = -1})
         Assert.Equal("25 min", CStr(found.Tables(0).Rows(0)("TimeDifference")))
-        Assert.Equal(1, CInt(found.Tables(0).Rows(0)("UserID")))
+        Assert.Equal("المدير", CStr(found.Tables(0).Rows(0)("UserName")))
         Assert.Equal(1, found.Tables(1).Rows.Count)
         Assert.Empty(da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "Chair 2", .FDate = Today, .TDate = Today, .UserID = -1}).Tables(0).Rows)
     End Sub

@@ -261,7 +261,7 @@ BEGIN
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost,
             d.DiscountPer, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost,
             d.TaxPer, CAST(d.serial AS int) AS serial, d.PtoductsDesc, d.ServicePer, d.IndexRow, d.OfferQty, d.OfferPrice,
-            d.Recycle, d.DisVal, CAST(ISNULL(p.TaxMode, 0) AS int) AS TaxMode, d.SInvoiceID AS HoldID
+            d.Recycle, d.DisVal, CAST(ISNULL(p.TaxMode, 0) AS int) AS TaxMode
         FROM dbo.Tbl_DetailsHold d
         OUTER APPLY (SELECT TOP (1) pp.ID, pp.ProductNameAr, pp.ProductNameEn, pp.TaxMode FROM dbo.Tbl_Products pp
                      WHERE pp.ProductBarcode = d.ProductBarcode) p
@@ -316,13 +316,12 @@ BEGIN
     IF @Type = N'Get_DispatchDriversByStatus'
     BEGIN
         IF @Status = 1
-            SELECT MIN(d.ID) AS ID, d.DriverID, MAX(d.DriverName) AS DriverName, COUNT(*) AS OrderCount,
-                MIN(d.D_OutTime) AS D_OutTime, SUM(ISNULL(d.NetTotal, 0)) AS NetTotal
+            SELECT d.DriverID, MAX(d.DriverName) AS DriverName, COUNT(*) AS OrderCount, MIN(d.D_OutTime) AS D_OutTime
             FROM dbo.Tbl_DriverDispatch d WHERE d.Status = 1
             GROUP BY d.DriverID ORDER BY MIN(d.D_OutTime);
         ELSE
             SELECT d.ID, d.OrderNo, d.D_Address, d.D_Time, d.D_Date, d.Status, d.DriverID, d.DriverName, d.D_OutTime,
-                d.NetTotal, d.CustName, d.CustID, d.D_PhoneNo, CAST(0 AS int) AS OrderCount
+                d.NetTotal, d.CustName, d.CustID, d.D_PhoneNo
             FROM dbo.Tbl_DriverDispatch d WHERE d.Status = @Status ORDER BY d.D_Date, d.ID;
         RETURN;
     END
@@ -367,7 +366,7 @@ BEGIN
     END
     IF @Type = N'Get_DispatchOutDriversByDriverID'
     BEGIN
-        SELECT d.ID, d.OrderNo, d.D_Address, d.D_PhoneNo, d.DriverID, d.DriverName, d.NetTotal, d.D_OutTime, d.Status
+        SELECT d.DriverID, d.OrderNo, d.D_Address, d.D_PhoneNo, d.NetTotal
         FROM dbo.Tbl_DriverDispatch d WHERE d.DriverID = @DriverID AND d.Status = 1
         ORDER BY d.D_OutTime, d.ID;
         RETURN;

@@ -248,7 +248,7 @@ BEGIN
         SELECT d.IsReturnCheck, ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
             COALESCE(CASE WHEN @Language = 1 THEN NULLIF(p.ProductNameEn, N'') END, NULLIF(d.PtoductsDesc, N''), p.ProductNameAr, d.ProductBarcode) AS ItemName,
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost, d.DiscountPer,
-            d.DisVal, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SInvoiceID AS AppointmentID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
+            d.DisVal, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost, d.TaxPer,
             CAST(d.serial AS int) AS serial, d.PtoductsDesc, d.ServicePer, d.IndexRow, d.OfferQty, d.OfferPrice, d.Recycle
         FROM dbo.Tbl_AppointmentDetails d
         OUTER APPLY (SELECT TOP (1) pp.ID, pp.ProductNameAr, pp.ProductNameEn FROM dbo.Tbl_Products pp WHERE pp.ProductBarcode = d.ProductBarcode) p
@@ -348,7 +348,7 @@ BEGIN
     -- Services in the date range (whole days), by invoice, chair/table and barber when given.
     IF @Type = N'SearchBarberHistory'
     BEGIN
-        SELECT CAST(b.ID AS nvarchar(20)) AS ID, b.InvoiceID, b.UserID, ISNULL(u.UserName, N'') AS UserName, b.FDate, b.TDate, b.HoldID,
+        SELECT CAST(b.ID AS nvarchar(20)) AS ID, b.InvoiceID, ISNULL(u.UserName, N'') AS UserName, b.FDate, b.TDate, b.HoldID,
             CAST(ISNULL((SELECT SUM(m.TotalValue) FROM dbo.Tbl_MasterInvoice m WHERE m.InvoiceID = b.InvoiceID), 0) AS float) AS TotalInv,
             CONCAT(DATEDIFF(minute, b.FDate, b.TDate), N' min') AS TimeDifference
         FROM dbo.Tbl_BarberHistory b
