@@ -283,7 +283,8 @@ BEGIN
     END
     IF (@Type = N'Insert' OR @Type = N'Update') AND ISNULL(LTRIM(RTRIM(@ArDescription)), N'') = N''
         THROW 54004, N'أدخل اسم المهمة.', 1;
-    -- The screen sends an empty array when the step has no picture; it is kept as no picture.
+    -- The screen sends an empty array when the step has no picture; it is kept as no picture
+    -- (an edit without a picture keeps the stored one: the list below carries no pictures).
     IF DATALENGTH(@StandardImage) = 0 SET @StandardImage = NULL;
     IF @Type = N'Insert'
     BEGIN
@@ -297,7 +298,7 @@ BEGIN
     IF @Type = N'Update'
     BEGIN
         UPDATE dbo.Tbl_DefStandardOperations SET ArDescription = @ArDescription, EnDescription = @EnDescription,
-            Ordered = @Ordered, IsActive = ISNULL(@IsActive, 1), StandardImage = @StandardImage, ServiceID = @ServiceID,
+            Ordered = @Ordered, IsActive = ISNULL(@IsActive, 1), StandardImage = ISNULL(@StandardImage, StandardImage), ServiceID = @ServiceID,
             LocationText = @LocationText, Location = @Location, Width = @Width, hight = @hight, VideoPath = @VideoPath
         WHERE ID = @ID;
         SELECT @ID;
@@ -309,15 +310,24 @@ BEGIN
         SELECT @ID;
         RETURN;
     END
-    -- All steps, one step, or the active steps of the given services ("3,7,9" product IDs) in order.
-    SELECT s.ID, s.ArDescription, s.EnDescription,
-        CASE WHEN @Language = 1 AND ISNULL(s.EnDescription, N'') <> N'' THEN s.EnDescription ELSE s.ArDescription END AS Descrip,
-        s.Ordered, s.IsActive, CASE WHEN DATALENGTH(s.StandardImage) > 0 THEN s.StandardImage END AS StandardImage, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
-        p.ProductNameAr, p.ProductNameEn
+    -- All steps for the grid (no pictures: a NULL one cannot be drawn there under Mono), or one
+    -- step, or the active steps of the given services ("3,7,9" product IDs) in order.
+    IF @Type = N'Select'
+    BEGIN
+        SELECT s.ID, s.ArDescription, s.EnDescription,
+            CASE WHEN @Language = 1 AND ISNULL(s.EnDescription, N'') <> N'' THEN s.EnDescription ELSE s.ArDescription END AS Descrip,
+            s.Ordered, s.IsActive, s.ServiceID, s.LocationText, s.Location, s.Width, s.hight, s.VideoPath,
+            p.ProductNameAr, p.ProductNameEn
+        FROM dbo.Tbl_DefStandardOperations s
+        LEFT JOIN dbo.Tbl_Products p ON p.ID = s.ServiceID
+        ORDER BY s.ServiceID, s.Ordered, s.ID;
+        RETURN;
+    END
+    SELECT s.ID, s.ArDescription, s.EnDescription, s.Ordered, s.IsActive, s.StandardImage, s.ServiceID, s.LocationText,
+        s.Location, s.Width, s.hight, s.VideoPath, p.ProductNameAr, p.ProductNameEn
     FROM dbo.Tbl_DefStandardOperations s
     LEFT JOIN dbo.Tbl_Products p ON p.ID = s.ServiceID
-    WHERE @Type = N'Select'
-       OR (@Type = N'SelectByID' AND s.ID = @ID)
+    WHERE (@Type = N'SelectByID' AND s.ID = @ID)
        OR (@Type = N'SelectByStrProducts' AND s.IsActive = 1
            AND CHARINDEX(CONCAT(N',', s.ServiceID, N','), CONCAT(N',', REPLACE(@StrProducts, N' ', N''), N',')) > 0)
     ORDER BY s.ServiceID, s.Ordered, s.ID;
