@@ -83,6 +83,12 @@ Public Class Part14_HoldSalonTests
         DA_HoldTables.Add("T-B")
         Assert.Equal(53001, SqlNumber(Sub() DA_HoldTables.Add("T-A")))
         DA_HoldTables.Rename("T-B", "T-C")
+        ' Table pictures: one of its own, replaced, then one shared picture for all.
+        DA_HoldTables.SetImage("T-C", {1, 2})
+        DA_HoldTables.SetImage("T-C", {3})
+        Assert.Equal({CByte(3)}, DA_HoldTables.Images()("T-C"))
+        DA_HoldTables.SetSharedImage({7})
+        Assert.Equal({DA_HoldTables.SharedImageKey}, DA_HoldTables.Images().Keys.ToArray())
         Dim da As New DA_HoldInvoice
         Assert.False(DA_HoldTables.IsBusy("T-A"))
         AddLine("T-A", "1001", 3, 1.5, 1)
@@ -234,7 +240,7 @@ Public Class Part14_HoldSalonTests
         DA_MasterInvoice.Con.Close()
         Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Today, .TDate = Today, .UserID = -1})
         Assert.Equal("25 min", CStr(found.Tables(0).Rows(0)("TimeDifference")))
-        Assert.Equal(1, CInt(found.Tables(0).Rows(0)("UserID")))
+        Assert.Equal("المدير", CStr(found.Tables(0).Rows(0)("UserName")))
         Assert.Equal(1, found.Tables(1).Rows.Count)
         Assert.Empty(da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "Chair 2", .FDate = Today, .TDate = Today, .UserID = -1}).Tables(0).Rows)
     End Sub
