@@ -235,19 +235,27 @@ Public Class Part15_PurchaseTests
         For Each r In rules.List().Select("TypeID = 3")
             rules.Delete(CInt(r("ID")))
         Next
+        ' Without a rule for it nobody may approve, not even the owner.
+        Assert.Equal("", Act(pr, 3, PurchaseAction.Submit))
+        Assert.NotEqual("", Act(pr, 3, PurchaseAction.Approve))
         rules.Save(0, 3, Nothing, 20, Nothing, 1, _clerk, Nothing, True)
         rules.Save(0, 3, Nothing, 20, Nothing, 2, Owner(), Nothing, True)
         Assert.Throws(Of SqlException)(Sub() rules.Save(0, 3, Nothing, 50, 10.0, 1, Nothing, Nothing, True))
         Dim cov = rules.Coverage().Select("TypeID = 3")(0)
         Assert.Equal(2, CInt(cov("ActiveRules")))
         Assert.Equal(20.0, CDbl(cov("LowestMin")))
-        Assert.Equal("", Act(pr, 3, PurchaseAction.Submit))
         Assert.NotEqual("", Act(pr, 3, PurchaseAction.Approve))
         Assert.Equal(1, New DA_PurchaseWorkflow().GetPending(_clerk, -1).Select("InvoiceID = " & pr).Length)
         Assert.Equal("", Act(pr, 3, PurchaseAction.Approve, _clerk))
         Assert.Equal(1, Status(pr, 3))
         Assert.Equal("", Act(pr, 3, PurchaseAction.Approve))
         Assert.Equal(2, Status(pr, 3))
+        ' An approved request goes straight to an order (not to a receipt), with its lines.
+        Dim doc As New DA_PurchaseDocument
+        Assert.Throws(Of SqlException)(Function() doc.ConvertDocument(pr, 3, 7, Owner(), _supplier))
+        Dim po = doc.ConvertDocument(pr, 3, 6, Owner(), _supplier)
+        Assert.Equal(3.0, CDbl(doc.Load(po, 6).Tables(1).Rows(0)("Qty")))
+        Assert.Equal(0, Status(po, 6))
         For Each r As DataRow In rules.List().Rows
             rules.Delete(CInt(r("ID")))
         Next
