@@ -395,7 +395,7 @@ BEGIN
     SET NOCOUNT ON;
     DECLARE @type int, @store int;
     SELECT @type = PurchaseTypeID, @store = StoreID FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID AND Recycle = 0;
-    IF @type NOT IN (1, 2) OR EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID)
+    IF @type IS NULL OR @type NOT IN (1, 2) OR EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID)
         RETURN;
     INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty)
     SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store),
