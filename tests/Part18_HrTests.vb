@@ -7,11 +7,12 @@ Imports SELNOLOR
 ' database for the class.
 <Collection("Database")>
 Public Class Part18_HrTests
-    Private Shared _cs As String
+    Private Shared _cs As String, _port As Integer
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
+        If _cs Is Nothing OrElse _port <> sql.Port Then
             _cs = sql.UseNewDatabase("Part18Hr")
+            _port = sql.Port
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
         Else
@@ -214,6 +215,70 @@ Public Class Part18_HrTests
         Assert.Contains("من قبل", Fails(Sub() DA_HR.PayPayroll(id, #10/1/2025#, False, 1)))
         Dim ss = DA_HR.SocialSecurityMonthly(2025, 9, branch)
         Assert.Equal(130.5D, CDec(ss.Rows(0)("Total")))
+    End Sub
+
+End Class
+
+' Posting through part 7 (internal accounting, template accounts linked): the advance, its early
+' repayment, the payroll and its payment each make their journal.
+<Collection("Database")>
+Public Class Part18_HrPostingTests
+    Private Shared _cs As String, _port As Integer
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing OrElse _port <> sql.Port Then
+            _cs = sql.UseNewDatabase("Part18HrPost")
+            _port = sql.Port
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+            Dim acc As New DA_Accounting()
+            acc.SetMode("Internal", 1)
+            acc.SeedTemplate(Date.Today.Year, 1)
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+        DocScope.Mode = DocScope.ScopeMode.All
+        DocScope.BranchFilter = -1
+        DocScope.SessionBranch = 0
+    End Sub
+
+    ' Debit - credit of the journal of a source on the account a map key is linked to.
+    Private Shared Function Side(sourceType As String, sourceId As Integer, mapKey As String) As Decimal
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(
+            "SELECT ISNULL(SUM(l.Debit - l.Credit), 0) FROM dbo.Acc_JournalLines l JOIN dbo.Acc_Journals j ON j.JournalID = l.JournalID " &
+            "JOIN dbo.Acc_AccountMap m ON m.AccountID = l.AccountID WHERE j.SourceType = @t AND j.SourceID = @s AND m.MapKey = @k AND j.Status = 1", con)
+            cmd.Parameters.AddWithValue("@t", sourceType) : cmd.Parameters.AddWithValue("@s", sourceId) : cmd.Parameters.AddWithValue("@k", mapKey)
+            con.Open()
+            Return CDec(cmd.ExecuteScalar())
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub AdvanceRepaymentAndPayrollArePosted()
+        Dim y = Date.Today.Year
+        Dim e = DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), "Posted Worker", Nothing, Nothing, Nothing, Nothing, New Date(y - 1, 1, 1),
+                                   Nothing, Nothing, Nothing, 1, 600D, 0D, 0D, 1, Nothing, 1)
+        Dim adv = DA_HR.AddAdvance(e, New Date(y, 1, 5), 200D, 2, Nothing, 1, 0D, New Date(y, 1, 1))
+        Assert.Equal("POSTED", DA_HR.PostAdvance(adv, 1))
+        Assert.Equal("ALREADY_POSTED", DA_HR.PostAdvance(adv, 1))
+        Assert.Equal(200D, Side("HR_ADVANCE", adv, "HR_ADVANCES"))
+        Assert.Equal(-200D, Side("HR_ADVANCE", adv, "HR_CASH"))
+        DA_HR.RepayAdvance(adv, 50D, New Date(y, 1, 20), Nothing, 1)
+        Dim rid = CInt(DA_HR.AdvanceStatement(e).Select("Kind = 'سداد مبكر'").Length)
+        Assert.Equal(1, rid)
+        ' January's 100 comes off the pay: 600 - 100 net.
+        Dim id = DA_HR.GeneratePayroll(y, 1, 1, 1)
+        Assert.Equal(500D, CDec(DA_HR.PayrollLines(id).Rows(0)("Net")))
+        DA_HR.ApprovePayroll(id, 1, False)
+        Assert.Equal("POSTED", DA_HR.PostPayroll(id, 1))
+        Assert.Equal(600D, Side("HR_PAYROLL", id, "HR_SALARY_EXPENSE"))
+        Assert.Equal(-500D, Side("HR_PAYROLL", id, "HR_SALARIES_PAYABLE"))
+        Assert.Equal(-100D, Side("HR_PAYROLL", id, "HR_ADVANCES"))
+        Dim journal = DA_HR.PayPayroll(id, New Date(y, 2, 1), True, 1)
+        Assert.NotEqual("0", journal)
+        Assert.Equal(500D, Side("HR_PAYROLL_PAY", id, "HR_SALARIES_PAYABLE"))
+        Assert.Equal(-500D, Side("HR_PAYROLL_PAY", id, "HR_BANK"))
     End Sub
 
 End Class

@@ -287,6 +287,7 @@ BEGIN
     EXEC dbo.SP_HR_Post @SourceType = N'HR_ADVANCE', @SourceID = @ID, @BranchID = @b, @JournalDate = @d,
          @Description = @desc, @UserID = @UserID, @JournalID = @jid OUTPUT;
     DROP TABLE #AccLines;
+    IF @jid IS NULL THROW 52151, N'المحاسبة ليست بالوضع الداخلي — لم تُرحَّل السلفة.', 1;
     UPDATE dbo.HR_Advances SET JournalID = @jid WHERE ID = @ID;
     DECLARE @rid int = (SELECT MIN(ID) FROM dbo.HR_AdvanceRepayments WHERE AdvanceID = @ID AND JournalID IS NULL);
     WHILE @rid IS NOT NULL
