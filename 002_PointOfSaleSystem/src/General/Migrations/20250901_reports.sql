@@ -266,11 +266,13 @@ BEGIN
         AND (ISNULL(@CasherName, -1) <= 0 OR v.UserID = @CasherName)
         AND (ISNULL(@Users, N'') = N'' OR N',' + @Users + N',' LIKE N'%,' + CAST(v.UserID AS nvarchar(12)) + N',%')
         AND (ISNULL(@SalePoint, -1) <= 0 OR s.PointNo IS NULL OR s.PointNo = @SalePoint);
+    -- An expense's branch: its BranchID, else the branch stamped on it (Frm_AddExpense stamps EXPENSE).
     SELECT @expenses = SUM(e.ExpenseValue)
     FROM dbo.Tbl_EnterExpense e
+    LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'EXPENSE' AND s.DocID = e.ID
     WHERE e.DateExpense >= @FromDate AND e.DateExpense <= @ToDate
-        AND dbo.FN_Branch_Visible(@Branch, e.BranchID) = 1
-        AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(ISNULL(e.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%');
+        AND dbo.FN_Branch_Visible(@Branch, COALESCE(e.BranchID, s.BranchID)) = 1
+        AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(COALESCE(e.BranchID, s.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%');
     SELECT @returns = SUM(s.ReturnCash)
     FROM dbo.FN_Rpt_SalesDocs() s
     WHERE s.ReturnAt >= @FromDate AND s.ReturnAt <= @ToDate
