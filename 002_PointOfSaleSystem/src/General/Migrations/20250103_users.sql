@@ -128,16 +128,17 @@ BEGIN
     INSERT INTO dbo.UserGroups (TypeGroupID, ArName, EnName) VALUES (1, N'مدير النظام', N'Administrators');
     INSERT INTO dbo.UserGroups (TypeGroupID, ArName, EnName) VALUES (3, N'الكاشير', N'Cashiers');
 END
+-- Exit, drawer and hold start unprotected: each asks a password only once Frm_Users sets one with it.
 IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_UserPermissions)
 BEGIN
     INSERT INTO dbo.Tbl_UserPermissions (GroupUserID, OpenDrawer, ChangeSalePrice, PrintSalesReport, ChangePermissions,
         ChangeinBillsSum, UpdateUsersPass, AllowRetrieve, PrintBills, UpdateBills, DiscountLimit, DiscountLimitVal,
         AllowItemsPassword, AllowExitSys, AllowOpenCash, AllowHold, OpenBalVal)
-    VALUES (1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 100, 0, 0, 1, 1, 1, 0);
+    VALUES (1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 100, 0, 0, 0, 0, 0, 0);
     INSERT INTO dbo.Tbl_UserPermissions (GroupUserID, OpenDrawer, ChangeSalePrice, PrintSalesReport, ChangePermissions,
         ChangeinBillsSum, UpdateUsersPass, AllowRetrieve, PrintBills, UpdateBills, DiscountLimit, DiscountLimitVal,
         AllowItemsPassword, AllowExitSys, AllowOpenCash, AllowHold, OpenBalVal)
-    VALUES (2, 1, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0, 1, 1, 1, 0);
+    VALUES (2, 1, 0, 0, 0, 0, 0, 0, 1, 0, 0, 0, 0, 0, 0, 0, 0);
 END
 IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_Gen_Users)
 BEGIN
