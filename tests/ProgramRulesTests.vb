@@ -41,3 +41,29 @@ Public Class PublicFunctionsTests
         Assert.Null(PublicFunctions.Selectby(t, 99))
     End Sub
 End Class
+
+' The add/edit/delete tool bar that CrudBar puts on the data screens: under Mono too it takes over
+' the screen's own Add click, so Add opens the Save/Cancel bar and Save runs the screen's add.
+Public Class CrudBarTests
+
+    <Fact>
+    Public Sub AddOpensTheSaveBarAndSaveRunsTheScreensAdd()
+        Using form As New System.Windows.Forms.Form(), strip As New System.Windows.Forms.ToolStrip()
+            Dim add As New System.Windows.Forms.ToolStripButton("Add"), edit As New System.Windows.Forms.ToolStripButton("Edit")
+            Dim delete As New System.Windows.Forms.ToolStripButton("Delete"), refresh As New System.Windows.Forms.ToolStripButton("Refresh")
+            strip.Items.AddRange({add, edit, delete, refresh})
+            form.Controls.Add(strip)
+            Dim added = 0
+            AddHandler add.Click, Sub() added += 1
+            CrudBar.Bind(form, add, edit, delete, refresh, Function() False)
+            Dim save = strip.Items("btn_CrudSave")
+            Assert.NotNull(save)
+            Assert.False(save.Available)
+            add.PerformClick()
+            Assert.Equal(0, added)
+            Assert.True(save.Available)
+            save.PerformClick()
+            Assert.Equal(1, added)
+        End Using
+    End Sub
+End Class

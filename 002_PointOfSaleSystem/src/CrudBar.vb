@@ -265,8 +265,9 @@ Public NotInheritable Class CrudBar
     Private Shared Function ClickKey(target As Component) As Object
         Dim type = If(TypeOf target Is ToolStripItem, GetType(ToolStripItem), GetType(Control))
         ' Reads the private static EventClick key that ToolStripItem or Control uses in its Events
-        ' list.
-        Return type.GetField("EventClick", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
+        ' list (Mono names the same key ClickEvent).
+        Const Flags = BindingFlags.Static Or BindingFlags.NonPublic
+        Return If(type.GetField("EventClick", Flags), type.GetField("ClickEvent", Flags)).GetValue(Nothing)
     End Function
 
     ''' <summary>Returns the component's current Click handler without modifying it.</summary>
