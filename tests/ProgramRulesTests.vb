@@ -67,3 +67,19 @@ Public Class CrudBarTests
         End Using
     End Sub
 End Class
+
+' The field-card layout of the small data screens reads each control's own visible flag (also
+' before the form is shown), under Mono as on .NET.
+Public Class FieldLayoutsTests
+
+    <Fact>
+    Public Sub ArrangeFindsTheVisibleFieldsOfAFormNotYetShown()
+        Using form As New System.Windows.Forms.Form(), box As New System.Windows.Forms.Panel()
+            Dim shown As New System.Windows.Forms.TextBox(), hidden As New System.Windows.Forms.TextBox() With {.Visible = False}
+            box.Controls.AddRange({New System.Windows.Forms.Label() With {.Text = "Name"}, shown, hidden})
+            form.Controls.Add(box)
+            Assert.True(FieldLayouts.Arrange(box))
+            Assert.False(FieldLayouts.Arrange(New System.Windows.Forms.Panel()))
+        End Using
+    End Sub
+End Class

@@ -18,6 +18,8 @@ Public NotInheritable Class FieldLayouts
     ''' whenever a parent is hidden, so controls on a form not yet shown still count.
     ''' </summary>
     Private Shared ReadOnly StateProperty As System.Reflection.MethodInfo = GetType(Control).GetMethod("GetState", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic, Nothing, New Type() {GetType(Integer)}, Nothing)
+    ' Mono's Control has no GetState; it keeps the same own flag behind VisibleInternal.
+    Private Shared ReadOnly MonoVisibleProperty As System.Reflection.PropertyInfo = GetType(Control).GetProperty("VisibleInternal", System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.NonPublic)
 
     Private Sub New()
     End Sub
@@ -45,6 +47,7 @@ Public NotInheritable Class FieldLayouts
     End Sub
 
     Private Shared Function Marked(ByVal c As Control) As Boolean
+        If StateProperty Is Nothing Then Return CBool(MonoVisibleProperty.GetValue(c))
         Return CBool(StateProperty.Invoke(c, New Object() {StateVisible}))
     End Function
 
