@@ -73,6 +73,10 @@ Public Class Part18_HrTests
         Dim a = NewEmployee("Huda Employee")
         Dim b = NewEmployee("Omar Employee")
         Assert.Equal(CStr(CInt(Scalar("SELECT Code FROM dbo.HR_Employees WHERE ID = @p0", b)) + 1), DA_HR.NextEmployeeCode())
+        ' A code with letters does not count.
+        Scalar("UPDATE dbo.HR_Employees SET Code = N'A99' WHERE ID = @p0", b)
+        Dim codes = DA_HR.Employees(-1).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).Where(Function(c) c.All(AddressOf Char.IsDigit))
+        Assert.Equal(CStr(codes.Max(Function(c) CInt(c)) + 1), DA_HR.NextEmployeeCode())
         Dim u1 = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'huda', N'x', N'Huda', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'sami', N'x', N'Sami Cashier', 1)")
         Assert.Contains(u1, DA_HR.UsersForLink(a).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
@@ -256,6 +260,11 @@ Public Class Part18_HrPostingTests
 
     <Fact>
     Public Sub AdvanceRepaymentAndPayrollArePosted()
+        ' H7: the HR keys of the account map (LIKE 'HR[_]%'), linked by the template.
+        Dim map = DA_HR.AccountMap()
+        Assert.Equal(7, map.Rows.Count)
+        Assert.All(map.Rows.Cast(Of DataRow), Sub(r) Assert.False(IsDBNull(r("AccountID"))))
+        Assert.Equal(5, DA_HR.AccountType(CInt(map.Select("MapKey = 'HR_SALARY_EXPENSE'")(0)("AccountID"))))
         Dim y = Date.Today.Year
         Dim e = DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), "Posted Worker", Nothing, Nothing, Nothing, Nothing, New Date(y - 1, 1, 1),
                                    Nothing, Nothing, Nothing, 1, 600D, 0D, 0D, 1, Nothing, 1)

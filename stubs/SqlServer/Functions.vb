@@ -413,6 +413,30 @@ Public Module TsqlFunctions
                                 Return CDec(AsDouble(v)).ToString(fmt, Inv)
                             End Function)
         F(c, "tsql_like_bool", Function(x) x(0))
+        F(c, "tsql_like", Function(x)
+                              If IsNull(x(0)) Then Return Nothing
+                              Dim pat = AsText(x(1)), rx As New StringBuilder("^")
+                              Dim i = 0
+                              While i < pat.Length
+                                  Dim ch = pat(i)
+                                  If ch = "%"c Then
+                                      rx.Append(".*")
+                                  ElseIf ch = "_"c Then
+                                      rx.Append(".")
+                                  ElseIf ch = "["c AndAlso pat.IndexOf("]"c, i + 1) > i Then
+                                      Dim close = pat.IndexOf("]"c, i + 1)
+                                      Dim body = pat.Substring(i + 1, close - i - 1)
+                                      rx.Append(If(body.StartsWith("^"), "[^" & Text.RegularExpressions.Regex.Escape(body.Substring(1)).Replace("\-", "-") & "]",
+                                                   "[" & Text.RegularExpressions.Regex.Escape(body).Replace("\-", "-") & "]"))
+                                      i = close
+                                  Else
+                                      rx.Append(Text.RegularExpressions.Regex.Escape(ch.ToString()))
+                                  End If
+                                  i += 1
+                              End While
+                              Return If(Text.RegularExpressions.Regex.IsMatch(AsText(x(0)), rx.Append("$").ToString(),
+                                        Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline), 1L, 0L)
+                          End Function)
         F(c, "tsql_hashbytes", Function(x)
                                    Dim v = A(x, 1)
                                    If IsNull(v) Then Return Nothing

@@ -501,6 +501,12 @@ Public Class Gen
                 Return Expr(p.Expression) & If(IsText(p.Expression), " COLLATE NOCASE", "") & If(p.NotDefined, " NOT IN (", " IN (") & rhs & ")"
             Case TypeOf b Is LikePredicate
                 Dim p = CType(b, LikePredicate)
+                ' A literal pattern with [ ] character classes (e.g. 'HR[_]%', '%[^0-9]%') is matched
+                ' the T-SQL way; SQLite's LIKE has no classes.
+                Dim lit = TryCast(p.SecondExpression, StringLiteral)
+                If lit IsNot Nothing AndAlso lit.Value.Contains("[") AndAlso p.EscapeExpression Is Nothing Then
+                    Return If(p.NotDefined, "NOT ", "") & "tsql_like(" & Expr(p.FirstExpression) & ", " & Expr(p.SecondExpression) & ")"
+                End If
                 Return Expr(p.FirstExpression) & If(p.NotDefined, " NOT LIKE ", " LIKE ") & Expr(p.SecondExpression) & If(p.EscapeExpression Is Nothing, "", " ESCAPE " & Expr(p.EscapeExpression))
             Case TypeOf b Is ExistsPredicate : Return "EXISTS (" & Query(CType(b, ExistsPredicate).Subquery.QueryExpression, True).Sql & ")"
             Case TypeOf b Is BooleanTernaryExpression
