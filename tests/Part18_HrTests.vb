@@ -196,8 +196,12 @@ Public Class Part18_HrTests
                                    Nothing, Nothing, Nothing, branch, 600D, 100D, 20D, 1, Nothing, 1)
         DA_HR.SaveSocialSecurity(e, True, "SS-1", #1/1/2024#)
         DA_HR.SaveAttendance(e, #9/3/2025#, Nothing, Nothing, True, Nothing, 1, True)
+        ' Another branch's advance first, so advance and installment numbers differ.
+        DA_HR.AddAdvance(NewEmployee("Other Branch Worker"), #8/1/2025#, 50D, 2, Nothing, 1, 0D, #9/1/2025#)
         DA_HR.AddAdvance(e, #8/10/2025#, 90D, 3, Nothing, 1, 0D, #9/1/2025#)
         Dim id = DA_HR.GeneratePayroll(2025, 9, branch, 1)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.HR_AdvanceDeductions d JOIN dbo.HR_AdvanceInstallments i ON i.ID = d.InstallmentID " &
+                                    "WHERE d.PayrollID = @p0 AND i.AdvanceID <> d.AdvanceID", id)))
         Dim line = DA_HR.PayrollLines(id).Rows(0)
         Assert.Equal(20D, CDec(line("AbsenceAmount")))
         Assert.Equal(30D, CDec(line("AdvanceInstallment")))

@@ -46,7 +46,7 @@ BEGIN
     WHERE e.Status = 1 AND e.HireDate <= @me AND (@BranchID = -1 OR e.BranchID = @BranchID);
     -- The installments due by the month's end that no other unposted payroll has taken.
     INSERT INTO dbo.HR_AdvanceDeductions (PayrollID, AdvanceID, InstallmentID, EmployeeID, Amount)
-    SELECT @id, a.ID, i.ID, a.EmployeeID, i.Amount - i.PaidAmount
+    SELECT @id, a.ID AS AdvanceID, i.ID AS InstallmentID, a.EmployeeID, i.Amount - i.PaidAmount AS Amount
     FROM dbo.HR_AdvanceInstallments i JOIN dbo.HR_Advances a ON a.ID = i.AdvanceID
     WHERE a.Status = 1 AND i.Status IN (0, 2) AND i.DueDate <= @me
       AND a.EmployeeID IN (SELECT EmployeeID FROM dbo.HR_PayrollLines WHERE PayrollID = @id)
