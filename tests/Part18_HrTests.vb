@@ -73,6 +73,10 @@ Public Class Part18_HrTests
         Dim a = NewEmployee("Huda Employee")
         Dim b = NewEmployee("Omar Employee")
         Assert.Equal(CStr(CInt(Scalar("SELECT Code FROM dbo.HR_Employees WHERE ID = @p0", b)) + 1), DA_HR.NextEmployeeCode())
+        ' A code with letters does not count.
+        Scalar("UPDATE dbo.HR_Employees SET Code = N'A99' WHERE ID = @p0", b)
+        Dim codes = DA_HR.Employees(-1).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Code"))).Where(Function(c) c.All(AddressOf Char.IsDigit))
+        Assert.Equal(CStr(codes.Max(Function(c) CInt(c)) + 1), DA_HR.NextEmployeeCode())
         Dim u1 = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'huda', N'x', N'Huda', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'sami', N'x', N'Sami Cashier', 1)")
         Assert.Contains(u1, DA_HR.UsersForLink(a).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
@@ -192,8 +196,12 @@ Public Class Part18_HrTests
                                    Nothing, Nothing, Nothing, branch, 600D, 100D, 20D, 1, Nothing, 1)
         DA_HR.SaveSocialSecurity(e, True, "SS-1", #1/1/2024#)
         DA_HR.SaveAttendance(e, #9/3/2025#, Nothing, Nothing, True, Nothing, 1, True)
+        ' Another branch's advance first, so advance and installment numbers differ.
+        DA_HR.AddAdvance(NewEmployee("Other Branch Worker"), #8/1/2025#, 50D, 2, Nothing, 1, 0D, #9/1/2025#)
         DA_HR.AddAdvance(e, #8/10/2025#, 90D, 3, Nothing, 1, 0D, #9/1/2025#)
         Dim id = DA_HR.GeneratePayroll(2025, 9, branch, 1)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.HR_AdvanceDeductions d JOIN dbo.HR_AdvanceInstallments i ON i.ID = d.InstallmentID " &
+                                    "WHERE d.PayrollID = @p0 AND i.AdvanceID <> d.AdvanceID", id)))
         Dim line = DA_HR.PayrollLines(id).Rows(0)
         Assert.Equal(20D, CDec(line("AbsenceAmount")))
         Assert.Equal(30D, CDec(line("AdvanceInstallment")))
@@ -256,6 +264,11 @@ Public Class Part18_HrPostingTests
 
     <Fact>
     Public Sub AdvanceRepaymentAndPayrollArePosted()
+        ' H7: the HR keys of the account map (LIKE 'HR[_]%'), linked by the template.
+        Dim map = DA_HR.AccountMap()
+        Assert.Equal(7, map.Rows.Count)
+        Assert.All(map.Rows.Cast(Of DataRow), Sub(r) Assert.False(IsDBNull(r("AccountID"))))
+        Assert.Equal(5, DA_HR.AccountType(CInt(map.Select("MapKey = 'HR_SALARY_EXPENSE'")(0)("AccountID"))))
         Dim y = Date.Today.Year
         Dim e = DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), "Posted Worker", Nothing, Nothing, Nothing, Nothing, New Date(y - 1, 1, 1),
                                    Nothing, Nothing, Nothing, 1, 600D, 0D, 0D, 1, Nothing, 1)
