@@ -35,6 +35,25 @@ RETURN (
     ) x
 );
 GO
+-- The sales report's pay-type filter (Frm_SalesRep.FillPaymentMethods): < 0 and > -100 none; -(100 + ID) an invoice
+-- paid (wholly or partly) with payment method ID (its payment lines, else its PayTypeID = the method's LegacyPayType);
+-- 4 split: PayTypeID 4 or paid with two methods or more; any other value: that PayTypeID.
+CREATE OR ALTER FUNCTION dbo.FN_Rpt_PayTypeMatch(@PayType int, @InvoiceID int, @PayTypeID int)
+RETURNS int
+AS
+BEGIN
+    IF ISNULL(@PayType, -1) < 0 AND ISNULL(@PayType, -1) > -100 RETURN 1;
+    IF @PayType <= -100
+    BEGIN
+        IF EXISTS (SELECT 1 FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @InvoiceID)
+            RETURN CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @InvoiceID AND MethodID = -100 - @PayType) THEN 1 ELSE 0 END;
+        RETURN CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_PaymentMethods WHERE ID = -100 - @PayType AND LegacyPayType = @PayTypeID) THEN 1 ELSE 0 END;
+    END
+    IF @PayTypeID = @PayType RETURN 1;
+    IF @PayType = 4 AND (SELECT COUNT(DISTINCT MethodID) FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @InvoiceID) > 1 RETURN 1;
+    RETURN 0;
+END
+GO
 -- The sales report's invoice grid (first made in 20250105_dashboard.sql, which took SaleCash from m.Cash: 0 on a
 -- cash sale). Now with the committed columns the report and the dashboard read: SaleValue/SaleCash (as sold),
 -- ReturnValue/ReturnCash, SoldIn/ReturnedIn (1 when sold/returned in the period's days), ReturnAt; an invoice sold
@@ -92,7 +111,7 @@ BEGIN
         AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
         AND (ISNULL(@Store, -1) <= 0 OR m.StoreID = @Store)
         AND (ISNULL(@CasherName, -1) <= 0 OR m.UserID = @CasherName)
-        AND (ISNULL(@PayType, -1) < 0 OR m.PayTypeID = @PayType)
+        AND dbo.FN_Rpt_PayTypeMatch(@PayType, m.InvoiceID, m.PayTypeID) = 1
         AND (ISNULL(@InvoiceType, -1) < 0 OR (m.InvoiceType = @InvoiceType
              AND (@InvoiceType <> 2 OR (s.ReturnAt >= @f AND s.ReturnAt < @t))))
         AND (ISNULL(@FromInvoice, N'') = N'' OR m.InvoiceID >= CAST(@FromInvoice AS int))
@@ -156,7 +175,7 @@ BEGIN
         AND (ISNULL(@CustomerName, -1) <= 0 OR s.CustomerID = @CustomerName)
         AND (ISNULL(@Store, -1) <= 0 OR s.StoreID = @Store)
         AND (ISNULL(@CasherName, -1) <= 0 OR s.UserID = @CasherName)
-        AND (ISNULL(@PayType, -1) < 0 OR s.PayTypeID = @PayType)
+        AND dbo.FN_Rpt_PayTypeMatch(@PayType, s.InvoiceID, s.PayTypeID) = 1
         AND (ISNULL(@FromInvoice, N'') = N'' OR s.InvoiceID >= CAST(@FromInvoice AS int))
         AND (ISNULL(@ToInvoice, N'') = N'' OR s.InvoiceID <= CAST(@ToInvoice AS int))
         AND (ISNULL(@Users, N'') = N'' OR N',' + @Users + N',' LIKE N'%,' + CAST(s.UserID AS nvarchar(12)) + N',%')
