@@ -231,14 +231,16 @@ Public Class Frm_BranchCompare
                 .ID = id, .Name = Convert.ToString(r("BranchName")), .Count = invoices.Rows.Count}
             ' When there are no invoices the sum is skipped and Sales becomes 0. A sum over only
             ' null TotalValue cells also comes back as DBNull, which the next line maps to 0.
-            Dim senderSales As Object = If(invoices.Rows.Count = 0, Nothing, invoices.Compute("SUM(TotalValue)", ""))
+            ' A returned invoice keeps only the returned value in TotalValue; SaleValue is what it sold for.
+            Dim valueCol As String = If(invoices.Columns.Contains("SaleValue"), "SaleValue", "TotalValue")
+            Dim senderSales As Object = If(invoices.Rows.Count = 0, Nothing, invoices.Compute("SUM(" & valueCol & ")", ""))
             f.Sales = If(senderSales Is Nothing OrElse IsDBNull(senderSales), 0D, Convert.ToDecimal(senderSales))
             For Each row As DataRow In invoices.Rows
                 ' InvoiceTime is used when present, otherwise InvoiceDate. The time is cut off so
                 ' every ByDay key is a midnight date. The daily trend matches keys with p.Key = k,
                 ' so a key carrying a time would never be drawn.
                 Dim sender As Date = If(IsDBNull(row("InvoiceTime")), CDate(row("InvoiceDate")), CDate(row("InvoiceTime"))).Date
-                Dim goods As Decimal = If(IsDBNull(row("TotalValue")), 0D, Convert.ToDecimal(row("TotalValue")))
+                Dim goods As Decimal = If(IsDBNull(row(valueCol)), 0D, Convert.ToDecimal(row(valueCol)))
                 f.ByDay(sender) = (If(f.ByDay.ContainsKey(sender), f.ByDay(sender), 0D)) + goods
             Next
             Dim returns As DataTable = New DA_POS.DA_MasterInvoice().GetReturnValue(criteria)
