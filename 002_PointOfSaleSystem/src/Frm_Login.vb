@@ -1476,6 +1476,10 @@ Public Class Frm_Login
             Me.Hide()
             Frm.ShowDialog()
             CrashLog.Trace("Login: أُغلقت الشاشة الرئيسية")
+            ' Under Mono, Application.Exit/Restart inside this modal window ends only its loop and disposes
+            ' this (main) form, whose gone window can't take the quit message: the program's own loop is
+            ' ended here with no main form, so the process does not linger.
+            If IsDisposed Then My.Application.ApplicationContext.MainForm = Nothing : Application.ExitThread()
             Exit Sub
         ElseIf dtPermission.Rows(0)("UG_TypeGroupID") = 3 Then 'مجموعة مكملة
 
@@ -1486,6 +1490,7 @@ Public Class Frm_Login
             Frm = New Frm_SalesPOS
             Me.Hide()
             Frm.ShowDialog()
+            If IsDisposed Then My.Application.ApplicationContext.MainForm = Nothing : Application.ExitThread()
 
             Exit Sub
         ElseIf dtPermission.Rows(0)("UG_TypeGroupID") = 4 And dtPermission.Rows(0)("UserType") = PublicVariables.UserType.barber Then
@@ -1497,6 +1502,7 @@ Public Class Frm_Login
             Frm = New Frm_TabletSales
             Me.Hide()
             Frm.ShowDialog()
+            If IsDisposed Then My.Application.ApplicationContext.MainForm = Nothing : Application.ExitThread()
 
             Exit Sub
         Else
