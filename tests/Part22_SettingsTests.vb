@@ -49,6 +49,72 @@ Public Class Part22_SettingsTests
         End Using
     End Sub
 
+    ' ST3: where servers can't be browsed (Mono), Get Server keeps the server typed in and lists its databases.
+    <Fact>
+    Public Sub GetServerListsTheDatabasesOfTheServerTypedIn()
+        Using form As New Frm_DatabaseConnection()
+            form.Show()
+            Application.DoEvents()
+            GetType(Frm_DatabaseConnection).GetMethod("Btn_GetServer_Click", BindingFlags.Instance Or BindingFlags.NonPublic).
+                Invoke(form, {Nothing, EventArgs.Empty})
+            Dim servers = DirectCast(form.Controls.Find("Cmb_GetServer", True).Single(), ComboBox)
+            Dim databases = DirectCast(form.Controls.Find("CmbDatabaes", True).Single(), ComboBox)
+            Assert.Equal("127.0.0.1," & _sql.Port, CStr(servers.Items(0)))
+            Assert.Contains("Part22", databases.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+            form.Close()
+        End Using
+    End Sub
+
+    ' ST5: a point's settings as the settings screen saves them, read back the way it reads them.
+    <Fact>
+    Public Sub SystemSettingsAreSavedPerPointAndReadBack()
+        Dim da As New DA_POS.DA_ProgramSettings
+        da.Update(1, 16, "Printer Invoice Copy", 2, DBNull.Value)
+        da.Update(1, 8, "Display Screen Active", True, DBNull.Value)
+        da.Update(1, 9, "Display Location X", "1366", DBNull.Value)
+        Dim rows = da.SelectAll(1).Rows.Cast(Of DataRow)().ToDictionary(Function(r) CInt(r("ID")), Function(r) CStr(r("Status")))
+        Assert.Equal("2", rows(16))
+        Assert.Contains(rows(8), {"1", "True"})
+        Assert.Equal("1366", rows(9))
+    End Sub
+
+    ' U1: five failed sign-ins lock the key; a good sign-in of another key is not affected and OK frees the key.
+    <Fact>
+    Public Sub FiveFailedSignInsLockTheKeyUntilCleared()
+        For i = 1 To 4
+            Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost22", "FAIL"))
+        Next
+        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost22", "FAIL") > 0)
+        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost22", "CHECK") > 0)
+        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:owner22", "CHECK"))
+        DA_POS.DA_Users.LoginLock("U:ghost22", "OK")
+        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost22", "CHECK"))
+    End Sub
+
+    ' L6: a made-up activation code for a remittance code is refused.
+    <Fact>
+    Public Sub MadeUpLegacyActivationCodeIsRefused()
+        Assert.False(Frm_SupportAuthorization.bVerifyTheValidityOfActivationCode("622248330", "12345678"))
+        Assert.False(Frm_SupportAuthorization.bVerifyTheValidityOfActivationCode("622248330", "99887766"))
+    End Sub
+
+    ' Y3: with the database server unreachable the connection probe reports offline (Mono gives error number 0).
+    <Fact>
+    Public Sub ProbeReportsOfflineWhenTheServerIsUnreachable()
+        Dim probe = GetType(Frm_Main).GetMethod("Probe", BindingFlags.Static Or BindingFlags.NonPublic)
+        Assert.True(CBool(probe.Invoke(Nothing, Nothing)))
+        Dim dead As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        dead.Start()
+        Dim port = CType(dead.LocalEndpoint, Net.IPEndPoint).Port
+        dead.Stop()
+        Try
+            GeneralApp.Connection.AddToMySettings("Data Source=127.0.0.1," & port & ";Initial Catalog=Part22;User ID=sa;Password=x;")
+            Assert.False(CBool(probe.Invoke(Nothing, Nothing)))
+        Finally
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End Try
+    End Sub
+
     Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
