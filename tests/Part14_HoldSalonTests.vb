@@ -83,6 +83,12 @@ Public Class Part14_HoldSalonTests
         DA_HoldTables.Add("T-B")
         Assert.Equal(53001, SqlNumber(Sub() DA_HoldTables.Add("T-A")))
         DA_HoldTables.Rename("T-B", "T-C")
+        ' Table pictures: one of its own, replaced, then one shared picture for all.
+        DA_HoldTables.SetImage("T-C", {1, 2})
+        DA_HoldTables.SetImage("T-C", {3})
+        Assert.Equal({CByte(3)}, DA_HoldTables.Images()("T-C"))
+        DA_HoldTables.SetSharedImage({7})
+        Assert.Equal({DA_HoldTables.SharedImageKey}, DA_HoldTables.Images().Keys.ToArray())
         Dim da As New DA_HoldInvoice
         Assert.False(DA_HoldTables.IsBusy("T-A"))
         AddLine("T-A", "1001", 3, 1.5, 1)
@@ -95,6 +101,13 @@ Public Class Part14_HoldSalonTests
         Assert.Contains("T-C", da.SelectByStatus(False).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ID"))))
         Assert.Equal(53002, SqlNumber(Sub() DA_HoldTables.Delete("T-A")))
         Assert.Equal(53002, SqlNumber(Sub() DA_HoldTables.Rename("T-A", "T-Z")))
+        ' System settings rename numbered free tables to the new prefix; named and busy ones stay.
+        DA_HoldTables.Add("tmp")
+        Dim no = CInt(da.SelectAll().Select("ID = 'tmp'")(0)("No"))
+        DA_HoldTables.Rename("tmp", "Table " & no)
+        Assert.Equal(1, New DA_ProgramSettings().UpdateHold("Salle"))
+        Assert.Single(da.SelectAll().Select("ID = 'Salle " & no & "'"))
+        Assert.Single(da.SelectAll().Select("ID = 'T-A'"))
         ' Recalled and paid: the table is free again and can go.
         DA_HoldTables.Discard("T-A")
         Assert.False(DA_HoldTables.IsBusy("T-A"))
@@ -213,15 +226,21 @@ Public Class Part14_HoldSalonTests
         Assert.Equal({"Wash", "Rinse"}, steps.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ArDescription"))))
         Assert.Equal("قص شعر", CStr(steps.Rows(0)("ProductNameAr")))
 
+        ' The sales screen sends the invoice and the chair only; the barber and times come from the chair.
+        DA_HoldTables.Add("Chair 1")
+        Dim hold As New DA_HoldInvoice
+        hold.UpdateStandardOperation(New BR_HoldInvoice With {.ID = "Chair 1", .UserID = 1, .StartDate = Now.AddMinutes(-25)})
+        hold.UpdateStandardOperationEndDate(New BR_HoldInvoice With {.ID = "Chair 1", .EndDate = Now})
         Dim da As New DA_DetailsInvoice
         DA_MasterInvoice.Con = New SqlConnection(_cs)
         DA_MasterInvoice.Con.Open()
         DA_MasterInvoice.tra = DA_MasterInvoice.Con.BeginTransaction()
-        Assert.Equal(1, da.Insert_BarberHistory(New BR_BarberHistory With {.InvoiceID = 9, .UserID = 1, .FDate = Now.AddMinutes(-25), .TDate = Now, .HoldID = "Chair 1"}))
+        Assert.Equal(1, da.Insert_BarberHistory(New BR_BarberHistory With {.InvoiceID = 9, .HoldID = "Chair 1"}))
         DA_MasterInvoice.tra.Commit()
         DA_MasterInvoice.Con.Close()
         Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Today, .TDate = Today, .UserID = -1})
         Assert.Equal("25 min", CStr(found.Tables(0).Rows(0)("TimeDifference")))
+        Assert.Equal("المدير", CStr(found.Tables(0).Rows(0)("UserName")))
         Assert.Equal(1, found.Tables(1).Rows.Count)
         Assert.Empty(da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "Chair 2", .FDate = Today, .TDate = Today, .UserID = -1}).Tables(0).Rows)
     End Sub

@@ -395,7 +395,7 @@ BEGIN
     SET NOCOUNT ON;
     DECLARE @type int, @store int;
     SELECT @type = PurchaseTypeID, @store = StoreID FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID AND Recycle = 0;
-    IF @type NOT IN (1, 2) OR EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID)
+    IF @type IS NULL OR @type NOT IN (1, 2) OR EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID)
         RETURN;
     INSERT INTO dbo.Tbl_PurchaseStock (InvoiceID, BarcodeNo, StoreID, Qty)
     SELECT @InvoiceID, d.ProductBarcode, ISNULL(d.LineStoreID, @store),
@@ -589,7 +589,7 @@ BEGIN
     ORDER BY m.InvoiceID;
 END
 GO
--- The cost of the same invoices: invoices add their value, returns take it off.
+-- The cost (total value) of the same invoices, as the report's grid total sums them.
 CREATE OR ALTER PROCEDURE dbo.SP_Rpt_PurchaseCost
     @fromDate datetime,
     @ToDate datetime,
@@ -620,6 +620,6 @@ BEGIN
     INSERT INTO @t EXEC dbo.SP_Rpt_PurchaseInvoices @fromDate, @ToDate, @ProductBarcode, @SalePoint, @SupplierName, @Branch,
         @Store, @CasherName, @ProductName, @SuppInvoiceNumber, @Transaction, @InvoiceWithTax, @FromInvoice, @ToInvoice,
         @GroupItem, -1, 0, @Users, @Suppliers, @Stores, @Branches;
-    SELECT ISNULL(SUM(CASE WHEN PurchaseTypeID = 2 THEN -TotalValue ELSE TotalValue END), 0) AS CostVaue FROM @t;
+    SELECT ISNULL(SUM(TotalValue), 0) AS CostVaue FROM @t;
 END
 GO

@@ -323,6 +323,10 @@ BEGIN
         END
     END
     UPDATE dbo.Acc_Accounts SET ParentID = @NewParentID WHERE AccountID = @AccountID;
+    -- Under a parent of another type the account takes the parent's type, if it has no entries.
+    UPDATE dbo.Acc_Accounts SET AccType = (SELECT p.AccType FROM dbo.Acc_Accounts p WHERE p.AccountID = @NewParentID)
+    WHERE AccountID = @AccountID AND @NewParentID IS NOT NULL
+      AND NOT EXISTS (SELECT 1 FROM dbo.Acc_JournalLines WHERE AccountID = @AccountID);
     SELECT @converted AS ParentConverted;
 END
 GO
@@ -513,7 +517,7 @@ BEGIN
         SELECT @found = 1, @date = CAST(InvoiceDate AS date), @br = BranchID, @total = TotalValue, @tax = TotalTax,
                @visa = Visa, @credit = Credit
         FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @SourceID AND Recycle = 0;
-        SET @cost = ISNULL((SELECT SUM(Qty * ProductCost) FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SourceID AND Recycle = 0), 0);
+        SET @cost = ISNULL((SELECT SUM(Qty * ISNULL(NULLIF(Cost, 0), ProductCost)) FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SourceID AND Recycle = 0), 0);
         SET @desc = N'فاتورة بيع ' + CAST(@SourceID AS nvarchar(20));
     END
     ELSE IF @SourceType = N'SALE_RETURN'
