@@ -27,7 +27,8 @@ Public Class Part22_SettingsTests
             form.Show()
             Application.DoEvents()
             ScreenStyle.Apply(form)
-            Dim fields = AllControls(form).Where(Function(c) (TypeOf c Is ComboBox OrElse TypeOf c Is CheckBox) AndAlso c.CanFocus).ToList()
+            ' A check box: the searchable combos keep Enter for their own search (a key handler of their own).
+            Dim fields = AllControls(form).Where(Function(c) TypeOf c Is CheckBox AndAlso c.CanFocus).ToList()
             Assert.NotEmpty(fields)
             Dim first = fields(0)
             first.Focus()
