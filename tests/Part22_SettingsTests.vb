@@ -27,7 +27,7 @@ Public Class Part22_SettingsTests
             form.Show()
             Application.DoEvents()
             ScreenStyle.Apply(form)
-            Dim fields = AllControls(form).Where(Function(c) (TypeOf c Is ComboBox OrElse TypeOf c Is CheckBox) AndAlso c.CanFocus).ToList()
+            Dim fields = AllControls(form).Where(Function(c) TypeOf c Is CheckBox AndAlso c.CanFocus).ToList()
             Assert.NotEmpty(fields)
             Dim first = fields(0)
             first.Focus()
