@@ -77,14 +77,12 @@ GO
 
 -- The book balance of an item in a store: the cashier's main store (IsMasterCasher) keeps it in
 -- Tbl_Products.Qty, as the stocktake list (DA_Products.GetJard) reads it; every other store in
--- Tbl_MultiStore.
+-- Tbl_MultiStore. That rule is dbo.FN_Stock_StoreQty's (20250204_products.sql); this gives it as decimal.
 CREATE OR ALTER FUNCTION dbo.FN_Stock_BookQty(@Barcode nvarchar(50), @StoreID int)
 RETURNS decimal(18,3)
 AS
 BEGIN
-    IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE ID = @StoreID AND IsMasterCasher = 1)
-        RETURN CAST(ISNULL((SELECT SUM(Qty) FROM dbo.Tbl_Products WHERE ProductBarcode = @Barcode), 0) AS decimal(18,3));
-    RETURN CAST(ISNULL((SELECT SUM(Quantity) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = @Barcode AND StoreID = @StoreID), 0) AS decimal(18,3));
+    RETURN CAST(dbo.FN_Stock_StoreQty(@Barcode, @StoreID) AS decimal(18,3));
 END
 GO
 
