@@ -37,7 +37,7 @@ Public Class Part12_MasterDataTests
             Assert.Equal(1, CInt(Scalar("SELECT CASE WHEN COUNT(*) > 0 THEN 1 ELSE 0 END FROM dbo." & t)))
         Next
         For Each t In {"Tbl_RelatedUnits", "Tbl_ProductFlavor", "Tbl_ProductAlternatives", "Tbl_MultiStore", "Tbl_OptionsGroup", "Tbl_OptionsGroupDetail", "Tbl_ScaleSettings"}
-            Assert.True(CInt(Scalar("SELECT COUNT(*) FROM dbo." & t)) >= 0)
+            Assert.False(IsDBNull(Scalar("SELECT OBJECT_ID(N'dbo." & t & "', N'U')")), t)
         Next
     End Sub
 
