@@ -560,7 +560,6 @@ Public Class Frm_Points
             ' twice.
             If _taxBox IsNot Nothing Then Exit Sub
             Dim frm As Control = Me.GroupBox3
-            Dim gv As Control = Me.GroupBox2
 
             _taxBox = New GroupBox() With {
                 .Text = If(LanguageID = 1, UiText.T("الربط مع الفوترة الضريبية"), "Tax e-Invoicing"),
@@ -568,21 +567,8 @@ Public Class Frm_Points
                 .RightToLeft = Me.RightToLeft
             }
 
-            ' Ensure the grid wins any docking collision, then sit the tax
-            ' card right of the grid and the form purely to its left.
-            gv.Left = 0
-            ' Worked layout: the grid is at least 470 wide, so the tax card starts at 476. The
-            ' card is 330 wide and ends at 806. The entry card then starts at 812, and the form's
-            ' width becomes the entry card's right edge plus 6.
-            gv.Width = Math.Max(gv.Width, 470)
-            _taxBox.Location = New Point(gv.Right + 6, frm.Top)
-            frm.Left = _taxBox.Right + 6
-            Dim cw As Integer = frm.Right + 6
-
-            ' The size limits are cleared first, so the new ClientSize is not clamped.
-            Me.MaximumSize = Size.Empty
-            Me.MinimumSize = Size.Empty
-            Me.ClientSize = New Size(cw, Me.ClientSize.Height)
+            ' ArrangeCard places the tax card inside the entry card. Moving the entry card beside
+            ' the grid and widening the form here pushed it out of a hosted screen (X=1382).
 
             ' Vertical positions: the checkbox sits at 28. Each field then takes 52 (18 for the
             ' label, 20 down to the textbox, 24 for the box, 8 gap). The four fields start at 62,
