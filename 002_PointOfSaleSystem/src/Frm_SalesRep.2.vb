@@ -382,16 +382,17 @@ Partial Class Frm_SalesRep
         _metrics.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
         _metrics.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
 
-        AddMetric(0, 0, Label30, lbl_Total, Modern.ModernTheme.Accent, True)
-        AddMetric(1, 0, Label23, lbl_TotalInv, Modern.ModernTheme.Success, False)
-        AddMetric(2, 0, Label18, lbl_TotalRetInv, Modern.ModernTheme.Danger, False)
-        AddMetric(3, 0, Label26, lbl_VoidTotal, Color.DarkViolet, False)
+        ' Each caption is the designer label whose text names that figure (they were paired off by one).
+        AddMetric(0, 0, Label32, lbl_Total, Modern.ModernTheme.Accent, True)
+        AddMetric(1, 0, Label25, lbl_TotalInv, Modern.ModernTheme.Success, False)
+        AddMetric(2, 0, Label20, lbl_TotalRetInv, Modern.ModernTheme.Danger, False)
+        AddMetric(3, 0, Label23, lbl_VoidTotal, Color.DarkViolet, False)
         AddMetric(4, 0, Label17, Lbl_InvCont, Modern.ModernTheme.TextPrimary, False)
-        AddMetric(0, 1, Label20, lbl_Profit, Modern.ModernTheme.Success, True)
-        AddMetric(1, 1, Label25, lbl_TotalCost, Modern.ModernTheme.TextPrimary, False)
-        AddMetric(2, 1, Label32, lbl_TotalExpenses, Modern.ModernTheme.Warning, False)
-        AddMetric(3, 1, Label21, lbl_BeginCash, Modern.ModernTheme.Info, False)
-        AddMetric(4, 1, Label24, lbl_CloseCash, Modern.ModernTheme.Info, False)
+        AddMetric(0, 1, Label24, lbl_Profit, Modern.ModernTheme.Success, True)
+        AddMetric(1, 1, Label30, lbl_TotalCost, Modern.ModernTheme.TextPrimary, False)
+        AddMetric(2, 1, Label21, lbl_TotalExpenses, Modern.ModernTheme.Warning, False)
+        AddMetric(3, 1, Label18, lbl_BeginCash, Modern.ModernTheme.Info, False)
+        AddMetric(4, 1, Label26, lbl_CloseCash, Modern.ModernTheme.Info, False)
     End Sub
 
     Private Sub AddMetric(column As Integer, row As Integer,

@@ -21,10 +21,10 @@ Partial Public Class Frm_SalesRep
     Private _fStores As MultiFilter
 
     ''' <summary>
-    ''' ReadOnly with no initializer here, so it can only be assigned in a constructor of this
-    ''' class. Until then it is Nothing.
+    ''' Created with the form (no constructor assigned it, so BuildFilters failed on Nothing and the
+    ''' report screen kept its old layout).
     ''' </summary>
-    Private ReadOnly _actionTips As System.Windows.Forms.ToolTip
+    Private ReadOnly _actionTips As New System.Windows.Forms.ToolTip
 
     Private _autoFitting As Boolean
 
