@@ -261,9 +261,9 @@ Public Class Frm_Points
                 ' The key is stored encrypted. CellClick decrypts it back into the textbox.
                 br.PointKey = PublicFunctions.EncryptXl(Txt_ComputerName.Text)
                 br.BranchID = PublicFunctions.ToInt(Cmb_BranchID.SelectedValue, 0)
-                ' The hold setting is saved as the combo's display text, and CellClick restores it
-                ' by setting Text. Both sides must stay text-based.
-                br.HoldID = Cmb_HoldID.Text
+                ' The hold setting is saved as the combo's display text (the table name), and CellClick
+                ' restores it by setting Text. The placeholder (value -1) saves an empty text.
+                br.HoldID = If(PublicFunctions.ToInt(Cmb_HoldID.SelectedValue, -1) = -1, "", Cmb_HoldID.Text)
                 ApplyTaxFields(br)
 
                 lastID = Da.Insert(br)
@@ -335,7 +335,7 @@ Public Class Frm_Points
                 br.EnName = Txt_EnName.Text
                 br.PointKey = PublicFunctions.EncryptXl(Txt_ComputerName.Text)
                 br.BranchID = PublicFunctions.ToInt(Cmb_BranchID.SelectedValue, 0)
-                br.HoldID = Cmb_HoldID.Text
+                br.HoldID = If(PublicFunctions.ToInt(Cmb_HoldID.SelectedValue, -1) = -1, "", Cmb_HoldID.Text)
                 ApplyTaxFields(br)
 
                 _ID = Da.Update(br)

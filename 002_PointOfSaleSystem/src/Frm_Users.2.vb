@@ -190,7 +190,7 @@ Partial Public Class Frm_Users
                 ' The index is stored, so the order of the combo's items is the saved code.
                 ' Reordering the items changes what existing values mean.
                 Br_User.UserType = Cmb_UserType.SelectedIndex
-                Br_User.HoldID = Cmb_HoldID.Text
+                Br_User.HoldID = If(PublicFunctions.ToInt(Cmb_HoldID.SelectedValue, -1) = -1, "", Cmb_HoldID.Text)
                 ' SelectedBranch can give no value. The trace below then logs "none".
                 Br_User.BranchID = SelectedBranch()
 

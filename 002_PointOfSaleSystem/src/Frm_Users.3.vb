@@ -98,7 +98,7 @@ Partial Public Class Frm_Users
                 BR_Users.ShiftWorkID = Cmb_ShiftWorkID.SelectedValue
                 BR_Users.UserLanguage = Cmb_UserLanguage.SelectedValue
                 BR_Users.HiredDate = Dtp_HiredDate.Value
-                BR_Users.HoldID = Cmb_HoldID.Text
+                BR_Users.HoldID = If(PublicFunctions.ToInt(Cmb_HoldID.SelectedValue, -1) = -1, "", Cmb_HoldID.Text)
                 BR_Users.UserType = Cmb_UserType.SelectedIndex
                 ' === Multi-branch: فرع المستخدم (Null = يعتمد فرع الجهاز) ===
                 BR_Users.BranchID = SelectedBranch()
