@@ -1,0 +1,92 @@
+Imports System.Data.SqlClient
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports PointOfSale_System
+
+' Issue 22 (p24): the points screen hosted in the main window, and the hold combo's placeholder
+' on the points and users screens, through the screens' own code against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part24_ScreensTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part24")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+    End Sub
+
+    ' As Frm_Main.MidShowForm hosts a screen: the entry card stays inside the 1072-px host, the grid
+    ' box keeps its size, and a point saved with the hold placeholder ('اختر') has no HoldID.
+    <Fact>
+    Public Sub HostedPointsScreenShowsItsCardAndSavesNoHoldForThePlaceholder()
+        Dim card As Rectangle, gridBox As Rectangle, display As Rectangle
+        DialogRunner.Run(
+            Sub()
+                Using host As New Form With {.ClientSize = New Size(1072, 547)}, frm As New Frm_Points()
+                    frm.TopLevel = False
+                    frm.FormBorderStyle = FormBorderStyle.None
+                    frm.Dock = DockStyle.Fill
+                    ScreenChrome.Normalize(frm, True)
+                    host.Controls.Add(frm)
+                    host.Show()
+                    frm.Show()
+                    Application.DoEvents()
+                    card = Ctl(frm, "GroupBox3").Bounds
+                    gridBox = Ctl(frm, "GroupBox2").Bounds
+                    display = frm.DisplayRectangle
+                    Ctl(frm, "Txt_ArName").Text = "Till 24"
+                    Ctl(frm, "Txt_ComputerName").Text = "PC-P24"
+                    DirectCast(Ctl(frm, "Cmb_HoldID"), ComboBox).SelectedIndex = 0
+                    Click(frm, "Btn_Add_Click")
+                End Using
+            End Sub)
+        Assert.InRange(card.Right, 1, display.Width)
+        Assert.InRange(gridBox.Height, 50, 700)
+        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Points WHERE ArName = N'Till 24'"))
+    End Sub
+
+    ' Frm_Users.Btn_Add_Click with the placeholder saves an empty HoldID; a table keeps its name.
+    <Fact>
+    Public Sub UsersScreenSavesTheTableNameOrNoHold()
+        Scalar("EXEC dbo.SP_HoldInvoice @Type = N'Insert'")
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Users()
+                    frm.Show()
+                    Application.DoEvents()
+                    For Each u In {New With {.Name = "p24a", .Hold = 0}, New With {.Name = "p24b", .Hold = 1}}
+                        Ctl(frm, "Txt_UserName").Text = u.Name
+                        Ctl(frm, "Txt_UserPass").Text = "Pass1234"
+                        Ctl(frm, "Txt_UserFullName").Text = u.Name
+                        Ctl(frm, "Txt_PhoneNo").Text = "0790000024"
+                        DirectCast(Ctl(frm, "Cmb_HoldID"), ComboBox).SelectedIndex = u.Hold
+                        Click(frm, "Btn_Add_Click")
+                        frm.Clear()
+                    Next
+                End Using
+            End Sub)
+        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'p24a'"))
+        Assert.Equal("Table 1", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'p24b'"))
+    End Sub
+
+    Private Shared Function Ctl(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True).Single()
+    End Function
+
+    Private Shared Sub Click(frm As Form, handler As String)
+        frm.GetType().GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Scalar(sqlText As String) As String
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
+            con.Open()
+            Return Convert.ToString(cmd.ExecuteScalar())
+        End Using
+    End Function
+End Class
