@@ -150,7 +150,7 @@ BEGIN
     ELSE IF @Type = N'SelectAllReceiptByCustID'
         SELECT v.ID, v.RDate, v.JD, v.Fils, v.Total AS TotalVoucher, v.CustomerID AS CustomerIDVoucher, c.CustName,
                v.TextValue, v.VoucherType, p.ADesc AS PayType, v.CheckNumber, v.Bank, v.Statment,
-               v.InvoiceID AS InvoiceIDVoucher, v.UserID AS UserIDVoucher, v.Recycle AS RecycleVoucher, N'سند قبض' AS Item
+               v.InvoiceID AS InvoiceIDVoucher, v.UserID AS UserIDVoucher, v.Recycle AS RecycleVoucher
         FROM dbo.Tbl_ReceiptVouchers v
         LEFT JOIN dbo.Tbl_Customers c ON c.ID = v.CustomerID
         LEFT JOIN dbo.Tbl_PayVoucher p ON p.ID = v.VoucherType
