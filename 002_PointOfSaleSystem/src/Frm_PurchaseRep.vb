@@ -95,7 +95,9 @@ Public Class Frm_PurchaseRep
             ReportBar.Attach(Me, Btn_SearchInvoice, Nothing)
             Dim miSumA4 As New Button With {.Name = "Btn_PurchaseSummaryA4", .Text = UiText.T("تقرير إجمالي A4")}
             AddHandler miSumA4.Click, AddressOf PrintSummaryA4
-            ReportBar.AddMenu(Me, UiText.T("تقارير وطباعة"), miSumA4)
+            ' AddMenu takes a list of buttons; a lone button made a failing cast that ended the
+            ' screen's layout here.
+            ReportBar.AddMenu(Me, UiText.T("تقارير وطباعة"), {miSumA4})
             ' Finds any control named "ReportBar" anywhere in the form; FirstOrDefault yields
             ' Nothing when there is none.
             _filters.Attach(Me, Btn_SearchInvoice, GroupBox3, GroupBox2, Me.Controls.Find("ReportBar", True).FirstOrDefault())
