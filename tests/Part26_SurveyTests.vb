@@ -32,6 +32,7 @@ Public Class Part26_SurveyTests
     Public Sub AppointmentSettingsRefusesEmptyTimesAndSavesAValidRange()
         Dim before = Scalar("SELECT COUNT(*) FROM dbo.Tbl_AppointmentSettings")
         Dim refused = DialogRunner.Run(Sub() SaveTimes("", ""))
+        refused.AddRange(DialogRunner.Run(Sub() SaveTimes("0900", "1700")))
         Assert.Contains(refused, Function(m) m.Contains("وقت البداية") OrElse m.Contains("start time"))
         Assert.Equal(before, Scalar("SELECT COUNT(*) FROM dbo.Tbl_AppointmentSettings"))
         DialogRunner.Run(Sub() SaveTimes("09:00", "17:00"))

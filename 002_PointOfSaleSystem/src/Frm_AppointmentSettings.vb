@@ -17,12 +17,12 @@ Public Class Frm_AppointmentSettings
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
     End Sub
-    ' Times that do not parse, or an end not after the start, are refused here with a message (the
+    ' Times that do not parse (or read as days, e.g. "0900"), or an end not after the start, are refused here with a message (the
     ' procedure refuses them too, and its error used to be only logged).
     Function IsValid() As Boolean
         Try
             Dim fromT, toT As TimeSpan
-            If Not TimeSpan.TryParse(MTxt_FromTime.Text, fromT) OrElse Not TimeSpan.TryParse(MTxt_ToTime.Text, toT) OrElse toT <= fromT Then
+            If Not TimeSpan.TryParse(MTxt_FromTime.Text, fromT) OrElse Not TimeSpan.TryParse(MTxt_ToTime.Text, toT) OrElse toT <= fromT OrElse toT.Days > 0 Then
                 Call New Frm_Message(ModernRtl.Says("وقت البداية يجب أن يسبق وقت النهاية.", "The start time must come before the end time."), resManager.GetString("Save"), False, "", False).ShowDialog()
                 Return False
             End If
