@@ -17,15 +17,8 @@ Public Class Frm_AppointmentSettings
         InitializeComponent()
         ' Add any initialization after the InitializeComponent() call.
     End Sub
-    ' Times that do not parse (or read as days, e.g. "0900"), or an end not after the start, are refused here with a message (the
-    ' procedure refuses them too, and its error used to be only logged).
     Function IsValid() As Boolean
         Try
-            Dim fromT, toT As TimeSpan
-            If Not TimeSpan.TryParse(MTxt_FromTime.Text, fromT) OrElse Not TimeSpan.TryParse(MTxt_ToTime.Text, toT) OrElse toT <= fromT OrElse toT.Days > 0 Then
-                Call New Frm_Message(ModernRtl.Says("وقت البداية يجب أن يسبق وقت النهاية.", "The start time must come before the end time."), resManager.GetString("Save"), False, "", False).ShowDialog()
-                Return False
-            End If
         Catch ex As Exception
             Log_Error(Me.Text, "IsValid", ex)
         End Try
@@ -42,6 +35,8 @@ Public Class Frm_AppointmentSettings
             If _ID = -1 Then
                 Dim timeFromString As String = MTxt_FromTime.Text
                 Dim originalFromTime As TimeSpan
+                ' Input that TimeSpan cannot parse leaves the property as the new object set it,
+                ' and the insert still goes ahead.
                 Dim isFromTimeRead As Boolean = TimeSpan.TryParse(timeFromString, originalFromTime)
                 If isFromTimeRead Then
                     ' Normalises the input to hh:mm:ss, e.g. "9:30" becomes "09:30:00".

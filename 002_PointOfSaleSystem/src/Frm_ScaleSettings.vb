@@ -18,15 +18,10 @@ Public Class Frm_ScaleSettings
     End Sub
 
     ''' <summary>
-    ''' Class type and conversion factor are read with CInt/CDbl on save: empty or non-numeric input is
-    ''' refused here with a message (it used to throw in the handler, be logged and save nothing silently).
+    ''' This always returns True, so the IsValid guards in the click handlers never stop a save.
     ''' </summary>
     Public Function IsValid() As Boolean
         Try
-            If Not IsNumeric(Txt_ClassType.Text) OrElse Not IsNumeric(Cmb_ConversionFactor.Text) Then
-                Call New Frm_Message(ModernRtl.Says("من فضلك أدخل نوع الصنف ومعامل التحويل أرقامًا", "Please enter the class type and the conversion factor as numbers"), MessageHandler.ResManager.GetString("Save"), False, "", False).ShowDialog()
-                Return False
-            End If
         Catch ex As Exception
             Call PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
         End Try
@@ -45,6 +40,8 @@ Public Class Frm_ScaleSettings
                 ' back into SelectedIndex, so reordering the Cmb_ScaleModel items changes the
                 ' meaning of saved rows.
                 Record.ScaleModel = Cmb_ScaleModel.SelectedIndex
+                ' An empty or non-numeric class type makes CInt throw. The Catch logs it and
+                ' nothing is inserted.
                 Record.ClassType = CInt(Txt_ClassType.Text)
                 Record.ScaleName = Txt_ScaleName.Text
                 Record.ExportPath = Txt_ScaleExportFile.Text
