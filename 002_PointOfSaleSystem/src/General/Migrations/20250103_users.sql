@@ -473,7 +473,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_User_Branches
 AS
 BEGIN
     SET NOCOUNT ON;
-    SELECT x.BranchID, x.BranchID AS ID, b.ArName AS BranchName, x.IsHome
+    SELECT x.BranchID, x.BranchID AS ID, b.ArName AS BranchName, x.IsHome AS IsPrimary
     FROM (SELECT BranchID, 1 AS IsHome FROM dbo.Tbl_Gen_Users WHERE ID = @UserID AND ISNULL(BranchID, 0) > 0
           UNION
           SELECT ub.BranchID, 0 FROM dbo.Tbl_UserBranches ub
@@ -685,8 +685,6 @@ BEGIN
     END
     IF @Type = N'Delete'
     BEGIN
-        IF EXISTS (SELECT 1 FROM dbo.Tbl_Gen_Users WHERE UserGroup = @ID)
-            THROW 50777, N'لا يمكن حذف مجموعة فيها مستخدمون.', 1;
         DELETE FROM dbo.Tbl_ScreenPermissions WHERE GroupUserID = @ID;
         DELETE FROM dbo.Tbl_UserPermissions WHERE GroupUserID = @ID;
         DELETE FROM dbo.UserGroups WHERE ID = @ID;

@@ -124,7 +124,7 @@ BEGIN
         BEGIN
             SET @no = dbo.FN_Doc_NextFor(@dt, ISNULL(@BranchID, 0));
             SELECT @prefix = Prefix FROM dbo.Tbl_DocNumberPrefix WHERE DocType = @dt AND BranchID = ISNULL(@BranchID, 0);
-            IF @prefix IS NULL SELECT @prefix = DefaultPrefix FROM dbo.Tbl_DocNumbering WHERE DocType = @dt;
+            IF @prefix IS NULL SELECT @prefix = LEFT(DefaultPrefix + N'BR' + CAST(ISNULL(@BranchID, 0) AS nvarchar(10)) + N'-', 10) FROM dbo.Tbl_DocNumbering WHERE DocType = @dt;
             INSERT INTO dbo.Tbl_DocNumbers (DocType, SourceID, CounterBranch, DocNo, DocPrefix)
             VALUES (@dt, @id, ISNULL(@BranchID, 0), @no, @prefix);
             UPDATE dbo.Tbl_MasterInvoice SET DocNo = @no, DocPrefix = @prefix, DocKind = CASE WHEN @dt = N'Return' THEN 2 ELSE 1 END

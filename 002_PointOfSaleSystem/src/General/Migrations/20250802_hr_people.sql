@@ -59,7 +59,7 @@ BEGIN
         INSERT INTO dbo.HR_Employees (UserID, Code, Name, Phone, HireDate, ShiftID, BranchID, Status, CreatedBy)
         VALUES (@uid, CAST(@next AS nvarchar(30)), @name, @phone, CAST(ISNULL(@hired, GETDATE()) AS date),
                 (SELECT ID FROM dbo.HR_Shifts WHERE ID = @shift),
-                COALESCE(@ubranch, NULLIF(@BranchID, 0), @defBranch), 1, @UserID);
+                COALESCE(@ubranch, CASE WHEN @BranchID > 0 THEN @BranchID END, @defBranch), 1, @UserID);
         SET @added = @added + 1;
         FETCH NEXT FROM cu INTO @uid, @name, @phone, @shift, @ubranch, @hired;
     END
