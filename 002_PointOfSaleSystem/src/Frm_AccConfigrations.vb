@@ -97,6 +97,7 @@ Public Class Frm_AccConfigrations
                 GeneralApp.Connection.AddToMySettingsAcc(ConnStr)
                 My.Settings.Save()
                 Application.Restart()
+                End ' under Mono Restart leaves this process running without a window
             End If
 
         Catch ex As Exception

@@ -142,6 +142,7 @@ Public Class Frm_DatabaseConnection
             b.DataSource = Cmb_GetServer.Text.Trim()
             b.InitialCatalog = CmbDatabaes.Text.Trim()
             b.TrustServerCertificate = True
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then b.Enlist = False ' as the App.config connection: under Mono an enlisted connection fails the item save with "Transaction failed"
 
             If rdoSSA.Checked Then
                 ' SQL Login
@@ -175,6 +176,7 @@ Public Class Frm_DatabaseConnection
             UiText.T("تم حفظ إعدادات الاتصال. سيُعاد تشغيل البرنامج على هذه القاعدة.")
             MessageBox.Show(msg, UiText.T("تم الحفظ"), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Application.Restart()
+            End ' under Mono Restart starts the new copy but leaves this one running without a window
             Exit Sub
 
         Catch ex As Exception
