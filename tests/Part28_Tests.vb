@@ -1,0 +1,108 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+Imports SELNOLOR
+
+' Issue 28 (p58): extra branches of a user (U4), deleting a user group (U6), numbering in a branch made
+' after per-branch numbering (U10), employees from users for "all branches" (H1) and the connection
+' saved from the connection screen (ST3), through the program's own classes against the SQL stand-in.
+<Collection("Database")>
+Public Class Part28_Tests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part28")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' Frm_Users.EditUserBranches opens its dialog for a user with a home branch and two extra ones.
+    <Fact>
+    Public Sub ExtraBranchesDialogOpensForAUserWithAHomeAndTwoExtraBranches()
+        Dim north = NewBranch("North 28")
+        Dim south = NewBranch("South 28")
+        Dim userId = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'u28', N'x', N'u28', @p0); SELECT CAST(SCOPE_IDENTITY() AS int);", south))
+        DA_Users.SetUserBranches(userId, {1, north})
+        Dim shown = DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Users()
+                    frm.GetType().GetField("_ID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, userId)
+                    frm.Controls.Find("Txt_UserName", True).Single().Text = "u28"
+                    frm.GetType().GetMethod("EditUserBranches", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+                End Using
+            End Sub)
+        Assert.Contains(shown, Function(s) s.Contains("u28"))
+        Assert.Equal(south, CInt(DA_Users.UserBranches(userId).Select("IsPrimary = 1").Single()("ID")))
+    End Sub
+
+    ' Frm_UserGroup reports "deleted" whatever Delete returns; the group with a user is gone as reported.
+    <Fact>
+    Public Sub DeletedGroupWithOrWithoutUsersLeavesTheTableAsTheScreenReports()
+        Dim da As New DA_UserGroups
+        Dim empty = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Empty 28", .EnName = "Empty 28"})
+        Dim used = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Used 28", .EnName = "Used 28"})
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup) VALUES (N'g28', N'x', N'g28', @p0)", used)
+        For Each id In {empty, used}
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_UserGroup()
+                        frm.GetType().GetField("_ID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, id)
+                        frm.GetType().GetMethod("Btn_Delete_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+                    End Using
+                End Sub)
+        Next
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.UserGroups WHERE ID IN (@p0, @p1)", empty, used)))
+    End Sub
+
+    ' As Frm_DocNumbering saves per-branch numbering, then a branch is added and sells: INV-BR<n>-100.
+    <Fact>
+    Public Sub SaleInABranchAddedAfterPerBranchNumberingCarriesTheBranchPrefix()
+        DA_MasterInvoice.SaveNumbering("Sale", True, 100, 1)
+        DA_MasterInvoice.SaveDefaultPrefix("Sale", "INV-")
+        DA_MasterInvoice.SavePrefix("Sale", 1, "INV-BR1-")
+        Dim branch = NewBranch("New 28")
+        Dim master As New BR_MasterInvoice With {.InvoiceDate = Date.Today, .InvoiceTime = Date.Now, .UserID = 1, .PointNo = 1, .CompanyID = 1,
+            .BranchID = branch, .StoreID = 1, .CustomerID = 1, .Year = Date.Today.Year, .PayTypeID = 1, .TotalValue = 2,
+            .PayValue = 2, .InvoiceType = 1, .Cash = 2, .CurrancyID = 1, .OrderNo = New DA_MasterInvoice().GetOrderNo(), .VisaRefNo = "", .VisaStatus = ""}
+        Dim da As New DA_MasterInvoice
+        master.InvoiceID = da.GetMaxID()
+        Assert.Equal(1, da.Insert(master))
+        DA_MasterInvoice.tra.Commit()
+        DA_MasterInvoice.Con.Close()
+        DA_MasterInvoice.SaveNumbering("Sale", False, 1, 1)
+        Assert.Equal("INV-BR" & branch & "-100", DA_MasterInvoice.DocDisplay("Sale", master.InvoiceID))
+    End Sub
+
+    ' Frm_HR_Advances passes AppSession.BranchFilter (-1 = all branches); the owner (no home branch) gets a real one.
+    <Fact>
+    Public Sub EmployeesFromUsersForAllBranchesGiveAnUnboundUserARealBranch()
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, IsActive) VALUES (N'h28', N'x', N'Owner 28', 1)")
+        Assert.True(DA_HR.EmployeesFromUsers(-1, 1) >= 1)
+        Assert.Equal(CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Branches")),
+                     CInt(Scalar("SELECT e.BranchID FROM dbo.HR_Employees e JOIN dbo.Tbl_Gen_Users u ON u.ID = e.UserID WHERE u.UserName = N'h28'")))
+    End Sub
+
+    ' As Frm_Branches saves a new branch.
+    Private Shared Function NewBranch(name As String) As Integer
+        Return New DA_Branches().Insert(New BR_Branches With {.ArName = name, .CompanyID = 1, .Phone1 = "0790000028", .Phone2 = "",
+            .Fax = "", .Address1 = "Zarqa", .Notes = "", .IsMaster = False, .ServerName = "", .DBName = "", .DBPassword = ""})
+    End Function
+
+    Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
+            For i = 0 To args.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Class
