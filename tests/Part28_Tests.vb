@@ -90,6 +90,46 @@ Public Class Part28_Tests
                      CInt(Scalar("SELECT e.BranchID FROM dbo.HR_Employees e JOIN dbo.Tbl_Gen_Users u ON u.ID = e.UserID WHERE u.UserName = N'h28'")))
     End Sub
 
+    ' Frm_DatabaseConnection (F12 on the login) saves a connection that, under Mono, does not enlist in the
+    ' item card's TransactionScope, as the App.config connection. Run in a second AppDomain, which has no
+    ' entry assembly, so the Application.Restart after the save throws (and is reported) instead of
+    ' restarting the test runner; the End after it is then not reached.
+    <Fact>
+    Public Sub ConnectionSavedFromTheConnectionScreenDoesNotEnlistUnderMono()
+        Dim setup = AppDomain.CurrentDomain.SetupInformation
+        Dim child = AppDomain.CreateDomain("Part28ST3", Nothing, New AppDomainSetup With {
+            .ApplicationBase = setup.ApplicationBase, .ConfigurationFile = setup.ConfigurationFile})
+        Try
+            child.SetData("cs", _cs)
+            child.DoCallBack(AddressOf SaveFromConnectionScreen)
+            Dim saved = CStr(child.GetData("saved"))
+            Assert.Contains("Initial Catalog=" & New SqlConnectionStringBuilder(_cs).InitialCatalog, saved)
+            Assert.Equal(Type.GetType("Mono.Runtime") Is Nothing, New SqlConnectionStringBuilder(saved).Enlist)
+        Finally
+            AppDomain.Unload(child)
+        End Try
+    End Sub
+
+    Private Shared Sub SaveFromConnectionScreen()
+        Dim d = AppDomain.CurrentDomain
+        If Assembly.GetEntryAssembly() IsNot Nothing Then d.SetData("saved", "") : Return
+        Dim b As New SqlConnectionStringBuilder(CStr(d.GetData("cs")))
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_DatabaseConnection()
+                    frm.Controls.Find("Cmb_GetServer", True).Single().Text = b.DataSource
+                    frm.Controls.Find("CmbDatabaes", True).Single().Text = b.InitialCatalog
+                    DirectCast(frm.Controls.Find("rdoSSA", True).Single(), RadioButton).Checked = True
+                    frm.Controls.Find("Cmb_Login", True).Single().Text = b.UserID
+                    frm.Controls.Find("txtLoginPassword", True).Single().Text = b.Password
+                    frm.GetType().GetMethod("Btn_Save_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+                End Using
+            End Sub)
+        d.SetData("saved", GeneralApp.Connection.ConnectionString)
+        GeneralApp.Connection.UseManualConnection = False
+        GeneralApp.Connection.AddToMySettings(CStr(d.GetData("cs")))
+    End Sub
+
     ' As Frm_Branches saves a new branch.
     Private Shared Function NewBranch(name As String) As Integer
         Return New DA_Branches().Insert(New BR_Branches With {.ArName = name, .CompanyID = 1, .Phone1 = "0790000028", .Phone2 = "",
