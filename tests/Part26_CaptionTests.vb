@@ -38,11 +38,13 @@ Public Class Part26_CaptionTests
             {"الهاتف 2", "Phone2"}, {"الفاكس", "Fax"}, {"البريد الإلكتروني", "Email"}, {"ملاحظات", "Notes"}, {"المجموعة", "GroupID"}}
         Dim typedC = FillByCaptions(Of Frm_Customers)(customer, cgid)
         Dim typedS = FillByCaptions(Of Frm_Suppliers)(supplier, sgid)
-        For Each kv In typedC
-            Assert.Equal(CDec(kv.Value), CDec(Scalar("SELECT " & kv.Key & " FROM dbo.Tbl_Customers WHERE CardNo = @p0", typedC("CardNo"))))
+        For Each kv In customer
+            Dim saved = Scalar("SELECT " & kv.Value & " FROM dbo.Tbl_Customers WHERE CardNo = @p0", typedC("CardNo"))
+            Assert.True(CDec(typedC(kv.Value)) = CDec(saved), "customer: typed " & typedC(kv.Value) & " beside '" & kv.Key & "', " & kv.Value & " holds " & saved)
         Next
-        For Each kv In typedS
-            Assert.Equal(CDec(kv.Value), CDec(Scalar("SELECT " & kv.Key & " FROM dbo.Tbl_Suppliers WHERE SuppName = @p0", typedS("SuppName"))))
+        For Each kv In supplier
+            Dim saved = Scalar("SELECT " & kv.Value & " FROM dbo.Tbl_Suppliers WHERE SuppName = @p0", typedS("SuppName"))
+            Assert.True(CDec(typedS(kv.Value)) = CDec(saved), "supplier: typed " & typedS(kv.Value) & " beside '" & kv.Key & "', " & kv.Value & " holds " & saved)
         Next
     End Sub
 
