@@ -34,7 +34,7 @@ Public Class Part26_CaptionTests
             {"العنوان", "Address1"}, {"الفاكس", "Fax"}, {"البريد الإلكتروني", "Email"}, {"الخصم", "Discount"},
             {"الحد الأعلى", "MaxLimit"}, {"رصيد العميل", "CustBalance"}, {"ملاحظات", "Notes"}, {"المجموعة", "GroupID"}}
         Dim supplier As New Dictionary(Of String, String) From {
-            {"اسم المورد", "SuppName"}, {"العنوان", "Address"}, {"الاسم", "PersonName"}, {"الهاتف 1", "Phone1"},
+            {"اسم المورد", "SuppName"}, {"العنوان", "Address"}, {"الشخص المسؤول", "PersonName"}, {"الهاتف 1", "Phone1"},
             {"الهاتف 2", "Phone2"}, {"الفاكس", "Fax"}, {"البريد الإلكتروني", "Email"}, {"ملاحظات", "Notes"}, {"المجموعة", "GroupID"}}
         Dim typedC = FillByCaptions(Of Frm_Customers)(customer, cgid)
         Dim typedS = FillByCaptions(Of Frm_Suppliers)(supplier, sgid)

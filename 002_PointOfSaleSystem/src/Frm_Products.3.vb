@@ -128,8 +128,9 @@ Partial Public Class Frm_Products
             lbl.BackColor = Color.Transparent
             lbl.TextAlign = ContentAlignment.MiddleLeft
             'Shed the designer's fixed width so the cell's AutoSize column
-            'sizes every caption to the widest one — no truncation in the grid.
-            lbl.Size = New Size(TextRenderer.MeasureText(lbl.Text, lbl.Font).Width + 6, 22)
+            'sizes every caption to the widest one — no truncation in the grid,
+            'measured on the text shown in the current language (translated later).
+            lbl.Size = New Size(TextRenderer.MeasureText(UiText.T(lbl.Text), lbl.Font).Width + 6, 22)
             Exit Sub
         End If
         Dim chk As CheckBox = TryCast(caption, CheckBox)

@@ -143,12 +143,13 @@ Public NotInheritable Class ModernLayout
         Dim lbl As Label = TryCast(caption, Label)
         If lbl IsNot Nothing Then
             ' AutoSize is off so the measured size sticks. The AutoSize label column then takes
-            ' its width from text width plus 6px.
+            ' its width from text width plus 6px, measured on the text shown in the current
+            ' language (the caption is translated after it is placed).
             lbl.AutoSize = False
             lbl.Anchor = AnchorStyles.Left Or AnchorStyles.Right
             lbl.ForeColor = ModernTheme.TextSecondary
             lbl.TextAlign = ContentAlignment.MiddleLeft
-            lbl.Size = New Size(TextRenderer.MeasureText(lbl.Text, lbl.Font).Width + 6, 22)
+            lbl.Size = New Size(TextRenderer.MeasureText(UiText.T(lbl.Text), lbl.Font).Width + 6, 22)
             Exit Sub
         End If
 
