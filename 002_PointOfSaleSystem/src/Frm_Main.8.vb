@@ -511,6 +511,8 @@ Partial Public Class Frm_Main
                                                   ' the current brand, chip text and logo are kept
                                                   ' unchanged.
                                                   If tblCompany Is Nothing OrElse tblCompany.Rows.Count = 0 Then Return
+                                                  ' Stored where ReadBrandInfo (and the screens) read them.
+                                                  dtMainCompanyInfo = tblCompany : dtMainUser = tblUser
                                                   Dim prevBrand = _brandName
                                                   Dim prevChip = _userChipText
                                                   ' The old logo is set aside and the field cleared

@@ -13,9 +13,9 @@ Partial Public Class Frm_SalesRep
         Obj_BR_MasterInvoice.CustomerID = Cmb_Customers.SelectedValue
         Obj_BR_MasterInvoice.StoreID = Cmb_Warehouse.SelectedValue
             Obj_BR_MasterInvoice.BranchID = Cmb_Branch.SelectedValue
-            ' InvoiceType 1 selects sales; the returns button below passes 2 to the same query and
-            ' report.
-            Obj_BR_MasterInvoice.InvoiceType = 1
+            ' The invoice types the grid lists: -1 all sales (a sale that later had a return is
+            ' InvoiceType 2), 2 returns only; the returns button below passes 2 to the same query.
+            Obj_BR_MasterInvoice.InvoiceType = If(Not RB_SalesBills.Checked AndAlso RB_SalesBack.Checked, 2, -1)
             Obj_BR_MasterInvoice.IsDeleviry = CB_Deleviry.Checked
             Obj_BR_MasterInvoice.Delivery_Man_No = Cmb_Delivery.SelectedValue
 
@@ -246,6 +246,8 @@ Partial Public Class Frm_SalesRep
         ' Btn_Clean only appears once the typed keys match this text.
         ' KeyValue gives the capital letter of a key, so the typed word is compared case-insensitively.
         If String.Equals(KeyString.Trim, "clean", StringComparison.OrdinalIgnoreCase) Then
+            ' Its designer box GroupBox4 is hidden by the layout, so the button joins the search's row.
+            Btn_SearchInv.Parent.Controls.Add(Btn_Clean)
             Btn_Clean.Visible = True
         End If
     End Sub

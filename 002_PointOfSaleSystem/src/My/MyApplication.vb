@@ -125,8 +125,10 @@ Namespace My
             Try
                 Dim exeConfig = System.Configuration.ConfigurationManager.OpenExeConfiguration(System.Configuration.ConfigurationUserLevel.PerUserRoamingAndLocal)
                 ' A missing user.config marks the first launch of this version for this user. Save
-                ' writes the file, so this upgrade runs only once.
-                If Not System.IO.File.Exists(exeConfig.FilePath) Then
+                ' writes the file, so this upgrade runs only once. Mono's FilePath names a file its
+                ' settings provider never writes (that keeps ~/.local/share/<company>/<exe>_Url_<hash>/user.config)
+                ' and its Upgrade does nothing, so under Mono there is nothing to upgrade.
+                If Not System.IO.File.Exists(exeConfig.FilePath) AndAlso Type.GetType("Mono.Runtime") Is Nothing Then
                     My.Settings.Upgrade()
                     My.Settings.Save()
                     GeneralApp.Connection.UpgradeSettingsFromPreviousVersion()
