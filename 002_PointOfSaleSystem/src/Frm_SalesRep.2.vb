@@ -34,6 +34,9 @@ Partial Class Frm_SalesRep
             BuildTotals()
 
             ReportBar.Attach(Me, Btn_SearchInv, Btn_SalesRep)
+            ' Btn_SearchInv is parked at 1x1 and cannot take focus, so keys typed on the bar's search button
+            ' (its first) go to Btn_SearchInv's KeyDown, which shows Btn_Clean on "clean".
+            AddHandler Me.Controls.Find("ReportBar", True)(0).Controls(0).KeyDown, AddressOf Btn_SearchInv_KeyDown
             ' ReportBar.Attach must run first so the ReportBar control exists to be found. If it
             ' is absent, Nothing is passed.
             _filters.Attach(TabPage1, Btn_SearchInv, SplitContainer1, GroupBox2,
