@@ -1,0 +1,162 @@
+Imports System.Collections.ObjectModel
+Imports System.Data.SqlClient
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Microsoft.VisualBasic.ApplicationServices
+Imports PointOfSale_System
+
+' Issues 27 (items 6, 7) and 28 (items 4, 7), p57: the sales report's printed list and hidden clean,
+' the main window's 60 s company reload and the settings upgrade at start, through the program's own
+' forms against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part27_28_ReportMainTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part27_28")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' RP2: a sale that later had a return (the POS leaves it as InvoiceType 2) is in the grid, and
+    ' "Preview and print" with the customer filter lists the same invoices instead of "no data".
+    <Fact>
+    Public Sub PrintedSalesListShowsTheReturnedSaleTheGridShows()
+        Dim cust = CInt(Scalar("INSERT INTO dbo.Tbl_Customers (CustName, PayType, IsActive) VALUES (N'P27 Sami', 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim returned = Invoice(1, cust, 2, 2)
+        Invoice(1, 1, 3, 1)
+        Dim gridIds As New List(Of Integer)
+        Dim shown = DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesRep()
+                    frm.Show()
+                    Application.DoEvents()
+                    DirectCast(Ctl(frm, "Cmb_Customers"), ComboBox).SelectedValue = cust
+                    Invoke(frm, "Btn_SearchInv_Click")
+                    For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows
+                        If Not row.IsNewRow Then gridIds.Add(CInt(row.Cells("Col_InvoiceID").Value))
+                    Next
+                    Invoke(frm, "Btn_SalesRep_Click")
+                End Using
+            End Sub)
+        Assert.Equal({returned}, gridIds.ToArray())
+        Dim report = shown.Single(Function(s) s.Contains("Rpt_SalesInv"))
+        Dim printedIds = report.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).
+            SkipWhile(Function(l) l <> "[MasterInvoice]").Skip(2).TakeWhile(Function(l) Not l.StartsWith("[")).
+            Select(Function(l) CInt(l.Split("|"c)(0).Trim())).ToArray()
+        Assert.Equal(gridIds.ToArray(), printedIds)
+    End Sub
+
+    ' ST16: "clean" typed on the report bar's search button shows Btn_Clean where it can be clicked
+    ' (its designer box GroupBox4 is hidden); clicking it cleans the chosen branch only.
+    <Fact>
+    Public Sub TypedCleanShowsAClickableButtonThatCleansTheBranch()
+        Dim branch = CInt(Scalar("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'P27 Test', N'P27 Test', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim gone = Invoice(branch, 1, 5, 1)
+        Dim keep = Invoice(1, 1, 7, 1)
+        Dim visible As Boolean
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesRep()
+                    frm.Show()
+                    Application.DoEvents()
+                    DirectCast(Ctl(frm, "Cmb_Branch"), ComboBox).SelectedValue = branch
+                    Dim searchButton = frm.Controls.Find("ReportBar", True)(0).Controls(0)
+                    Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic)
+                    For Each k In {Keys.C, Keys.L, Keys.E, Keys.A, Keys.N}
+                        onKeyDown.Invoke(searchButton, {New KeyEventArgs(k)})
+                    Next
+                    Dim clean = DirectCast(Ctl(frm, "Btn_Clean"), Button)
+                    visible = clean.Visible
+                    clean.PerformClick()
+                End Using
+            End Sub)
+        Assert.True(visible)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", gone)))
+        Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", keep)))
+    End Sub
+
+    ' Y4: the main window's timed reload keeps the fetched company where ReadBrandInfo reads it, so
+    ' a company renamed while the window is open shows its new name.
+    <Fact>
+    Public Sub MainWindowReloadShowsTheRenamedCompany()
+        Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'P28 Old', EnName = N'P28 Old'")
+        Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
+        Dim brand As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Main()
+                    Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'P28 New', EnName = N'P28 New'")
+                    ' Mono posts a WindowsFormsSynchronizationContext to the thread that first made one (an
+                    ' earlier test's), so the worker reports back through a plain context here.
+                    Threading.SynchronizationContext.SetSynchronizationContext(New Threading.SynchronizationContext())
+                    Invoke(frm, "ReloadCompanyAndUserAsync")
+                    Dim until = Date.Now.AddSeconds(20)
+                    While Date.Now < until AndAlso CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")) <> "P28 New"
+                        Application.DoEvents()
+                        Threading.Thread.Sleep(50)
+                    End While
+                    Application.DoEvents()
+                    brand = CStr(GetType(Frm_Main).GetField("_brandName", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm))
+                End Using
+            End Sub)
+        Assert.Equal("P28 New", CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")))
+        Assert.Equal("P28 New", brand)
+    End Sub
+
+    ' ST14: under Mono the program's start (MyApplication_Startup) runs no settings upgrade: the
+    ' user.config it looked for is a path Mono's settings provider never writes, so the upgrade (and
+    ' its save) ran at every start. The decision is read from the program's own log line.
+    <Fact>
+    Public Sub StartUnderMonoRunsNoSettingsUpgrade()
+        If Type.GetType("Mono.Runtime") Is Nothing Then Return
+        Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Settings: upgraded"
+        Dim logFile = Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
+        Dim count = Function() If(File.Exists(logFile), File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark)), 0)
+        Dim before = count()
+        DialogRunner.Run(
+            Sub()
+                Dim app = Activator.CreateInstance(GetType(Frm_Main).Assembly.GetType("PointOfSale_System.My.MyApplication"), True)
+                app.GetType().GetMethod("MyApplication_Startup", BindingFlags.Instance Or BindingFlags.NonPublic).
+                    Invoke(app, {app, New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {}))})
+            End Sub)
+        Assert.Equal(before, count())
+    End Sub
+
+    Private Shared Function Invoice(branch As Integer, customer As Integer, total As Double, type As Integer) As Integer
+        Return CInt(Scalar("INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, InvoiceTime, UserID, PointNo, CompanyID, BranchID, StoreID, CustomerID, [Year], " &
+                           "PayTypeID, TotalValue, PayValue, InvoiceType, Cash, Credit) VALUES (@p0, @p1, 1, 1, 1, @p2, 1, @p3, @p4, 1, @p5, @p5, @p6, 0, 0); SELECT CAST(SCOPE_IDENTITY() AS int)",
+                           Date.Today, Date.Now, branch, customer, Date.Today.Year, total, type))
+    End Function
+
+    Private Shared Function Ctl(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True).First()
+    End Function
+
+    Private Shared Sub Invoke(target As Object, method As String)
+        Dim args = If(target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).GetParameters().Length = 0,
+                      New Object() {}, New Object() {Nothing, EventArgs.Empty})
+        target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(target, args)
+    End Sub
+
+    Private Shared Sub Exec(sqlText As String)
+        Scalar(sqlText)
+    End Sub
+
+    Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
+            For i = 0 To args.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
+End Class
