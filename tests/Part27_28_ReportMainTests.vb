@@ -7,8 +7,8 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Imports PointOfSale_System
 
 ' Issues 27 (items 6, 7) and 28 (items 4, 7), p57: the sales report's printed list and hidden clean,
-' the main window's 60 s company reload and the settings upgrade at start, through the program's own
-' forms against the SQL Server stand-in.
+' the main window's 60 s company reload, the settings upgrade at start and the English PIN pad, through
+' the program's own forms and classes against the SQL Server stand-in.
 <Collection("Database")>
 Public Class Part27_28_ReportMainTests
     Private Shared _cs As String
@@ -128,6 +128,28 @@ Public Class Part27_28_ReportMainTests
                     Invoke(app, {app, New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {}))})
             End Sub)
         Assert.Equal(before, count())
+    End Sub
+
+    ' ST14 after the switch: on the English login the PIN pad's Clear (and the clear after a failed
+    ' try) empties the PIN instead of typing the Arabic key word into it, so PIN 1234 signs in.
+    <Fact>
+    Public Sub EnglishPinPadClearEmptiesThePin()
+        Dim lang = PublicVariables.LanguageID
+        Dim pin As String = Nothing
+        Try
+            PublicVariables.LanguageID = MyEnum.English_Language
+            Using pad As New PinPad()
+                pad.Press("9")
+                pad.Clear()
+                For Each d In {"1", "2", "3", "4"}
+                    pad.Press(d)
+                Next
+                pin = pad.Pin
+            End Using
+        Finally
+            PublicVariables.LanguageID = lang
+        End Try
+        Assert.Equal("1234", pin)
     End Sub
 
     Private Shared Function Invoice(branch As Integer, customer As Integer, total As Double, type As Integer) As Integer

@@ -78,7 +78,7 @@ Public Class PinPad
 
     Public Sub Press(key As String)
         Select Case key
-            Case UiText.T("مسح") : _pin = String.Empty
+            Case "مسح" : _pin = String.Empty ' the key's own label (in English UiText.T gives "Clear", and the Arabic word was typed into the PIN)
             Case "⌫" : If _pin.Length > 0 Then _pin = _pin.Substring(0, _pin.Length - 1)
             Case Else
                 If _pin.Length < MaxLength Then _pin &= key
