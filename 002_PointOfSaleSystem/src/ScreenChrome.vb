@@ -469,7 +469,17 @@ Public NotInheritable Class ScreenChrome
                 ' built.
                 HideToolbarExits(screen)
                 [exit] = AddExitButton(screen, Nothing)
-            ElseIf [exit].Parent IsNot screen Then
+            Else
+                ' A found exit answers Escape too, as a built one does (AddExitButton).
+                Dim found As Button = [exit]
+                screen.KeyPreview = True
+                AddHandler screen.KeyDown, Sub(s, e)
+                                               If e.Handled OrElse e.KeyData <> Keys.Escape OrElse EscapeBelongsToControl(screen) Then Return
+                                               e.Handled = True
+                                               found.PerformClick()
+                                           End Sub
+            End If
+            If [exit].Parent IsNot screen Then
                 ' A button nested in a container is moved to the screen itself.
                 [exit].Parent.Controls.Remove([exit])
                 screen.Controls.Add([exit])
@@ -562,6 +572,14 @@ Public NotInheritable Class ScreenChrome
         End If
 
         If button.Location <> New Point(targetLeft, 0) Then button.Location = New Point(targetLeft, 0)
+        ' A toolbar under the button keeps its items clear of it (Mono lays them from the left).
+        For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)().Where(Function(t) t.Bounds.IntersectsWith(button.Bounds))
+            If targetLeft = 0 AndAlso bar.Padding.Left < button.Width Then bar.Padding = New Padding(button.Width, bar.Padding.Top, bar.Padding.Right, bar.Padding.Bottom)
+            If targetLeft > 0 AndAlso bar.Padding.Right < button.Width Then bar.Padding = New Padding(bar.Padding.Left, bar.Padding.Top, button.Width, bar.Padding.Bottom)
+        Next
+        ' Under Mono BringToFront of a control already first in Controls leaves its window where it
+        ' is (often under the toolbar), so it is sent back first to make the raise real.
+        button.SendToBack()
         button.BringToFront()
         ' The colour is matched after BringToFront, against whatever the button now overlaps.
         MatchBackground(screen, button)
@@ -689,6 +707,7 @@ Public NotInheritable Class ScreenChrome
                                                                                                           Where Not ReferenceEquals(c, closeButton)
                                                                                                           Select c.TabIndex), 0))
                                       If closeButton.TabIndex <= topIndex Then closeButton.TabIndex = topIndex + 1
+                                      closeButton.SendToBack() ' see SnapExit: makes the raise real under Mono
                                       closeButton.BringToFront()
                                       MatchBackground(screen, closeButton)
                                   End Sub
@@ -755,6 +774,7 @@ Public NotInheritable Class ScreenChrome
         ' Hover and press use the same color, so the flat button stays invisible.
         button.FlatAppearance.MouseOverBackColor = color
         button.FlatAppearance.MouseDownBackColor = color
+        button.ForeColor = ModernTheme.OnColor(color)
     End Sub
 
     ''' <summary>
@@ -797,9 +817,10 @@ Public NotInheritable Class ScreenChrome
         button.FlatAppearance.MouseOverBackColor = Color.Transparent
         button.FlatAppearance.MouseDownBackColor = Color.Transparent
         button.UseVisualStyleBackColor = False
-        ' Clearing the caption keeps styled buttons recognisable, because IsExitButton accepts
-        ' known names with an empty caption.
-        button.Text = String.Empty
+        ' The CloseSystem image is a blank placeholder, so the button shows a drawn "×" caption;
+        ' IsExitButton accepts known names with that caption.
+        button.Text = "×"
+        button.Font = ModernTheme.GetFont(16, FontStyle.Bold)
         button.Image = Nothing
     End Sub
 
