@@ -572,8 +572,8 @@ Public NotInheritable Class ScreenChrome
         End If
 
         If button.Location <> New Point(targetLeft, 0) Then button.Location = New Point(targetLeft, 0)
-        ' A toolbar under the button keeps its items clear of it (Mono lays them from the left).
-        For Each bar As ToolStrip In screen.Controls.OfType(Of ToolStrip)().Where(Function(t) t.Bounds.IntersectsWith(button.Bounds))
+        ' A toolbar or button bar under the button keeps its items clear of it (Mono lays them from the left).
+        For Each bar As Control In screen.Controls.Cast(Of Control)().Where(Function(t) (TypeOf t Is ToolStrip OrElse TypeOf t Is FlowLayoutPanel) AndAlso t.Bounds.IntersectsWith(button.Bounds))
             If targetLeft = 0 AndAlso bar.Padding.Left < button.Width Then bar.Padding = New Padding(button.Width, bar.Padding.Top, bar.Padding.Right, bar.Padding.Bottom)
             If targetLeft > 0 AndAlso bar.Padding.Right < button.Width Then bar.Padding = New Padding(bar.Padding.Left, bar.Padding.Top, button.Width, bar.Padding.Bottom)
         Next
