@@ -574,8 +574,9 @@ Public NotInheritable Class ScreenChrome
         If button.Location <> New Point(targetLeft, 0) Then button.Location = New Point(targetLeft, 0)
         ' A toolbar or button bar under the button keeps its items clear of it (Mono lays them from the left).
         For Each bar As Control In screen.Controls.Cast(Of Control)().Where(Function(t) (TypeOf t Is ToolStrip OrElse TypeOf t Is FlowLayoutPanel) AndAlso t.Bounds.IntersectsWith(button.Bounds))
-            If targetLeft = 0 AndAlso bar.Padding.Left < button.Width Then bar.Padding = New Padding(button.Width, bar.Padding.Top, bar.Padding.Right, bar.Padding.Bottom)
-            If targetLeft > 0 AndAlso bar.Padding.Right < button.Width Then bar.Padding = New Padding(bar.Padding.Left, bar.Padding.Top, button.Width, bar.Padding.Bottom)
+            Dim pad As Padding = bar.Padding
+            If targetLeft = 0 Then pad.Left = Math.Max(pad.Left, button.Width) Else pad.Right = Math.Max(pad.Right, button.Width)
+            If pad <> bar.Padding Then bar.Padding = pad : bar.PerformLayout()
         Next
         ' Under Mono BringToFront of a control already first in Controls leaves its window where it
         ' is (often under the toolbar), so it is sent back first to make the raise real.
