@@ -342,7 +342,7 @@ Public NotInheritable Class ScreenChrome
                                             child.Bounds = New Rectangle(workArea.Left + (workArea.Width - fw) \ 2,
                                                                          workArea.Top + (workArea.Height - fh) \ 2,
                                                                          fw, fh)
-                                            ' A built button has an empty caption under a known
+                                            ' A built button has a "×" caption under a known
                                             ' name, so later scans also count it as an exit
                                             ' button.
                                             If Not HasExitButton(child) Then _
@@ -666,7 +666,7 @@ Public NotInheritable Class ScreenChrome
     ''' the screen on click or Escape and, with a prompt, asks before closing.
     ''' </summary>
     Public Shared Function AddExitButton(screen As Form, Optional unsavedPrompt As Func(Of String) = Nothing) As Button
-        ' With this known name and an empty caption, the button passes HasExitButton and
+        ' With this known name and its "×" caption, the button passes HasExitButton and
         ' IsExitButton.
         Dim closeButton As New Button() With {
             .Name = ExitButtonNames(1),
@@ -772,7 +772,7 @@ Public NotInheritable Class ScreenChrome
         ' A control that is not fully opaque falls back to the screen's colour.
         Dim color As Color = If(source IsNot Nothing AndAlso source.BackColor.A = 255, source.BackColor, screen.BackColor)
         button.BackColor = color
-        ' Hover and press use the same color, so the flat button stays invisible.
+        ' Hover and press use the same color, so the flat button shows no box of its own.
         button.FlatAppearance.MouseOverBackColor = color
         button.FlatAppearance.MouseDownBackColor = color
         button.ForeColor = ModernTheme.OnColor(color)
