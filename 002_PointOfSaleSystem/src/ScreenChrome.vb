@@ -474,7 +474,9 @@ Public NotInheritable Class ScreenChrome
                 Dim found As Button = [exit]
                 screen.KeyPreview = True
                 AddHandler screen.KeyDown, Sub(s, e)
-                                               If e.Handled OrElse e.KeyData <> Keys.Escape OrElse EscapeBelongsToControl(screen) Then Return
+                                               ' A screen that already closed itself on Escape is left alone.
+                                               If e.Handled OrElse e.KeyData <> Keys.Escape OrElse screen.IsDisposed OrElse screen.DialogResult <> DialogResult.None Then Return
+                                               If EscapeBelongsToControl(screen) Then Return
                                                e.Handled = True
                                                found.PerformClick()
                                            End Sub
