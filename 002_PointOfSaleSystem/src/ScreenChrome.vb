@@ -342,7 +342,7 @@ Public NotInheritable Class ScreenChrome
                                             child.Bounds = New Rectangle(workArea.Left + (workArea.Width - fw) \ 2,
                                                                          workArea.Top + (workArea.Height - fh) \ 2,
                                                                          fw, fh)
-                                            ' A built button has an empty caption under a known
+                                            ' A built button has a "×" caption under a known
                                             ' name, so later scans also count it as an exit
                                             ' button.
                                             If Not HasExitButton(child) Then _
@@ -469,7 +469,19 @@ Public NotInheritable Class ScreenChrome
                 ' built.
                 HideToolbarExits(screen)
                 [exit] = AddExitButton(screen, Nothing)
-            ElseIf [exit].Parent IsNot screen Then
+            Else
+                ' A found exit answers Escape too, as a built one does (AddExitButton).
+                Dim found As Button = [exit]
+                screen.KeyPreview = True
+                AddHandler screen.KeyDown, Sub(s, e)
+                                               ' A screen that already closed itself on Escape is left alone.
+                                               If e.Handled OrElse e.KeyData <> Keys.Escape OrElse screen.IsDisposed OrElse screen.DialogResult <> DialogResult.None Then Return
+                                               If EscapeBelongsToControl(screen) Then Return
+                                               e.Handled = True
+                                               found.PerformClick()
+                                           End Sub
+            End If
+            If [exit].Parent IsNot screen Then
                 ' A button nested in a container is moved to the screen itself.
                 [exit].Parent.Controls.Remove([exit])
                 screen.Controls.Add([exit])
@@ -562,6 +574,15 @@ Public NotInheritable Class ScreenChrome
         End If
 
         If button.Location <> New Point(targetLeft, 0) Then button.Location = New Point(targetLeft, 0)
+        ' A toolbar or button bar under the button keeps its items clear of it (Mono lays them from the left).
+        For Each bar As Control In screen.Controls.Cast(Of Control)().Where(Function(t) (TypeOf t Is ToolStrip OrElse TypeOf t Is FlowLayoutPanel) AndAlso t.Bounds.IntersectsWith(button.Bounds))
+            Dim pad As Padding = bar.Padding
+            If targetLeft = 0 Then pad.Left = Math.Max(pad.Left, button.Width) Else pad.Right = Math.Max(pad.Right, button.Width)
+            If pad <> bar.Padding Then bar.Padding = pad : bar.PerformLayout()
+        Next
+        ' Under Mono BringToFront of a control already first in Controls leaves its window where it
+        ' is (often under the toolbar), so it is sent back first to make the raise real.
+        button.SendToBack()
         button.BringToFront()
         ' The colour is matched after BringToFront, against whatever the button now overlaps.
         MatchBackground(screen, button)
@@ -647,7 +668,7 @@ Public NotInheritable Class ScreenChrome
     ''' the screen on click or Escape and, with a prompt, asks before closing.
     ''' </summary>
     Public Shared Function AddExitButton(screen As Form, Optional unsavedPrompt As Func(Of String) = Nothing) As Button
-        ' With this known name and an empty caption, the button passes HasExitButton and
+        ' With this known name and its "×" caption, the button passes HasExitButton and
         ' IsExitButton.
         Dim closeButton As New Button() With {
             .Name = ExitButtonNames(1),
@@ -689,6 +710,7 @@ Public NotInheritable Class ScreenChrome
                                                                                                           Where Not ReferenceEquals(c, closeButton)
                                                                                                           Select c.TabIndex), 0))
                                       If closeButton.TabIndex <= topIndex Then closeButton.TabIndex = topIndex + 1
+                                      closeButton.SendToBack() ' see SnapExit: makes the raise real under Mono
                                       closeButton.BringToFront()
                                       MatchBackground(screen, closeButton)
                                   End Sub
@@ -752,9 +774,10 @@ Public NotInheritable Class ScreenChrome
         ' A control that is not fully opaque falls back to the screen's colour.
         Dim color As Color = If(source IsNot Nothing AndAlso source.BackColor.A = 255, source.BackColor, screen.BackColor)
         button.BackColor = color
-        ' Hover and press use the same color, so the flat button stays invisible.
+        ' Hover and press use the same color, so the flat button shows no box of its own.
         button.FlatAppearance.MouseOverBackColor = color
         button.FlatAppearance.MouseDownBackColor = color
+        button.ForeColor = ModernTheme.OnColor(color)
     End Sub
 
     ''' <summary>
@@ -797,9 +820,10 @@ Public NotInheritable Class ScreenChrome
         button.FlatAppearance.MouseOverBackColor = Color.Transparent
         button.FlatAppearance.MouseDownBackColor = Color.Transparent
         button.UseVisualStyleBackColor = False
-        ' Clearing the caption keeps styled buttons recognisable, because IsExitButton accepts
-        ' known names with an empty caption.
-        button.Text = String.Empty
+        ' The CloseSystem image is a blank placeholder, so the button shows a drawn "×" caption;
+        ' IsExitButton accepts known names with that caption.
+        button.Text = "×"
+        button.Font = ModernTheme.GetFont(16, FontStyle.Bold)
         button.Image = Nothing
     End Sub
 
