@@ -130,9 +130,10 @@ Public Class Frm_HoldInvoiceRestaurants
             Dim dt As DataTable = _DA_Points.SelectByID(_BR_Points)
             If dt.Rows.Count > 0 Then
 
-                UserHoldID = dt.Rows(0)("HoldID")
-                ' The sender here is the form, not a button; the handler uses UserHoldID instead.
-                Pnl_Hold_Click(sender, e)
+                UserHoldID = Convert.ToString(dt.Rows(0)("HoldID"))
+                ' The sender here is the form, not a button; the handler uses UserHoldID instead. A point with no
+                ' table of its own leaves the map open for a click.
+                If UserHoldID <> "" Then Pnl_Hold_Click(sender, e)
             End If
         End If
 

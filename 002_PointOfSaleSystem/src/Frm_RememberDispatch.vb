@@ -6,7 +6,7 @@ Public Class Frm_RememberDispatch
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         ' Counts down from lbl_Time's initial text, one step per one-second tick.
         lbl_Time.Text = Val(lbl_Time.Text) - 1
-        If Val(lbl_Time.Text) = 0 Then
+        If Val(lbl_Time.Text) <= 0 Then
             Timer1.Enabled = False
             Me.Close()
         End If

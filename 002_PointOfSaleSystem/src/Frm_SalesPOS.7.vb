@@ -384,11 +384,11 @@ Partial Public Class Frm_SalesPOS
                                 PasswordOK = True
                             End If
                             Obj_BR_DetailsInvoice = New BR_DetailsInvoice
-                            ' Capture the line's IndexRow before RemoveAt, because after removal
-                            ' this row index points at a different line or at none.
+                            ' Capture the line's IndexRow before removal, because after it this row index points at a
+                            ' different line or at none. A bound line is deleted from its table, or a re-park writes it back.
                             Obj_BR_DetailsInvoice.SInvoiceID = ToInt(Lbl_InvoiceNo.Text, 0)
                             Obj_BR_DetailsInvoice.IndexRow = CInt(gv_data.Rows(e.RowIndex).Cells("Col_IndexRow").Value)
-                            gv_data.Rows.RemoveAt(e.RowIndex)
+                            If TypeOf gv_data.Rows(e.RowIndex).DataBoundItem Is DataRowView Then DirectCast(gv_data.Rows(e.RowIndex).DataBoundItem, DataRowView).Delete() Else gv_data.Rows.RemoveAt(e.RowIndex)
                             For i = 0 To gv_data.Rows.Count - 1
                                 gv_data.Rows(i).Cells("Col_IndexRow").Value = i + 1
                             Next

@@ -284,7 +284,7 @@ Partial Public Class Frm_SalesPOS
 
     Private Sub Frm_Sales_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyData = Keys.F1 Then
-            Btn_addProducts_Click(sender, e)
+            Btn_addProducts_Click(sender, e, "")
         ElseIf e.KeyData = Keys.F2 Then
             Btn_SearchInvoice_Click(sender, e)
         ElseIf e.KeyData = Keys.F3 Then

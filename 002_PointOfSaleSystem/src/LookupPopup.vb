@@ -227,6 +227,8 @@ Partial Friend Class LookupPopup
             Else
                 Show()
             End If
+            ' Mono focuses a form's first control on Show despite ShowWithoutActivation; the field takes it back.
+            owner.Input.Focus()
         End If
     End Sub
 End Class
