@@ -220,7 +220,7 @@ Partial Friend Class LookupPopup
         If y + h > wa.Bottom Then y = Math.Max(wa.Top, r.Top - h - 1)
         Bounds = New Rectangle(x, y, w, h)
         If Not Visible Then
-            Dim owner_form = owner.FindForm()
+            Dim owner_form = owner.FindForm(), hadFocus As Boolean = owner.ContainsFocus
             If owner_form IsNot Nothing Then
                 ' An owned form stays above its owner form.
                 Show(owner_form) ' لا يسرق التركيز (ShowWithoutActivation)
@@ -228,7 +228,7 @@ Partial Friend Class LookupPopup
                 Show()
             End If
             ' Mono focuses a form's first control on Show despite ShowWithoutActivation; the field takes it back.
-            owner.Input.Focus()
+            If hadFocus Then owner.Input.Focus()
         End If
     End Sub
 End Class
