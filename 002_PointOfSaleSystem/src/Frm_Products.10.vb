@@ -466,6 +466,10 @@ Partial Public Class Frm_Products
             End Try
             e.FormattingApplied = True
         End If
+        ' Mono draws a combo cell's raw value: the store column shows the store's name.
+        If e.ColumnIndex = Col_Storeid.Index AndAlso _allStores IsNot Nothing AndAlso IsNumeric(e.Value) Then
+            For Each r As DataRow In _allStores.Select("ID = " & CInt(e.Value)) : e.Value = r("StoreName") : e.FormattingApplied = True : Next
+        End If
     End Sub
 
     Private Sub gv_MultiStore_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles gv_MultiStore.CurrentCellDirtyStateChanged
@@ -489,6 +493,8 @@ Partial Public Class Frm_Products
         If _storeEditor Is Nothing Then Exit Sub
         ' Keeps the cell value from before the edit.
         _storeEditorStart = gv_MultiStore.CurrentCell.Value
+        ' Mono's combo opens on its first store whatever the row holds: it shows the row's store.
+        If _storeEditorStart IsNot Nothing AndAlso Not IsDBNull(_storeEditorStart) Then _storeEditor.SelectedValue = _storeEditorStart
         AddHandler _storeEditor.SelectedIndexChanged, AddressOf StoreEditor_Changed
         AddHandler _storeEditor.SelectionChangeCommitted, AddressOf StoreEditor_Committed
     End Sub

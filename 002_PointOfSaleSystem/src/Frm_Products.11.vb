@@ -49,6 +49,9 @@ Partial Public Class Frm_Products
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
         StrTemp = ""
         Try
+            ' Mono commits the store combo's display text into an unbound cell: the picked store's
+            ' id goes in instead.
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_Storeid.Index AndAlso _storeEditor IsNot Nothing AndAlso _storeEditor.SelectedValue IsNot Nothing Then gv_MultiStore.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _storeEditor.SelectedValue
             If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_AddQty.Index Then
                 Dim row = gv_MultiStore.Rows(e.RowIndex)
                 Dim addQty As Double = CellNumber(row.Cells("Col_AddQty").Value)
@@ -181,6 +184,12 @@ Partial Public Class Frm_Products
     Private Sub gv_MultiStore_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) _
     Handles gv_MultiStore.DataError
         Try
+            ' Mono commits the store combo's display text (the store name), which the bound int
+            ' column refuses: the picked store's id goes in instead and the edit is closed.
+            If e.ColumnIndex = Col_Storeid.Index AndAlso _storeEditor IsNot Nothing AndAlso _storeEditor.SelectedValue IsNot Nothing Then
+                gv_MultiStore.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _storeEditor.SelectedValue
+                gv_MultiStore.CancelEdit()
+            End If
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)

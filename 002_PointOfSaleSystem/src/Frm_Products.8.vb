@@ -199,6 +199,12 @@ Partial Public Class Frm_Products
             dgvcmb.DataSource = displayDt
             dgvcmb.DisplayMember = "StoreName"
             dgvcmb.ValueMember = "ID"
+            ' Mono sets these on the column's template only: rows already in the grid (the new row
+            ' of an unbound grid) get them here, else their dropdown lists no store.
+            For Each r As DataGridViewRow In gv_MultiStore.Rows
+                Dim c = TryCast(r.Cells(3), DataGridViewComboBoxCell)
+                If c IsNot Nothing AndAlso Not c.ReadOnly Then c.DataSource = displayDt : c.DisplayMember = "StoreName" : c.ValueMember = "ID"
+            Next
 
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "FillGvComboBox", ex)
