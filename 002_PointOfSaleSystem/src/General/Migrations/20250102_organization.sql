@@ -230,7 +230,8 @@ BEGIN
     END
 END
 GO
--- Gives a branch its own store and point of sale when it has none yet.
+-- Gives a branch its own store and point of sale when it has none yet. The store is the branch's
+-- main store (IsMasterStore); the cashier store (IsMasterCasher) stays one for the whole system.
 CREATE OR ALTER PROCEDURE dbo.SP_Branch_Provision
     @BranchID int
 AS
@@ -244,7 +245,7 @@ BEGIN
     IF @storeId IS NULL
     BEGIN
         INSERT INTO dbo.Tbl_Stores (ArName, EnName, IsMasterStore, IsMasterCasher, BranchID)
-        VALUES (N'مستودع ' + @name, N'Store ' + @name, 0, 1, @BranchID);
+        VALUES (N'مستودع ' + @name, N'Store ' + @name, 1, 0, @BranchID);
         SET @storeId = CAST(SCOPE_IDENTITY() AS int);
     END
     SELECT TOP (1) @pointId = ID FROM dbo.Tbl_Points WHERE BranchID = @BranchID AND IsArchived = 0 ORDER BY ID;

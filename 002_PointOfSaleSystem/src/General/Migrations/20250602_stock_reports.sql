@@ -318,3 +318,31 @@ BEGIN
     DROP TABLE #r;
 END
 GO
+
+-- A branch store that SP_Branch_Provision once made a second cashier store kept its stock in the
+-- cashier store's Tbl_Products.Qty: its own movements go back to its Tbl_MultiStore rows, and it
+-- becomes its branch's main store (FN_Stock_StoreQty, one cashier store for the whole system).
+DECLARE @cashier int = (SELECT MIN(ID) FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1);
+IF EXISTS (SELECT 1 FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1 AND ID <> @cashier)
+BEGIN
+    CREATE TABLE #moved (Barcode nvarchar(50) NULL, StoreID int NULL, Qty decimal(18,3) NULL);
+    INSERT INTO #moved (Barcode, StoreID, Qty)
+    SELECT m.Barcode, m.StoreID, SUM(m.Qty) FROM dbo.FN_Stock_Movements() m
+    WHERE m.StoreID IN (SELECT ID FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1 AND ID <> @cashier)
+    GROUP BY m.Barcode, m.StoreID;
+    UPDATE dbo.Tbl_Products SET Qty = ISNULL(Qty, 0) - (SELECT SUM(x.Qty) FROM #moved x WHERE x.Barcode = Tbl_Products.ProductBarcode)
+    WHERE ProductBarcode IN (SELECT Barcode FROM #moved);
+    UPDATE dbo.Tbl_MultiStore SET Quantity = (SELECT x.Qty FROM #moved x WHERE x.Barcode = Tbl_MultiStore.BarcodeNo AND x.StoreID = Tbl_MultiStore.StoreID)
+    WHERE EXISTS (SELECT 1 FROM #moved x WHERE x.Barcode = Tbl_MultiStore.BarcodeNo AND x.StoreID = Tbl_MultiStore.StoreID);
+    INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)
+    SELECT x.Barcode, x.StoreID, x.Qty, 0, 0, ISNULL((SELECT p.Cost FROM dbo.Tbl_Products p WHERE p.ProductBarcode = x.Barcode), 0)
+    FROM #moved x
+    WHERE NOT EXISTS (SELECT 1 FROM dbo.Tbl_MultiStore s WHERE s.BarcodeNo = x.Barcode AND s.StoreID = x.StoreID);
+    UPDATE dbo.Tbl_Stores
+    SET IsMasterStore = CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_Stores o WHERE o.BranchID = Tbl_Stores.BranchID AND o.IsMasterStore = 1 AND o.ID <> Tbl_Stores.ID)
+                             THEN IsMasterStore ELSE 1 END,
+        IsMasterCasher = 0
+    WHERE IsMasterCasher = 1 AND ID <> @cashier;
+    DROP TABLE #moved;
+END
+GO
