@@ -213,8 +213,12 @@ Public NotInheritable Class CrudBar
         Dim item = TryCast(target, ToolStripItem)
         If item IsNot Nothing Then
             ' Apply runs on every idle pass, so properties are only assigned when their value
-            ' differs.
-            If item.Available <> visible Then item.Available = visible
+            ' differs. Mono lays the strip out again only for an item it has already placed, so
+            ' the strip is laid out here; without it a shown item stayed off-screen until a resize.
+            If item.Available <> visible Then
+                item.Available = visible
+                If item.Owner IsNot Nothing Then item.Owner.PerformLayout()
+            End If
             If Not item.Enabled Then item.Enabled = True
             Return
         End If

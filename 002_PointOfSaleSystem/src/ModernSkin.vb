@@ -418,8 +418,13 @@ Public NotInheritable Class ModernSkin
         End With
 
         grid.AlternatingRowsDefaultCellStyle.BackColor = ModernTheme.SurfaceAlt
-        ' The row template only affects rows added afterwards; existing rows keep their height.
+        ' The row template only affects rows added afterwards, so rows already bound are raised
+        ' too: under the padding above a shorter row has no room for a line, and Mono drew its
+        ' cells empty.
         grid.RowTemplate.Height = 34
+        For Each r As DataGridViewRow In grid.Rows
+            If r.Height < 34 Then r.Height = 34
+        Next
     End Sub
 
 End Class
