@@ -608,6 +608,9 @@ Public Class Frm_AddExpense
                                               it.Size = New Size(w, 44)
                                           End If
                                       Next
+                                      ' Mono places the items again only on a layout, so without
+                                      ' it the wider buttons kept their old places and overlapped.
+                                      ToolStrip1.PerformLayout()
                                   End Sub, MethodInvoker))
             End Sub
         End If
