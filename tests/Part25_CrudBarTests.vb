@@ -101,6 +101,24 @@ Public Class Part25_CrudBarTests
         Assert.All(heights, Sub(h) Assert.True(h >= need + 4, $"row {h} px, a line needs {need} px and borders"))
     End Sub
 
+    ' A toast whose time runs out while a message window is open goes away (under Mono its Close
+    ' was ignored while another window was modal, and the toast stayed drawn over the screen).
+    <Fact>
+    Public Sub ToastGoesAwayWhenAMessageIsOpenedAfterIt()
+        Dim left As Integer = -1
+        RunSteps(Function() New Form() With {.Size = New Size(600, 400)},
+                 Sub(frm)
+                     Toast.Show(frm, ToastKind.Success, "Invoice closed 1", 1200)
+                     Using msg As New Form(), closer As New System.Windows.Forms.Timer With {.Interval = 2500}
+                         AddHandler closer.Tick, Sub() msg.Close()
+                         closer.Start()
+                         msg.ShowDialog(frm)
+                     End Using
+                 End Sub,
+                 Sub(frm) left = Application.OpenForms.OfType(Of Toast)().Count())
+        Assert.Equal(0, left)
+    End Sub
+
     ' Names each item as "placed" when it is shown and laid out inside the strip without
     ' overlapping another shown item.
     Private Shared Function Placed(strip As ToolStrip, ParamArray names As String()) As String

@@ -63,9 +63,10 @@ Public Class Toast
         If _fadingOut Then
             If Opacity <= 0.08 Then
                 _fade.Stop()
-                ' Close disposes this non-modal form, and Dispose stops both timers so no tick
-                ' reaches a closed form.
-                Close()
+                ' Disposed, not closed: Mono ignores Close while another window is modal (a
+                ' message opened after the toast), which left the toast drawn for good. Dispose
+                ' also stops both timers so no tick reaches a closed form.
+                Dispose()
             Else
                 Opacity -= 0.08
             End If
