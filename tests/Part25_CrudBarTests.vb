@@ -106,8 +106,10 @@ Public Class Part25_CrudBarTests
     <Fact>
     Public Sub ToastGoesAwayWhenAMessageIsOpenedAfterIt()
         Dim left As Integer = -1
+        Dim earlier As List(Of Toast) = Nothing
         RunSteps(Function() New Form() With {.Size = New Size(600, 400)},
                  Sub(frm)
+                     earlier = Application.OpenForms.OfType(Of Toast)().ToList()
                      Toast.Show(frm, ToastKind.Success, "Invoice closed 1", 1200)
                      Using msg As New Form(), closer As New System.Windows.Forms.Timer With {.Interval = 2500}
                          AddHandler closer.Tick, Sub() msg.Close()
@@ -115,7 +117,7 @@ Public Class Part25_CrudBarTests
                          msg.ShowDialog(frm)
                      End Using
                  End Sub,
-                 Sub(frm) left = Application.OpenForms.OfType(Of Toast)().Count())
+                 Sub(frm) left = Application.OpenForms.OfType(Of Toast)().Except(earlier).Count())
         Assert.Equal(0, left)
     End Sub
 
