@@ -1,0 +1,66 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports PointOfSale_System
+
+' Issue 26 (p54): the sales report's filter captions (Frm_SalesRep.resx) name the lists the code fills into
+' the boxes it pairs them with (the CompactFilters pairs of Frm_SalesRep.2.vb), read from the form as the
+' program builds it, against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part26_ReportCaptionTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part26Captions")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+            Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")
+            Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point P26', N'Point P26', 1)")
+            Exec("INSERT INTO dbo.Tbl_CustomersGroups (ArName, EnName, IsActive) VALUES (N'Group P26', N'Group P26', 1)")
+            Exec("INSERT INTO dbo.Tbl_Customers (GroupID, CustName, PayType, IsActive) VALUES (1, N'Cust P26', 1, 1)")
+            Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'user p26', N'x', N'User P26', 1, 1, 1, 0)")
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' Each caption's box lists what the caption names: "العميل" the customers, "الفرع" the branches,
+    ' "رقم نقطة البيع" the points of sale, "المستخدم" the users, "طريقة الدفع" the payment methods,
+    ' "مجموعة العملاء" the customer groups.
+    <Fact>
+    Public Sub SalesReportFilterCaptionsNameTheListsInTheirBoxes()
+        Dim lists As New Dictionary(Of String, List(Of String))
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesRep()
+                    frm.Show()
+                    Application.DoEvents()
+                    Dim filters = frm.GetType().GetField("_filters", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+                    Dim pairs = DirectCast(filters.GetType().GetField("_pairs", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(filters),
+                                           List(Of KeyValuePair(Of Control, Control)))
+                    For Each p In pairs
+                        Dim box = TryCast(p.Value, ComboBox)
+                        If box Is Nothing Then box = p.Value.Controls.OfType(Of ComboBox)().FirstOrDefault()
+                        If box Is Nothing OrElse TypeOf p.Key IsNot Label Then Continue For
+                        lists(p.Key.Text) = box.Items.Cast(Of Object)().Select(Function(i) box.GetItemText(i)).ToList()
+                    Next
+                End Using
+            End Sub)
+        Assert.Contains("Cust P26", lists("العميل"))
+        Assert.Contains("Branch P26", lists("الفرع"))
+        Assert.Contains("Point P26", lists("رقم نقطة البيع"))
+        Assert.Contains("user p26", lists("المستخدم"))
+        Assert.Contains("نقدي", lists("طريقة الدفع"))
+        Assert.Contains("Group P26", lists("مجموعة العملاء"))
+    End Sub
+
+    Private Shared Sub Exec(sqlText As String)
+        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
+            con.Open()
+            cmd.ExecuteNonQuery()
+        End Using
+    End Sub
+End Class
