@@ -12,7 +12,7 @@ Public Class Part26_ReportCaptionTests
 
     Public Sub New(sql As SqlStandIn)
         If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part26Captions")
+            _cs = sql.UseNewDatabase("Part26ReportCaptions")
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
             Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")

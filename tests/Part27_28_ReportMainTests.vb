@@ -58,9 +58,8 @@ Public Class Part27_28_ReportMainTests
     ' (its designer box GroupBox4 is hidden); clicking it cleans the chosen branch only.
     <Fact>
     Public Sub TypedCleanShowsAClickableButtonThatCleansTheBranch()
-        ' An earlier test may leave a branch scope that keeps the test branch out of the report's list.
-        DA_POS.DocScope.Mode = DA_POS.DocScope.ScopeMode.None
-        DA_POS.DocScope.Accessible = Nothing
+        ' DA_MasterInvoice's shared connection keeps the database of the first test that used it.
+        DA_POS.DA_MasterInvoice.Con = New SqlConnection(_cs)
         Dim branch = CInt(Scalar("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'P27 Test', N'P27 Test', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim gone = Invoice(branch, 1, 5, 1)
         Dim keep = Invoice(1, 1, 7, 1)
