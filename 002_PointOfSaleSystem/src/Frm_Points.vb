@@ -339,7 +339,7 @@ Public Class Frm_Points
                 ApplyTaxFields(br)
 
                 _ID = Da.Update(br)
-                LookupCache.Invalidate("Points")
+                LookupCache.Invalidate("Points") : LookupCache.Invalidate("Sale.Point|" & CStr(br.ID))
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("EditDone")
                 Dim Frm As New Frm_Message(ResManager.GetString("EditDone"), ResManager.GetString("Edit"), False, "", False)
