@@ -1,0 +1,93 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Threading.Tasks
+Imports System.Windows.Forms
+Imports PointOfSale_System
+
+' Issue 25 leftovers (p59), through the program's own screens against the SQL Server stand-in:
+' the customer statement's invoice grid (RP5) and the point's e-invoicing keys reaching the sale
+' screen (T1).
+<Collection("Database")>
+Public Class Part25_LeftoverTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        If _cs Is Nothing Then
+            _cs = sql.UseNewDatabase("Part25Leftover")
+            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(_cs)
+        End If
+    End Sub
+
+    ' RP5: the statement's invoice grid shows only its display columns (number, date, time, user,
+    ' customer, payment method, total), each wide enough for a value, instead of 28 columns of "..".
+    <Fact>
+    Public Sub StatementInvoiceGridShowsItsDisplayColumnsWideEnoughToRead()
+        Dim shownCols As New List(Of String)
+        Dim narrow As New List(Of String)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_CustAccountStatement()
+                    frm.Show()
+                    Pump()
+                    Dim grid = DirectCast(frm.Controls.Find("gv_data", True).First(), DataGridView)
+                    For Each c As DataGridViewColumn In grid.Columns
+                        If Not c.Visible Then Continue For
+                        shownCols.Add(c.Name)
+                        If c.Width < 40 Then narrow.Add($"{c.Name} {c.Width} px")
+                    Next
+                End Using
+            End Sub)
+        Assert.Equal("Col_InvoiceID Col_InvoiceDate Col_InvoiceTime Col_UserName Col_CustomerName Col_PayName Col_Total",
+                     String.Join(" ", shownCols))
+        Assert.Empty(narrow)
+    End Sub
+
+    ' T1: Client-Id and Secret saved for a point on the Points screen are what the sale screen's
+    ' point read (SaleCatalog.Point) hands out next, even when that point was read just before.
+    <Fact>
+    Public Sub PointsScreenSaveReachesTheSaleScreensPointRead()
+        Dim before = SalePoint(1)
+        Assert.Equal(1, before.Rows.Count)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Points()
+                    frm.Show()
+                    Pump()
+                    Dim grid = DirectCast(frm.Controls.Find("gv_data", True).First(), DataGridView)
+                    Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("Col_ID").Value) = 1).Index
+                    GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).
+                        Invoke(grid, {New DataGridViewCellEventArgs(1, row)})
+                    Pump()
+                    Field(Of CheckBox)(frm, "_chkTaxEnabled").Checked = True
+                    Field(Of TextBox)(frm, "_txtClientId").Text = "client-p59"
+                    Field(Of TextBox)(frm, "_txtClientSecret").Text = "secret-p59"
+                    Field(Of TextBox)(frm, "_txtTaxRegNo").Text = "11223344"
+                    DirectCast(frm.Controls.Find("ToolStrip1", True).First(), ToolStrip).Items("Btn_Edit").PerformClick()
+                    Pump()
+                End Using
+            End Sub)
+        Dim after = SalePoint(1)
+        Assert.Equal("client-p59|secret-p59", after.Rows(0)("ClientId").ToString() & "|" & after.Rows(0)("ClientSecret").ToString())
+    End Sub
+
+    ' The sale screen's read of its point (SaleCatalog.Point, Friend in the program).
+    Private Shared Function SalePoint(pointNo As Integer) As DataTable
+        Dim read = GetType(Frm_Points).Assembly.GetType("PointOfSale_System.SaleCatalog").GetMethod("Point")
+        Return DirectCast(read.Invoke(Nothing, {pointNo}), Task(Of DataTable)).Result
+    End Function
+
+    Private Shared Function Field(Of T)(frm As Form, name As String) As T
+        Return DirectCast(frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), T)
+    End Function
+
+    Private Shared Sub Pump()
+        For i = 1 To 20
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
+    End Sub
+End Class
