@@ -74,6 +74,27 @@ Public Class Part25_LeftoverTests
         Assert.Equal("client-p59|secret-p59", after.Rows(0)("ClientId").ToString() & "|" & after.Rows(0)("ClientSecret").ToString())
     End Sub
 
+    ' I18: the low-stock screen's search row shows its group list, search box and limit box inside
+    ' its group, each wide enough to type in (the captions took the whole 360 px group before).
+    <Fact>
+    Public Sub LowStockSearchRowShowsItsInputBoxesInsideItsGroup()
+        Dim bad As New List(Of String)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Alert()
+                    frm.Show()
+                    Pump()
+                    Dim box = frm.Controls.Find("GroupBox2", True).First()
+                    For Each name In {"Cmb_ProductsGroup", "Txt_Search", "Txt_LimitSearch"}
+                        Dim c = frm.Controls.Find(name, True).First()
+                        Dim r = box.RectangleToClient(c.RectangleToScreen(c.ClientRectangle))
+                        If c.Width < 60 OrElse Not box.ClientRectangle.Contains(r) Then bad.Add($"{name} {r}")
+                    Next
+                End Using
+            End Sub)
+        Assert.Empty(bad)
+    End Sub
+
     ' The sale screen's read of its point (SaleCatalog.Point, Friend in the program).
     Private Shared Function SalePoint(pointNo As Integer) As DataTable
         Dim read = GetType(Frm_Points).Assembly.GetType("PointOfSale_System.SaleCatalog").GetMethod("Point")
