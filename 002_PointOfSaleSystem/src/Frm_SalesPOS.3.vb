@@ -267,8 +267,9 @@ Partial Public Class Frm_SalesPOS
         For i = 0 To wrap.ColumnCount - 1
             _entryCells.Add(wrap.GetControlFromPosition(i, 0))
         Next
-        ' Every resize of the table re-checks the mode, and the call below sets the first mode.
-        AddHandler wrap.Resize, Sub() ApplyEntryMode()
+        ' Every resize of the table re-checks the mode (posted, so the group's new height is not
+        ' overwritten by the resize still in progress), and the call below sets the first mode.
+        AddHandler wrap.Resize, Sub() If wrap.IsHandleCreated Then wrap.BeginInvoke(New MethodInvoker(AddressOf ApplyEntryMode)) Else ApplyEntryMode()
         ApplyEntryMode()
     End Sub
 
