@@ -390,7 +390,8 @@ Partial Public Class Frm_SalesPOS
         If _customerRow Is Nothing Then _customerRow = EmptyResults()
         _customerRow.Rows.Clear()
         Dim customerId As Integer = ToInt(Cmb_Customers.SelectedValue, 0)
-        Dim customerName As String = Cmb_Customers.GetItemText(Cmb_Customers.SelectedItem)
+        ' Mono's GetItemText throws on no selection where .NET gives "" (closing the add form unsaved).
+        Dim customerName As String = If(Cmb_Customers.SelectedItem Is Nothing, "", Cmb_Customers.GetItemText(Cmb_Customers.SelectedItem))
         ' An ID of 1 or less, including the 0 fallback for no selection, clears the box. The
         ' combo's own text then shows as a hint instead of a result row.
         If customerId <= 1 Then
