@@ -11,27 +11,16 @@ Public Class Part13_SalesTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part13Sales")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1001', N'Tea', 1, 2, 1, 50)")
-            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1002', N'Sugar', 1, 3, 2, 40)")
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part13Sales", _cs,
+            Sub()
+                Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1001', N'Tea', 1, 2, 1, 50)")
+                Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1002', N'Sugar', 1, 3, 2, 40)")
+            End Sub)
         GeneralApp.LookupCache.Clear()
     End Sub
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql, args)
     End Function
 
     Private Shared Sub Exec(sql As String)

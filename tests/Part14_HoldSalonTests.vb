@@ -26,10 +26,7 @@ Public Class Part14_HoldSalonTests
     End Sub
 
     Private Function Exec(sql As String) As Object
-        Using con As New SqlConnection(_cs)
-            con.Open()
-            Return New SqlCommand(sql, con).ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql)
     End Function
 
     Private Shared Sub AddLine(holdId As String, barcode As String, qty As Double, price As Double, index As Integer)

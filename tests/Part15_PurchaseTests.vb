@@ -40,10 +40,7 @@ Public Class Part15_PurchaseTests
     End Sub
 
     Private Shared Function Scalar(sql As String) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql)
     End Function
 
     Private Shared Function Stock(barcode As String, store As Integer) As Double

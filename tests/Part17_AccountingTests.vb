@@ -28,10 +28,7 @@ Public Class Part17_AccountingTests
     End Sub
 
     Private Function Scalar(sql As String) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql)
     End Function
 
     Private Function Acc(code As String) As Integer

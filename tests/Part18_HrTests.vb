@@ -26,13 +26,7 @@ Public Class Part18_HrTests
     End Sub
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql, args)
     End Function
 
     Private Shared Function NewEmployee(name As String, Optional basic As Decimal = 600D, Optional jobTitle As Integer? = Nothing) As Integer

@@ -15,15 +15,7 @@ Public Class Part19_ReportTests
     Private Shared ReadOnly D As Date = Date.Today
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part19Reports")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-            Seed()
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part19Reports", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
         DocScope.SessionBranch = 0
@@ -33,13 +25,7 @@ Public Class Part19_ReportTests
     End Sub
 
     Private Shared Function Exec(sql As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql, args)
     End Function
 
     Private Shared Sub Invoice(branch As Integer, point As Integer, customer As Integer, payType As Integer, total As Double, type As Integer,

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Net
 Imports PointOfSale_System
@@ -60,10 +59,7 @@ Public Class Part20_SyncTests
     End Sub
 
     Private Shared Function Scalar(cs As String, sql As String) As Object
-        Using con As New SqlConnection(cs), cmd As New SqlCommand(sql, con)
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(cs, sql)
     End Function
 
     Private Shared Sub Sale(cs As String, total As Double)

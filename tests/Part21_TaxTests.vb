@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Data.SqlClient
 Imports System.IO
 Imports PointOfSale_System
 Imports DA_POS
@@ -42,29 +41,18 @@ Public Class Part21_TaxTests
 
     Public Sub New(sql As SqlStandIn, gateway As TaxGatewayStandIn)
         _gateway = gateway
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part21Tax")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-            Exec("INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue) VALUES (N'ضريبة 16', N'VAT 16', 16)")
-            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2001', N'Soap', 1, 5, 3, 50, (SELECT MAX(ID) FROM dbo.Tbl_Tax))")
-            Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2002', N'Bread', 1, 1, 1, 50, 1)")
-            Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'Corner Shop', TaxNumber = N'11223344', Fax = N'4455', UnderTax = 1")
-            Exec("UPDATE dbo.Tbl_Points SET ClientId = N'client-1', ClientSecret = N'secret-1'")
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part21Tax", _cs,
+            Sub()
+                Exec("INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue) VALUES (N'ضريبة 16', N'VAT 16', 16)")
+                Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2001', N'Soap', 1, 5, 3, 50, (SELECT MAX(ID) FROM dbo.Tbl_Tax))")
+                Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2002', N'Bread', 1, 1, 1, 50, 1)")
+                Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'Corner Shop', TaxNumber = N'11223344', Fax = N'4455', UnderTax = 1")
+                Exec("UPDATE dbo.Tbl_Points SET ClientId = N'client-1', ClientSecret = N'secret-1'")
+            End Sub)
     End Sub
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql, args)
     End Function
 
     Private Shared Sub Exec(sql As String, ParamArray args() As Object)

@@ -11,14 +11,7 @@ Public Class Part22_SettingsTests
 
     Public Sub New(sql As SqlStandIn)
         _sql = sql
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part22")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part22", _cs)
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -11,14 +10,7 @@ Public Class Part24_ScreensTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part24")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part24", _cs)
     End Sub
 
     ' As Frm_Main.MidShowForm hosts a screen: the entry card stays inside the 1072-px host, the grid
@@ -84,9 +76,6 @@ Public Class Part24_ScreensTests
     End Sub
 
     Private Shared Function Scalar(sqlText As String) As String
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            con.Open()
-            Return Convert.ToString(cmd.ExecuteScalar())
-        End Using
+        Return Convert.ToString(SqlStandIn.Scalar(_cs, sqlText))
     End Function
 End Class

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Drawing
 Imports System.Runtime.InteropServices
 Imports System.Threading
@@ -13,14 +12,7 @@ Public Class Part25_CloseButtonTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part25Close")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part25Close", _cs)
     End Sub
 
     ' As Frm_Main.MidShowForm opens a dialog screen: the exit button shows a caption, the window
@@ -148,9 +140,6 @@ Public Class Part25_CloseButtonTests
     End Function
 
     Private Shared Function Scalar(sqlText As String) As String
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            con.Open()
-            Return Convert.ToString(cmd.ExecuteScalar())
-        End Using
+        Return Convert.ToString(SqlStandIn.Scalar(_cs, sqlText))
     End Function
 End Class

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Threading
@@ -13,14 +12,7 @@ Public Class Part25_CrudBarTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part25")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part25", _cs)
     End Sub
 
     ' Add shows Save and Cancel, and picking a row shows Edit and Delete, each laid out inside the
@@ -170,22 +162,7 @@ Public Class Part25_CrudBarTests
             Invoke(grid, {New DataGridViewCellEventArgs(1, row)})
     End Sub
 
-    ' Lets the window run its queued messages and idle passes, as between two user actions.
-    Private Shared Sub Pump()
-        For i = 1 To 20
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Next
-    End Sub
-
-    Private Shared Function Ctl(frm As Form, name As String) As Control
-        Return frm.Controls.Find(name, True).First()
-    End Function
-
     Private Shared Function Scalar(sqlText As String) As String
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            con.Open()
-            Return Convert.ToString(cmd.ExecuteScalar())
-        End Using
+        Return Convert.ToString(SqlStandIn.Scalar(_cs, sqlText))
     End Function
 End Class

@@ -1,4 +1,3 @@
-Imports System.Threading
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
@@ -10,14 +9,7 @@ Public Class Part25_GridColumnsTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part25GridColumns")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part25GridColumns", _cs)
     End Sub
 
     ' The F2 search grid shows number, date, time, user, customer, payment, total, print, view,
@@ -60,10 +52,4 @@ Public Class Part25_GridColumnsTests
         Return DirectCast(frm.Controls.Find(name, True).First(), DataGridView)
     End Function
 
-    Private Shared Sub Pump()
-        For i = 1 To 20
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Next
-    End Sub
 End Class

@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
 Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports PointOfSale_System
@@ -12,14 +11,7 @@ Public Class Part25_LeftoverTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part25Leftover")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part25Leftover", _cs)
     End Sub
 
     ' RP5: the statement's invoice grid shows only its display columns (number, date, time, user,
@@ -105,10 +97,4 @@ Public Class Part25_LeftoverTests
         Return DirectCast(frm.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), T)
     End Function
 
-    Private Shared Sub Pump()
-        For i = 1 To 20
-            Application.DoEvents()
-            Thread.Sleep(10)
-        Next
-    End Sub
 End Class

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DA_POS
@@ -12,14 +11,7 @@ Public Class Part26_CaptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part26Captions")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part26Captions", _cs)
     End Sub
 
     ' Each caption the card shows, found by its text, gets a value in the box the card's grid pairs
@@ -94,10 +86,6 @@ Public Class Part26_CaptionTests
     End Function
 
     Private Shared Function Scalar(sqlText As String, p0 As String) As String
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            cmd.Parameters.AddWithValue("@p0", p0)
-            con.Open()
-            Return Convert.ToString(cmd.ExecuteScalar())
-        End Using
+        Return Convert.ToString(SqlStandIn.Scalar(_cs, sqlText, p0))
     End Function
 End Class

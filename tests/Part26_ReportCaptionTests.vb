@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
@@ -11,19 +10,14 @@ Public Class Part26_ReportCaptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part26ReportCaptions")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-            Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")
-            Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point P26', N'Point P26', 1)")
-            Exec("INSERT INTO dbo.Tbl_CustomersGroups (ArName, EnName, IsActive) VALUES (N'Group P26', N'Group P26', 1)")
-            Exec("INSERT INTO dbo.Tbl_Customers (GroupID, CustName, PayType, IsActive) VALUES (1, N'Cust P26', 1, 1)")
-            Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'user p26', N'x', N'User P26', 1, 1, 1, 0)")
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part26ReportCaptions", _cs,
+            Sub()
+                Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")
+                Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point P26', N'Point P26', 1)")
+                Exec("INSERT INTO dbo.Tbl_CustomersGroups (ArName, EnName, IsActive) VALUES (N'Group P26', N'Group P26', 1)")
+                Exec("INSERT INTO dbo.Tbl_Customers (GroupID, CustName, PayType, IsActive) VALUES (1, N'Cust P26', 1, 1)")
+                Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'user p26', N'x', N'User P26', 1, 1, 1, 0)")
+            End Sub)
         GeneralApp.LookupCache.Clear()
     End Sub
 
@@ -58,9 +52,6 @@ Public Class Part26_ReportCaptionTests
     End Sub
 
     Private Shared Sub Exec(sqlText As String)
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            con.Open()
-            cmd.ExecuteNonQuery()
-        End Using
+        SqlStandIn.Scalar(_cs, sqlText)
     End Sub
 End Class

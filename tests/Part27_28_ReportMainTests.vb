@@ -14,14 +14,7 @@ Public Class Part27_28_ReportMainTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part27_28")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part27_28", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
@@ -160,10 +153,6 @@ Public Class Part27_28_ReportMainTests
                            Date.Today, Date.Now, branch, customer, Date.Today.Year, total, type))
     End Function
 
-    Private Shared Function Ctl(frm As Form, name As String) As Control
-        Return frm.Controls.Find(name, True).First()
-    End Function
-
     Private Shared Sub Invoke(target As Object, method As String)
         Dim args = If(target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).GetParameters().Length = 0,
                       New Object() {}, New Object() {Nothing, EventArgs.Empty})
@@ -175,12 +164,6 @@ Public Class Part27_28_ReportMainTests
     End Sub
 
     Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sqlText, args)
     End Function
 End Class

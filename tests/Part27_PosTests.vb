@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DA_POS
@@ -13,17 +12,12 @@ Public Class Part27_PosTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part27Pos")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-            Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods) VALUES " &
-                   "(N'2701', N'شاي', N'Tea', 2, 1, 0), (N'2702', N'قهوة', N'Coffee', 3, 1, 0); " &
-                   "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part27Pos", _cs,
+            Sub()
+                Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods) VALUES " &
+                       "(N'2701', N'شاي', N'Tea', 2, 1, 0), (N'2702', N'قهوة', N'Coffee', 3, 1, 0); " &
+                       "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
+            End Sub)
     End Sub
 
     ' R2/R4: a recalled table, a line removed with the cross, parked again: the hold keeps only the
@@ -176,19 +170,12 @@ Public Class Part27_PosTests
             .OfferPrice = 0, .Total = qty * price, .Cost = 0, .ReurnQty = 0, .DisVal = 0})
     End Sub
 
-    Private Shared Function Ctl(frm As Form, name As String) As Control
-        Return frm.Controls.Find(name, True).First()
-    End Function
-
     Private Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
         target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
             .First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
     End Sub
 
     Private Shared Function Scalar(sqlText As String) As String
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sqlText, con)
-            con.Open()
-            Return Convert.ToString(cmd.ExecuteScalar())
-        End Using
+        Return Convert.ToString(SqlStandIn.Scalar(_cs, sqlText))
     End Function
 End Class

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DA_POS
@@ -14,14 +13,7 @@ Public Class Part27_StockTests
     Private ReadOnly _da As New DA_StockLedger
 
     Public Sub New(sql As SqlStandIn)
-        If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part27")
-            Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
-            Assert.True(r.Success, r.Message)
-        Else
-            GeneralApp.Connection.UseManualConnection = False
-            GeneralApp.Connection.AddToMySettings(_cs)
-        End If
+        sql.UseMigratedDatabase("Part27", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
@@ -175,21 +167,11 @@ Public Class Part27_StockTests
         Application.DoEvents()
     End Sub
 
-    Private Shared Function Ctl(frm As Form, name As String) As Control
-        Return frm.Controls.Find(name, True).First()
-    End Function
-
     Private Shared Sub Invoke(frm As Form, method As String, ParamArray args() As Object)
         GetType(Frm_Products).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(frm, args)
     End Sub
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
-        Using con As New SqlConnection(_cs), cmd As New SqlCommand(sql, con)
-            For i = 0 To args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, args(i))
-            Next
-            con.Open()
-            Return cmd.ExecuteScalar()
-        End Using
+        Return SqlStandIn.Scalar(_cs, sql, args)
     End Function
 End Class

@@ -32,6 +32,18 @@ Friend Module DialogRunner
         Return shown
     End Function
 
+    ' Lets a window run its queued messages and idle passes, as between two user actions.
+    Public Sub Pump()
+        For i = 1 To 20
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
+    End Sub
+
+    Public Function Ctl(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True).First()
+    End Function
+
     Private Sub Answer(shown As List(Of String), saveAs As String)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If f.InvokeRequired OrElse Not f.Modal OrElse Not f.Visible Then Continue For

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Data.SqlClient
+Imports PointOfSale_System
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -54,6 +55,31 @@ Public Class SqlStandIn
         GeneralApp.Connection.UseManualConnection = False
         GeneralApp.Connection.AddToMySettings(ConnectionString(name))
         Return ConnectionString(name)
+    End Function
+
+    ''' <summary>Makes the named database the program's connection: made, migrated and seeded when cs is
+    ''' still Nothing (the class's first test), and only made the connection again afterwards.</summary>
+    Public Sub UseMigratedDatabase(name As String, ByRef cs As String, Optional seed As Action = Nothing)
+        If cs Is Nothing Then
+            cs = UseNewDatabase(name)
+            Dim r = DatabaseUpgrader.Run(cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
+            Assert.True(r.Success, r.Message)
+            seed?.Invoke()
+        Else
+            GeneralApp.Connection.UseManualConnection = False
+            GeneralApp.Connection.AddToMySettings(cs)
+        End If
+    End Sub
+
+    ''' <summary>Runs one statement on the database cs, with args as @p0, @p1, ..., and gives its first value.</summary>
+    Public Shared Function Scalar(cs As String, sqlText As String, ParamArray args() As Object) As Object
+        Using con As New SqlConnection(cs), cmd As New SqlCommand(sqlText, con)
+            For i = 0 To args.Length - 1
+                cmd.Parameters.AddWithValue("@p" & i, args(i))
+            Next
+            con.Open()
+            Return cmd.ExecuteScalar()
+        End Using
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
