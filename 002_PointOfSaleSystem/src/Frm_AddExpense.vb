@@ -333,7 +333,7 @@ Public Class Frm_AddExpense
             Dim dtExpense As DataTable = DASub.SelectByID(BRSub)
             txt_ExpenseValue.Text = dt.Rows(0)("ExpenseValue").ToString
             Txt_Note.Text = dt.Rows(0)("Note").ToString
-            Dtp_DateExpense.Text = dt.Rows(0)("DateExpense").ToString
+            Dtp_DateExpense.Value = dt.Rows(0)("DateExpense")
 
             ' The type is selected by its display text, using the Arabic name when LanguageID is 1
             ' and the English name otherwise.
