@@ -83,6 +83,7 @@ Partial Public Class Frm_HR_Attendance
     Private Sub SaveChanges()
         ' التعديل الجماعي من الجدول — تسجيل حضور يدوي أصيل بالصلاحية.
         _grid.EndEdit()
+        CType(_grid.CurrentRow?.DataBoundItem, DataRowView)?.EndEdit()
         If _table Is Nothing Then Return
         ' Only Modified rows are collected, since the grid allows no added or deleted rows.
         Dim dirty() As DataRow = (From r As DataRow In _table.Rows Where r.RowState = DataRowState.Modified).ToArray()
