@@ -305,6 +305,7 @@ Public Class Frm_Customers
             ' Groups and payment types are bound before Clear, because Clear builds the tree.
             FillCustomersGroup()
             FillPaymentType()
+            FillPriceType()
             Clear()
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "Frm_Customers_Load", ex)
@@ -342,6 +343,12 @@ Public Class Frm_Customers
             Me.Cmb_PayType.ValueMember = "Pymnt_Type_ID"
             Me.Cmb_PayType.DataSource = dt
         End If
+    End Sub
+    ' The POS's price levels, values 1-3.
+    Public Sub FillPriceType()
+        Me.Cmb_PriceType.DisplayMember = "Value"
+        Me.Cmb_PriceType.ValueMember = "Key"
+        Me.Cmb_PriceType.DataSource = Frm_SalesPOS.LevelNames.Select(Function(n, i) New KeyValuePair(Of Integer, String)(i + 1, n)).ToList()
     End Sub
     Public Sub FillCustomersGroup()
         Dim G As New DA_POS.DA_CustomersGroups

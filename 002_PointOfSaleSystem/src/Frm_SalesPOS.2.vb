@@ -15,7 +15,7 @@ Imports System.Runtime.InteropServices
 Partial Public Class Frm_SalesPOS
     Inherits Frm_Design
 
-    Private Shared ReadOnly LevelNames() As String = {"سعر 1 (البيع)", "سعر 2", "سعر 3"}
+    Friend Shared ReadOnly LevelNames() As String = {"سعر 1 (البيع)", "سعر 2", "سعر 3"}
     Private Shared ReadOnly OfferDebugFlag As String = IO.Path.Combine(
         Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData),
         "ZenviVo", "offers-debug.flag")
