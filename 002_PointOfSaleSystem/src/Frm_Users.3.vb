@@ -420,6 +420,19 @@ Partial Public Class Frm_Users
                 End If
             Next
 
+            ' Users whose group was deleted stay listed, under a node of their own, so that they can
+            ' be given another group.
+            Dim Node_NoGroup As TreeNode = New TreeNode(UiText.T("بلا مجموعة"))
+            Node_NoGroup.Tag = "0"
+            For Each row As DataRow In DA_POS.DA_Users.ListVisible().Rows
+                If Not groupIds.Contains(row("UserGroup").ToString()) Then
+                    Dim Node_User As TreeNode = New TreeNode(row("UserName").ToString())
+                    Node_User.Tag = row("ID").ToString()
+                    Node_NoGroup.Nodes.Add(Node_User)
+                End If
+            Next
+            If Node_NoGroup.Nodes.Count > 0 Then Node_UserViewer.Nodes.Add(Node_NoGroup)
+
             TV_Users.Nodes.Add(Node_UserViewer)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "FillTreeView", ex)

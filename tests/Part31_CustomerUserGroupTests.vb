@@ -1,0 +1,81 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+Imports SELNOLOR
+
+' Issue 31 (h4): the customer card's price level (C1/S1) and the users of a deleted user group
+' (U6), through the program's own screens against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part31_CustomerUserGroupTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("Part31", _cs)
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' C1: a customer saved on the card with the POS's level 3 keeps it, and the card shows it again.
+    <Fact>
+    Public Sub CustomerCardSavesAndShowsThePriceLevelChosen()
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Customers()
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Ctl(frm, "Txt_CustName").Text = "Level 31"
+                    Ctl(frm, "Txt_Phone1").Text = "0790000031"
+                    DirectCast(Ctl(frm, "Cmb_PriceType"), ComboBox).SelectedIndex = 2
+                    Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
+                    Invoke(frm, "LoadCustomerById", CInt(Scalar("SELECT ID FROM dbo.Tbl_Customers WHERE CustName = N'Level 31'")))
+                    shown = Ctl(frm, "Cmb_PriceType").Text
+                End Using
+            End Sub)
+        Assert.Equal(3, CInt(Scalar("SELECT PriceType FROM dbo.Tbl_Customers WHERE CustName = N'Level 31'")))
+        Assert.Equal("سعر 3", shown)
+    End Sub
+
+    ' U6: the two users of a deleted group stay on the users screen; one is given the cashiers' group.
+    <Fact>
+    Public Sub UsersOfADeletedGroupStayListedAndCanBeGivenAnotherGroup()
+        Dim group = New DA_UserGroups().Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Gone 31", .EnName = "Gone 31"})
+        For Each name In {"a31", "b31"}
+            Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (@p0, N'', @p0, @p1, N'079', 1)", name, group)
+        Next
+        Dim listed As New List(Of String)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_UserGroup()
+                    frm.GetType().GetField("_ID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, group)
+                    Invoke(frm, "Btn_Delete_Click", Nothing, EventArgs.Empty)
+                End Using
+                Using frm As New Frm_Users()
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim tree = DirectCast(Ctl(frm, "TV_Users"), TreeView)
+                    Dim users = tree.Nodes(0).Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)())
+                    listed.AddRange(users.Select(Function(n) n.Text))
+                    tree.SelectedNode = users.First(Function(n) n.Text = "a31")
+                    Ctl(frm, "Txt_UserPass").Text = "Pass31"
+                    DirectCast(Ctl(frm, "Cmb_UserGroup"), ComboBox).SelectedValue = 2
+                    Invoke(frm, "Btn_Edit_Click", Nothing, EventArgs.Empty)
+                End Using
+            End Sub)
+        Assert.Contains("a31", listed)
+        Assert.Contains("b31", listed)
+        Assert.Equal(2, CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE UserName = N'a31'")))
+    End Sub
+
+    Private Shared Function Ctl(frm As Form, name As String) As Control
+        Return frm.Controls.Find(name, True).Single()
+    End Function
+
+    Private Shared Sub Invoke(frm As Form, method As String, ParamArray args() As Object)
+        frm.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, args)
+    End Sub
+
+    Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
+        Return SqlStandIn.Scalar(_cs, sqlText, args)
+    End Function
+End Class
