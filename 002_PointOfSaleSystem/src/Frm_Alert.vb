@@ -142,6 +142,7 @@ Public Class Frm_Alert
             ' DT already holds the new DataSet.
             DT.Tables(0).TableName = "Products"
             DT.Tables(1).TableName = "CompanyInfo"
+            gv_data.AutoGenerateColumns = False
             gv_data.DataSource = DT.Tables(0)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "Search", ex)
