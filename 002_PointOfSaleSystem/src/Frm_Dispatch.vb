@@ -74,7 +74,6 @@ Public Class Frm_Dispatch
             gv_Out.DataSource = clsd.Get_DispatchDriversByStatus(1)
             Me.lbl_OrderCount.Text = gvOrders.Rows.Count
             Me.lbl_OutCount.Text = gv_Out.Rows.Count
-            Me.lbl_AvailCount.Text = gv_Drivers.Rows.Count
             clsd = New ClsDelivery()
             Dim Dt As DataTable = clsd.Get_DriversByStatus(1)
             ' gv_Drivers is unbound and filled row by row, so it is cleared first; otherwise every
@@ -83,6 +82,7 @@ Public Class Frm_Dispatch
             For i = 0 To Dt.Rows.Count - 1 Step +1
                 gv_Drivers.Rows.Add(Dt.Rows(i).Item("ID"), Dt.Rows(i).Item("DriverName"))
             Next
+            Me.lbl_AvailCount.Text = gv_Drivers.Rows.Count
             ' Binding leaves the first row selected. Clearing it keeps a refresh from handing an
             ' unchosen order or driver to the dispatch handlers.
             If gv_Drivers.Rows.Count > 0 Then
