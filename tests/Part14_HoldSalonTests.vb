@@ -149,6 +149,7 @@ Public Class Part14_HoldSalonTests
         Dim d As New ClsDelivery
         d.InsertDriverDispatch("501", "Street 1", "0791", Now, "10:00", 0, 0, "", 7.5, 1, "Cash")
         d.InsertDriverDispatch("502", "Street 2", "0792", Now, "10:05", 0, 0, "", 3, 1, "Cash")
+        Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'P14Driver', N'', N'P14 Driver', 1, 1, 1, 1)")
         Dim driver = d.GetDrivers().Rows(0)
         d.InsertDriversAvailable(CInt(driver("ID")), CStr(driver("DriverName")), 1)
         Assert.Equal(1, d.Get_DriversByStatus(1).Rows.Count)

@@ -305,11 +305,11 @@ BEGIN
         ORDER BY d.IndexRow;
         RETURN;
     END
-    -- Drivers are the program's active users.
+    -- Drivers are the active users of UserType 1 (driver on the users screen).
     IF @Type = N'GetDrivers'
     BEGIN
         SELECT u.ID, COALESCE(NULLIF(u.UserFullName, N''), u.UserName) AS DriverName
-        FROM dbo.Tbl_Gen_Users u WHERE u.IsActive = 1 ORDER BY u.ID;
+        FROM dbo.Tbl_Gen_Users u WHERE u.IsActive = 1 AND u.UserType = 1 ORDER BY u.ID;
         RETURN;
     END
     -- 0: the waiting orders; 1: the drivers out, with their order count and time out.
