@@ -223,7 +223,7 @@ Partial Public Class Frm_TabletSales
                 frm.CustomerID = Cmb_Customers.SelectedValue
                 ' Setting 14 feeds AutoHold; DBNull counts as False.
                 frm.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, 14)), False, PublicFunctions.Selectby(DtProgramSettings, 14))
-                frm.ShowDialog()
+                frm.HoldWithoutWindow(Me)
                 If frm.DialogResult = DialogResult.OK Then
                     PublicCls_Sales.PrintHoldInvoice(frm.PrintTablID)
                     IsClear()
