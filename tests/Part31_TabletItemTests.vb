@@ -41,6 +41,45 @@ Public Class Part31_TabletItemTests
         Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = (SELECT MAX(ID) FROM dbo.Tbl_HoldInvoice WHERE HoldStatus = 1)")))
     End Sub
 
+    ' I1: with a second store made the branch's main store (the box then shows that store's
+    ' balance), a quantity typed on Edit is the cashier store's, posted as a count.
+    <Fact>
+    Public Sub QuantityTypedOnEditIsKeptWhenASecondStoreIsTheBranchMainStore()
+        Dim cashier = DA_MultiStore.MasterStoreId().Value
+        Call New DA_Store().Insert(New BR_Store With {.ArName = "P31 Back", .EnName = "P31 Back", .BranchID = 1, .IsMasterStore = True})
+        DA_MultiStore.ClearMainStore(cashier)
+        Dim code As String = Nothing
+        AppSession.BranchID = 1
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_Products()
+                        frm.Show()
+                        Application.DoEvents()
+                        code = Ctl(frm, "Txt_ProductBarcode").Text
+                        Ctl(frm, "Txt_ProductNameAr").Text = "P31 item"
+                        Ctl(frm, "Txt_ProductNameEn").Text = "P31 item"
+                        Ctl(frm, "Txt_SellPrice").Text = "5"
+                        Ctl(frm, "txt_Qty").Text = "25"
+                        Invoke(frm, "Btn_Add_Click")
+                        frm.SearchProductsByBarcode(code)
+                        Ctl(frm, "txt_Qty").Text = "30"
+                        Invoke(frm, "Btn_Edit_Click")
+                    End Using
+                End Sub)
+        Finally
+            AppSession.BranchID = 0
+        End Try
+        Assert.Equal(30D, CDec(Scalar("SELECT Qty FROM dbo.Tbl_Products WHERE ProductBarcode = @p0", code)))
+        Dim moves = "SELECT Kind + N' ' + CAST(CAST(Qty AS int) AS nvarchar(20)) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0 AND StoreID = @p1 AND ID "
+        Assert.Equal("OPENING 25", Scalar(moves & "= (SELECT MIN(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
+        Assert.Equal("COUNT_ADJUST 5", Scalar(moves & "= (SELECT MAX(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
+    End Sub
+
+    Private Shared Sub Invoke(frm As Frm_Products, method As String)
+        GetType(Frm_Products).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+    End Sub
+
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sql, args)
     End Function

@@ -268,9 +268,10 @@ Partial Public Class Frm_Products
             Obj_BR_Products.Tax = Cmb_Tax.SelectedValue
             Obj_BR_Products.Qty = Val(txt_Qty.Text)
             ' When the branch's main store is not the cashier store the box shows that store's balance
-            ' (ShowDisplayQty): the item's own quantity is then sent unchanged.
+            ' (ShowDisplayQty): left as loaded, the item's own quantity is sent unchanged; a quantity
+            ' typed there is the cashier store's.
             Dim shownStore = DisplayStoreId(), cashierStore = DA_POS.DA_MultiStore.MasterStoreId()
-            If shownStore.HasValue AndAlso cashierStore.HasValue AndAlso shownStore.Value <> cashierStore.Value Then
+            If shownStore.HasValue AndAlso cashierStore.HasValue AndAlso shownStore.Value <> cashierStore.Value AndAlso Val(txt_Qty.Text) = _loadedQty Then
                 Obj_BR_Products.Qty = CDbl(DA_POS.DA_MultiStore.ItemQty(Txt_ProductBarcode.Text.Trim(), cashierStore.Value, False))
             End If
             Obj_BR_Products.IsActive = CB_IsActive.Checked
