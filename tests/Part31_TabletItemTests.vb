@@ -1,0 +1,86 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+Imports SELNOLOR
+
+' Issue 31 (h5): F3 on the barber's tablet screen (B4) and the quantity typed on the item card
+' with a second store (I1), through the program's own forms against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part31_TabletItemTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("Part31", _cs,
+            Sub()
+                Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, ProductsGroup) VALUES " &
+                       "(N'3101', N'قص شعر', N'Haircut', 5, 0, 30, 1), (N'3102', N'حلاقة ذقن', N'Shave', 3, 0, 15, 1); " &
+                       "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
+            End Sub)
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' B4: one F3 on the tablet screen with two services parks one hold with both lines.
+    <Fact>
+    Public Sub OneF3OnTheTabletParksOneHold()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim before = CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_HoldInvoice"))
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_TabletSales()
+                    frm.Show()
+                    Application.DoEvents()
+                    frm.FillData("3101")
+                    frm.FillData("3102")
+                    GetType(Frm_TabletSales).GetMethod("Frm_Sales_KeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+                        Invoke(frm, {frm, New KeyEventArgs(Keys.F3)})
+                End Using
+            End Sub)
+        Assert.Equal(before + 1, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_HoldInvoice")))
+        Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = (SELECT MAX(ID) FROM dbo.Tbl_HoldInvoice WHERE HoldStatus = 1)")))
+    End Sub
+
+    ' I1: with a second store made the branch's main store (the box then shows that store's
+    ' balance), a quantity typed on Edit is the cashier store's, posted as a count.
+    <Fact>
+    Public Sub QuantityTypedOnEditIsKeptWhenASecondStoreIsTheBranchMainStore()
+        Dim cashier = DA_MultiStore.MasterStoreId().Value
+        Call New DA_Store().Insert(New BR_Store With {.ArName = "P31 Back", .EnName = "P31 Back", .BranchID = 1, .IsMasterStore = True})
+        DA_MultiStore.ClearMainStore(cashier)
+        Dim code As String = Nothing
+        AppSession.BranchID = 1
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_Products()
+                        frm.Show()
+                        Application.DoEvents()
+                        code = Ctl(frm, "Txt_ProductBarcode").Text
+                        Ctl(frm, "Txt_ProductNameAr").Text = "P31 item"
+                        Ctl(frm, "Txt_ProductNameEn").Text = "P31 item"
+                        Ctl(frm, "Txt_SellPrice").Text = "5"
+                        Ctl(frm, "txt_Qty").Text = "25"
+                        Invoke(frm, "Btn_Add_Click")
+                        frm.SearchProductsByBarcode(code)
+                        Ctl(frm, "txt_Qty").Text = "30"
+                        Invoke(frm, "Btn_Edit_Click")
+                    End Using
+                End Sub)
+        Finally
+            AppSession.BranchID = 0
+        End Try
+        Assert.Equal(30D, CDec(Scalar("SELECT Qty FROM dbo.Tbl_Products WHERE ProductBarcode = @p0", code)))
+        Dim moves = "SELECT Kind + N' ' + CAST(CAST(Qty AS int) AS nvarchar(20)) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0 AND StoreID = @p1 AND ID "
+        Assert.Equal("OPENING 25", Scalar(moves & "= (SELECT MIN(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
+        Assert.Equal("COUNT_ADJUST 5", Scalar(moves & "= (SELECT MAX(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
+    End Sub
+
+    Private Shared Sub Invoke(frm As Frm_Products, method As String)
+        GetType(Frm_Products).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
+        Return SqlStandIn.Scalar(_cs, sql, args)
+    End Function
+End Class
