@@ -108,6 +108,14 @@ Public NotInheritable Class ScreenChrome
             End If
         End If
 
+        ' Under Mono a box anchored top and bottom is laid out against the scroll area that is in
+        ' turn sized from that box and the bottom-docked controls, so the area grew at every layout
+        ' pass until the box's grid outgrew the view, and activating the grid (a click on a row)
+        ' scrolled the toolbar away. In a scrolling screen such a box keeps its designed height.
+        For Each box As Control In screen.Controls
+            If box.Dock = DockStyle.None AndAlso (box.Anchor And (AnchorStyles.Top Or AnchorStyles.Bottom)) = (AnchorStyles.Top Or AnchorStyles.Bottom) Then box.Anchor = box.Anchor And Not AnchorStyles.Bottom
+        Next
+
         ' Only the overflow becomes a scrollbar.
         screen.AutoScroll = True
         ' This reads the current ClientSize, so the caller must run it before changing the
