@@ -249,6 +249,9 @@ Public Class Frm_CloseCash
         FrmRep.Button2.Visible = False
         FrmRep.Btn_Exit.Visible = False
         ApplyShiftToReport(FrmRep, True)
+        ' Fitted to the screen as the menus open this report: at its 502-px design height the
+        ' filters and totals left its two grids a header row.
+        ScreenChrome.Normalize(FrmRep)
         FrmRep.ShowDialog()
     End Sub
 
