@@ -104,10 +104,13 @@ Public Class Frm_Points
 
     ''' <summary>
     ''' Setting DataSource can add columns for every field in the table. Hiding them here keeps
-    ''' fields such as ClientSecret out of view after each rebind.
+    ''' fields such as ClientSecret out of view after each rebind. Mono had shared the Fill width
+    ''' among those columns too and does not share it again when they are hidden, which left the
+    ''' shown columns a few pixels wide after a save; a layout pass shares it among them.
     ''' </summary>
     Private Sub Points_BindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
         HideExtraColumns()
+        gv_data.PerformLayout()
     End Sub
 
     Private Sub HideExtraColumns()
