@@ -109,11 +109,13 @@ Public NotInheritable Class ScreenChrome
         End If
 
         ' Under Mono a box anchored top and bottom is laid out against the scroll area that is in
-        ' turn sized from that box and the bottom-docked controls, so the area grew at every layout
-        ' pass until the box's grid outgrew the view, and activating the grid (a click on a row)
-        ' scrolled the toolbar away. In a scrolling screen such a box keeps its designed height.
+        ' turn sized from that box and the bottom-docked controls: a box reaching into them or past
+        ' the design area grew the area at every layout pass, until its grid outgrew the view and
+        ' activating the grid (a click on a row) scrolled the toolbar away. Such a box keeps its
+        ' designed height.
+        Dim docked As Integer = screen.Controls.Cast(Of Control)().Where(Function(c) c.Dock = DockStyle.Bottom).Sum(Function(c) c.Height)
         For Each box As Control In screen.Controls
-            If box.Dock = DockStyle.None AndAlso (box.Anchor And (AnchorStyles.Top Or AnchorStyles.Bottom)) = (AnchorStyles.Top Or AnchorStyles.Bottom) Then box.Anchor = box.Anchor And Not AnchorStyles.Bottom
+            If box.Dock = DockStyle.None AndAlso (box.Anchor And (AnchorStyles.Top Or AnchorStyles.Bottom)) = (AnchorStyles.Top Or AnchorStyles.Bottom) AndAlso box.Bottom + docked > clientNow.Height Then box.Anchor = box.Anchor And Not AnchorStyles.Bottom
         Next
 
         ' Only the overflow becomes a scrollbar.
