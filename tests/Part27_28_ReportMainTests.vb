@@ -48,33 +48,43 @@ Public Class Part27_28_ReportMainTests
     End Sub
 
     ' ST16: "clean" typed on the report bar's search button shows Btn_Clean where it can be clicked
-    ' (its designer box GroupBox4 is hidden); clicking it cleans the chosen branch only.
+    ' (its designer box GroupBox4 is hidden); clicking it cleans the chosen branch only and the grid
+    ' is searched again. The report opened again cleans again: the first clean closed and disposed
+    ' DA_MasterInvoice's shared connection, as a saved sale does.
     <Fact>
     Public Sub TypedCleanShowsAClickableButtonThatCleansTheBranch()
-        ' DA_MasterInvoice's shared connection keeps the database of the first test that used it.
-        DA_POS.DA_MasterInvoice.Con = New SqlConnection(_cs)
         Dim branch = CInt(Scalar("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'P27 Test', N'P27 Test', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
-        Dim gone = Invoice(branch, 1, 5, 1)
+        Dim gone = {Invoice(branch, 1, 5, 1), 0}
         Dim keep = Invoice(1, 1, 7, 1)
         Dim visible As Boolean
+        Dim listed As New List(Of Integer)
         DialogRunner.Run(
             Sub()
-                Using frm As New Frm_SalesRep()
-                    frm.Show()
-                    Application.DoEvents()
-                    DirectCast(Ctl(frm, "Cmb_Branch"), ComboBox).SelectedValue = branch
-                    Dim searchButton = frm.Controls.Find("ReportBar", True)(0).Controls(0)
-                    Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic)
-                    For Each k In {Keys.C, Keys.L, Keys.E, Keys.A, Keys.N}
-                        onKeyDown.Invoke(searchButton, {New KeyEventArgs(k)})
-                    Next
-                    Dim clean = DirectCast(Ctl(frm, "Btn_Clean"), Button)
-                    visible = clean.Visible
-                    clean.PerformClick()
-                End Using
+                For pass = 0 To 1
+                    If pass = 1 Then gone(1) = Invoice(branch, 1, 6, 1)
+                    Using frm As New Frm_SalesRep()
+                        frm.Show()
+                        Application.DoEvents()
+                        DirectCast(Ctl(frm, "Cmb_Branch"), ComboBox).SelectedValue = branch
+                        Invoke(frm, "Btn_SearchInv_Click")
+                        Dim searchButton = frm.Controls.Find("ReportBar", True)(0).Controls(0)
+                        Dim onKeyDown = GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic)
+                        For Each k In {Keys.C, Keys.L, Keys.E, Keys.A, Keys.N}
+                            onKeyDown.Invoke(searchButton, {New KeyEventArgs(k)})
+                        Next
+                        Dim clean = DirectCast(Ctl(frm, "Btn_Clean"), Button)
+                        visible = clean.Visible
+                        clean.PerformClick()
+                        listed.Clear()
+                        For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows
+                            If Not row.IsNewRow Then listed.Add(CInt(row.Cells("Col_InvoiceID").Value))
+                        Next
+                    End Using
+                Next
             End Sub)
         Assert.True(visible)
-        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", gone)))
+        Assert.Empty(listed)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID IN (@p0, @p1)", gone(0), gone(1))))
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", keep)))
     End Sub
 

@@ -1222,6 +1222,7 @@ Public Class DA_MasterInvoice
     End Function
     Public Function Clean(BranchID As Integer) As Integer
         Try
+            Con = New SqlConnection(Connection.ConStr)
             cmd = New SqlCommand()
             cmd.Connection = Con
             cmd.CommandType = 4

@@ -231,7 +231,7 @@ Partial Public Class Frm_SalesRep
             ' The clean button is hidden again after each run, so the key sequence must be typed
             ' again for another run.
             Btn_Clean.Visible = False
-            Btn_SearchInvoice_Click(sender, e)
+            Btn_SearchInv_Click(sender, e)
             Dim FrmMass As New Frm_Message(UiText.T("تمت عملية التنظيف بنجاح"), UiText.T("تنظيف"), False, "", False)
             FrmMass.ShowDialog()
 
