@@ -54,9 +54,9 @@ Partial Public Class Frm_SalesPOS
                 For Each prow As DataGridViewRow In gv_data.Rows
                     If prow.Cells("Col_Barcode").Value Is Nothing Then Continue For
                     ' Keyed by Col_IndexRow. Rows with no barcode are skipped, a repeated index
-                    ' keeps the last value, and a blank return quantity counts as 0.
+                    ' keeps the last value, and a blank return quantity or an unticked line counts as 0.
                     _priorReturned(CInt(Val(prow.Cells("Col_IndexRow").Value))) _
-                        = Val(Convert.ToString(prow.Cells("Col_ReurnQty").Value))
+                        = If(CBool(prow.Cells("Col_Check").Value), Val(Convert.ToString(prow.Cells("Col_ReurnQty").Value)), 0)
                 Next
                 ' Type 1 opens in sales mode; any other type opens in returns mode.
                 If Obj.InvoiceType = 1 Then

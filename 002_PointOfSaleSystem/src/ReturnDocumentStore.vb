@@ -127,7 +127,7 @@ Public NotInheritable Class ReturnDocumentStore
         Public Mode As Integer
         ''' <summary>The original invoice row itself is saved as a return (InvoiceType 2).</summary>
         Public OriginalIsExplicitReturn As Boolean
-        ''' <summary>Every line of the original is returned in full (ReurnQty reaches Qty).</summary>
+        ''' <summary>Every line of the original is returned in full (a ticked line's ReurnQty reaches Qty).</summary>
         Public FullRefund As Boolean
     End Class
 
@@ -161,7 +161,7 @@ Public NotInheritable Class ReturnDocumentStore
                 "SELECT @sent, " &
                 " CAST(CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @orig AND InvoiceType = 2) THEN 1 ELSE 0 END AS bit), " &
                 " CAST(CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @orig AND Recycle = 'False') " &
-                "  AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @orig AND Recycle = 'False' AND ISNULL(ReurnQty, 0) < Qty) " &
+                "  AND NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @orig AND Recycle = 'False' AND CASE WHEN IsReturnCheck = 1 THEN ISNULL(ReurnQty, 0) ELSE 0 END < Qty) " &
                 "  THEN 1 ELSE 0 END AS bit);", con)
                 cmd.Parameters.AddWithValue("@orig", head.OriginalInvoiceID)
                 Using reader As SqlDataReader = cmd.ExecuteReader()

@@ -198,7 +198,7 @@ BEGIN
     END
     IF @Type = N'GetOldQtyFromRSale'
     BEGIN
-        SELECT ISNULL(SUM(ReurnQty), 0) AS Qty FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SInvoiceID AND ProductBarcode = @ProductBarcode;
+        SELECT ISNULL(SUM(ReurnQty), 0) AS Qty FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SInvoiceID AND ProductBarcode = @ProductBarcode AND IsReturnCheck = 1;
         RETURN;
     END
     IF @Type = N'Select' OR @Type = N'SelectByID' OR @Type = N'SelectByBarcodeNo'

@@ -163,11 +163,11 @@ BEGIN
         END
         SELECT @isMaster = IsMasterCasher FROM dbo.Tbl_Stores WHERE ID = @store;
         IF ISNULL(@isMaster, 0) = 1
-            UPDATE dbo.Tbl_Products SET Qty = Qty + (SELECT SUM(d.Qty - ISNULL(d.ReurnQty, 0)) FROM dbo.Tbl_DetailsInvoice d
+            UPDATE dbo.Tbl_Products SET Qty = Qty + (SELECT SUM(d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN ISNULL(d.ReurnQty, 0) ELSE 0 END) FROM dbo.Tbl_DetailsInvoice d
                                                      WHERE d.SInvoiceID = @InvoiceID AND d.ProductBarcode = Tbl_Products.ProductBarcode)
             WHERE ProductBarcode IN (SELECT ProductBarcode FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @InvoiceID);
         ELSE
-            UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity + (SELECT SUM(d.Qty - ISNULL(d.ReurnQty, 0)) FROM dbo.Tbl_DetailsInvoice d
+            UPDATE dbo.Tbl_MultiStore SET Quantity = Quantity + (SELECT SUM(d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN ISNULL(d.ReurnQty, 0) ELSE 0 END) FROM dbo.Tbl_DetailsInvoice d
                                                                  WHERE d.SInvoiceID = @InvoiceID AND d.ProductBarcode = Tbl_MultiStore.BarcodeNo)
             WHERE StoreID = @store AND BarcodeNo IN (SELECT ProductBarcode FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @InvoiceID);
         DELETE FROM dbo.Tbl_InvoicePayments WHERE InvoiceID = @InvoiceID;

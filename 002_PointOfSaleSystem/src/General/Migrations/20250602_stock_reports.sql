@@ -28,8 +28,8 @@ RETURN
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = rl.Barcode
     WHERE ISNULL(i.Recycle, 0) = 0 AND rl.Qty > 0 AND p.ProductType <> 1
     UNION ALL
-    -- Older returns only marked on the sale line (ReurnQty beyond the return documents): shown at
-    -- the date of their invoice (DateApprox).
+    -- Older returns only marked on the sale line (ReurnQty of a ticked line, IsReturnCheck = 1, beyond
+    -- the return documents): shown at the date of their invoice (DateApprox).
     SELECT CASE WHEN CAST(i.InvoiceTime AS date) = CAST(i.InvoiceDate AS date) THEN i.InvoiceTime ELSE i.InvoiceDate END, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode,
            CAST(d.ReurnQty - ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
                                      WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0) AS decimal(18,3)),
@@ -37,7 +37,7 @@ RETURN
     FROM dbo.Tbl_DetailsInvoice d
     JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
-    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND p.ProductType <> 1
+    WHERE ISNULL(i.Recycle, 0) = 0 AND ISNULL(d.Recycle, 0) = 0 AND p.ProductType <> 1 AND d.IsReturnCheck = 1
       AND d.ReurnQty > ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
                                WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0)
     UNION ALL
