@@ -9,7 +9,7 @@ Public Class Part31_CleanMovementTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31", _cs,
+        sql.UseMigratedDatabase("Part31_CleanMovement", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES " &
                                   "(N'3101', N'Tea', 1, 2, 1, 0), (N'3102', N'Sugar', 1, 3, 2, 0)")

@@ -11,7 +11,7 @@ Public Class Part31_CustomerUserGroupTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31", _cs)
+        sql.UseMigratedDatabase("Part31_CustomerUserGroup", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 

@@ -12,7 +12,7 @@ Public Class Part31_ExpenseAttendanceTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31", _cs)
+        sql.UseMigratedDatabase("Part31_ExpenseAttendance", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 

@@ -11,7 +11,7 @@ Public Class Part31_TabletItemTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31", _cs,
+        sql.UseMigratedDatabase("Part31_TabletItem", _cs,
             Sub()
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, ProductsGroup) VALUES " &
                        "(N'3101', N'قص شعر', N'Haircut', 5, 0, 30, 1), (N'3102', N'حلاقة ذقن', N'Shave', 3, 0, 15, 1); " &

@@ -11,7 +11,7 @@ Public Class Part32_HostPointsCashTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part32", _cs)
+        sql.UseMigratedDatabase("Part32_HostPointsCash", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
     End Sub
 
