@@ -104,8 +104,9 @@ Public NotInheritable Class TextCaret
         AddHandler tb.Enter, Sub(s, e)
                                  ' Select-all when tabbing/autofocusing into a single-line
                                  ' field, deferred, never on a mouse focus (MouseUp owns
-                                 ' that case).
-                                 If Control.MouseButtons <> MouseButtons.None OrElse tb.Multiline Then Return
+                                 ' that case), nor in a grid's cell editor (the key that
+                                 ' opened it is already typed there and would be replaced).
+                                 If Control.MouseButtons <> MouseButtons.None OrElse tb.Multiline OrElse TypeOf tb Is IDataGridViewEditingControl Then Return
                                  SafeUI.Post(tb, Sub()
                                                      ' Checked again when the deferred call runs, because
                                                      ' focus may have left or a button may be down by
