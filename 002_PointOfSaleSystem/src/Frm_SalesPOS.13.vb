@@ -452,6 +452,8 @@ Partial Public Class Frm_SalesPOS
             Cmb_Customers.Enabled = True
             Btn_HoldInvoice.Enabled = True
         End If
+        ' Mono fills the columns again only on a layout pass, not when one is shown or hidden.
+        gv_data.PerformLayout()
         Txt_Barcode.Focus()
     End Sub
 
