@@ -473,6 +473,8 @@ Partial Public Class Frm_Users
 
                 If Dt.Rows.Count > 0 Then
                     Cmb_UserGroup.SelectedValue = IIf(IsDBNull(Dt.Rows(0)("UserGroup")), 1, Dt.Rows(0)("UserGroup"))
+                    ' A group no item has (deleted) leaves the box empty, as in .NET (Mono keeps the last item), so a save asks for a group.
+                    If Convert.ToString(Cmb_UserGroup.SelectedValue) <> Convert.ToString(IIf(IsDBNull(Dt.Rows(0)("UserGroup")), 1, Dt.Rows(0)("UserGroup"))) Then Cmb_UserGroup.SelectedIndex = -1
                     Txt_UserName.Text = IIf(IsDBNull(Dt.Rows(0)("UserName")), "", Dt.Rows(0)("UserName"))
                     Txt_UserPass.Text = PointOfSale_System.PublicFunctions.DecryptXl(IIf(IsDBNull(Dt.Rows(0)("UserPass")), "", Dt.Rows(0)("UserPass")))
                     Txt_UserFullName.Text = IIf(IsDBNull(Dt.Rows(0)("UserFullName")), "", Dt.Rows(0)("UserFullName"))
