@@ -56,8 +56,9 @@ END
 GO
 -- The sales report's invoice grid (first made in 20250105_dashboard.sql, which took SaleCash from m.Cash: 0 on a
 -- cash sale). Now with the committed columns the report and the dashboard read: SaleValue/SaleCash (as sold),
--- ReturnValue/ReturnCash, SoldIn/ReturnedIn (1 when sold/returned in the period's days), ReturnAt; an invoice sold
--- or returned in the period is listed.
+-- ReturnValue/ReturnCash, SoldIn/ReturnedIn (1 when sold/returned in the period), ReturnAt; an invoice sold
+-- or returned in the period is listed. The period keeps the times given: @fromDate to the end of @ToDate's second
+-- (CombineEnd's 14:30:59), or to the end of @ToDate's day when @ToDate is a date alone (00:00).
 CREATE OR ALTER PROCEDURE dbo.SP_Rpt_SalesInvoices
     @fromDate datetime,
     @ToDate datetime,
@@ -85,8 +86,8 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
-    SET @f = CAST(CAST(@fromDate AS date) AS datetime);
-    SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+    SET @f = @fromDate;
+    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
     SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, u.UserName, m.PointNo, m.CompanyID,
         m.BranchID, m.StoreID, m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue,
         m.TotalTax, m.TotalDiscount, m.Recycle, m.InvoiceType, m.Cash, m.Visa, m.Credit, s.SaleCash, s.SaleValue, s.ReturnValue, s.ReturnCash, s.ReturnAt,
@@ -135,7 +136,7 @@ BEGIN
 END
 GO
 -- Return value (@What = 'RETURN') or net cost of the goods sold (@What = 'COST') of the sales report's filter:
--- sales sold and returns made in the period's days (as the invoice grid, SP_Rpt_SalesInvoices, reads the days).
+-- sales sold and returns made in the period (as the invoice grid, SP_Rpt_SalesInvoices, reads the period).
 CREATE OR ALTER PROCEDURE dbo.SP_Rpt_SalesTotals
     @What nvarchar(20),
     @fromDate datetime,
@@ -160,8 +161,8 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
-    SET @f = CAST(CAST(@fromDate AS date) AS datetime);
-    SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+    SET @f = @fromDate;
+    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
     DECLARE @sel TABLE (InvoiceID int, SoldIn int, ReturnedIn int, ReturnValue float);
     INSERT INTO @sel (InvoiceID, SoldIn, ReturnedIn, ReturnValue)
     SELECT s.InvoiceID,
@@ -423,8 +424,8 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
-    SET @f = CAST(CAST(@fromDate AS date) AS datetime);
-    SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+    SET @f = @fromDate;
+    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
     SELECT TOP (@Top) d.ProductBarcode, MAX(ISNULL(p.ProductNameAr, d.PtoductsDesc)) AS ItemName,
         CAST(SUM(d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) AS float) AS Qty,
         CAST(SUM((d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) * d.SellPrice) AS float) AS Sales
