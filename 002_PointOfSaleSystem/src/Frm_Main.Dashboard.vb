@@ -562,7 +562,7 @@ Public Class DashboardPanel
             ' Only finished days enter the shared cache. Caching today would freeze its bar at
             ' the first snapshot.
             If kv.Key < Date.Today Then _pastDays(DayKey(kv.Key, scope)) = tot
-            _today = tot
+            If kv.Key = Date.Today Then _today = tot
         Next
 
         For Each d In days
