@@ -387,11 +387,11 @@ Public Class Frm_CustAccountStatement
             Dim grid As New TableLayoutPanel With {
                 .Dock = DockStyle.Fill, .ColumnCount = 6, .RowCount = 2, .Margin = New Padding(0)}
             grid.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))          ' caption
-            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 160))     ' amount
+            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 130))     ' amount
             grid.ColumnStyles.Add(New ColumnStyle(SizeType.AutoSize))          ' caption
-            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 160))     ' amount
+            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 130))     ' amount
             grid.ColumnStyles.Add(New ColumnStyle(SizeType.Percent, 100))     ' spacer
-            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 190))     ' print button
+            grid.ColumnStyles.Add(New ColumnStyle(SizeType.Absolute, 120))     ' print button
             grid.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
             grid.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
 
