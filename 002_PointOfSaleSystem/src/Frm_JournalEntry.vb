@@ -159,9 +159,11 @@ Partial Public Class Frm_JournalEntry
         ' ----------------------------------------------------------------------------
         AddHandler _grid.Scroll, Sub() HidePicker()
         ' Text that cannot become a Decimal is rejected here with a message, instead of the grid's
-        ' exception dialog.
+        ' exception dialog. An emptied amount is blank, as .NET stores it; Mono's grid parses the empty
+        ' text as a number and fails, so its edit is dropped and the amount cleared.
         AddHandler _grid.DataError, Sub(s, e)
                                         e.ThrowException = False
+                                        If _grid.IsCurrentCellInEditMode AndAlso _grid.EditingControl.Text.Trim() = "" Then _grid.CancelEdit() : _grid.CurrentCell.Value = DBNull.Value : Return
                                         Toast.Warn(Me, UiText.T("السطر ") & (e.RowIndex + 1) & UiText.T(": المبلغ رقم موجب."))
                                     End Sub
 
@@ -494,6 +496,9 @@ Partial Public Class Frm_JournalEntry
     Friend Sub StartNew()
         HidePicker()
         _journalId = Nothing : _editCount = 0 : _token = Guid.NewGuid()
+        ' As in LoadJournal, the current cell is let go first, its edit dropped: clearing the rows under
+        ' a cell being edited left Mono's grid without rows, and FocusCell then failed (index out of range).
+        _grid.CancelEdit() : _grid.CurrentCell = Nothing
         _lines.Rows.Clear()
         _date.Value = Date.Today : _desc.Clear() : AddRow()
         SetLocked(Nothing)
