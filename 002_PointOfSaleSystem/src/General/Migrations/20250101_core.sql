@@ -75,7 +75,7 @@ CREATE TABLE dbo.Tbl_ProgramSettings (
 );
 GO
 -- Defaults for point 1, the settings the screens read by ID (Setup Completed and Business Type
--- are written by the first-run setup).
+-- are written by the first-run setup; Salon Mode stays empty, so the business type decides).
 IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_ProgramSettings WHERE PointNumber = 1)
 BEGIN
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 1, N'Distribute invoices by printer', N'0');
@@ -102,7 +102,7 @@ BEGIN
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 24, N'Print On Hold Recall', N'0');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 25, N'QR Printer', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 26, N'Label Printer', N'');
-    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 27, N'Salon Mode', N'0');
+    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 27, N'Salon Mode', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 28, N'Auto Num Pad', N'0');
 END
 GO
