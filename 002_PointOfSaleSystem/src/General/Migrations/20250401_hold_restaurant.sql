@@ -312,7 +312,8 @@ BEGIN
         FROM dbo.Tbl_Gen_Users u WHERE u.IsActive = 1 AND u.UserType = 1 ORDER BY u.ID;
         RETURN;
     END
-    -- 0: the waiting orders; 1: the drivers out, with their order count and time out.
+    -- 0: the waiting orders, D_Time their minutes waiting (the board's timer keeps a time without
+    -- ":" counting); 1: the drivers out, with their order count and time out.
     IF @Type = N'Get_DispatchDriversByStatus'
     BEGIN
         IF @Status = 1
@@ -320,7 +321,7 @@ BEGIN
             FROM dbo.Tbl_DriverDispatch d WHERE d.Status = 1
             GROUP BY d.DriverID ORDER BY MIN(d.D_OutTime);
         ELSE
-            SELECT d.ID, d.OrderNo, d.D_Address, d.D_Time, d.D_Date, d.Status, d.DriverID, d.DriverName, d.D_OutTime,
+            SELECT d.ID, d.OrderNo, d.D_Address, DATEDIFF(minute, d.D_Date, GETDATE()) AS D_Time, d.D_Date, d.Status, d.DriverID, d.DriverName, d.D_OutTime,
                 d.NetTotal, d.CustName, d.CustID, d.D_PhoneNo
             FROM dbo.Tbl_DriverDispatch d WHERE d.Status = @Status ORDER BY d.D_Date, d.ID;
         RETURN;
