@@ -209,7 +209,10 @@ Partial Public Class Frm_Products
             dt = Obj_DA_MultiStore.SelectByBarcode(Obj_BR_MultiStore)
             ' MULTISTORE_CONSOLIDATE: master-store row shows the current balance of the item.
             ShowMasterBalance(dt, Convert.ToString(ItemBarcode))
-            gv_MultiStore.DataSource = dt
+            ' Under Mono a grid bound to an empty table commits an empty row at a click in its new
+            ' row and its store list does not open: an item without store rows gets the unbound grid
+            ' of a new item.
+            If dt.Rows.Count = 0 Then dt = Nothing : gv_MultiStore.DataSource = Nothing : gv_MultiStore.Rows.Clear() Else gv_MultiStore.DataSource = dt
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "FillGvDataByBarcode", ex)
         End Try

@@ -216,13 +216,11 @@ Partial Public Class Frm_Products
         Txt_AlternatName.Text = ""
         Txt_StartBalance.Text = 0
         CB_OpAlternateName.Checked = False
-        ' A bound table is emptied and rebound. An unbound grid is cleared only when it holds more
-        ' than one row.
+        ' A bound grid is unbound (under Mono a grid bound to an empty table commits an empty row at
+        ' a click in its new row). An unbound grid is cleared only when it holds more than one row.
         If Not IsNothing(dt) Then
-            If dt.Rows.Count > 0 Then
-                dt.Rows.Clear()
-                gv_MultiStore.DataSource = dt
-            End If
+            dt = Nothing
+            gv_MultiStore.DataSource = Nothing
         Else
             If gv_MultiStore.Rows.Count > 1 Then
                 gv_MultiStore.Rows.Clear()
