@@ -136,6 +136,8 @@ Partial Public Class Frm_SearchProducts
         _gridCard.Padding = New Padding(1)
 
         gv_data.Dock = DockStyle.Fill
+        ' Only the designed columns: the search's extra result columns got a column each.
+        gv_data.AutoGenerateColumns = False
         ModernSkin.SkinGrid(gv_data)
         gv_data.DefaultCellStyle.Padding = New Padding(9, 3, 9, 3)
         gv_data.RowTemplate.Height = 32
