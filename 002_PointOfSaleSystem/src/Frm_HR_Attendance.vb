@@ -12,6 +12,10 @@ Partial Public Class Frm_HR_Attendance
         _grid.AllowUserToAddRows = False
         _grid.AllowUserToDeleteRows = False
         _grid.RowHeadersVisible = False
+        ' A click opens the cell's editor: under Mono a button clicked while a cell was being edited
+        ' (Save, Refresh) left the keys with that closed editor, so a click on a cell alone took no
+        ' typing until the editor was opened again.
+        AddHandler _grid.CellClick, Sub() _grid.BeginEdit(True)
         _grid.Tag = HrScreen.Heads("Code", UiText.T("الرقم"), "Name", UiText.T("الموظف"),
             "Shift", UiText.T("الوردية"), "In", UiText.T("الدخول (س:د)"), "Out", UiText.T("الخروج (س:د)"),
             "IsAbsent", UiText.T("غائب"), "LateMinutes", UiText.T("تأخير (د)"),

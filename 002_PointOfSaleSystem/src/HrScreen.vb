@@ -182,6 +182,10 @@ Public Class HrScreen
                 col.DefaultCellStyle.Format = If(key.EndsWith("At"), "yyyy-MM-dd HH:mm", "yyyy-MM-dd")
             End If
         Next
+        ' Under Mono the Fill width was shared among the hidden columns too and is not shared again
+        ' when they are hidden, so after a rebind (a save) the shown columns kept a fraction of the
+        ' width; a layout pass shares it among them.
+        g.PerformLayout()
     End Sub
 
     ''' <summary>يبني قاموس رؤوس من أزواج (خاصية, نص عربي).</summary>
