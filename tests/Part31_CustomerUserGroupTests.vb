@@ -71,10 +71,6 @@ Public Class Part31_CustomerUserGroupTests
         Return frm.Controls.Find(name, True).Single()
     End Function
 
-    Private Shared Sub Invoke(frm As Form, method As String, ParamArray args() As Object)
-        frm.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, args)
-    End Sub
-
     Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sqlText, args)
     End Function

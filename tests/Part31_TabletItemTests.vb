@@ -61,10 +61,10 @@ Public Class Part31_TabletItemTests
                         Ctl(frm, "Txt_ProductNameEn").Text = "P31 item"
                         Ctl(frm, "Txt_SellPrice").Text = "5"
                         Ctl(frm, "txt_Qty").Text = "25"
-                        Invoke(frm, "Btn_Add_Click")
+                        Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
                         frm.SearchProductsByBarcode(code)
                         Ctl(frm, "txt_Qty").Text = "30"
-                        Invoke(frm, "Btn_Edit_Click")
+                        Invoke(frm, "Btn_Edit_Click", Nothing, EventArgs.Empty)
                     End Using
                 End Sub)
         Finally
@@ -74,10 +74,6 @@ Public Class Part31_TabletItemTests
         Dim moves = "SELECT Kind + N' ' + CAST(CAST(Qty AS int) AS nvarchar(20)) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0 AND StoreID = @p1 AND ID "
         Assert.Equal("OPENING 25", Scalar(moves & "= (SELECT MIN(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
         Assert.Equal("COUNT_ADJUST 5", Scalar(moves & "= (SELECT MAX(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
-    End Sub
-
-    Private Shared Sub Invoke(frm As Frm_Products, method As String)
-        GetType(Frm_Products).GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
     End Sub
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object

@@ -147,11 +147,6 @@ Public Class Part32_PurchaseReturnTests
         GetType(Control).GetMethod("WndProc", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, args)
     End Sub
 
-    Private Shared Sub Invoke(target As Object, method As String, ParamArray args As Object())
-        target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
-            .First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
-    End Sub
-
     Private Shared Function Scalar(sqlText As String, ParamArray args As Object()) As Object
         Return SqlStandIn.Scalar(_cs, sqlText, args)
     End Function

@@ -13,10 +13,6 @@ Public Class Part35_JournalEntryTests
         sql.UseMigratedDatabase("p35journal", _cs)
     End Sub
 
-    Private Shared Function Invoke(frm As Form, name As String, ParamArray args() As Object) As Object
-        Return GetType(Frm_JournalEntry).GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, args)
-    End Function
-
     Private Shared Function Field(frm As Form, name As String) As Control
         Return CType(GetType(Frm_JournalEntry).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), Control)
     End Function

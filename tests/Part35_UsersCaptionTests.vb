@@ -77,10 +77,6 @@ Public Class Part35_UsersCaptionTests
         Assert.Equal({"المستودع الرئيسي", "المستودع الرئيسي"}, store)
     End Sub
 
-    Private Shared Sub Invoke(frm As Form, method As String, ParamArray args() As Object)
-        frm.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, args)
-    End Sub
-
     Private Shared Function Scalar(sqlText As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sqlText, args)
     End Function

@@ -44,6 +44,12 @@ Friend Module DialogRunner
         Return frm.Controls.Find(name, True).First()
     End Function
 
+    ' Calls an object's own method by name, public or not, with as many arguments as it takes.
+    Public Function Invoke(target As Object, method As String, ParamArray args() As Object) As Object
+        Return target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
+            .First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
+    End Function
+
     Private Sub Answer(shown As List(Of String), saveAs As String)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If f.InvokeRequired OrElse Not f.Modal OrElse Not f.Visible Then Continue For
