@@ -75,7 +75,8 @@ CREATE TABLE dbo.Tbl_ProgramSettings (
 );
 GO
 -- Defaults for point 1, the settings the screens read by ID (Setup Completed and Business Type
--- are written by the first-run setup; Salon Mode stays empty, so the business type decides).
+-- are written by the first-run setup; Salon Mode, Tax Posting Enabled, Close Previous Screen and
+-- Auto Num Pad stay empty, so the business type or the code's default decides).
 IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_ProgramSettings WHERE PointNumber = 1)
 BEGIN
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 1, N'Distribute invoices by printer', N'0');
@@ -97,13 +98,13 @@ BEGIN
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 17, N'Is Tax Inclusive', N'0');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 18, N'Purchase Printer', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 19, N'Allow Unapproved', N'0');
-    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 22, N'Tax Posting Enabled', N'0');
-    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 23, N'Close Previous Screen', N'0');
+    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 22, N'Tax Posting Enabled', N'');
+    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 23, N'Close Previous Screen', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 24, N'Print On Hold Recall', N'0');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 25, N'QR Printer', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 26, N'Label Printer', N'');
     INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 27, N'Salon Mode', N'');
-    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 28, N'Auto Num Pad', N'0');
+    INSERT INTO dbo.Tbl_ProgramSettings (PointNumber, ID, Description, Status) VALUES (1, 28, N'Auto Num Pad', N'');
 END
 GO
 CREATE OR ALTER PROCEDURE dbo.SP_ProgramSettings
