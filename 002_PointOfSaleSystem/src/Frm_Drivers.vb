@@ -18,7 +18,7 @@ Public Class Frm_Drivers
             Dim Da As New DA_POS.DA_Users
 
             ' The check uses the user id from settings; Val turns a non-numeric setting into 0.
-            X = Da.ChechUserNamePassAndCardNo(Val(My.Settings.UserName), txtPassword.Text)
+            X = Da.ChechUserNamePassAndCardNo(Val(My.Settings.UserName), PublicFunctions.EncryptXl(txtPassword.Text))
             If X.Rows.Count < 1 Then
                 Console.Beep()
                 Console.Beep()
