@@ -79,11 +79,18 @@ Partial Public Class Frm_HR_MasterData
                     Case "DaysPerYear" : c.DefaultValue = 14D
                 End Select
             Next
+            ' Under Mono a bound grid's own new row commits empty rows (its AddNew re-enters the grid,
+            ' and the view lists the committed row twice), so the sheet's new row is a blank table row
+            ' at its end: a value typed in it makes it an added row and puts the next blank row under it.
+            If allowAdd AndAlso s.Kind <> DA_HR.LookupKind.Shift Then
+                s.Table.Rows.Add().AcceptChanges()
+                AddHandler s.Table.ColumnChanged, Sub(o, e) If e.Row.RowState = DataRowState.Unchanged AndAlso e.Row.IsNull("ID") Then e.Row.SetAdded() : e.Row.Table.Rows.Add().AcceptChanges()
+            End If
             s.Grid.DataSource = s.Table
             ' With add rights but no edit rights, existing rows stay editable in the grid;
             ' SaveCurrent rejects those changes by row state.
             s.Grid.ReadOnly = (Not allowEdit AndAlso Not allowAdd)
-            s.Grid.AllowUserToAddRows = allowAdd
+            s.Grid.AllowUserToAddRows = False
             s.Grid.AllowUserToDeleteRows = canDel
             For Each c As DataGridViewColumn In s.Grid.Columns
                 If c.DataPropertyName = "StartTime" OrElse c.DataPropertyName = "EndTime" Then c.DefaultCellStyle.Format = "hh\:mm"
