@@ -1,0 +1,47 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+
+' Issue 40 (item 1), h4: HR master data (H2), hosted in the main window as the HR menu opens it,
+' takes new rows under Mono, through the program's own forms against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part40_HrMasterDataTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("p40h4hrmaster", _cs)
+        Frm_Main.dtMainCompanyInfo = New DA_CompanyInformations().SelectFirstCompany()
+        GeneralApp.LookupCache.Clear()
+    End Sub
+
+    ' Two departments, each typed in a click on the sheet's last row, are stored by the Save
+    ' button with no empty row (before: the click committed empty rows and Save was refused).
+    <Fact>
+    Public Sub TwoDepartmentsTypedInTheLastRowAreSaved()
+        DialogRunner.Run(
+            Sub()
+                Using main As New Frm_Main()
+                    main.Show()
+                    Dim frm As New Frm_HR_MasterData()
+                    main.MidShowForm(frm)
+                    DialogRunner.Pump()
+                    Dim grid = frm.Controls.OfType(Of TabControl)().Single().TabPages(0).Controls.OfType(Of DataGridView)().Single()
+                    For Each name In {"P40 Sales", "P40 Stores"}
+                        Dim box = grid.GetCellDisplayRectangle(grid.Columns("Name").Index, grid.Rows.Count - 1, False)
+                        GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid,
+                            {New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)})
+                        DialogRunner.Pump()
+                        grid.BeginEdit(True)
+                        grid.EditingControl.Text = name
+                        grid.EndEdit()
+                        DialogRunner.Pump()
+                    Next
+                    frm.Controls.OfType(Of FlowLayoutPanel)().SelectMany(Function(p) p.Controls.OfType(Of Button)()).First(Function(b) b.Text = UiText.T("حفظ")).PerformClick()
+                    DialogRunner.Pump()
+                End Using
+            End Sub)
+        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Departments")))
+        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Departments WHERE Name IN (N'P40 Sales', N'P40 Stores')")))
+    End Sub
+End Class
