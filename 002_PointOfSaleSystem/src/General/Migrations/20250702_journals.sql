@@ -515,14 +515,14 @@ BEGIN
     IF @SourceType = N'SALE'
     BEGIN
         SELECT @found = 1, @date = CAST(InvoiceDate AS date), @br = BranchID, @total = TotalValue, @tax = TotalTax,
-               @visa = Visa, @credit = Credit
+               @visa = CASE PayTypeID WHEN 3 THEN TotalValue ELSE Visa END, @credit = CASE PayTypeID WHEN 2 THEN TotalValue ELSE Credit END
         FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @SourceID AND Recycle = 0;
         SET @cost = ISNULL((SELECT SUM(Qty * ISNULL(NULLIF(Cost, 0), ProductCost)) FROM dbo.Tbl_DetailsInvoice WHERE SInvoiceID = @SourceID AND Recycle = 0), 0);
         SET @desc = N'فاتورة بيع ' + CAST(@SourceID AS nvarchar(20));
     END
     ELSE IF @SourceType = N'SALE_RETURN'
     BEGIN
-        SELECT @found = 1, @date = CAST(r.ReturnDate AS date), @br = m.BranchID
+        SELECT @found = 1, @date = CAST(r.ReturnDate AS date), @br = m.BranchID, @kind = m.PayTypeID
         FROM dbo.Tbl_ReturnDocuments r LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = r.OriginalInvoiceID
         WHERE r.ReturnID = @SourceID;
         SELECT @total = SUM((Qty * Price - DisVal) * (1 + TaxPer / 100)), @tax = SUM((Qty * Price - DisVal) * TaxPer / 100)
@@ -582,7 +582,7 @@ BEGIN
     END
     IF @SourceType = N'SALE'
     BEGIN
-        -- Card and credit as saved; the cash box takes the rest of the total.
+        -- Card and credit as saved (a card-only or credit-only sale, type 3 or 2, the whole total); the cash box takes the rest.
         SET @visa = ISNULL(@visa, 0); SET @credit = ISNULL(@credit, 0);
         IF @visa + @credit > @total SET @credit = CASE WHEN @total - @visa > 0 THEN @total - @visa ELSE 0 END;
         IF @visa > @total SET @visa = @total;
@@ -593,7 +593,7 @@ BEGIN
             INSERT INTO #AccLines (MapKey, Debit, Credit, Note) VALUES (N'COGS', @cost, 0, N'التكلفة'), (N'INVENTORY', 0, @cost, N'التكلفة');
     END
     ELSE IF @SourceType = N'SALE_RETURN'
-        INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'SALES_RETURN', @total - @tax, 0), (N'SALES_TAX', @tax, 0), (N'CASH', 0, @total);
+        INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'SALES_RETURN', @total - @tax, 0), (N'SALES_TAX', @tax, 0), (CASE @kind WHEN 2 THEN N'CUSTOMERS' WHEN 3 THEN N'BANK' ELSE N'CASH' END, 0, @total);
     ELSE IF @SourceType = N'PURCHASE'
         INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'INVENTORY', @total - @tax, 0), (N'PURCHASE_TAX', @tax, 0), (N'SUPPLIERS', 0, @total);
     ELSE IF @SourceType = N'PURCHASE_RETURN'

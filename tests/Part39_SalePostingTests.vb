@@ -1,0 +1,61 @@
+' Issue 39 item 1, h1: in Internal accounting mode a sale paid by one method (credit or card) is
+' saved by the POS with Cash, Visa and Credit 0 and the method in PayTypeID; SP_Acc_PostSource must
+' post it to that method's account, and the return of a credit sale back to the customer.
+<Collection("Database")>
+Public Class Part39_SalePostingTests
+    Private Shared _cs As String
+    Private ReadOnly _da As New DA_POS.DA_Accounting()
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("p39h1saleposting", _cs,
+            Sub()
+                _da.SetMode("Internal", DA_POS.DA_Users.OwnerUserId())
+                _da.SeedTemplate(Date.Today.Year, DA_POS.DA_Users.OwnerUserId())
+            End Sub)
+        PointOfSale_System.AppSession.UserID = DA_POS.DA_Users.OwnerUserId()
+        PointOfSale_System.AccountingPosting.ForgetMode()
+    End Sub
+
+    ' The master as Frm_SalesPOS.SaveInvoice writes it for a single method (Cash, Visa, Credit 0),
+    ' then posted as the POS posts it after the commit.
+    Private Shared Function SaveAndPost(payType As Integer, total As Double) As Integer
+        Dim master As New SELNOLOR.BR_MasterInvoice With {.InvoiceDate = Date.Today, .InvoiceTime = Date.Now, .UserID = 1, .PointNo = 1, .CompanyID = 1,
+            .BranchID = 1, .StoreID = 1, .CustomerID = 2, .Year = Date.Today.Year, .PayTypeID = payType, .TotalValue = total,
+            .PayValue = total, .TotalTax = 0, .TotalDiscount = 0, .Cash = 0, .Visa = 0, .Credit = 0, .InvoiceType = 1, .CurrancyID = 1, .OrderNo = New DA_POS.DA_MasterInvoice().GetOrderNo(), .VisaRefNo = "", .VisaStatus = ""}
+        Dim da As New DA_POS.DA_MasterInvoice
+        master.InvoiceID = da.GetMaxID()
+        Assert.Equal(1, da.Insert(master))
+        DA_POS.DA_MasterInvoice.tra.Commit()
+        DA_POS.DA_MasterInvoice.Con.Close()
+        PointOfSale_System.AccountingPosting.Post("SALE", master.InvoiceID, 1)
+        Return master.InvoiceID
+    End Function
+
+    Private Function Side(source As String, id As Integer, code As String, column As String) As Decimal
+        Dim lines = _da.Journals(Date.Today, Date.Today, source, id, PointOfSale_System.AppSession.UserID, "").Tables(1)
+        Dim v = lines.Compute("SUM(" & column & ")", "Code = '" & code & "'")
+        Return If(IsDBNull(v), 0D, CDec(v))
+    End Function
+
+    ' A credit-only sale (type 2) debits the customers (1103), a card-only sale (type 3) the bank
+    ' (1102); neither touches the cash box (before: both were posted Dr 1101).
+    <Fact>
+    Public Sub SingleMethodSalePostsToItsOwnAccount()
+        Dim credit = SaveAndPost(2, 5)
+        Dim card = SaveAndPost(3, 7)
+        Assert.Equal({5D, 0D}, {Side("SALE", credit, "1103", "Debit"), Side("SALE", credit, "1101", "Debit")})
+        Assert.Equal({7D, 0D}, {Side("SALE", card, "1102", "Debit"), Side("SALE", card, "1101", "Debit")})
+    End Sub
+
+    ' The return of a credit sale, kept and posted as Frm_SalesPOS does it, credits the customers
+    ' (1103) and not the cash box (before: Cr 1101).
+    <Fact>
+    Public Sub ReturnOfACreditSaleCreditsTheCustomer()
+        Dim id = SaveAndPost(2, 10)
+        Dim lines = PointOfSale_System.TaxRepost.NewDetailsTable()
+        lines.Rows.Add(1, "1001", 1.0, 4.0, 0.0, 0.0, 0.0, "Tea", 4.0)
+        Dim rid = PointOfSale_System.ReturnDocumentStore.Create(id, 1, 1, Date.Today, lines)
+        PointOfSale_System.AccountingPosting.Post("SALE_RETURN", rid, 1)
+        Assert.Equal({4D, 0D}, {Side("SALE_RETURN", rid, "1103", "Credit"), Side("SALE_RETURN", rid, "1101", "Credit")})
+    End Sub
+End Class
