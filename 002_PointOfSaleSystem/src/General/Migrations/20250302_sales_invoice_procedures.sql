@@ -247,6 +247,7 @@ BEGIN
     -- returns as their own line; then the company's names and logo.
     IF @Type = N'TotalSales'
     BEGIN
+        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
         SELECT CASE WHEN m.InvoiceType = 2 THEN CASE WHEN @Language = 0 THEN N'مرتجع' ELSE N'Returns' END
                     WHEN m.PayTypeID = 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
                     WHEN m.PayTypeID = 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
@@ -254,8 +255,8 @@ BEGIN
                     ELSE CASE WHEN @Language = 0 THEN N'متعدد' ELSE N'Split' END END AS PayType,
             COUNT(*) AS CountID, SUM(m.TotalValue) AS Total
         FROM dbo.Tbl_MasterInvoice m
-        WHERE m.Recycle = 0 AND m.InvoiceDate >= CAST(CAST(@FromDate AS date) AS datetime)
-            AND ISNULL(m.InvoiceTime, m.InvoiceDate) >= @FromDate AND ISNULL(m.InvoiceTime, m.InvoiceDate) <= @ToDate
+        WHERE m.Recycle = 0
+            AND ISNULL(m.InvoiceTime, m.InvoiceDate) >= @FromDate AND ISNULL(m.InvoiceTime, m.InvoiceDate) < @t
             AND (ISNULL(@InvoiceType, -1) < 0 OR m.InvoiceType = @InvoiceType)
             AND (ISNULL(@UserID, -1) <= 0 OR m.UserID = @UserID)
             AND (ISNULL(@IsDeleviry, 0) = 0 OR ISNULL(m.Delivery_Man_No, 0) > 0)
@@ -273,11 +274,12 @@ BEGIN
     -- The sales report's (and the cash close's) returned value and cost of the period.
     IF @Type = N'GetReturnValue' OR @Type = N'GetCostValue'
     BEGIN
+        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
         DECLARE @sel TABLE (InvoiceID int, InvoiceType int, TotalValue float);
         INSERT INTO @sel (InvoiceID, InvoiceType, TotalValue)
         SELECT m.InvoiceID, m.InvoiceType, m.TotalValue FROM dbo.Tbl_MasterInvoice m
-        WHERE m.Recycle = 0 AND m.InvoiceDate >= CAST(CAST(@FromDate AS date) AS datetime)
-            AND m.InvoiceDate < DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime))
+        WHERE m.Recycle = 0 AND ISNULL(m.InvoiceTime, m.InvoiceDate) >= @FromDate
+            AND ISNULL(m.InvoiceTime, m.InvoiceDate) < @t
             AND (ISNULL(@SalePoint, -1) <= 0 OR m.PointNo = @SalePoint)
             AND (ISNULL(@CustomerName, -1) <= 0 OR m.CustomerID = @CustomerName)
             AND (ISNULL(@Branch, -1) <= 0 OR m.BranchID = @Branch)
@@ -313,11 +315,11 @@ BEGIN
     -- (p19) Report operations of the sales report (Frm_SalesRep.7/.8, Frm_CustAccountStatement): each result set is
     -- renamed to a DS_Sales table for a Crystal report, so it carries that table's columns. They use
     -- dbo.FN_Rpt_SalesDocs() (p19, 20250901_reports.sql: what each invoice sold/returned; resolves at run time).
-    -- Sales and returns in the period's days (by InvoiceDate / the return's day), one row per invoice: DS_Sales.MasterInvoice.
+    -- Sales and returns in the period (a To of 00:00 takes its whole day), one row per invoice: DS_Sales.MasterInvoice.
     IF @Type = N'RepSalesInv'
     BEGIN
-        SET @f = CAST(CAST(@FromDate AS date) AS datetime);
-        SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+        SET @f = @FromDate;
+        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
         SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
             m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
             m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,
@@ -348,8 +350,8 @@ BEGIN
     -- fromDate/ToDate itself, so they are not returned).
     IF @Type = N'TotalSalesDetails'
     BEGIN
-        SET @f = CAST(CAST(@FromDate AS date) AS datetime);
-        SET @t = DATEADD(DAY, 1, CAST(CAST(@ToDate AS date) AS datetime));
+        SET @f = @FromDate;
+        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
         SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
             m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
             m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,
