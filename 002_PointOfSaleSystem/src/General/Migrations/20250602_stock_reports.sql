@@ -12,7 +12,7 @@ RETURN
     FROM dbo.Tbl_StockMoves m
     UNION ALL
     SELECT CASE WHEN CAST(i.InvoiceTime AS date) = CAST(i.InvoiceDate AS date) THEN i.InvoiceTime ELSE i.InvoiceDate END, 'SALE', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode, CAST(-d.Qty AS decimal(18,3)),
-           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 0, 2, d.ID
+           CAST(ISNULL(NULLIF(d.Cost, 0), d.ProductCost) AS decimal(18,4)), i.UserID, NULL, NULL, 0, 2, d.ID
     FROM dbo.Tbl_DetailsInvoice d
     JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
@@ -20,7 +20,7 @@ RETURN
     UNION ALL
     -- Returns with a return document of their own date (Tbl_ReturnDocuments).
     SELECT r.ReturnDate, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, rl.Barcode, CAST(rl.Qty AS decimal(18,3)),
-           CAST((SELECT MAX(d.ProductCost) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = i.InvoiceID AND d.ProductBarcode = rl.Barcode) AS decimal(18,4)),
+           CAST((SELECT MAX(ISNULL(NULLIF(d.Cost, 0), d.ProductCost)) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = i.InvoiceID AND d.ProductBarcode = rl.Barcode) AS decimal(18,4)),
            ISNULL(r.UserID, i.UserID), NULL, N'مستند مرتجع ' + CAST(r.ReturnID AS nvarchar(20)), 0, 3, r.ReturnID * 1000 + rl.IndexRow
     FROM dbo.Tbl_ReturnDocumentLines rl
     JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
@@ -33,7 +33,7 @@ RETURN
     SELECT CASE WHEN CAST(i.InvoiceTime AS date) = CAST(i.InvoiceDate AS date) THEN i.InvoiceTime ELSE i.InvoiceDate END, 'SALE_RETURN', CAST(i.InvoiceID AS nvarchar(30)), i.StoreID, d.ProductBarcode,
            CAST(d.ReurnQty - ISNULL((SELECT SUM(rl.Qty) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
                                      WHERE r.OriginalInvoiceID = i.InvoiceID AND rl.Barcode = d.ProductBarcode), 0) AS decimal(18,3)),
-           CAST(d.ProductCost AS decimal(18,4)), i.UserID, NULL, NULL, 1, 4, d.ID
+           CAST(ISNULL(NULLIF(d.Cost, 0), d.ProductCost) AS decimal(18,4)), i.UserID, NULL, NULL, 1, 4, d.ID
     FROM dbo.Tbl_DetailsInvoice d
     JOIN dbo.Tbl_MasterInvoice i ON i.InvoiceID = d.SInvoiceID
     JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
