@@ -98,6 +98,9 @@ Public Class Frm_Procurement
             .BackColor = System.Drawing.Color.Transparent,
             .Margin = New System.Windows.Forms.Padding(0)
         }
+        ' Mono's AutoScroll leaves Dock=Fill children out of the scroll height, so the absolute rows
+        ' summed here give the list its scroll height; otherwise the last entries can't be reached.
+        _navList.AutoScrollMinSize = New System.Drawing.Size(0, CInt(_navList.RowStyles.Cast(Of System.Windows.Forms.RowStyle)().Sum(Function(r) r.Height)))
         ' This 100% row is added after all the absolute rows. It absorbs the leftover height so
         ' buttons and separators stay packed at the top. It must remain the last row.
         _navList.RowStyles.Add(New System.Windows.Forms.RowStyle(
