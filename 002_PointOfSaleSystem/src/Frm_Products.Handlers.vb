@@ -8,6 +8,9 @@ Partial Public Class Frm_Products
 
     Private Sub OnFormShown(sender As Object, e As EventArgs)
         ' The first real client size is known only once the form is on screen.
+        ' The card fits itself to it, so the design-size scroll area that hosting in the main
+        ' window gives it (1150 x 640) is dropped: it laid the card out wider than the window.
+        AutoScroll = False
         ApplyFit()
     End Sub
 
