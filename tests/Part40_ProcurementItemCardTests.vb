@@ -46,7 +46,7 @@ Public Class Part40_ProcurementItemCardTests
     End Sub
 
     ' I1: the barcode, English name and cost boxes lie inside the card, and the third row of the
-    ' extra-data panel (first cost) inside its scroll host (before: the right column ran past the
+    ' extra-data panel (first cost), opened, inside its scroll host (before: the right column ran past the
     ' window's edge and the panel showed one row).
     <Fact>
     Public Sub ItemCardAtTheMainWindowsStartSizeShowsItsFields()
@@ -59,6 +59,8 @@ Public Class Part40_ProcurementItemCardTests
                     DialogRunner.Invoke(main, "btn_Products_Click", Nothing, EventArgs.Empty)
                     DialogRunner.Pump()
                     Dim frm = Application.OpenForms.OfType(Of Frm_Products)().First()
+                    CType(DialogRunner.Ctl(frm, "sec_extra"), CollapsibleSection).Expanded = True
+                    DialogRunner.Pump()
                     Dim card = ScreenRect(frm)
                     For Each name In {"Txt_ProductBarcode", "Txt_ProductNameEn", "Txt_Cost"}
                         If Not card.Contains(ScreenRect(DialogRunner.Ctl(frm, name))) Then outside.Add(name)
