@@ -590,7 +590,6 @@ Public Class Frm_Login
         _modeLink = SmallLink(String.Empty)
         _modeLink.Font = ModernTheme.GetFont(10.0F, FontStyle.Bold)
         _modeLink.LinkBehavior = LinkBehavior.AlwaysUnderline
-        _modeLink.TextAlign = ContentAlignment.MiddleCenter
         AddHandler _modeLink.LinkClicked, Sub(s, e) SetPinMode(Not _pinMode)
         Panel1.Controls.Add(_modeLink)
         PlaceModeLink()
@@ -600,8 +599,7 @@ Public Class Frm_Login
         Dim langSwitch As LinkLabel = SmallLink(If(ModernRtl.IsArabic, "English", "العربية"))
         langSwitch.Name = "lnk_Language"
         langSwitch.Font = ModernTheme.GetFont(9.5F, FontStyle.Bold)
-        langSwitch.TextAlign = ContentAlignment.MiddleCenter
-        langSwitch.SetBounds((Panel1.Width - 90) \ 2, 12, 90, 24)
+        langSwitch.Location = New Point((Panel1.Width - langSwitch.Width) \ 2, 12)
         AddHandler langSwitch.LinkClicked, Sub(s, e)
                                                Try
                                                    My.Settings.LanguagID = If(ModernRtl.IsArabic, "2", "1")
@@ -639,7 +637,7 @@ Public Class Frm_Login
     ' The mode link sits just below the login button.
     Friend Sub PlaceModeLink()
         If _modeLink Is Nothing Then Exit Sub
-        _modeLink.SetBounds(12, Btn_Login.Bottom + 4, Panel1.Width - 24, 22)
+        _modeLink.Location = New Point((Panel1.Width - _modeLink.Width) \ 2, Btn_Login.Bottom + 4)
         _modeLink.BringToFront()
     End Sub
 
@@ -653,7 +651,7 @@ Public Class Frm_Login
     Private Shared Function SmallLink(linkText As String) As LinkLabel
         Return New LinkLabel With {
             .Text = linkText,
-            .AutoSize = False,
+            .AutoSize = True,
             .BackColor = ModernTheme.Surface,
             .TabStop = False,
             .Font = ModernTheme.GetFont(9.0F, FontStyle.Regular),
