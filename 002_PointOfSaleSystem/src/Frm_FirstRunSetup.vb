@@ -163,8 +163,8 @@ Public Class Frm_FirstRunSetup
     ''' <summary>يضيف صفحة جديدة إلى المعالج.</summary>
     Private Function NewPage() As Panel
         Dim page As New Panel With {
-            .Dock = DockStyle.Fill,
-            .AutoScroll = True,
+            .Dock = DockStyle.Top,
+            .AutoSize = True,
             .Visible = False,
             .RightToLeft = RightToLeft.Yes
         }
