@@ -97,7 +97,7 @@ Public NotInheritable Class VoucherLayout
 
             ' ---------- branded header band (payment screen; receipt header untouched) ----------
             If Not isReceipt AndAlso f.Controls.Find("pnl_ScreenHeader", False).Length = 0 Then
-                Dim band As New Panel() With {.Name = "pnl_ScreenHeader", .Height = 52, .Dock = DockStyle.Top, .BackColor = ModernTheme.Surface}
+                Dim band As New Panel() With {.Name = "pnl_ScreenHeader", .Height = 52, .Dock = DockStyle.Top, .BackColor = ModernTheme.Surface, .Padding = New Padding(48, 0, 48, 0)}
                 Dim bandTitle As New Label() With {.Text = ModernRtl.Says("سنــد صــرف", "Payment Voucher"), .Dock = DockStyle.Fill, .AutoSize = False, .BackColor = ModernTheme.Surface, .ForeColor = ModernTheme.TextPrimary, .Font = ModernTheme.GetFont(15, FontStyle.Bold), .Padding = New Padding(64, 0, 64, 0), .TextAlign = ContentAlignment.MiddleLeft}
                 band.Controls.Add(bandTitle)
                 f.Controls.Add(band)
