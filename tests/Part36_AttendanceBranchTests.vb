@@ -75,21 +75,23 @@ Public Class Part36_BranchTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' As Frm_Main.MidShowForm opens it, with three branches: the toolbar (Edit, Delete) and the
-    ' list lie in the window's view at once, and every branch row is displayed in the list.
+    ' As Frm_Main.MidShowForm opens it, with three branches: the dialog fits a 768-px screen
+    ' (issue 40 item 4), the toolbar (Edit, Delete) and the list lie in the window's view at once,
+    ' and every branch row is displayed in the list.
     <Fact>
     Public Sub BranchesDialogShowsToolbarAndListTogether()
         For Each n In {"North 36", "South 36"}
             Call New DA_Branches().Insert(New BR_Branches With {.ArName = n, .CompanyID = 1, .Phone1 = "0790000000", .Phone2 = "",
                 .Fax = "", .Address1 = "", .Notes = "", .IsMaster = False, .ServerName = "", .DBName = "", .DBPassword = ""})
         Next
-        Dim inView As Boolean?, shown As Integer
+        Dim inView As Boolean?, shown As Integer, height As Integer
         Dim measure As EventHandler =
             Sub(s, e)
                 Dim dlg = Application.OpenForms.OfType(Of Frm_Branches)().FirstOrDefault()
                 If dlg Is Nothing OrElse Not dlg.Visible OrElse inView.HasValue Then Return
                 Dim grid = DirectCast(DialogRunner.Ctl(dlg, "gv_data"), DataGridView)
                 Dim view = dlg.RectangleToScreen(dlg.ClientRectangle)
+                height = dlg.Height
                 inView = view.Contains(grid.RectangleToScreen(grid.ClientRectangle)) AndAlso
                          view.Contains(DialogRunner.Ctl(dlg, "ToolStrip1").RectangleToScreen(DialogRunner.Ctl(dlg, "ToolStrip1").ClientRectangle))
                 shown = grid.DisplayedRowCount(False)
@@ -107,6 +109,7 @@ Public Class Part36_BranchTests
         Finally
             RemoveHandler Application.Idle, measure
         End Try
+        Assert.InRange(height, 1, 768 * 9 \ 10)
         Assert.True(inView)
         Assert.Equal(3, shown)
     End Sub

@@ -4,9 +4,9 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 40 (items 3, 4, 9, 10), h6: the login links, the branches dialog, the first-run setup's
-' tax step and the payment voucher show whole at 1366x768 under Mono, through the program's own
-' forms against the SQL Server stand-in.
+' Issue 40 (items 3, 9, 10), h6: the login links, the first-run setup's tax step and the payment
+' voucher show whole at 1366x768 under Mono, through the program's own forms against the SQL
+' Server stand-in. The branches dialog's fit (item 4) is checked in Part36_BranchTests.
 <Collection("Database")>
 Public Class Part40_LayoutFitTests
     Private Shared _cs As String
@@ -49,42 +49,6 @@ Public Class Part40_LayoutFitTests
         For i = 0 To 1
             Assert.InRange(inked(i), needed(i) * 3 \ 4, Integer.MaxValue)
         Next
-    End Sub
-
-    ' U7: with three more branches, the dialog fits a 768-px screen and shows its toolbar and all
-    ' four branches together.
-    <Fact>
-    Public Sub BranchesDialogFitsA768Screen()
-        For Each n In {"North 40", "South 40", "East 40"}
-            Call New DA_Branches().Insert(New BR_Branches With {.ArName = n, .CompanyID = 1, .Phone1 = "0790000000", .Phone2 = "",
-                .Fax = "", .Address1 = "", .Notes = "", .IsMaster = False, .ServerName = "", .DBName = "", .DBPassword = ""})
-        Next
-        Dim height As Integer, inView As Boolean?, shown As Integer
-        Dim measure As EventHandler =
-            Sub(s, e)
-                Dim dlg = Application.OpenForms.OfType(Of Frm_Branches)().FirstOrDefault()
-                If dlg Is Nothing OrElse Not dlg.Visible OrElse inView.HasValue Then Return
-                Dim grid = DirectCast(DialogRunner.Ctl(dlg, "gv_data"), DataGridView), bar = DialogRunner.Ctl(dlg, "ToolStrip1")
-                Dim view = dlg.RectangleToScreen(dlg.ClientRectangle)
-                height = dlg.Height
-                inView = view.Contains(grid.RectangleToScreen(grid.ClientRectangle)) AndAlso view.Contains(bar.RectangleToScreen(bar.ClientRectangle))
-                shown = grid.DisplayedRowCount(False)
-            End Sub
-        AddHandler Application.Idle, measure
-        Try
-            DialogRunner.Run(
-                Sub()
-                    Using main As New Frm_Main()
-                        main.Show()
-                        main.MidShowForm(New Frm_Branches())
-                    End Using
-                End Sub)
-        Finally
-            RemoveHandler Application.Idle, measure
-        End Try
-        Assert.InRange(height, 1, 768 * 9 \ 10)
-        Assert.True(inView)
-        Assert.Equal(4, shown)
     End Sub
 
     ' ST1, step 3: choosing "taxable" leaves the radio buttons and check boxes clear of any
