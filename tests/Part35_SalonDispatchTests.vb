@@ -87,10 +87,7 @@ Public Class Part35_DispatchTests
                     Dim cells = DirectCast(Ctl(frm, "gv_Drivers"), DataGridView).Rows.Cast(Of DataGridViewRow)().
                                 Select(Function(r) r.Cells("Col_DriverName")).ToList()
                     cells.Add(DirectCast(Ctl(frm, "gv_Out"), DataGridView).Rows(0).Cells("Col_OutTime"))
-                    For Each c In cells
-                        Dim text = CStr(c.FormattedValue)
-                        If TextRenderer.MeasureText(text, c.InheritedStyle.Font).Width > c.OwningColumn.Width Then cut.Add($"{text} in {c.OwningColumn.Width} px")
-                    Next
+                    cut = CutCells(cells)
                     For Each name In {"gv_Drivers", "gvOrders", "gv_Out"}
                         Dim g = Ctl(frm, name)
                         If Not frm.ClientRectangle.Contains(frm.RectangleToClient(g.RectangleToScreen(g.ClientRectangle))) Then outside.Add(name)

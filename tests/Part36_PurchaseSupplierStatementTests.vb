@@ -74,13 +74,7 @@ Public Class Part36_SupplierGridTests
                     For Each c As DataGridViewColumn In grid.Columns
                         If c.Visible AndAlso c.Name.StartsWith("Col_") Then shown.Add(c.Name)
                     Next
-                    For Each r As DataGridViewRow In grid.Rows
-                        For Each name In shown
-                            Dim cell = r.Cells(name)
-                            Dim w = TextRenderer.MeasureText(Convert.ToString(cell.FormattedValue), cell.InheritedStyle.Font).Width
-                            If w > cell.OwningColumn.Width Then cut.Add($"{cell.FormattedValue} {w} > {cell.OwningColumn.Width}")
-                        Next
-                    Next
+                    cut = CutCells(From r In grid.Rows.Cast(Of DataGridViewRow)() From name In shown Select r.Cells(name))
                 End Using
             End Sub)
         Assert.Equal("Col_SuppName Col_Phone1", String.Join(" ", shown))
@@ -115,13 +109,7 @@ Public Class Part36_StatementTests
                     Pump()
                     Dim grid = DirectCast(Ctl(frm, "gv_DetailsInvoice"), DataGridView)
                     rows = grid.Rows.Count
-                    For Each r As DataGridViewRow In grid.Rows
-                        For Each cell As DataGridViewCell In r.Cells
-                            If Not cell.OwningColumn.Visible Then Continue For
-                            Dim w = TextRenderer.MeasureText(Convert.ToString(cell.FormattedValue), cell.InheritedStyle.Font).Width
-                            If w > cell.OwningColumn.Width Then cut.Add($"{cell.OwningColumn.Name} '{cell.FormattedValue}' {w} > {cell.OwningColumn.Width}")
-                        Next
-                    Next
+                    cut = CutCells(From r In grid.Rows.Cast(Of DataGridViewRow)() From cell In r.Cells.Cast(Of DataGridViewCell)() Where cell.OwningColumn.Visible Select cell)
                 End Using
             End Sub)
         Assert.Equal(2, rows)

@@ -27,14 +27,7 @@ Public Class Part40_ReadableGridsTests
 
     ' Text cells of the grid that are shown but narrower than their text.
     Private Shared Function CutCells(grid As DataGridView) As List(Of String)
-        Dim cut As New List(Of String)
-        For Each row As DataGridViewRow In grid.Rows
-            For Each c In row.Cells.OfType(Of DataGridViewTextBoxCell)()
-                Dim need = TextRenderer.MeasureText(CStr(c.FormattedValue), c.InheritedStyle.Font).Width
-                If c.Visible AndAlso need > c.OwningColumn.Width Then cut.Add($"{grid.Name}.{c.OwningColumn.Name} {c.OwningColumn.Width} px < {need}")
-            Next
-        Next
-        Return cut
+        Return DialogRunner.CutCells(grid.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.OfType(Of DataGridViewTextBoxCell)()).Where(Function(c) c.Visible))
     End Function
 
     ' R6: "Khalid Mahmoud Haddad" on shift and "Yousef Ibrahim Nasser" out read whole (before:
@@ -51,11 +44,8 @@ Public Class Part40_ReadableGridsTests
                 Using frm As New Frm_Dispatch()
                     frm.Show()
                     DialogRunner.Pump()
-                    For Each c In {DirectCast(DialogRunner.Ctl(frm, "gv_Drivers"), DataGridView).Rows(0).Cells("Col_DriverName"),
-                                   DirectCast(DialogRunner.Ctl(frm, "gv_Out"), DataGridView).Rows(0).Cells("Col_OutDriverName")}
-                        Dim text = CStr(c.FormattedValue)
-                        If TextRenderer.MeasureText(text, c.InheritedStyle.Font).Width > c.OwningColumn.Width Then cut.Add($"{text} in {c.OwningColumn.Width} px")
-                    Next
+                    cut = DialogRunner.CutCells({DirectCast(DialogRunner.Ctl(frm, "gv_Drivers"), DataGridView).Rows(0).Cells("Col_DriverName"),
+                                                 DirectCast(DialogRunner.Ctl(frm, "gv_Out"), DataGridView).Rows(0).Cells("Col_OutDriverName")})
                 End Using
             End Sub)
         Assert.Empty(cut)

@@ -44,6 +44,14 @@ Friend Module DialogRunner
         Return frm.Controls.Find(name, True).First()
     End Function
 
+    ' The cells among these whose text is wider than their column, which the grid cuts to "...".
+    Public Function CutCells(cells As IEnumerable(Of DataGridViewCell)) As List(Of String)
+        Return (From c In cells
+                Let w = TextRenderer.MeasureText(Convert.ToString(c.FormattedValue), c.InheritedStyle.Font).Width
+                Where w > c.OwningColumn.Width
+                Select $"{c.DataGridView.Name}.{c.OwningColumn.Name} '{c.FormattedValue}' {w} > {c.OwningColumn.Width}").ToList()
+    End Function
+
     ' Calls an object's own method by name, public or not, with as many arguments as it takes.
     Public Function Invoke(target As Object, method As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
