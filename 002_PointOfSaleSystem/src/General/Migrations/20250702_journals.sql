@@ -527,6 +527,11 @@ BEGIN
         WHERE r.ReturnID = @SourceID;
         SELECT @total = SUM((Qty * Price - DisVal) * (1 + TaxPer / 100)), @tax = SUM((Qty * Price - DisVal) * TaxPer / 100)
         FROM dbo.Tbl_ReturnDocumentLines WHERE ReturnID = @SourceID;
+        -- The returned lines go back to stock at the sale lines' cost, read as the SALE branch reads it.
+        SET @cost = ISNULL((SELECT SUM(rl.Qty * d.Cost) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
+            JOIN (SELECT SInvoiceID, ProductBarcode, MAX(ISNULL(NULLIF(Cost, 0), ProductCost)) AS Cost FROM dbo.Tbl_DetailsInvoice WHERE Recycle = 0 GROUP BY SInvoiceID, ProductBarcode) d
+              ON d.SInvoiceID = r.OriginalInvoiceID AND d.ProductBarcode = rl.Barcode
+            WHERE rl.ReturnID = @SourceID), 0);
         SET @desc = N'مرتجع بيع ' + CAST(@SourceID AS nvarchar(20));
     END
     ELSE IF @SourceType IN (N'PURCHASE', N'PURCHASE_RETURN')
@@ -587,13 +592,22 @@ BEGIN
         IF @visa + @credit > @total SET @credit = CASE WHEN @total - @visa > 0 THEN @total - @visa ELSE 0 END;
         IF @visa > @total SET @visa = @total;
         SET @cash = @total - @visa - @credit;
+        -- A non-cash amount paid by a method that has its own account (Frm_PaymentMethods) debits that account; the rest stays on the bank.
+        INSERT INTO #AccLines (AccountID, Debit, Note)
+        SELECT pm.AccountID, p.Amount, pm.NameAr FROM dbo.Tbl_InvoicePayments p JOIN dbo.Tbl_PaymentMethods pm ON pm.ID = p.MethodID
+        WHERE p.InvoiceID = @SourceID AND pm.IsCash = 0 AND pm.Kind <> 2 AND pm.AccountID IS NOT NULL;
+        SET @visa = @visa - ISNULL((SELECT SUM(Debit) FROM #AccLines), 0);
         INSERT INTO #AccLines (MapKey, Debit, Note) VALUES (N'CASH', @cash, N'نقداً'), (N'BANK', @visa, N'بطاقة'), (N'CUSTOMERS', @credit, N'آجل');
         INSERT INTO #AccLines (MapKey, Credit, Note) VALUES (N'SALES', @total - @tax, NULL), (N'SALES_TAX', @tax, NULL);
         IF @cost > 0
             INSERT INTO #AccLines (MapKey, Debit, Credit, Note) VALUES (N'COGS', @cost, 0, N'التكلفة'), (N'INVENTORY', 0, @cost, N'التكلفة');
     END
     ELSE IF @SourceType = N'SALE_RETURN'
+    BEGIN
         INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'SALES_RETURN', @total - @tax, 0), (N'SALES_TAX', @tax, 0), (CASE @kind WHEN 2 THEN N'CUSTOMERS' WHEN 3 THEN N'BANK' ELSE N'CASH' END, 0, @total);
+        IF @cost > 0
+            INSERT INTO #AccLines (MapKey, Debit, Credit, Note) VALUES (N'INVENTORY', @cost, 0, N'التكلفة'), (N'COGS', 0, @cost, N'التكلفة');
+    END
     ELSE IF @SourceType = N'PURCHASE'
         INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'INVENTORY', @total - @tax, 0), (N'PURCHASE_TAX', @tax, 0), (N'SUPPLIERS', 0, @total);
     ELSE IF @SourceType = N'PURCHASE_RETURN'
