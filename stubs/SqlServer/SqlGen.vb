@@ -272,7 +272,7 @@ Public Class Gen
     Private Function FindColumn(qual As String, col As String, ByRef type As SqlType) As Source
         For f = Frames.Count - 1 To 0 Step -1
             For Each s In Frames(f)
-                If qual IsNot Nothing AndAlso Not s.Alias.Equals(qual, StringComparison.OrdinalIgnoreCase) AndAlso Not (s.Table IsNot Nothing AndAlso s.Table.Equals(qual, StringComparison.OrdinalIgnoreCase)) Then Continue For
+                If qual IsNot Nothing AndAlso Not s.Alias.Equals(qual, StringComparison.OrdinalIgnoreCase) Then Continue For
                 Dim c = s.Columns.FirstOrDefault(Function(x) x.Name.Equals(col, StringComparison.OrdinalIgnoreCase))
                 If c IsNot Nothing Then type = c.Type : Return s
                 If qual IsNot Nothing Then Return s
