@@ -653,8 +653,10 @@ Public Class Frm_PurchaseRequest
         ' Does nothing on a read-only grid. Callers that rely on a new row check ReadOnly first.
         If _grid.ReadOnly Then Exit Sub
         Dim i = _grid.Rows.Add()
-        _grid.Rows(i).Cells("Col_Qty").Value = 1
-        _grid.Rows(i).Cells("Col_Price").Value = 0
+        ' Seeded as Double: Mono's grid parses a typed quantity or price with the type of the cell's
+        ' current value, and an Integer seed refused "3.25".
+        _grid.Rows(i).Cells("Col_Qty").Value = 1.0
+        _grid.Rows(i).Cells("Col_Price").Value = 0.0
         _grid.Rows(i).Cells("Col_Total").Value = 0
         If _cmbStore.SelectedValue IsNot Nothing Then
             ' The line store defaults to the header store. A value that cannot convert leaves the
@@ -784,7 +786,7 @@ Public Class Frm_PurchaseRequest
         FillFromBarcode(target)
         ' A reused blank line may hold a quantity of zero or less after editing, so it is raised
         ' to 1.
-        If ToNum(_grid.Rows(target).Cells("Col_Qty").Value) <= 0 Then _grid.Rows(target).Cells("Col_Qty").Value = 1
+        If ToNum(_grid.Rows(target).Cells("Col_Qty").Value) <= 0 Then _grid.Rows(target).Cells("Col_Qty").Value = 1.0
         RecalculateRow(target)
         _grid.CurrentCell = _grid.Rows(target).Cells("Col_Qty")
         ' True means a new line was started, and callers count it as added.
@@ -849,9 +851,9 @@ Public Class Frm_PurchaseRequest
     Private Sub RecalculateRow(rowIndex As Integer)
         Dim q = ToNum(_grid.Rows(rowIndex).Cells("Col_Qty").Value)
         Dim p = ToNum(_grid.Rows(rowIndex).Cells("Col_Price").Value)
-        ' Rounded to 2 places with Math.Round's default midpoint-to-even rule: 2.5 × 0.25 = 0.625
-        ' gives 0.62.
-        _grid.Rows(rowIndex).Cells("Col_Total").Value = Math.Round(q * p, 2)
+        ' Rounded to 3 places, the dinar's fils (1.5 × 3.25 = 4.875 stays whole), with Math.Round's
+        ' default midpoint-to-even rule: 0.25 × 0.25 = 0.0625 gives 0.062.
+        _grid.Rows(rowIndex).Cells("Col_Total").Value = Math.Round(q * p, 3)
     End Sub
 
     Private Sub RecalculateTotals()
