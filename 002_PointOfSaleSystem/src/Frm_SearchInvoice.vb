@@ -999,7 +999,7 @@ Partial Public Class Frm_SearchInvoice
 
     Private Sub gv_data_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gv_data.CellMouseClick
         If e.RowIndex > -1 Then
-            If e.ColumnIndex = 0 Then
+            If e.ColumnIndex = Col_Print.Index Then
                 PublicCls_Sales.PrintInvoiceSearch(gv_data.Rows(e.RowIndex).Cells("Col_InvoiceID").Value, "-1", False)
             ElseIf e.ColumnIndex = Col_View.Index Then
                 ' This branch differs from the print branch above only in the last argument.

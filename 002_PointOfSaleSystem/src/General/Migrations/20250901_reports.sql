@@ -220,19 +220,20 @@ CREATE OR ALTER PROCEDURE dbo.SP_Rpt_TotalSales
 AS
 BEGIN
     SET NOCOUNT ON;
+    DECLARE @t datetime = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
     DECLARE @docs TABLE (K int, Amount float);
     INSERT INTO @docs (K, Amount)
     SELECT CASE WHEN s.SaleCash >= s.SaleValue THEN 1 WHEN s.SaleCredit >= s.SaleValue THEN 2
                 WHEN s.SaleCash = 0 AND s.SaleCredit = 0 THEN 3 ELSE 4 END, s.SaleValue
     FROM dbo.FN_Rpt_SalesDocs() s
-    WHERE s.SaleAt >= @FromDate AND s.SaleAt <= @ToDate
+    WHERE s.SaleAt >= @FromDate AND s.SaleAt < @t
         AND (ISNULL(@UserID, -1) <= 0 OR s.UserID = @UserID)
         AND (ISNULL(@PointNo, -1) <= 0 OR s.PointNo = @PointNo)
         AND dbo.FN_Branch_Visible(@Branch, s.BranchID) = 1;
     INSERT INTO @docs (K, Amount)
     SELECT 0, s.ReturnValue
     FROM dbo.FN_Rpt_SalesDocs() s
-    WHERE s.ReturnAt >= @FromDate AND s.ReturnAt <= @ToDate
+    WHERE s.ReturnAt >= @FromDate AND s.ReturnAt < @t
         AND (ISNULL(@UserID, -1) <= 0 OR s.UserID = @UserID)
         AND (ISNULL(@PointNo, -1) <= 0 OR s.PointNo = @PointNo)
         AND dbo.FN_Branch_Visible(@Branch, s.BranchID) = 1;
@@ -266,6 +267,7 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @receipts float, @payments float, @expenses float, @returns float;
+    DECLARE @t datetime = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
     SELECT @receipts = SUM(v.Total)
     FROM dbo.Tbl_ReceiptVouchers v
     LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'RECEIPT' AND s.DocID = v.ID
@@ -295,7 +297,7 @@ BEGIN
         AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(COALESCE(e.BranchID, s.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%');
     SELECT @returns = SUM(s.ReturnCash)
     FROM dbo.FN_Rpt_SalesDocs() s
-    WHERE s.ReturnAt >= @FromDate AND s.ReturnAt <= @ToDate
+    WHERE s.ReturnAt >= @FromDate AND s.ReturnAt < @t
         AND dbo.FN_Branch_Visible(@Branch, s.BranchID) = 1
         AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(s.BranchID AS nvarchar(12)) + N',%')
         AND (ISNULL(@CasherName, -1) <= 0 OR s.UserID = @CasherName)
