@@ -21,7 +21,7 @@ Public Class Frm_Accounting
     Private ReadOnly _pendingTab As New TabPage(UiText.T("المعلّقة"))
 
     Private ReadOnly _modeBox As New ComboBox()
-    Private ReadOnly _yearBox As New NumericUpDown()
+    Private ReadOnly _yearBox As New NumberBox()
     Private ReadOnly _mapGrid As DataGridView = MakeGrid()
     Private ReadOnly _mapAccount As New LookupBox()
     Private ReadOnly _yearsGrid As DataGridView = MakeGrid()

@@ -10,7 +10,7 @@ Partial Public Class Frm_ApprovalRules
     Private ReadOnly _cmbGroup As New ComboBox()
     Private ReadOnly _txtMin As New TextBox()
     Private ReadOnly _txtMax As New TextBox()
-    Private ReadOnly _numLevel As New NumericUpDown()
+    Private ReadOnly _numLevel As New NumberBox()
     Private ReadOnly _chkActive As New CheckBox()
 
 End Class

@@ -17,7 +17,7 @@ Public Class Frm_BackupDataBase
     Private ReadOnly _refreshed As New TextBox()
     Private ReadOnly _folder As New TextBox()
     Private ReadOnly _time As New DateTimePicker()
-    Private ReadOnly _keep As New NumericUpDown()
+    Private ReadOnly _keep As New NumberBox()
     Private ReadOnly _status As New Label()
     Private ReadOnly _backupNow As New Button()
     Private _id As Integer = -1

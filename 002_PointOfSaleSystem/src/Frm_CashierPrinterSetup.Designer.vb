@@ -3,7 +3,7 @@ Partial Class Frm_CashierPrinterSetup
 
     Private ReadOnly _list As New ListView()
     Private ReadOnly _paper As New ComboBox()
-    Private ReadOnly _copies As New NumericUpDown()
+    Private ReadOnly _copies As New NumberBox()
     Private ReadOnly _escpos As New CheckBox()
     Private ReadOnly _drawer As New CheckBox()
     Private ReadOnly _cut As New CheckBox()

@@ -233,7 +233,7 @@ Partial Public Class Frm_HR_Advances
                                     .Font = ModernTheme.BodyFont}
             ' Setting Value outside Minimum..Maximum throws ArgumentOutOfRangeException, so the
             ' initial value is clamped to 0..10,000,000 first; a negative suggestion opens as 0.
-            Dim amount As New NumericUpDown With {.Minimum = 0, .Maximum = 10000000, .DecimalPlaces = 3,
+            Dim amount As New NumberBox With {.Minimum = 0, .Maximum = 10000000, .DecimalPlaces = 3,
                                                   .ThousandsSeparator = True, .Value = CDec(Math.Min(10000000,
                                                       Math.Max(0, initial))), .Width = 180, .Location = New Point(120, 50)}
             Dim ok As New Button With {.Text = UiText.T("موافق"), .DialogResult = DialogResult.OK, .Size = New Size(100, 34), .Location = New Point(210, 96)}

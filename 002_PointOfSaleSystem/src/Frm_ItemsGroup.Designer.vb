@@ -26,7 +26,7 @@ Partial Class Frm_ItemsGroup
         Dim DataGridViewCellStyle2 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Dim DataGridViewCellStyle1 As System.Windows.Forms.DataGridViewCellStyle = New System.Windows.Forms.DataGridViewCellStyle()
         Me.GroupBox3 = New System.Windows.Forms.GroupBox()
-        Me.Txt_Ordered = New System.Windows.Forms.NumericUpDown()
+        Me.Txt_Ordered = New NumberBox()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.Panel3 = New System.Windows.Forms.Panel()
         Me.Pic_GroupImage = New System.Windows.Forms.PictureBox()

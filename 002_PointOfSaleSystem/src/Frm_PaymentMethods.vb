@@ -14,7 +14,7 @@ Public Class Frm_PaymentMethods
     Private ReadOnly _account As New ComboBox()
     Private ReadOnly _isCash As New CheckBox()
     Private ReadOnly _isActive As New CheckBox()
-    Private ReadOnly _sort As New NumericUpDown()
+    Private ReadOnly _sort As New NumberBox()
     Private _id As Integer = 0
 
     Public Sub New()

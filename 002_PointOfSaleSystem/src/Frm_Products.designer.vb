@@ -137,7 +137,7 @@ Partial Class Frm_Products
         Me.txt_Company = New System.Windows.Forms.TextBox()
         Me.lbl_barcode = New System.Windows.Forms.Label()
         Me.Label18 = New System.Windows.Forms.Label()
-        Me.NumericUpDown1 = New System.Windows.Forms.NumericUpDown()
+        Me.NumericUpDown1 = New NumberBox()
         Me.CB_Price = New System.Windows.Forms.CheckBox()
         Me.CB_Barcode = New System.Windows.Forms.CheckBox()
         Me.CB_Company = New System.Windows.Forms.CheckBox()

@@ -13,7 +13,7 @@ Partial Class Frm_QuantityOffers
     Private ReadOnly _to As New DateTimePicker()
     Private ReadOnly _branch As New ComboBox()
     Private ReadOnly _store As New ComboBox()
-    Private ReadOnly _priority As New NumericUpDown()
+    Private ReadOnly _priority As New NumberBox()
     Private ReadOnly _scope As New ComboBox()
     Private ReadOnly _active As New CheckBox()
     Private ReadOnly _preview As New Label()

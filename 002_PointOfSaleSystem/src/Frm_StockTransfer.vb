@@ -10,7 +10,7 @@ Public Class Frm_StockTransfer
     Private ReadOnly _to As New ComboBox
     Private ReadOnly _note As New TextBox
     Private ReadOnly _lookup As New LookupBox
-    Private ReadOnly _qty As New NumericUpDown
+    Private ReadOnly _qty As New NumberBox
     Private ReadOnly _info As New Label
     Private ReadOnly _quick As New CheckBox
     Private ReadOnly _negative As New CheckBox

@@ -255,20 +255,11 @@ Public Class HrScreen
                                          Optional decimals As Integer = 0, Optional width As Integer = 90) As NumericUpDown
         ' Minimum and Maximum are set before Value, and Value is clamped, because NumericUpDown
         ' throws on an out-of-range Value. min 0, max 100, value 150 gives 100.
-        ' Digits run left to right: under Mono a right-to-left box draws them under its up-down buttons.
         Return New NumberBox With {
             .Minimum = min, .Maximum = max, .DecimalPlaces = decimals,
             .Value = Math.Max(min, Math.Min(max, value)), .Width = width,
-            .Margin = New Padding(0, 4, 10, 0), .ThousandsSeparator = (decimals > 0), .RightToLeft = RightToLeft.No}
+            .Margin = New Padding(0, 4, 10, 0), .ThousandsSeparator = (decimals > 0)}
     End Function
-
-    ''' <summary>Mono's NumericUpDown leaves ChangingText set when it rewrites its text unchanged, so the
-    ''' next typed edit is not read (a typed 3 stays 1). It is cleared here, as .NET's own Text setter does.</summary>
-    Private NotInheritable Class NumberBox : Inherits NumericUpDown
-        Protected Overrides Sub UpdateEditText()
-            MyBase.UpdateEditText() : ChangingText = False
-        End Sub
-    End Class
 
     ''' <summary>قائمة منسدلة ثابتة.</summary>
     Protected Shared Function MakeCombo(width As Integer) As ComboBox
