@@ -286,7 +286,8 @@ BEGIN
            CAST(ISNULL((SELECT SUM(d.Qty * ISNULL(NULLIF(d.Cost, 0), d.ProductCost)) FROM dbo.Tbl_DetailsInvoice d WHERE d.SInvoiceID = m.InvoiceID AND d.Recycle = 0), 0) AS decimal(19,3)),
            CASE WHEN m.InvoiceID IS NULL OR m.Recycle = 1 THEN N'المستند محذوف والقيد قائم' ELSE N'قيمة القيد لا تطابق المستند' END
     FROM dbo.Acc_Journals j LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = j.SourceID
-    WHERE j.SourceType = N'SALE' AND j.Status = 1 AND j.ReversesJournalID IS NULL AND j.JournalDate BETWEEN @FromDate AND @ToDate;
+    WHERE j.SourceType = N'SALE' AND j.Status = 1 AND j.ReversesJournalID IS NULL AND j.JournalDate BETWEEN @FromDate AND @ToDate
+      AND (m.Recycle = 1 OR ISNULL(m.InvoiceType, 1) <> 2); -- a return rewrites its sale's row (type 2), which then no longer states the sale
     DELETE FROM #a WHERE Problem = N'قيمة القيد لا تطابق المستند' AND PostedValue = ExpectedValue AND ISNULL(PostedCost, 0) = ExpectedCost;
     -- Saved sales with no journal at all, in internal mode.
     IF dbo.FN_Acc_Mode() = N'Internal'
