@@ -25,8 +25,8 @@ Public Class Part43_JournalAuditTests
         DA_POS.DA_MasterInvoice.Con.Close()
     End Sub
 
-    ' Credit sale 15 with a return of 10 (row rewritten to type 2, 10; SALE_RETURN posted), and cash
-    ' sale 5 edited to 7 while the mode was not Internal (not posted): the audit flags and reposts only
+    ' Credit sale 15 with a return of 10 (row rewritten to type 2, 10; SALE_RETURN posted), cash sale 3,
+    ' and cash sale 5 edited to 7 while the mode was not Internal (not posted): the audit flags and reposts only
     ' the edited sale, and the returned sale's SALE journal of 15 stands (before: both flagged, the
     ' first reposted as a sale of 10).
     <Fact>
@@ -38,6 +38,8 @@ Public Class Part43_JournalAuditTests
             .BranchID = 1, .StoreID = 1, .CustomerID = 2, .Year = Date.Today.Year, .PayTypeID = 1, .TotalTax = 0, .TotalDiscount = 0,
             .CurrancyID = 1, .OrderNo = 2, .VisaRefNo = "", .VisaStatus = ""}
         Save(sold, 15, 1) : PointOfSale_System.AccountingPosting.Post("SALE", sold.InvoiceID, 1)
+        Save(edited, 3, 1) : PointOfSale_System.AccountingPosting.Post("SALE", edited.InvoiceID, 1)
+        edited.InvoiceID = -1 ' that sale of 3 matches its journal and comes first in the audit (the stand-in once numbered #a's K with gaps past it)
         Save(edited, 5, 1) : PointOfSale_System.AccountingPosting.Post("SALE", edited.InvoiceID, 1)
         Save(sold, 10, 2)
         Dim lines = PointOfSale_System.TaxRepost.NewDetailsTable()

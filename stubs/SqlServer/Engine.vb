@@ -1401,7 +1401,7 @@ Public Class Engine
             If d.DefaultSql IsNot Nothing AndAlso (notNull OrElse s.Definition.ColumnDefinitions.Count > 0) Then
                 If notNull OrElse (c.DefaultConstraint IsNot Nothing AndAlso c.DefaultConstraint.WithValues) Then Exec("UPDATE " & Gen.Q(t) & " SET " & Gen.Q(d.Name) & " = " & d.DefaultSql)
             End If
-            If d.Identity Then Exec("UPDATE " & Gen.Q(t) & " SET " & Gen.Q(d.Name) & " = rowid")
+            If d.Identity Then Exec("UPDATE " & Gen.Q(t) & " SET " & Gen.Q(d.Name) & " = (SELECT COUNT(*) FROM " & Gen.Q(t) & " AS n WHERE n.rowid <= " & Gen.Q(t) & ".rowid)")
             If c.Constraints.OfType(Of UniqueConstraintDefinition)().Any() Then Exec("CREATE UNIQUE INDEX " & Gen.Q(t & "__uq_" & d.Name) & " ON " & Gen.Q(t) & " (" & Gen.Q(d.Name) & ")")
             defs.Add(d)
         Next
