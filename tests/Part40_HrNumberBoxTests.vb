@@ -50,12 +50,8 @@ Public Class Part40_HrNumberBoxTests
                         main.MidShowForm(frm)
                         DialogRunner.Pump()
                         Dim year = Box(frm, "_year")
-                        Dim edit = year.Controls.OfType(Of Windows.Forms.TextBox)().Single()
-                        Dim buttons = year.Controls.Cast(Of Windows.Forms.Control)().Single(Function(c) c IsNot edit)
-                        Dim lastEnd = edit.GetPositionFromCharIndex(edit.TextLength - 1).X + Windows.Forms.TextRenderer.MeasureText(
-                            edit.Text.Substring(edit.TextLength - 1), edit.Font, Drawing.Size.Empty, Windows.Forms.TextFormatFlags.NoPadding).Width
-                        texts.Add(edit.Text)
-                        overrun.Add(lastEnd - buttons.Left)
+                        texts.Add(year.Text)
+                        overrun.Add(DialogRunner.DigitOverrun(year))
                         CType(frm, Windows.Forms.Form).Close()
                     Next
                 End Using

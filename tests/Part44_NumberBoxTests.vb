@@ -58,11 +58,7 @@ Public Class Part44_NumberBoxTests
                         Dim frm = Application.OpenForms.Cast(Of Form)().Last(Function(f) f IsNot main)
                         Dim box = If(frm.Controls.Find(names(1), True).FirstOrDefault(),
                                      CType(frm.GetType().GetField(names(1), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), Control))
-                        Dim edit = box.Controls.OfType(Of TextBox)().Single()
-                        Dim buttons = box.Controls.Cast(Of Control)().Single(Function(c) c IsNot edit)
-                        Dim lastEnd = box.PointToClient(edit.PointToScreen(edit.GetPositionFromCharIndex(edit.TextLength - 1))).X + TextRenderer.MeasureText(
-                            edit.Text.Substring(edit.TextLength - 1), edit.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width
-                        overrun.Add($"{names(1)} '{edit.Text}' {lastEnd - buttons.Left}")
+                        overrun.Add($"{names(1)} '{box.Text}' {DialogRunner.DigitOverrun(box)}")
                         frm.Close()
                     Next
                 End Using

@@ -52,6 +52,14 @@ Friend Module DialogRunner
                 Select $"{c.DataGridView.Name}.{c.OwningColumn.Name} '{c.FormattedValue}' {w} > {c.OwningColumn.Width}").ToList()
     End Function
 
+    ' How far a number box's last digit runs past the left edge of its up-down buttons (0 or less: clear of them).
+    Public Function DigitOverrun(box As Control) As Integer
+        Dim edit = box.Controls.OfType(Of TextBox)().Single()
+        Dim buttons = box.Controls.Cast(Of Control)().Single(Function(c) c IsNot edit)
+        Return box.PointToClient(edit.PointToScreen(edit.GetPositionFromCharIndex(edit.TextLength - 1))).X + TextRenderer.MeasureText(
+            edit.Text.Substring(edit.TextLength - 1), edit.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width - buttons.Left
+    End Function
+
     ' Calls an object's own method by name, public or not, with as many arguments as it takes.
     Public Function Invoke(target As Object, method As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _
