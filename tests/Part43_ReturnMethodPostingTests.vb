@@ -52,12 +52,17 @@ Public Class Part43_ReturnMethodPostingTests
     End Sub
 
     ' A13: the card method linked to 1101 as Frm_PaymentMethods saves it; a card sale of 5 debits 1101, not the
-    ' bank 1102 (before: 1102 whatever the method's account).
+    ' bank 1102 (before: 1102 whatever the method's account), and its refund credits 1101 back (before: 1102).
     <Fact>
-    Public Sub CardSaleDebitsItsMethodsAccount()
+    Public Sub CardSaleAndItsRefundUseItsMethodsAccount()
         Dim cashBox = CInt(DA_POS.DA_PaymentMethods.PostableAccounts().Select("Caption LIKE '1101%'")(0)("AccountID"))
         DA_POS.DA_PaymentMethods.Save(DA_POS.DA_PaymentMethods.DefaultCardMethodID, "فيزا", "Card", "Wallet", cashBox, False, True, 2)
         Dim id = SaveAndPost(3, 5, 0)
-        Assert.Equal({5D, 0D}, {Side("SALE", id, "1101", "Debit"), Side("SALE", id, "1102", "Debit")})
+        Dim lines = PointOfSale_System.TaxRepost.NewDetailsTable()
+        lines.Rows.Add(1, "4301", 1.0, 5.0, 0.0, 0.0, 0.0, "Coffee", 5.0)
+        Dim rid = PointOfSale_System.ReturnDocumentStore.Create(id, 1, 1, Date.Today, lines)
+        PointOfSale_System.AccountingPosting.Post("SALE_RETURN", rid, 1)
+        Assert.Equal({5D, 0D, 5D, 0D}, {Side("SALE", id, "1101", "Debit"), Side("SALE", id, "1102", "Debit"),
+                                       Side("SALE_RETURN", rid, "1101", "Credit"), Side("SALE_RETURN", rid, "1102", "Credit")})
     End Sub
 End Class

@@ -604,7 +604,11 @@ BEGIN
     END
     ELSE IF @SourceType = N'SALE_RETURN'
     BEGIN
-        INSERT INTO #AccLines (MapKey, Debit, Credit) VALUES (N'SALES_RETURN', @total - @tax, 0), (N'SALES_TAX', @tax, 0), (CASE @kind WHEN 2 THEN N'CUSTOMERS' WHEN 3 THEN N'BANK' ELSE N'CASH' END, 0, @total);
+        -- A card sale's refund goes back to the account its method's sale debited (Frm_PaymentMethods), where it has one.
+        DECLARE @refund int = (SELECT TOP 1 pm.AccountID FROM dbo.Tbl_ReturnDocuments r JOIN dbo.Tbl_InvoicePayments p ON p.InvoiceID = r.OriginalInvoiceID
+            JOIN dbo.Tbl_PaymentMethods pm ON pm.ID = p.MethodID WHERE r.ReturnID = @SourceID AND @kind = 3 AND pm.IsCash = 0 AND pm.Kind <> 2 AND pm.AccountID IS NOT NULL);
+        INSERT INTO #AccLines (MapKey, AccountID, Debit, Credit) VALUES (N'SALES_RETURN', NULL, @total - @tax, 0), (N'SALES_TAX', NULL, @tax, 0),
+            (CASE WHEN @refund IS NULL THEN CASE @kind WHEN 2 THEN N'CUSTOMERS' WHEN 3 THEN N'BANK' ELSE N'CASH' END END, @refund, 0, @total);
         IF @cost > 0
             INSERT INTO #AccLines (MapKey, Debit, Credit, Note) VALUES (N'INVENTORY', @cost, 0, N'التكلفة'), (N'COGS', 0, @cost, N'التكلفة');
     END
