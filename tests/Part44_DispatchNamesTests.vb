@@ -12,14 +12,14 @@ Public Class Part44_DispatchNamesTests
         sql.UseMigratedDatabase("p44h8dispatch", _cs)
     End Sub
 
-    ' R6: two drivers on shift and two out, 30-character names, read whole on both grids (before:
-    ' "Abdulrahman Mohamm..." in 250 px at 14.25 pt bold).
+    ' R6: two drivers on shift and two out, 30-character names of wide letters, read whole on both grids
+    ' (before: "Abdulrahman Mohamm..." in 250 px at 14.25 pt bold; "Mamdouh Mohammed Waleed Ham..." at 9.75 pt).
     <Fact>
     Public Sub BoardShowsThirtyCharacterNamesWhole()
         Dim d As New ClsDelivery
-        d.InsertDriversAvailable(4401, "Abdulrahman Mohammed Al-Otaibi", 1)
+        d.InsertDriversAvailable(4401, "Mamdouh Mohammed Waleed Hammam", 1)
         d.InsertDriversAvailable(4402, "عبدالرحمن سليمان عبدالله العمر", 1)
-        For Each o In {New With {.No = "4403", .Id = 4405, .Name = "Mohammed Abdulkareem Al-Masri"}, New With {.No = "4404", .Id = 4406, .Name = "محمد عبدالكريم مصطفى المومني"}}
+        For Each o In {New With {.No = "4403", .Id = 4405, .Name = "Mamdouh Mohammed Waleed Hammam"}, New With {.No = "4404", .Id = 4406, .Name = "محمد عبدالكريم مصطفى المومني"}}
             d.InsertDriverDispatch(o.No, "Amman", "0790000000", Now, Now.ToLocalTime, 0, 0, "", 5, 1, "Cust")
             d.UpdateDriverDispatch(o.No, Now.ToString(), 1, o.Id, o.Name)
         Next
@@ -52,7 +52,7 @@ Public Class Part44_DispatchNamesTests
                 PointOfSale_System.PublicVariables.LanguageID = language
                 DialogRunner.Run(
                     Sub()
-                        Using frm As New Frm_OutDispatch With {.DriverID = 4407, .DriverName = "Abdulrahman Mohammed Al-Otaibi", .DriverTime = CStr(Now)}
+                        Using frm As New Frm_OutDispatch With {.DriverID = 4407, .DriverName = "Mamdouh Mohammed Waleed Hammam", .DriverTime = CStr(Now)}
                             frm.Show()
                             ScreenStyle.Apply(frm)
                             DialogRunner.Pump()

@@ -165,7 +165,7 @@ Partial Class Frm_Dispatch
         'Col_OutDriverName
         '
         Me.Col_OutDriverName.DataPropertyName = "DriverName"
-        DataGridViewCellStyle5.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle5.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         DataGridViewCellStyle5.ForeColor = System.Drawing.Color.Blue
         DataGridViewCellStyle5.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
         Me.Col_OutDriverName.DefaultCellStyle = DataGridViewCellStyle5
@@ -425,7 +425,7 @@ Partial Class Frm_Dispatch
         'Col_DriverName
         '
         Me.Col_DriverName.DataPropertyName = "DriverName"
-        DataGridViewCellStyle13.Font = New System.Drawing.Font("Arial", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        DataGridViewCellStyle13.Font = New System.Drawing.Font("Arial", 9.0!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         DataGridViewCellStyle13.ForeColor = System.Drawing.Color.Blue
         Me.Col_DriverName.DefaultCellStyle = DataGridViewCellStyle13
         Me.Col_DriverName.FillWeight = 47.41374!
