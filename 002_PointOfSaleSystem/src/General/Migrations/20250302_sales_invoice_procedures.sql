@@ -14,6 +14,15 @@ BEGIN
     RETURN @last + 1;
 END
 GO
+-- The end of a report period, not included: the end of @ToDate's second, or of its whole day when @ToDate is 00:00
+-- (the printed sales reports here and in 20250901_reports.sql).
+CREATE OR ALTER FUNCTION dbo.FN_Rpt_PeriodEnd(@ToDate datetime)
+RETURNS datetime
+AS
+BEGIN
+    RETURN CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+END
+GO
 CREATE OR ALTER PROCEDURE dbo.SP_MasterInvoice
     @Type nvarchar(50),
     @InvoiceID int = NULL,
@@ -247,7 +256,7 @@ BEGIN
     -- returns as their own line; then the company's names and logo.
     IF @Type = N'TotalSales'
     BEGIN
-        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+        SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
         SELECT CASE WHEN m.InvoiceType = 2 THEN CASE WHEN @Language = 0 THEN N'مرتجع' ELSE N'Returns' END
                     WHEN m.PayTypeID = 1 THEN CASE WHEN @Language = 0 THEN N'نقدي' ELSE N'Cash' END
                     WHEN m.PayTypeID = 2 THEN CASE WHEN @Language = 0 THEN N'آجل' ELSE N'Credit' END
@@ -274,7 +283,7 @@ BEGIN
     -- The sales report's (and the cash close's) returned value and cost of the period.
     IF @Type = N'GetReturnValue' OR @Type = N'GetCostValue'
     BEGIN
-        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+        SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
         DECLARE @sel TABLE (InvoiceID int, InvoiceType int, TotalValue float);
         INSERT INTO @sel (InvoiceID, InvoiceType, TotalValue)
         SELECT m.InvoiceID, m.InvoiceType, m.TotalValue FROM dbo.Tbl_MasterInvoice m
@@ -319,7 +328,7 @@ BEGIN
     IF @Type = N'RepSalesInv'
     BEGIN
         SET @f = @FromDate;
-        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+        SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
         SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
             m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
             m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,
@@ -351,7 +360,7 @@ BEGIN
     IF @Type = N'TotalSalesDetails'
     BEGIN
         SET @f = @FromDate;
-        SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+        SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
         SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, m.PointNo, m.CompanyID, m.BranchID, m.StoreID,
             m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue, m.TotalTax, m.TotalDiscount, m.Recycle,
             m.InvoiceType, m.Cash, m.Visa, m.Credit, u.UserName, c.CustName,

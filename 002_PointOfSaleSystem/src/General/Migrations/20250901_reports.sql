@@ -87,7 +87,7 @@ BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
     SET @f = @fromDate;
-    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+    SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
     SELECT m.InvoiceID, m.InvoiceDate, m.InvoiceTime, m.PrintNo, m.UserID, u.UserName, m.PointNo, m.CompanyID,
         m.BranchID, m.StoreID, m.CustomerID, m.[Year], m.PayTypeID, m.TotalValue, m.PayValue, m.PointValue,
         m.TotalTax, m.TotalDiscount, m.Recycle, m.InvoiceType, m.Cash, m.Visa, m.Credit, s.SaleCash, s.SaleValue, s.ReturnValue, s.ReturnCash, s.ReturnAt,
@@ -162,7 +162,7 @@ BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
     SET @f = @fromDate;
-    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+    SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
     DECLARE @sel TABLE (InvoiceID int, SoldIn int, ReturnedIn int, ReturnValue float);
     INSERT INTO @sel (InvoiceID, SoldIn, ReturnedIn, ReturnValue)
     SELECT s.InvoiceID,
@@ -220,7 +220,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_Rpt_TotalSales
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @t datetime = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+    DECLARE @t datetime = dbo.FN_Rpt_PeriodEnd(@ToDate);
     DECLARE @docs TABLE (K int, Amount float);
     INSERT INTO @docs (K, Amount)
     SELECT CASE WHEN s.SaleCash >= s.SaleValue THEN 1 WHEN s.SaleCredit >= s.SaleValue THEN 2
@@ -267,7 +267,7 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @receipts float, @payments float, @expenses float, @returns float;
-    DECLARE @t datetime = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+    DECLARE @t datetime = dbo.FN_Rpt_PeriodEnd(@ToDate);
     SELECT @receipts = SUM(v.Total)
     FROM dbo.Tbl_ReceiptVouchers v
     LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'RECEIPT' AND s.DocID = v.ID
@@ -427,7 +427,7 @@ BEGIN
     SET NOCOUNT ON;
     DECLARE @f datetime, @t datetime;
     SET @f = @fromDate;
-    SET @t = CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
+    SET @t = dbo.FN_Rpt_PeriodEnd(@ToDate);
     SELECT TOP (@Top) d.ProductBarcode, MAX(ISNULL(p.ProductNameAr, d.PtoductsDesc)) AS ItemName,
         CAST(SUM(d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) AS float) AS Qty,
         CAST(SUM((d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) * d.SellPrice) AS float) AS Sales
