@@ -158,8 +158,8 @@ Public Class Frm_PaymentMethods
     End Function
 
     Private Sub ClearFields()
-        _id = 0
         _grid.ClearSelection()
+        _id = 0
         _nameAr.Clear()
         _nameEn.Clear()
         _icon.SelectedIndex = 0
