@@ -324,7 +324,8 @@ Public Class Frm_Dispatch
                         Isnew = True
                     End If
                 Next
-                Me.FillData()
+                ' Only after a send: a rebind moves CurrentRow to the first driver before the dialog reads it.
+                If Isnew Then Me.FillData()
             End If
             Table1.Clear()
             For i As Integer = 0 To gvOrders.Rows.Count - 1

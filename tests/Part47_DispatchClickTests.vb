@@ -1,0 +1,37 @@
+Imports System.Windows.Forms
+Imports PointOfSale_System
+Imports DA_POS
+
+' Issue 47 item 5, h5: the dispatch board's first click on a driver out (R8), through the program's
+' own form and ClsDelivery against the stand-in.
+<Collection("Database")>
+Public Class Part47_DispatchClickTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("p47h5dispatchclick", _cs)
+    End Sub
+
+    ' Three drivers out; the first click on the third opens the third's dialog (before: the first's,
+    ' as the board rebound gv_Out before it read the clicked row).
+    <Fact>
+    Public Sub FirstClickOnAnOutDriverOpensThatDriversDialog()
+        Dim d As New ClsDelivery
+        For i = 1 To 3
+            d.InsertDriverDispatch(CStr(4710 + i), "Amman", "0790000000", Now, Now.ToLocalTime, 0, 0, "", 5, 1, "Cust")
+            d.UpdateDriverDispatch(CStr(4710 + i), Now.AddMinutes(i - 10).ToString(), 1, 4720 + i, "Out Driver " & i)
+        Next
+        Dim shown As List(Of String) = DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Dispatch()
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim g = DirectCast(DialogRunner.Ctl(frm, "gv_Out"), DataGridView)
+                    g.CurrentCell = g.Rows(2).Cells("Col_OutDriverName")
+                    DialogRunner.Invoke(g, "OnCellClick", New DataGridViewCellEventArgs(g.CurrentCell.ColumnIndex, 2))
+                End Using
+            End Sub)
+        Assert.Contains(shown, Function(s) s.Contains("Out Driver 3"))
+        Assert.DoesNotContain(shown, Function(s) s.Contains("Out Driver 1"))
+    End Sub
+End Class
