@@ -78,9 +78,9 @@ Partial Public Class Frm_Users
             If Dt.Rows.Count > 0 Then
                 ' When several rows exist for the group, only the first row's ID is updated.
                 UserPer.ID = Dt.Rows(0)("ID")
-                _ID = UserSqlCls.Update(UserPer)
+                UserSqlCls.Update(UserPer)
             Else
-                _ID = UserSqlCls.Insert(UserPer)
+                UserSqlCls.Insert(UserPer)
             End If
             lbl_Error.ForeColor = Color.Green
             lbl_Error.Text = ResManager.GetString("SaveDone")
