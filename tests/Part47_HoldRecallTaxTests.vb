@@ -1,0 +1,45 @@
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+Imports SELNOLOR
+
+' Issue 47 (item 3), h3: a recalled hold (S4) through the program's own classes against the SQL Server stand-in.
+' Prices include tax (setting 17); VAT 16 on Tea 5 (default mode), Sugar 3 (inclusive) and Milk 2 (exclusive).
+<Collection("Database")>
+Public Class Part47_HoldRecallTaxTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("p47h3holdrecalltax", _cs,
+            Sub()
+                SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, TaxMode) VALUES " &
+                       "(N'4701', N'شاي', N'Tea', 5, 1, 0, 0), (N'4702', N'سكر', N'Sugar', 3, 1, 0, 1), (N'4703', N'حليب', N'Milk', 2, 1, 0, 2); " &
+                       "UPDATE dbo.Tbl_ProgramSettings SET Status = N'1' WHERE ID = 17; UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
+            End Sub)
+    End Sub
+
+    ' S4: the held cart is recalled as Btn_HoldInvoice_Click binds it: 5 + 3 + 2 * 1.16 = 10.32 (before: 5.8 + 3 + 2 = 10.8).
+    <Fact>
+    Public Sub RecalledHoldKeepsTheHeldCartsTotal()
+        Dim i = 0
+        For Each l In {({"4701", 5}), ({"4702", 3}), ({"4703", 2})}
+            i += 1
+            Call New DA_DetailsHold().Insert(New BR_DetailsHold With {.SInvoiceID = "H47", .SPrintNo = 0, .SBranchID = 1, .ProductBarcode = CStr(l(0)),
+                .Price = CDbl(l(1)), .Qty = 1, .ProductCost = 0, .DiscountPer = 0, .TaxPer = 16, .TaxValue = 0, .serial = 0, .PtoductsDesc = "",
+                .ServicePer = 0, .GroupID = 1, .SellPrice = CDbl(l(1)), .IndexRow = i, .OfferQty = 0, .OfferPrice = 0, .Total = CDbl(l(1)),
+                .Cost = 0, .ReurnQty = 0, .DisVal = 0})
+        Next
+        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Dim total As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    Dim h = frm.Handle
+                    DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "H47"})
+                    frm.SumTotal()
+                    total = DialogRunner.Ctl(frm, "Lbl_Total").Text
+                End Using
+            End Sub)
+        Assert.Equal(10.32, Math.Round(Val(total), 2))
+    End Sub
+End Class
