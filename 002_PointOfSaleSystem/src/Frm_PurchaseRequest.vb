@@ -582,9 +582,9 @@ Public Class Frm_PurchaseRequest
             _actions.Controls.Add(b)
         Next
 
-        ' التحويل: بعد الاعتماد أو الإرسال، وطلب العرض والعرض ما لم يُلغيا أو يُرفضا.
+        ' التحويل: بعد الاعتماد أو الإرسال أو الاستلام الجزئي (لباقي الأمر)، وطلب العرض والعرض ما لم يُلغيا أو يُرفضا.
         Dim doneState = _invoiceId > 0 AndAlso
-            (_status = DocStatus.Approved OrElse _status = DocStatus.Sent OrElse
+            (_status = DocStatus.Approved OrElse _status = DocStatus.Sent OrElse _status = DocStatus.PartiallyReceived OrElse
              ((DocType = PurchaseDocType.Rfq OrElse DocType = PurchaseDocType.SupplierQuotation) AndAlso
               _status <> DocStatus.Cancelled AndAlso _status <> DocStatus.Rejected))
         If doneState Then

@@ -334,8 +334,9 @@ CREATE OR ALTER PROCEDURE dbo.SP_Purchase_StockApply
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @type int, @store int, @recycle bit, @dir int, @pass int;
-    SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = Recycle FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID;
+    DECLARE @type int, @store int, @recycle bit, @dir int, @pass int, @po int;
+    SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = Recycle, @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END
+    FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID;
     -- Pass 1 takes back what was applied (sign -1), pass 2 applies the document as it is now.
     SET @pass = 1;
     WHILE @pass <= 2
@@ -351,6 +352,13 @@ BEGIN
             FROM dbo.Tbl_DetailsPurchase d
             WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
             GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);
+            -- An invoice of an order brings in only what the order's invoices (this one counted) take beyond its
+            -- posted receipts, which stocked the rest; at most its own quantity.
+            IF @type = 1 AND @po IS NOT NULL
+                UPDATE a SET Qty = CASE WHEN r.Rest >= 0 THEN 0 WHEN r.Rest + a.Qty <= 0 THEN a.Qty ELSE -r.Rest END
+                FROM dbo.Tbl_PurchaseStock a JOIN (SELECT ProductBarcode, SUM(ReceivedQty - InvoicedQty) AS Rest FROM dbo.Tbl_DetailsPurchase
+                    WHERE SInvoiceID = @po AND Recycle = 0 GROUP BY ProductBarcode) r ON r.ProductBarcode = a.BarcodeNo
+                WHERE a.InvoiceID = @InvoiceID;
             INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)
             SELECT a.BarcodeNo, a.StoreID, 0, 0, 0, 0 FROM dbo.Tbl_PurchaseStock a
             WHERE a.InvoiceID = @InvoiceID

@@ -276,7 +276,7 @@ BEGIN
     -- An RFQ goes whole to each supplier's quotation (SP_QuotationEnsure); other conversions take what live earlier ones
     -- of the same source line have not (a line saved again from the screen loses SourceIndexRow: matched by barcode).
     SELECT s.IndexRow, s.ProductBarcode, s.PtoductsDesc,
-        CASE WHEN @TargetTypeID = 7 THEN s.Qty - s.ReceivedQty WHEN @TargetTypeID = 1 AND @SourceTypeID = 6 THEN s.Qty - s.InvoicedQty
+        CASE WHEN @TargetTypeID = 1 AND @SourceTypeID = 6 THEN s.Qty - s.InvoicedQty
             WHEN @TargetTypeID = 5 THEN s.Qty
             ELSE s.Qty - ISNULL((SELECT SUM(c.Qty) FROM dbo.Tbl_DetailsPurchase c JOIN dbo.Tbl_MasterPurchase cm ON cm.InvoiceID = c.SInvoiceID
                 WHERE cm.SourceInvoiceID = @SourceInvoiceID AND cm.SourceTypeID = @SourceTypeID AND cm.Recycle = 0
@@ -308,8 +308,8 @@ BEGIN
     FROM @lines;
     IF @TargetTypeID = 5
         UPDATE dbo.Tbl_MasterPurchase SET TotalValue = 0 WHERE InvoiceID = @id;
-    -- An invoice made from an order counts as invoiced on the order and brings its stock in;
-    -- one made from a goods receipt was stocked by the receipt.
+    -- An invoice made from an order counts as invoiced on the order and brings in the stock its
+    -- receipts did not; one made from a goods receipt was stocked by the receipt.
     IF @TargetTypeID = 1
     BEGIN
         SET @po = CASE WHEN @SourceTypeID = 6 THEN @SourceInvoiceID ELSE (SELECT SourceInvoiceID FROM dbo.Tbl_MasterPurchase
@@ -346,7 +346,8 @@ BEGIN
 END
 GO
 -- Links a saved purchase invoice to the order it bills: the order's lines count the invoice's
--- quantities as invoiced (once), and a fully invoiced order becomes Invoiced.
+-- quantities as invoiced (once), its stock leaves out what the order's receipts brought in,
+-- and a fully invoiced order becomes Invoiced.
 CREATE OR ALTER PROCEDURE dbo.SP_PurchaseLinkInvoice
     @InvoiceID int,
     @PoID int,
@@ -369,6 +370,7 @@ BEGIN
     UPDATE dbo.Tbl_DetailsPurchase SET InvoicedQty = InvoicedQty + ISNULL((SELECT SUM(i.Qty) FROM dbo.Tbl_DetailsPurchase i
             WHERE i.SInvoiceID = @InvoiceID AND i.Recycle = 0 AND i.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode), 0)
     WHERE SInvoiceID = @PoID AND Recycle = 0;
+    EXEC dbo.SP_Purchase_StockApply @InvoiceID, @UserID;
     IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @PoID AND Recycle = 0 AND InvoicedQty < Qty)
         UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 8 WHERE InvoiceID = @PoID;
     SELECT 1 AS Linked;

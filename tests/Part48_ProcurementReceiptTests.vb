@@ -1,0 +1,116 @@
+Imports System.Data.SqlClient
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports DA_POS
+Imports SELNOLOR
+Imports PointOfSale_System
+
+' Issue 48 items 1-3, h7: goods receipts of a purchase order through DA_PurchaseDocument, Frm_PurchaseRequest
+' and the invoice save of Frm_Purchase, against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part48_ProcurementReceiptTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("p48h7receipt", _cs,
+            Sub()
+                For Each b In {"T", "C"}
+                    SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr) VALUES (@p0, @p0)", b)
+                Next
+                Call New DA_ApprovalRules().Save(0, 6, Nothing, 0, Nothing, 1, DA_Users.OwnerUserId(), Nothing, True)
+            End Sub)
+    End Sub
+
+    ' What Frm_PurchaseRequest.SaveDocument sends: the grid's lines, without their source line.
+    Private Shared Function SaveDoc(type As Integer, id As Object, lines As (String, Double)()) As Integer
+        Dim t = DA_PurchaseDocument.CreateLinesTable()
+        For i = 0 To lines.Length - 1
+            t.Rows.Add(i + 1, lines(i).Item1, lines(i).Item1, lines(i).Item2, 2, lines(i).Item2 * 2, 1, Today, DBNull.Value, DBNull.Value)
+        Next
+        Return New DA_PurchaseDocument().Save(New Dictionary(Of String, Object) From {{"InvoiceID", id}, {"TypeID", type},
+            {"BranchID", 1}, {"StoreID", 1}, {"SupplierID", Supplier()}, {"UserID", DA_Users.OwnerUserId()}}, t)
+    End Function
+
+    ' An order of the lines given, submitted and approved.
+    Private Shared Function ApprovedOrder(lines As (String, Double)()) As Integer
+        Dim po = SaveDoc(6, DBNull.Value, lines), msg As String = Nothing
+        For Each a In {PurchaseAction.Submit, PurchaseAction.Approve}
+            Assert.True(New DA_PurchaseWorkflow().Perform(New BR_PurchaseWorkflow With {.InvoiceID = po, .TypeID = 6, .ActionID = CInt(a), .UserID = DA_Users.OwnerUserId()}, msg), msg)
+        Next
+        Return po
+    End Function
+
+    ' Order Tea 3, Coffee 2; its receipt saved again with Tea 3 only and posted: the order is partly received.
+    Private Shared Function PartlyReceivedOrder() As Integer
+        Dim po = ApprovedOrder({("T", 3), ("C", 2)}), doc As New DA_PurchaseDocument
+        Dim grn = SaveDoc(7, doc.ConvertDocument(po, 6, 7, DA_Users.OwnerUserId(), Supplier()), {("T", 3)})
+        doc.ReceiptPost(grn, DA_Users.OwnerUserId())
+        Assert.Equal(6, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po)))
+        Return po
+    End Function
+
+    Private Shared Function Supplier() As Integer
+        Return CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Suppliers"))
+    End Function
+
+    Private Shared Function Stock(barcode As String) As Double
+        Return CDbl(SqlStandIn.Scalar(_cs, "SELECT dbo.FN_Stock_BookQty(@p0, 1)", barcode))
+    End Function
+
+    ' Item 1: an order converted to a receipt a second time before the first is posted is refused
+    ' (before: each receipt took the whole order).
+    <Fact>
+    Public Sub SecondReceiptOfAnOrderTakesOnlyWhatLiveReceiptsLeft()
+        Dim po = ApprovedOrder({("C", 1)})
+        Dim doc As New DA_PurchaseDocument
+        doc.ConvertDocument(po, 6, 7, DA_Users.OwnerUserId(), Supplier())
+        Dim ex = Assert.Throws(Of SqlException)(Function() doc.ConvertDocument(po, 6, 7, DA_Users.OwnerUserId(), Supplier()))
+        Assert.Contains("لا توجد كميات متبقّية للتحويل.", ex.Message)
+    End Sub
+
+    ' Item 2: a partly received order's screen offers its receipt; that receipt takes the Coffee left and
+    ' its posting makes the order fully received (before: only print was offered).
+    <Fact>
+    Public Sub PartlyReceivedOrderOffersReceiptOfItsRest()
+        Dim po = PartlyReceivedOrder(), labels As String() = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_PurchaseRequest(po, PurchaseDocType.PurchaseOrder)
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim actions = CType(GetType(Frm_PurchaseRequest).GetField("_actions", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), Control)
+                    labels = actions.Controls.OfType(Of Button)().Select(Function(b) b.Text).ToArray()
+                End Using
+            End Sub)
+        Assert.Contains(UiText.T("تحويل إلى ") & PurchaseDocTypeInfo.Label(PurchaseDocType.GoodsReceipt), labels)
+        Dim doc As New DA_PurchaseDocument
+        doc.ReceiptPost(doc.ConvertDocument(po, 6, 7, DA_Users.OwnerUserId(), Supplier()), DA_Users.OwnerUserId())
+        Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po)))
+    End Sub
+
+    ' Item 3: the partly received order invoiced as Frm_Purchase's "فوترة الأمر المحدّد" does (its lines
+    ' ordered - invoiced, saved with their stock, then linked): the Tea its receipt stocked is not stocked
+    ' again, the Coffee not received is (before: Tea rose by 3 twice).
+    <Fact>
+    Public Sub InvoiceOfAReceivedOrderStocksOnlyWhatWasNotReceived()
+        Dim tea = Stock("T"), coffee = Stock("C")
+        Dim po = PartlyReceivedOrder()
+        Dim da As New DA_MasterPurchase
+        Dim h As New BR_MasterPurchase With {.InvoiceID = da.GetMaxID(), .InvoiceDate = Today, .InvoiceTime = Now, .PrintNo = 0,
+            .UserID = DA_Users.OwnerUserId(), .PointNo = 1, .CompanyID = 1, .BranchID = 1, .StoreID = 1, .SupplierID = Supplier(),
+            .Year = Today.Year, .TotalValue = 10, .PurchaseTypeID = 1, .SupplierInvoiceNumber = "S48", .Note = "", .ChangeValue = 0,
+            .ReceivedStore = 0, .CurrancyID = 1, .InvoiceWithTax = 2}
+        Assert.Equal(1, da.Insert(h))
+        For Each l In {("T", 3.0, 1), ("C", 2.0, 2)}
+            Call New DA_DetailsPurchase().Insert(New BR_DetailsPurchase With {.SInvoiceID = h.InvoiceID, .ProductBarcode = l.Item1,
+                .UnitPrice = 2, .Qty = l.Item2, .Cost = -1, .DiscountPer = 0, .TaxPer = 0, .PtoductsDesc = l.Item1, .ServicePer = 0,
+                .GroupID = 1, .SellPrice = 0, .IndexRow = l.Item3, .ExpiryDate = Today, .Bouns = 0, .TaxValue = 0, .DiscountValue = 0,
+                .Total = l.Item2 * 2, .FirstCost = -1, .LastCost = -1, .ItemCost = 2})
+        Next
+        DA_MasterPurchase.ApplyStock(h.InvoiceID, DA_Users.OwnerUserId())
+        DA_MasterPurchase.tra.Commit()
+        DA_MasterPurchase.Con.Close()
+        Assert.Equal(1, CInt(New DA_PurchaseDocument().LinkInvoice(h.InvoiceID, po, DA_Users.OwnerUserId()).Rows(0)("Linked")))
+        Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
+    End Sub
+End Class
