@@ -137,8 +137,9 @@ Partial Public Class Frm_Purchase
         ' bar.
         _poPanel.Controls.Add(_poGrid)
         _poPanel.Controls.Add(barHost)
-        Me.Controls.Add(_poPanel)
-        _poPanel.BringToFront()
+        ' At the foot of the items side: added last there, it docks before the item tiles, which fill
+        ' the rest. On the form it docked after the lines box (Fill) and covered the invoice's lines.
+        GB_Items.Controls.Add(_poPanel)
         ' Right-to-left layout is applied when LanguageID is 1.
         ModernRtl.Apply(_poPanel, PublicVariables.LanguageID = 1)
     End Sub
