@@ -463,7 +463,7 @@ Partial Public Class Frm_SearchInvoice
         If _returned.Count = 0 Then Return
         For Each row As DataGridViewRow In gv_data.Rows
             If _returned.Contains(Convert.ToString(row.Cells("Col_InvoiceID").Value)) Then
-                row.DefaultCellStyle.ForeColor = Color.Red
+                row.DefaultCellStyle = New DataGridViewCellStyle(row.DefaultCellStyle) With {.ForeColor = Color.Red}
             End If
         Next
     End Sub

@@ -271,7 +271,7 @@ BEGIN
     SELECT @receipts = SUM(v.Total)
     FROM dbo.Tbl_ReceiptVouchers v
     LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'RECEIPT' AND s.DocID = v.ID
-    WHERE v.Recycle = 0 AND ISNULL(v.VoucherType, 1) = 1 AND v.RDate >= @FromDate AND v.RDate <= @ToDate
+    WHERE v.Recycle = 0 AND ISNULL(v.VoucherType, 1) = 1 AND v.RDate >= @FromDate AND v.RDate < @t
         AND dbo.FN_Branch_Visible(@Branch, s.BranchID) = 1
         AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(ISNULL(s.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%')
         AND (ISNULL(@CasherName, -1) <= 0 OR v.UserID = @CasherName)
@@ -282,7 +282,7 @@ BEGIN
     SELECT @payments = SUM(v.Total)
     FROM dbo.Tbl_PaymentVouchers v
     LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'PAYMENT' AND s.DocID = v.ID
-    WHERE v.Recycle = 0 AND ISNULL(v.VoucherType, 1) = 1 AND v.RDate >= @FromDate AND v.RDate <= @ToDate
+    WHERE v.Recycle = 0 AND ISNULL(v.VoucherType, 1) = 1 AND v.RDate >= @FromDate AND v.RDate < @t
         AND dbo.FN_Branch_Visible(@Branch, s.BranchID) = 1
         AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(ISNULL(s.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%')
         AND (ISNULL(@CasherName, -1) <= 0 OR v.UserID = @CasherName)
@@ -292,7 +292,7 @@ BEGIN
     SELECT @expenses = SUM(e.ExpenseValue)
     FROM dbo.Tbl_EnterExpense e
     LEFT JOIN dbo.Tbl_DocStamp s ON s.DocType = N'EXPENSE' AND s.DocID = e.ID
-    WHERE e.DateExpense >= @FromDate AND e.DateExpense <= @ToDate
+    WHERE e.DateExpense >= @FromDate AND e.DateExpense < @t
         AND dbo.FN_Branch_Visible(@Branch, COALESCE(e.BranchID, s.BranchID)) = 1
         AND (ISNULL(@Branches, N'') = N'' OR N',' + @Branches + N',' LIKE N'%,' + CAST(COALESCE(e.BranchID, s.BranchID, dbo.FN_Branch_Default()) AS nvarchar(12)) + N',%');
     SELECT @returns = SUM(s.ReturnCash)
