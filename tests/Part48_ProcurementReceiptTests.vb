@@ -88,29 +88,51 @@ Public Class Part48_ProcurementReceiptTests
         Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po)))
     End Sub
 
-    ' Item 3: the partly received order invoiced as Frm_Purchase's "فوترة الأمر المحدّد" does (its lines
-    ' ordered - invoiced, saved with their stock, then linked): the Tea its receipt stocked is not stocked
-    ' again, the Coffee not received is (before: Tea rose by 3 twice).
-    <Fact>
-    Public Sub InvoiceOfAReceivedOrderStocksOnlyWhatWasNotReceived()
-        Dim tea = Stock("T"), coffee = Stock("C")
-        Dim po = PartlyReceivedOrder()
+    ' The order invoiced as Frm_Purchase's "فوترة الأمر المحدّد" does: the lines saved with their stock, then linked.
+    Private Shared Sub InvoiceOrder(po As Integer, lines As (String, Double)())
         Dim da As New DA_MasterPurchase
         Dim h As New BR_MasterPurchase With {.InvoiceID = da.GetMaxID(), .InvoiceDate = Today, .InvoiceTime = Now, .PrintNo = 0,
             .UserID = DA_Users.OwnerUserId(), .PointNo = 1, .CompanyID = 1, .BranchID = 1, .StoreID = 1, .SupplierID = Supplier(),
             .Year = Today.Year, .TotalValue = 10, .PurchaseTypeID = 1, .SupplierInvoiceNumber = "S48", .Note = "", .ChangeValue = 0,
             .ReceivedStore = 0, .CurrancyID = 1, .InvoiceWithTax = 2}
         Assert.Equal(1, da.Insert(h))
-        For Each l In {("T", 3.0, 1), ("C", 2.0, 2)}
-            Call New DA_DetailsPurchase().Insert(New BR_DetailsPurchase With {.SInvoiceID = h.InvoiceID, .ProductBarcode = l.Item1,
-                .UnitPrice = 2, .Qty = l.Item2, .Cost = -1, .DiscountPer = 0, .TaxPer = 0, .PtoductsDesc = l.Item1, .ServicePer = 0,
-                .GroupID = 1, .SellPrice = 0, .IndexRow = l.Item3, .ExpiryDate = Today, .Bouns = 0, .TaxValue = 0, .DiscountValue = 0,
-                .Total = l.Item2 * 2, .FirstCost = -1, .LastCost = -1, .ItemCost = 2})
+        For i = 0 To lines.Length - 1
+            Call New DA_DetailsPurchase().Insert(New BR_DetailsPurchase With {.SInvoiceID = h.InvoiceID, .ProductBarcode = lines(i).Item1,
+                .UnitPrice = 2, .Qty = lines(i).Item2, .Cost = -1, .DiscountPer = 0, .TaxPer = 0, .PtoductsDesc = lines(i).Item1, .ServicePer = 0,
+                .GroupID = 1, .SellPrice = 0, .IndexRow = i + 1, .ExpiryDate = Today, .Bouns = 0, .TaxValue = 0, .DiscountValue = 0,
+                .Total = lines(i).Item2 * 2, .FirstCost = -1, .LastCost = -1, .ItemCost = 2})
         Next
         DA_MasterPurchase.ApplyStock(h.InvoiceID, DA_Users.OwnerUserId())
         DA_MasterPurchase.tra.Commit()
         DA_MasterPurchase.Con.Close()
         Assert.Equal(1, CInt(New DA_PurchaseDocument().LinkInvoice(h.InvoiceID, po, DA_Users.OwnerUserId()).Rows(0)("Linked")))
+    End Sub
+
+    ' Item 3: the partly received order invoiced (its lines ordered - invoiced): the Tea its receipt stocked is not
+    ' stocked again, the Coffee not received is (before: Tea rose by 3 twice).
+    <Fact>
+    Public Sub InvoiceOfAReceivedOrderStocksOnlyWhatWasNotReceived()
+        Dim tea = Stock("T"), coffee = Stock("C")
+        InvoiceOrder(PartlyReceivedOrder(), {("T", 3.0), ("C", 2.0)})
         Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
+    End Sub
+
+    ' Item 3, the other order of steps: a receipt converted as a draft, the order invoiced, then the receipt
+    ' posted brings the goods in once (before: Tea rose by 2 twice). An order partly invoiced first takes a
+    ' receipt of all its lines, which stocks only the Tea not invoiced and makes it fully received (before:
+    ' the receipt left out the invoiced Coffee and the order stayed partly received).
+    <Fact>
+    Public Sub ReceiptPostedAfterItsOrdersInvoiceStocksNothingAgain()
+        Dim tea = Stock("T"), coffee = Stock("C"), doc As New DA_PurchaseDocument, user = DA_Users.OwnerUserId()
+        Dim po = ApprovedOrder({("T", 2), ("C", 1)})
+        Dim grn = doc.ConvertDocument(po, 6, 7, user, Supplier())
+        doc.ConvertDocument(po, 6, 1, user, Supplier())
+        doc.ReceiptPost(grn, user)
+        Assert.Equal({tea + 2, coffee + 1}, {Stock("T"), Stock("C")})
+        Dim po2 = ApprovedOrder({("T", 1), ("C", 1)})
+        InvoiceOrder(po2, {("C", 1.0)})
+        doc.ReceiptPost(doc.ConvertDocument(po2, 6, 7, user, Supplier()), user)
+        Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
+        Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po2)))
     End Sub
 End Class

@@ -274,13 +274,14 @@ BEGIN
         LineStoreID int, LineRequiredDate datetime, GroupID int);
     INSERT INTO @lines (IndexRow, ProductBarcode, ProductsDesc, Qty, UnitPrice, LineStoreID, LineRequiredDate, GroupID)
     -- An RFQ goes whole to each supplier's quotation (SP_QuotationEnsure); other conversions take what live earlier ones
-    -- of the same source line have not (a line saved again from the screen loses SourceIndexRow: matched by barcode).
+    -- of the same source line have not, a receipt what live receipts have not (a line saved again from the screen loses
+    -- SourceIndexRow: matched by barcode).
     SELECT s.IndexRow, s.ProductBarcode, s.PtoductsDesc,
         CASE WHEN @TargetTypeID = 1 AND @SourceTypeID = 6 THEN s.Qty - s.InvoicedQty
             WHEN @TargetTypeID = 5 THEN s.Qty
             ELSE s.Qty - ISNULL((SELECT SUM(c.Qty) FROM dbo.Tbl_DetailsPurchase c JOIN dbo.Tbl_MasterPurchase cm ON cm.InvoiceID = c.SInvoiceID
                 WHERE cm.SourceInvoiceID = @SourceInvoiceID AND cm.SourceTypeID = @SourceTypeID AND cm.Recycle = 0
-                    AND cm.DocStatus NOT IN (3, 4) AND c.Recycle = 0 AND (c.SourceIndexRow = s.IndexRow
+                    AND cm.DocStatus NOT IN (3, 4) AND (@TargetTypeID <> 7 OR cm.PurchaseTypeID = 7) AND c.Recycle = 0 AND (c.SourceIndexRow = s.IndexRow
                     OR (c.SourceIndexRow IS NULL AND c.ProductBarcode = s.ProductBarcode))), 0) END,
         s.UnitPrice, s.LineStoreID, s.LineRequiredDate, s.GroupID
     FROM dbo.Tbl_DetailsPurchase s WHERE s.SInvoiceID = @SourceInvoiceID AND s.Recycle = 0;
