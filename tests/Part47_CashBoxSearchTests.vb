@@ -1,4 +1,5 @@
 Imports System.Drawing
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
@@ -42,7 +43,8 @@ Public Class Part47_CashBoxSearchTests
     End Sub
 
     ' S5: the search's sales mode paints only the returned invoice red (before, under Mono: all three rows, since
-    ' the rows share one DefaultCellStyle).
+    ' the rows share one DefaultCellStyle), and still after a sort by a column and after the cashier filter
+    ' (before: Mono rebuilds the rows and no row stayed red).
     <Fact>
     Public Sub SalesSearchPaintsOnlyTheReturnedInvoiceRed()
         Dim red As New List(Of String)
@@ -51,11 +53,19 @@ Public Class Part47_CashBoxSearchTests
                 Using frm As New Frm_SearchInvoice()
                     frm.Show()
                     DialogRunner.Pump()
-                    For Each row As DataGridViewRow In DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).Rows
-                        If row.Cells("Col_TotalValue").InheritedStyle.ForeColor = Color.Red Then red.Add(CStr(row.Cells("Col_InvoiceID").Value))
-                    Next
+                    Dim gv = DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView)
+                    Dim paint = Sub()
+                                    DialogRunner.Pump()
+                                    red.Add(String.Join(",", gv.Rows.Cast(Of DataGridViewRow)().Where(Function(r) r.Cells("Col_TotalValue").InheritedStyle.ForeColor = Color.Red).Select(Function(r) CStr(r.Cells("Col_InvoiceID").Value))))
+                                End Sub
+                    paint()
+                    gv.Sort(gv.Columns("Col_TotalValue"), System.ComponentModel.ListSortDirection.Descending)
+                    paint()
+                    DirectCast(GetType(Frm_SearchInvoice).GetField("_userFilter", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), ComboBox).SelectedIndex = 1
+                    GetType(Frm_SearchInvoice).GetMethod("ApplyClientFilter", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+                    paint()
                 End Using
             End Sub)
-        Assert.Equal({"1"}, red)
+        Assert.Equal({"1", "1", "1"}, red)
     End Sub
 End Class

@@ -447,6 +447,7 @@ Partial Public Class Frm_SearchInvoice
         ' Before the first search there is nothing to filter.
         If _results Is Nothing Then Return
         _results.DefaultView.RowFilter = ClientFilter()
+        MarkReturned()
     End Sub
 
     Private Sub StyleTypeOption(rb As RadioButton, tone As Color)
@@ -475,6 +476,7 @@ Partial Public Class Frm_SearchInvoice
         gv_data.SelectionMode = DataGridViewSelectionMode.FullRowSelect
         gv_data.MultiSelect = False
         AddHandler gv_data.DataBindingComplete, AddressOf Grid_DataBindingComplete
+        AddHandler gv_data.Sorted, Sub() MarkReturned()
     End Sub
 
     Private Sub Grid_DataBindingComplete(sender As Object, e As DataGridViewBindingCompleteEventArgs)
