@@ -89,7 +89,7 @@ Public Class Part48_ProcurementReceiptTests
     End Sub
 
     ' The order invoiced as Frm_Purchase's "فوترة الأمر المحدّد" does: the lines saved with their stock, then linked.
-    Private Shared Sub InvoiceOrder(po As Integer, lines As (String, Double)())
+    Private Shared Function InvoiceOrder(po As Integer, lines As (String, Double)()) As Integer
         Dim da As New DA_MasterPurchase
         Dim h As New BR_MasterPurchase With {.InvoiceID = da.GetMaxID(), .InvoiceDate = Today, .InvoiceTime = Now, .PrintNo = 0,
             .UserID = DA_Users.OwnerUserId(), .PointNo = 1, .CompanyID = 1, .BranchID = 1, .StoreID = 1, .SupplierID = Supplier(),
@@ -106,7 +106,8 @@ Public Class Part48_ProcurementReceiptTests
         DA_MasterPurchase.tra.Commit()
         DA_MasterPurchase.Con.Close()
         Assert.Equal(1, CInt(New DA_PurchaseDocument().LinkInvoice(h.InvoiceID, po, DA_Users.OwnerUserId()).Rows(0)("Linked")))
-    End Sub
+        Return h.InvoiceID
+    End Function
 
     ' Item 3: the partly received order invoiced (its lines ordered - invoiced): the Tea its receipt stocked is not
     ' stocked again, the Coffee not received is (before: Tea rose by 3 twice).
@@ -119,8 +120,9 @@ Public Class Part48_ProcurementReceiptTests
 
     ' Item 3, the other order of steps: a receipt converted as a draft, the order invoiced, then the receipt
     ' posted brings the goods in once (before: Tea rose by 2 twice). An order partly invoiced first takes a
-    ' receipt of all its lines, which stocks only the Tea not invoiced and makes it fully received (before:
-    ' the receipt left out the invoiced Coffee and the order stayed partly received).
+    ' receipt of all its lines and makes it fully received (before: the receipt left out the invoiced Coffee and
+    ' the order stayed partly received); that invoice saved again, as the purchases screen does, stocks nothing
+    ' again and takes nothing away.
     <Fact>
     Public Sub ReceiptPostedAfterItsOrdersInvoiceStocksNothingAgain()
         Dim tea = Stock("T"), coffee = Stock("C"), doc As New DA_PurchaseDocument, user = DA_Users.OwnerUserId()
@@ -130,8 +132,9 @@ Public Class Part48_ProcurementReceiptTests
         doc.ReceiptPost(grn, user)
         Assert.Equal({tea + 2, coffee + 1}, {Stock("T"), Stock("C")})
         Dim po2 = ApprovedOrder({("T", 1), ("C", 1)})
-        InvoiceOrder(po2, {("C", 1.0)})
+        Dim inv = InvoiceOrder(po2, {("C", 1.0)})
         doc.ReceiptPost(doc.ConvertDocument(po2, 6, 7, user, Supplier()), user)
+        SqlStandIn.Scalar(_cs, "EXEC dbo.SP_Purchase_StockApply @p0, 1", inv)
         Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
         Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po2)))
     End Sub

@@ -352,12 +352,11 @@ BEGIN
             FROM dbo.Tbl_DetailsPurchase d
             WHERE d.SInvoiceID = @InvoiceID AND d.Recycle = 0 AND ISNULL(d.LineStoreID, @store) IS NOT NULL
             GROUP BY d.ProductBarcode, ISNULL(d.LineStoreID, @store);
-            -- An order's goods enter stock once: its invoice brings in only what the order's invoices (this one counted)
-            -- take beyond its posted receipts, and a receipt being posted only what they have not; at most its own quantity.
-            IF @type IN (1, 7) AND @po IS NOT NULL
-                UPDATE a SET Qty = CASE WHEN @type = 7 THEN a.Qty ELSE 0 END + CASE WHEN @type = 7 THEN -1 ELSE 1 END *
-                    CASE WHEN r.Rest <= 0 THEN 0 WHEN r.Rest >= a.Qty THEN a.Qty ELSE r.Rest END
-                FROM dbo.Tbl_PurchaseStock a JOIN (SELECT ProductBarcode, SUM(InvoicedQty - ReceivedQty) AS Rest FROM dbo.Tbl_DetailsPurchase
+            -- An invoice of an order brings in only what the order's invoices (this one counted) take beyond its
+            -- posted receipts, which stocked the rest; at most its own quantity.
+            IF @type = 1 AND @po IS NOT NULL
+                UPDATE a SET Qty = CASE WHEN r.Rest >= 0 THEN 0 WHEN r.Rest + a.Qty <= 0 THEN a.Qty ELSE -r.Rest END
+                FROM dbo.Tbl_PurchaseStock a JOIN (SELECT ProductBarcode, SUM(ReceivedQty - InvoicedQty) AS Rest FROM dbo.Tbl_DetailsPurchase
                     WHERE SInvoiceID = @po AND Recycle = 0 GROUP BY ProductBarcode) r ON r.ProductBarcode = a.BarcodeNo
                 WHERE a.InvoiceID = @InvoiceID;
             INSERT INTO dbo.Tbl_MultiStore (BarcodeNo, StoreID, Quantity, FirstCost, LastCost, Cost)

@@ -386,7 +386,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_PurchaseReceipt
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @po int, @status int;
+    DECLARE @po int, @status int, @inv int;
     SELECT @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END, @status = DocStatus
     FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID AND PurchaseTypeID = 7 AND Recycle = 0;
     IF @Type = N'Preview'
@@ -429,6 +429,14 @@ BEGIN
                     WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty < Qty) THEN 7
                     ELSE 6 END
             WHERE InvoiceID = @po AND DocStatus IN (2, 5, 6);
+            -- The order's invoices made before this receipt stocked its goods: applied again, they leave them to the receipt.
+            WHILE 1 = 1
+            BEGIN
+                SELECT @inv = MIN(InvoiceID) FROM dbo.Tbl_MasterPurchase WHERE SourceTypeID = 6 AND SourceInvoiceID = @po
+                    AND PurchaseTypeID = 1 AND Recycle = 0 AND InvoiceID > ISNULL(@inv, 0);
+                IF @inv IS NULL BREAK;
+                EXEC dbo.SP_Purchase_StockApply @inv, @UserID;
+            END
         END
         INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
         VALUES (@InvoiceID, 7, 6, @UserID, NULL, @status, 9);
