@@ -119,7 +119,8 @@ Public Class Part48_ProcurementReceiptTests
     End Sub
 
     ' Item 3, the other order of steps: a receipt converted as a draft, the order invoiced, then the receipt
-    ' posted brings the goods in once (before: Tea rose by 2 twice). An order partly invoiced first takes a
+    ' posted brings the goods in once (before: Tea rose by 2 twice); deleting that invoice leaves them, and the
+    ' order fully received (before: partly received). An order partly invoiced first takes a
     ' receipt of all its lines and makes it fully received (before: the receipt left out the invoiced Coffee and
     ' the order stayed partly received); that invoice saved again, as the purchases screen does, stocks nothing
     ' again and takes nothing away.
@@ -128,9 +129,12 @@ Public Class Part48_ProcurementReceiptTests
         Dim tea = Stock("T"), coffee = Stock("C"), doc As New DA_PurchaseDocument, user = DA_Users.OwnerUserId()
         Dim po = ApprovedOrder({("T", 2), ("C", 1)})
         Dim grn = doc.ConvertDocument(po, 6, 7, user, Supplier())
-        doc.ConvertDocument(po, 6, 1, user, Supplier())
+        Dim inv1 = doc.ConvertDocument(po, 6, 1, user, Supplier())
         doc.ReceiptPost(grn, user)
         Assert.Equal({tea + 2, coffee + 1}, {Stock("T"), Stock("C")})
+        Call New DA_MasterPurchase().DeleteWithStock(inv1, user)
+        Assert.Equal({tea + 2, coffee + 1}, {Stock("T"), Stock("C")})
+        Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po)))
         Dim po2 = ApprovedOrder({("T", 1), ("C", 1)})
         Dim inv = InvoiceOrder(po2, {("C", 1.0)})
         doc.ReceiptPost(doc.ConvertDocument(po2, 6, 7, user, Supplier()), user)

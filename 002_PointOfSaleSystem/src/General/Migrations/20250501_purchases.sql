@@ -436,7 +436,8 @@ BEGIN
         UPDATE dbo.Tbl_DetailsPurchase SET InvoicedQty = InvoicedQty - ISNULL((SELECT SUM(i.Qty) FROM dbo.Tbl_DetailsPurchase i
                 WHERE i.SInvoiceID = @InvoiceID AND i.Recycle = 0 AND i.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode), 0)
         WHERE SInvoiceID = @po;
-        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND ReceivedQty > 0) THEN 6 ELSE 2 END
+        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty < Qty) THEN 7
+                WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND ReceivedQty > 0) THEN 6 ELSE 2 END
         WHERE InvoiceID = @po AND DocStatus = 8;
     END
     UPDATE dbo.Tbl_DetailsPurchase SET Recycle = 1 WHERE SInvoiceID = @InvoiceID;
