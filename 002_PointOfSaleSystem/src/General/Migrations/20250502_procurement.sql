@@ -301,12 +301,13 @@ BEGIN
         Priority, RequiredDate, ISNULL(@PaymentTerms, PaymentTerms), ISNULL(@DeliveryTerms, DeliveryTerms),
         ISNULL(@ExpectedDate, ExpectedDeliveryDate), @SourceInvoiceID, @SourceTypeID, CurrancyID, 2, NULL
     FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @SourceInvoiceID;
+    -- The item's group and expiry, as the purchases screen saves its lines (it saves a converted invoice again).
     INSERT INTO dbo.Tbl_DetailsPurchase (SInvoiceID, ProductBarcode, PtoductsDesc, Qty, UnitPrice, Total, ItemCost, Cost,
-        LineStoreID, LineRequiredDate, GroupID, IndexRow, SourceIndexRow)
+        LineStoreID, LineRequiredDate, GroupID, IndexRow, SourceIndexRow, ExpiryDate)
     SELECT @id, ProductBarcode, ProductsDesc, Qty, CASE WHEN @TargetTypeID = 5 THEN NULL ELSE UnitPrice END,
         CASE WHEN @TargetTypeID = 5 THEN NULL ELSE Qty * ISNULL(UnitPrice, 0) END, ISNULL(UnitPrice, 0), ISNULL(UnitPrice, 0),
-        LineStoreID, LineRequiredDate, GroupID, IndexRow, IndexRow
-    FROM @lines;
+        LineStoreID, LineRequiredDate, ISNULL(GroupID, p.ProductsGroup), IndexRow, IndexRow, p.EndDate
+    FROM @lines l OUTER APPLY (SELECT TOP (1) pp.ProductsGroup, pp.EndDate FROM dbo.Tbl_Products pp WHERE pp.ProductBarcode = l.ProductBarcode) p;
     IF @TargetTypeID = 5
         UPDATE dbo.Tbl_MasterPurchase SET TotalValue = 0 WHERE InvoiceID = @id;
     -- An invoice made from an order counts as invoiced on the order and brings in the stock its
