@@ -23,6 +23,18 @@ BEGIN
     RETURN CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
 END
 GO
+-- A sale line's tax-inclusive flag as the sales grid keeps it: the item's mode (1 inclusive, 2 exclusive), else
+-- setting 17 "Is Tax Inclusive" of the point (else of the first point).
+CREATE OR ALTER FUNCTION dbo.FN_Line_TaxInclusive(@TaxMode int, @PointNo int)
+RETURNS bit
+AS
+BEGIN
+    RETURN CASE ISNULL(@TaxMode, 0) WHEN 1 THEN 1 WHEN 2 THEN 0
+        ELSE CASE WHEN ISNULL((SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 AND s.PointNumber = @PointNo),
+                              (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 ORDER BY s.PointNumber))
+                       IN (N'1', N'True') THEN 1 ELSE 0 END END;
+END
+GO
 CREATE OR ALTER PROCEDURE dbo.SP_MasterInvoice
     @Type nvarchar(50),
     @InvoiceID int = NULL,
@@ -548,16 +560,11 @@ BEGIN
     -- The lines of an invoice, as the sales grid, the invoice details and the reports bind them.
     IF @Type = N'SelectBySInvoiceID'
     BEGIN
-        -- TaxMode is the line's tax-inclusive flag as the sales grid keeps it: the item's mode
-        -- (1 inclusive, 2 exclusive), else setting 17 "Is Tax Inclusive" of the point (else of the first point).
         SELECT d.ID, d.SInvoiceID, ISNULL(d.SPrintNo, 0) AS SPrintNo, ISNULL(d.SBranchID, 0) AS SBranchID, d.ProductBarcode, d.Price,
             d.Qty, d.ProductCost, d.DiscountPer, d.DisVal, d.TaxPer, d.TaxPer AS Tax, d.TaxValue, ISNULL(d.serial, 0) AS serial, d.PtoductsDesc,
             ISNULL(NULLIF(d.PtoductsDesc, N''), p.ProductNameAr) AS ItemName, d.ServicePer, ISNULL(d.GroupID, 0) AS GroupID, d.SellPrice,
             ISNULL(d.IndexRow, 0) AS IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck, d.Recycle,
-            CAST(CASE ISNULL(p.TaxMode, 0) WHEN 1 THEN 1 WHEN 2 THEN 0
-                 ELSE CASE WHEN ISNULL((SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 AND s.PointNumber = m.PointNo),
-                                       (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 ORDER BY s.PointNumber))
-                                IN (N'1', N'True') THEN 1 ELSE 0 END END AS bit) AS TaxMode,
+            dbo.FN_Line_TaxInclusive(p.TaxMode, m.PointNo) AS TaxMode,
             d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty AS Profit,
             CASE WHEN d.Cost * d.Qty = 0 THEN 0 ELSE (d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty) * 100.0 / (d.Cost * d.Qty) END AS ProfitPer
         FROM dbo.Tbl_DetailsInvoice d
