@@ -367,7 +367,7 @@ Public Class Frm_SearchInvoicePurchase
     Private Sub StyleFilters()
 
         Me.GroupBox1.Dock = DockStyle.Top
-        Me.GroupBox1.Height = 108
+        Me.GroupBox1.Height = 150
         Me.GroupBox1.Padding = New Padding(3, 8, 3, 8)
         ModernSkinCards.MakeCard(Me.GroupBox1, Nothing, 10)
 
