@@ -23,6 +23,8 @@ Partial Public Class Frm_Products
             Btn_RelatedUnit.Enabled = True
             Btn_Store.Enabled = True
             Btn_Alternative.Enabled = True
+            CB_IsScale.Checked = IIf(IsDBNull(dt.Rows(0)("IsScale")), False, dt.Rows(0)("IsScale"))
+            Cmb_ScaleKey.Text = IIf(IsDBNull(dt.Rows(0)("ScaleKey")), 21, dt.Rows(0)("ScaleKey"))
             Cmb_ProductsGroup.SelectedValue = IIf(IsDBNull(dt.Rows(0)("ProductsGroup")), 1, dt.Rows(0)("ProductsGroup"))
             Txt_ProductBarcode.Text = IIf(IsDBNull(dt.Rows(0)("ProductBarcode")), "", dt.Rows(0)("ProductBarcode"))
             MarkItemLoaded()
@@ -51,6 +53,8 @@ Partial Public Class Frm_Products
 
             Pic_Items.Image = PublicFunctions.StreamToImage(IIf(IsDBNull(dt.Rows(0)("Items")), Nothing, dt.Rows(0)("Items")), Me.Text)
             Txt_StartBalance.Text = IIf(IsDBNull(dt.Rows(0)("StartBalance")), 0, dt.Rows(0)("StartBalance"))
+            Cmb_ProductType.SelectedIndex = IIf(IsDBNull(dt.Rows(0)("ProductType")), 0, dt.Rows(0)("ProductType"))
+            Cmb_TaxMode.SelectedIndex = IIf(IsDBNull(dt.Rows(0)("TaxMode")), 0, dt.Rows(0)("TaxMode"))
             ' -1 marks "no existing item". SaveExistingItem then skips the update, and
             ' Btn_Add_Click treats the form as new.
             ID = IIf(IsDBNull(dt.Rows(0)("ID")), -1, dt.Rows(0)("ID"))
