@@ -326,7 +326,7 @@ END
 GO
 -- Takes back the stock a document applied before (Tbl_PurchaseStock) and applies its live lines
 -- again: invoices and posted goods receipts add to the line's store, returns take out of it.
--- A deleted (Recycle) document applies nothing. As everywhere, the cashier's main store
+-- A deleted (Recycle) or cancelled document applies nothing. As everywhere, the cashier's main store
 -- (Tbl_Stores.IsMasterCasher) keeps its stock in Tbl_Products.Qty, every other store in Tbl_MultiStore.
 CREATE OR ALTER PROCEDURE dbo.SP_Purchase_StockApply
     @InvoiceID int,
@@ -335,7 +335,7 @@ AS
 BEGIN
     SET NOCOUNT ON;
     DECLARE @type int, @store int, @recycle bit, @dir int, @pass int, @po int;
-    SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = Recycle, @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END
+    SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = CASE WHEN DocStatus = 4 THEN 1 ELSE Recycle END, @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END
     FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID;
     -- Pass 1 takes back what was applied (sign -1), pass 2 applies the document as it is now.
     SET @pass = 1;

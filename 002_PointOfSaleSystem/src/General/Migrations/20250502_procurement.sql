@@ -379,7 +379,8 @@ BEGIN
 END
 GO
 -- Goods receipt: Preview gives each line's ordered and earlier received quantity on its order;
--- Post brings the receipt's quantities into stock once and updates the order.
+-- Post brings the receipt's quantities into stock once and updates the order; Cancel (SP_PurchaseWorkflow,
+-- on a posted receipt it has just cancelled) takes them back the same way.
 CREATE OR ALTER PROCEDURE dbo.SP_PurchaseReceipt
     @Type nvarchar(20),
     @InvoiceID int,
@@ -387,7 +388,7 @@ CREATE OR ALTER PROCEDURE dbo.SP_PurchaseReceipt
 AS
 BEGIN
     SET NOCOUNT ON;
-    DECLARE @po int, @status int, @inv int;
+    DECLARE @po int, @status int, @inv int, @sign int = CASE WHEN @Type = N'Cancel' THEN -1 ELSE 1 END;
     SELECT @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END, @status = DocStatus
     FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID AND PurchaseTypeID = 7 AND Recycle = 0;
     IF @Type = N'Preview'
@@ -400,14 +401,14 @@ BEGIN
         ORDER BY d.IndexRow;
         RETURN;
     END
-    IF @Type = N'Post'
+    IF @Type IN (N'Post', N'Cancel')
     BEGIN
         IF @status IS NULL
         BEGIN
             RAISERROR(N'سند الاستلام غير موجود.', 16, 1);
             RETURN;
         END
-        IF @status IN (3, 4, 9)
+        IF @status IN (3, 4, 9) AND @sign = 1
         BEGIN
             RAISERROR(N'سند الاستلام معتمد أو ملغى من قبل.', 16, 1);
             RETURN;
@@ -420,16 +421,17 @@ BEGIN
         END
         BEGIN TRAN;
         EXEC dbo.SP_Purchase_StockApply @InvoiceID, @UserID;
-        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 9 WHERE InvoiceID = @InvoiceID;
+        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 9 WHERE InvoiceID = @InvoiceID AND @sign = 1;
         IF @po IS NOT NULL
         BEGIN
-            UPDATE dbo.Tbl_DetailsPurchase SET ReceivedQty = ReceivedQty + ISNULL((SELECT SUM(r.Qty) FROM dbo.Tbl_DetailsPurchase r
+            UPDATE dbo.Tbl_DetailsPurchase SET ReceivedQty = ReceivedQty + @sign * ISNULL((SELECT SUM(r.Qty) FROM dbo.Tbl_DetailsPurchase r
                     WHERE r.SInvoiceID = @InvoiceID AND r.Recycle = 0 AND r.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode), 0)
             WHERE SInvoiceID = @po AND Recycle = 0;
             UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE
                     WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty < Qty) THEN 7
-                    ELSE 6 END
-            WHERE InvoiceID = @po AND DocStatus IN (2, 5, 6);
+                    WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty > 0) THEN 6
+                    ELSE ISNULL((SELECT MAX(ToStatus) FROM dbo.Tbl_PurchaseWorkflowLog WHERE InvoiceID = @po AND ToStatus IN (2, 5)), 2) END
+            WHERE InvoiceID = @po AND DocStatus IN (2, 5, 6, 7);
             -- The order's invoices made before this receipt stocked its goods: applied again, they leave them to the receipt.
             WHILE 1 = 1
             BEGIN
@@ -439,10 +441,12 @@ BEGIN
                 EXEC dbo.SP_Purchase_StockApply @inv, @UserID;
             END
         END
-        INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
-        VALUES (@InvoiceID, 7, 6, @UserID, NULL, @status, 9);
+        IF @sign = 1
+            INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus)
+            VALUES (@InvoiceID, 7, 6, @UserID, NULL, @status, 9);
         COMMIT;
-        SELECT @InvoiceID AS InvoiceID;
+        IF @sign = 1
+            SELECT @InvoiceID AS InvoiceID;
     END
 END
 GO
@@ -535,6 +539,9 @@ BEGIN
             SubmittedAt = CASE WHEN @ActionID = 1 THEN GETDATE() ELSE SubmittedAt END,
             RejectReason = CASE WHEN @ActionID IN (3, 5) THEN @Comment WHEN @ActionID = 7 THEN NULL ELSE RejectReason END
         WHERE InvoiceID = @InvoiceID;
+        -- A posted goods receipt that is cancelled gives back its stock and its order's received quantities.
+        IF @TypeID = 7 AND @status = 9 AND EXISTS (SELECT 1 FROM dbo.Tbl_PurchaseStock WHERE InvoiceID = @InvoiceID)
+            EXEC dbo.SP_PurchaseReceipt N'Cancel', @InvoiceID, @UserID;
         INSERT INTO dbo.Tbl_PurchaseWorkflowLog (InvoiceID, TypeID, ActionID, UserID, Comment, FromStatus, ToStatus, LevelNo)
         VALUES (@InvoiceID, @TypeID, @ActionID, @UserID, @Comment, @status, @new, @lvl);
         IF (@ActionID = 3 OR (@ActionID = 2 AND @new = 2)) AND @requester IS NOT NULL
