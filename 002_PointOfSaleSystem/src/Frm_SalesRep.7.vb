@@ -172,7 +172,7 @@ Partial Public Class Frm_SalesRep
 
                 'اللون الاحمر لمرتجع المبيعات
                 If gv_DetailsInvoice.Rows(RowIndex).Cells("IsReturnCheck").Value Then
-                    gv_DetailsInvoice.Rows(RowIndex).DefaultCellStyle.ForeColor = Color.Red
+                    gv_DetailsInvoice.Rows(RowIndex).DefaultCellStyle = New DataGridViewCellStyle(gv_DetailsInvoice.Rows(RowIndex).DefaultCellStyle) With {.ForeColor = Color.Red}
                 End If
             Next
 

@@ -448,6 +448,7 @@ Partial Public Class Frm_SearchInvoice
         If _results Is Nothing Then Return
         _results.DefaultView.RowFilter = ClientFilter()
         MarkReturned()
+        RecalculateSummary()
     End Sub
 
     Private Sub StyleTypeOption(rb As RadioButton, tone As Color)
