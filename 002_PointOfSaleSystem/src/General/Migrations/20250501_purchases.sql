@@ -337,6 +337,21 @@ BEGIN
     DECLARE @type int, @store int, @recycle bit, @dir int, @pass int, @po int;
     SELECT @type = PurchaseTypeID, @store = StoreID, @recycle = Recycle, @po = CASE WHEN SourceTypeID = 6 THEN SourceInvoiceID END
     FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @InvoiceID;
+    -- An order's invoiced quantities are those of its live invoices (made from it or from its receipts) as saved,
+    -- and it is Invoiced (8) while they cover it, else received as its receipts left it.
+    IF @type = 1 AND @po IS NOT NULL
+    BEGIN
+        UPDATE dbo.Tbl_DetailsPurchase SET InvoicedQty = ISNULL((SELECT SUM(i.Qty) FROM dbo.Tbl_DetailsPurchase i JOIN dbo.Tbl_MasterPurchase im
+                ON im.InvoiceID = i.SInvoiceID AND im.PurchaseTypeID = 1 AND im.Recycle = 0 WHERE i.Recycle = 0 AND i.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode
+                AND ((im.SourceTypeID = 6 AND im.SourceInvoiceID = @po) OR (im.SourceTypeID = 7 AND im.SourceInvoiceID IN
+                    (SELECT g.InvoiceID FROM dbo.Tbl_MasterPurchase g WHERE g.SourceTypeID = 6 AND g.SourceInvoiceID = @po)))), 0)
+        WHERE SInvoiceID = @po;
+        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND InvoicedQty < Qty) THEN 8
+                WHEN DocStatus <> 8 THEN DocStatus
+                WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty < Qty) THEN 7
+                WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND ReceivedQty > 0) THEN 6 ELSE 2 END
+        WHERE InvoiceID = @po AND DocStatus IN (2, 5, 6, 7, 8);
+    END
     -- Pass 1 takes back what was applied (sign -1), pass 2 applies the document as it is now.
     SET @pass = 1;
     WHILE @pass <= 2
@@ -431,15 +446,6 @@ BEGIN
     END
     UPDATE dbo.Tbl_MasterPurchase SET Recycle = 1 WHERE InvoiceID = @InvoiceID;
     EXEC dbo.SP_Purchase_StockApply @InvoiceID, @UserID;
-    IF @po IS NOT NULL
-    BEGIN
-        UPDATE dbo.Tbl_DetailsPurchase SET InvoicedQty = InvoicedQty - ISNULL((SELECT SUM(i.Qty) FROM dbo.Tbl_DetailsPurchase i
-                WHERE i.SInvoiceID = @InvoiceID AND i.Recycle = 0 AND i.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode), 0)
-        WHERE SInvoiceID = @po;
-        UPDATE dbo.Tbl_MasterPurchase SET DocStatus = CASE WHEN NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND Recycle = 0 AND ReceivedQty < Qty) THEN 7
-                WHEN EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @po AND ReceivedQty > 0) THEN 6 ELSE 2 END
-        WHERE InvoiceID = @po AND DocStatus = 8;
-    END
     UPDATE dbo.Tbl_DetailsPurchase SET Recycle = 1 WHERE SInvoiceID = @InvoiceID;
     SELECT N'DELETED' AS Result, @type AS PurchaseTypeID;
 END
