@@ -348,20 +348,21 @@ Public Class Frm_Dispatch
     Dim IsLeav As Boolean = False
     Dim IsSelectGridV As Boolean = False
     ''' <summary>
-    ''' With no waiting orders, a click offers to close the driver: status 2 with True, then the row
-    ''' is removed. Otherwise selected orders are dispatched as in Btn_Ok_Click.
+    ''' With no waiting orders, a click offers to close the clicked driver: status 2 with True, then
+    ''' the lists are read again. Otherwise selected orders are dispatched as in Btn_Ok_Click.
     ''' </summary>
     Private Sub gv_Drivers_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_Drivers.CellClick
         ' check if click on header 
         If Not GridGuard.IsDataRow(sender, e) Then Return
         If Me.gvOrders.Rows.Count = 0 Then
+            Dim DriverID = gv_Drivers.Rows(e.RowIndex).Cells("Col_ID").Value
             Dim frm As New Frm_CloseDriver
             frm.ShowDialog()
             If frm.IsCloseDriver = True Then
                 Dim clsDelivery As New ClsDelivery
-                clsDelivery.UpdateDriversAvailable(Me.gv_Drivers.CurrentRow.Cells("Col_ID").Value, 2, True)
+                clsDelivery.UpdateDriversAvailable(DriverID, 2, True)
 
-                gv_Drivers.Rows.RemoveAt(gv_Drivers.CurrentRow.Index)
+                FillData()
                 Exit Sub
             End If
         End If
@@ -408,12 +409,13 @@ Public Class Frm_Dispatch
         ' check the row index that clicked 
         If e.RowIndex = -1 Then Return
 
+        Dim DriverID = gv_Drivers.Rows(e.RowIndex).Cells("Col_ID").Value
         Dim frm As New Frm_CloseDriver
         frm.ShowDialog()
         If frm.IsCloseDriver = True Then
             Dim clsDelivery As New ClsDelivery
-            clsDelivery.UpdateDriversAvailable(Me.gv_Drivers.CurrentRow.Cells("Col_ID").Value, 2, True)
-            gv_Drivers.Rows.RemoveAt(gv_Drivers.CurrentRow.Index)
+            clsDelivery.UpdateDriversAvailable(DriverID, 2, True)
+            FillData()
         End If
     End Sub
     ''' <summary>

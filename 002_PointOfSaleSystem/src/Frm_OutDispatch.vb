@@ -120,7 +120,7 @@ Public Class Frm_OutDispatch
     ''' </summary>
     Function GetAllOrdersUpdated(DriverID As Integer) As Integer
         Dim Objclsdelivery As New ClsDelivery
-        Return Objclsdelivery.Get_DispatchOutDriversByDriverIDandStatus(DriverID, 0)
+        Return Objclsdelivery.Get_DispatchOutDriversByDriverIDandStatus(DriverID, 1)
     End Function
 
 
