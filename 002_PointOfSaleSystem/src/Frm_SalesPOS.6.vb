@@ -330,8 +330,11 @@ Partial Public Class Frm_SalesPOS
                 If Dt_Customers.PrimaryKey.Length = 0 Then Dt_Customers.PrimaryKey = {Dt_Customers.Columns("ID")}
                 ' With preserveChanges False, incoming values overwrite local ones. Columns
                 ' missing from the bound table are dropped rather than added to the combo's
-                ' schema.
+                ' schema. Under Mono the merge drops the combo's selection, so the customer
+                ' chosen (the walk-in on a new sale) is selected again.
+                Dim chosen As Object = Cmb_Customers.SelectedValue
                 Dt_Customers.Merge(incoming, False, MissingSchemaAction.Ignore)
+                SafeUI.SelectValueOrFirst(Cmb_Customers, chosen)
                 _customerKeys = Nothing
             ElseIf key = SaleCatalog.GroupsKey Then
                 GroupImageCache.Clear()
