@@ -1385,6 +1385,27 @@ Public Class Frm_Login
         SecureLogin()
     End Sub
 
+    ''' <summary>The signed-in user's session as the POS and the other screens read it: user, permissions, point
+    ''' and branch.</summary>
+    Private Sub SignIn(loginUserId As Integer, loginUserName As String)
+        Dim Usrda As New DA_Users
+        PublicVariables.GenUserName = loginUserName
+        ID = loginUserId
+        dtPermission = Usrda.GetUserPermissionsAndGroupByUser(ID)
+        ISAdmin = dtPermission.Rows.Count > 0 AndAlso (dtPermission.Rows(0)("UG_TypeGroupID") = 1 OrElse dtPermission.Rows(0)("UG_TypeGroupID") = 2)
+        My.Settings.UserName = loginUserId
+
+        ' حركات الكاشير تُكتب باسم الجهاز فقط.
+        ' كلمة المرور أصبحت سر المستخدم الشخصي، ولا سلطة لها على هوية الفرع أو النقطة.
+        StationIdentity.Resolve(Me)
+        Dim stationPoint = StationFiles.PointNumber
+        If stationPoint > 0 Then PointNo = stationPoint.ToString()
+        BranchNo = StationFiles.BranchNumber.ToString()
+        AppSession.Initialize(ID, PublicVariables.GenUserName)
+        PointNo = AppSession.PointNo
+        BranchNo = AppSession.BranchID.ToString()
+    End Sub
+
     Private Sub CompleteLogin(dt As DataTable, loginUserId As Integer, loginUserName As String)
         Dim Usrobj As New BR_Users
         Dim Usrda As New DA_Users
@@ -1419,21 +1440,10 @@ Public Class Frm_Login
 
         My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(If(IsDBNull(dt.Rows(0)("Color")), "", Convert.ToString(dt.Rows(0)("Color"))))
         My.Settings.TextColor = ModernTheme.NormalizeTextColor(If(IsDBNull(dt.Rows(0)("TextColor")), "", Convert.ToString(dt.Rows(0)("TextColor"))))
-        PublicVariables.GenUserName = loginUserName
-        ID = loginUserId
-        dtPermission = Usrda.GetUserPermissionsAndGroupByUser(ID)
+        SignIn(loginUserId, loginUserName)
         My.Settings.Save()
         Txt_Password.Clear()
 
-        ' حركات الكاشير تُكتب باسم الجهاز فقط.
-        ' كلمة المرور أصبحت سر المستخدم الشخصي، ولا سلطة لها على هوية الفرع أو النقطة.
-        StationIdentity.Resolve(Me)
-        Dim stationPoint = StationFiles.PointNumber
-        If stationPoint > 0 Then PointNo = stationPoint.ToString()
-        BranchNo = StationFiles.BranchNumber.ToString()
-        AppSession.Initialize(ID, PublicVariables.GenUserName)
-        PointNo = AppSession.PointNo
-        BranchNo = AppSession.BranchID.ToString()
         ' Check-in record (skipped in diagnostic mode by InsertAction).
         InOrOut = 1
         InsertAction()
@@ -1639,6 +1649,9 @@ Public Class Frm_Login
                     Return False
                 End If
             End Using
+            ' The guide's screens, its first sale too, run as the owner the wizard made.
+            Dim ownerId = DA_POS.DA_Users.OwnerUserId()
+            If ownerId > 0 Then SignIn(ownerId, Convert.ToString(New DA_Users().SelectByID(New BR_Users With {.ID = ownerId}).Rows(0)("UserName")).Trim())
 
             Using started As New Frm_GettingStarted
                 ScreenChrome.ShowSubScreen(started, Nothing)
