@@ -1,4 +1,3 @@
-Imports System.Threading
 Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
@@ -12,27 +11,6 @@ Public Class Part51_DispatchUnassignCloseTests
 
     Public Sub New(sql As SqlStandIn)
         sql.UseMigratedDatabase("i51d_dispatch", _cs)
-    End Sub
-
-    ' Runs the steps on a UI thread of their own; each modal window, once idle, is given to answer.
-    Private Shared Sub RunUi(steps As Action, answer As Action(Of Form))
-        Dim failure As Exception = Nothing
-        Dim worker As New Thread(
-            Sub()
-                Dim onIdle As EventHandler = Sub(s, e) Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.Visible).ToList().ForEach(answer)
-                AddHandler Application.Idle, onIdle
-                Try
-                    steps()
-                Catch ex As Exception
-                    failure = ex
-                Finally
-                    RemoveHandler Application.Idle, onIdle
-                End Try
-            End Sub)
-        worker.SetApartmentState(ApartmentState.STA)
-        worker.Start()
-        If Not worker.Join(60000) Then Throw New TimeoutException("A window was left open.")
-        If failure IsNot Nothing Then Throw New InvalidOperationException(failure.Message, failure)
     End Sub
 
     ' R8: Badr out with orders 5102 and 5105; unassigning 5105 leaves him out, unassigning 5102 frees
@@ -55,7 +33,7 @@ Public Class Part51_DispatchUnassignCloseTests
         Dim status As New List(Of Integer)
         Try
             For Each order In {"5105", "5102"}
-                RunUi(Sub()
+                DialogRunner.Run(Sub()
                           Using frm As New Frm_OutDispatch With {.DriverID = 5101, .DriverName = "Badr"}
                               frm.Show()
                               DialogRunner.Pump()
@@ -64,7 +42,7 @@ Public Class Part51_DispatchUnassignCloseTests
                               Next
                               DialogRunner.Invoke(frm, "Btn_UnssignAll_Click", frm, EventArgs.Empty)
                           End Using
-                      End Sub,
+                      End Sub, answerWith:=
                       Sub(pad)
                           DialogRunner.Ctl(pad, "Txt_Ok").Text = "1234"
                           DirectCast(DialogRunner.Ctl(pad, "Btn_Done"), Button).PerformClick()
@@ -90,7 +68,7 @@ Public Class Part51_DispatchUnassignCloseTests
         d.InsertDriverDispatch("5120", "Amman", "0790000000", Now, Now.ToLocalTime, 0, 0, "", 5, 1, "Cust")
         Dim left As New List(Of String)
         Dim frm As Frm_Dispatch = Nothing
-        RunUi(Sub()
+        DialogRunner.Run(Sub()
                   frm = New Frm_Dispatch()
                   Using frm
                       frm.Show()
@@ -102,7 +80,7 @@ Public Class Part51_DispatchUnassignCloseTests
                       DialogRunner.Invoke(g, "OnCellMouseDoubleClick", New DataGridViewCellMouseEventArgs(1, dana, 5, 5, New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)))
                       left.AddRange(g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Col_DriverName").Value)))
                   End Using
-              End Sub,
+              End Sub, answerWith:=
               Sub(dlg)
                   ' The board refreshes, as its timer does, while the dialog stays open; then yes.
                   DialogRunner.Invoke(frm, "tiRferesh_Tick", frm, EventArgs.Empty)

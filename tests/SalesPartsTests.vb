@@ -8,14 +8,15 @@ Imports Newtonsoft.Json.Linq
 Imports PointOfSale_System
 
 ' Runs program code that opens modal windows on a UI thread of its own. Each modal window is
-' answered once idle: a file dialog gets the given file name, any other is closed and its text kept.
+' answered once idle: by answerWith when given, else a file dialog gets the given file name, any other is
+' closed and its text kept.
 Friend Module DialogRunner
-    Public Function Run(action As Action, Optional saveAs As String = Nothing) As List(Of String)
+    Public Function Run(action As Action, Optional saveAs As String = Nothing, Optional answerWith As Action(Of Form) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim failure As Exception = Nothing
         Dim worker As New Thread(
             Sub()
-                Dim onIdle As EventHandler = Sub(s, e) Answer(shown, saveAs)
+                Dim onIdle As EventHandler = Sub(s, e) Answer(shown, saveAs, answerWith)
                 AddHandler Application.Idle, onIdle
                 Try
                     action()
@@ -66,9 +67,10 @@ Friend Module DialogRunner
             .First(Function(m) m.Name = method AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
     End Function
 
-    Private Sub Answer(shown As List(Of String), saveAs As String)
+    Private Sub Answer(shown As List(Of String), saveAs As String, answerWith As Action(Of Form))
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
             If f.InvokeRequired OrElse Not f.Modal OrElse Not f.Visible Then Continue For
+            If answerWith IsNot Nothing Then answerWith(f) : Continue For
             Dim owner = f.GetType().GetField("owner", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f)
             If TypeOf owner Is FileDialog AndAlso saveAs IsNot Nothing Then
                 Dim fd = GetType(FileDialog)
