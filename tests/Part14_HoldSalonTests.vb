@@ -236,7 +236,7 @@ Public Class Part14_HoldSalonTests
         Assert.Equal(1, da.Insert_BarberHistory(New BR_BarberHistory With {.InvoiceID = 9, .HoldID = "Chair 1"}))
         DA_MasterInvoice.tra.Commit()
         DA_MasterInvoice.Con.Close()
-        Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Today, .TDate = Today, .UserID = -1})
+        Dim found = da.SearchBarberHistory(New BR_BarberHistory With {.InvoiceID = 0, .HoldID = "-1", .FDate = Now.AddMinutes(-25), .TDate = Today, .UserID = -1})
         Assert.Equal("25 min", CStr(found.Tables(0).Rows(0)("TimeDifference")))
         Assert.Equal("المدير", CStr(found.Tables(0).Rows(0)("UserName")))
         Assert.Equal(1, found.Tables(1).Rows.Count)
