@@ -1392,8 +1392,6 @@ Public Class Frm_Login
         PublicVariables.GenUserName = loginUserName
         ID = loginUserId
         dtPermission = Usrda.GetUserPermissionsAndGroupByUser(ID)
-        ISAdmin = dtPermission.Rows.Count > 0 AndAlso (dtPermission.Rows(0)("UG_TypeGroupID") = 1 OrElse dtPermission.Rows(0)("UG_TypeGroupID") = 2)
-        My.Settings.UserName = loginUserId
 
         ' حركات الكاشير تُكتب باسم الجهاز فقط.
         ' كلمة المرور أصبحت سر المستخدم الشخصي، ولا سلطة لها على هوية الفرع أو النقطة.
@@ -1651,7 +1649,12 @@ Public Class Frm_Login
             End Using
             ' The guide's screens, its first sale too, run as the owner the wizard made.
             Dim ownerId = DA_POS.DA_Users.OwnerUserId()
-            If ownerId > 0 Then SignIn(ownerId, Convert.ToString(New DA_Users().SelectByID(New BR_Users With {.ID = ownerId}).Rows(0)("UserName")).Trim())
+            If ownerId > 0 Then
+                SignIn(ownerId, Convert.ToString(New DA_Users().SelectByID(New BR_Users With {.ID = ownerId}).Rows(0)("UserName")).Trim())
+                ' What CompleteLogin sets besides: the saved user (the opening cash's) and the admin flag of its routing.
+                My.Settings.UserName = ownerId
+                ISAdmin = dtPermission.Rows.Count > 0 AndAlso (dtPermission.Rows(0)("UG_TypeGroupID") = 1 OrElse dtPermission.Rows(0)("UG_TypeGroupID") = 2)
+            End If
 
             Using started As New Frm_GettingStarted
                 ScreenChrome.ShowSubScreen(started, Nothing)

@@ -369,9 +369,7 @@ BEGIN
         RETURN;
     END
     UPDATE dbo.Tbl_MasterPurchase SET SourceInvoiceID = @PoID, SourceTypeID = 6 WHERE InvoiceID = @InvoiceID;
-    UPDATE dbo.Tbl_DetailsPurchase SET InvoicedQty = InvoicedQty + ISNULL((SELECT SUM(i.Qty) FROM dbo.Tbl_DetailsPurchase i
-            WHERE i.SInvoiceID = @InvoiceID AND i.Recycle = 0 AND i.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode), 0)
-    WHERE SInvoiceID = @PoID AND Recycle = 0;
+    -- Now the order's invoice, it counts in the order's invoiced quantities, which SP_Purchase_StockApply works out.
     EXEC dbo.SP_Purchase_StockApply @InvoiceID, @UserID;
     IF NOT EXISTS (SELECT 1 FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @PoID AND Recycle = 0 AND InvoicedQty < Qty)
         UPDATE dbo.Tbl_MasterPurchase SET DocStatus = 8 WHERE InvoiceID = @PoID;
