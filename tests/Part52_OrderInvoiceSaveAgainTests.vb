@@ -4,7 +4,8 @@ Imports SELNOLOR
 Imports PointOfSale_System
 
 ' Issue 52 item 1: an order's invoice saved again from the purchases screen, then deleted, through Frm_Purchase
-' and DA_MasterPurchase against the stand-in.
+' and DA_MasterPurchase against the stand-in. The invoice is the one "تحويل إلى المشتريات" makes, which the screen
+' could not save again at all before issue 48 gave its lines a group and an expiry.
 <Collection("Database")>
 Public Class Part52_OrderInvoiceSaveAgainTests
     Private Shared _cs As String
