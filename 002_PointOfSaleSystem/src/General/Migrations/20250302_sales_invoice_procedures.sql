@@ -557,19 +557,21 @@ BEGIN
         SELECT @@ROWCOUNT;
         RETURN;
     END
-    -- The lines of an invoice, as the sales grid, the invoice details and the reports bind them.
+    -- The lines of an invoice, as the sales grid, the invoice details and the reports bind them. A line's tax-inclusive
+    -- flag is how it was sold: an exclusive line's Total holds its amount before tax (quantity, or the returned
+    -- quantity, times SellPrice less the offer) plus its TaxValue, an inclusive line's Total that amount alone.
     IF @Type = N'SelectBySInvoiceID'
     BEGIN
         SELECT d.ID, d.SInvoiceID, ISNULL(d.SPrintNo, 0) AS SPrintNo, ISNULL(d.SBranchID, 0) AS SBranchID, d.ProductBarcode, d.Price,
             d.Qty, d.ProductCost, d.DiscountPer, d.DisVal, d.TaxPer, d.TaxPer AS Tax, d.TaxValue, ISNULL(d.serial, 0) AS serial, d.PtoductsDesc,
             ISNULL(NULLIF(d.PtoductsDesc, N''), p.ProductNameAr) AS ItemName, d.ServicePer, ISNULL(d.GroupID, 0) AS GroupID, d.SellPrice,
             ISNULL(d.IndexRow, 0) AS IndexRow, d.OfferQty, d.OfferPrice, d.Total, d.Cost, d.ReurnQty, d.IsReturnCheck, d.Recycle,
-            dbo.FN_Line_TaxInclusive(p.TaxMode, m.PointNo) AS TaxMode,
+            CAST(CASE WHEN ABS(d.Total - d.TaxValue - x.Amount) < ABS(d.Total - x.Amount) THEN 0 ELSE 1 END AS bit) AS TaxMode,
             d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty AS Profit,
             CASE WHEN d.Cost * d.Qty = 0 THEN 0 ELSE (d.Total - ISNULL(d.DisVal, 0) - d.Cost * d.Qty) * 100.0 / (d.Cost * d.Qty) END AS ProfitPer
         FROM dbo.Tbl_DetailsInvoice d
         LEFT JOIN dbo.Tbl_Products p ON p.ProductBarcode = d.ProductBarcode
-        LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = d.SInvoiceID
+        CROSS APPLY (SELECT (d.Qty * d.SellPrice - ISNULL(d.OfferPrice, 0)) * ISNULL(NULLIF(d.ReurnQty, 0), d.Qty) / NULLIF(d.Qty, 0) AS Amount) x
         WHERE d.SInvoiceID = @SInvoiceID
             AND (ISNULL(@GroupID, -1) <= 0 OR d.GroupID = @GroupID)
             AND (ISNULL(@ProductBarcode, N'') = N'' OR d.ProductBarcode = @ProductBarcode)
