@@ -23,18 +23,6 @@ BEGIN
     RETURN CASE WHEN @ToDate = CAST(CAST(@ToDate AS date) AS datetime) THEN DATEADD(DAY, 1, @ToDate) ELSE DATEADD(SECOND, 1, @ToDate) END;
 END
 GO
--- A sale line's tax-inclusive flag as the sales grid keeps it: the item's mode (1 inclusive, 2 exclusive), else
--- setting 17 "Is Tax Inclusive" of the point (else of the first point).
-CREATE OR ALTER FUNCTION dbo.FN_Line_TaxInclusive(@TaxMode int, @PointNo int)
-RETURNS bit
-AS
-BEGIN
-    RETURN CASE ISNULL(@TaxMode, 0) WHEN 1 THEN 1 WHEN 2 THEN 0
-        ELSE CASE WHEN ISNULL((SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 AND s.PointNumber = @PointNo),
-                              (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 ORDER BY s.PointNumber))
-                       IN (N'1', N'True') THEN 1 ELSE 0 END END;
-END
-GO
 CREATE OR ALTER PROCEDURE dbo.SP_MasterInvoice
     @Type nvarchar(50),
     @InvoiceID int = NULL,

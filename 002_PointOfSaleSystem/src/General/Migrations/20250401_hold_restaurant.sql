@@ -254,7 +254,8 @@ BEGIN
         RETURN;
     END
     -- The lines in the sales grid's shape; SInvoiceID -1 marks them as lines of a sale not yet saved.
-    -- TaxMode is the line's tax-inclusive flag as the sales grid keeps it (a hold has no point: the first point's setting).
+    -- TaxMode is the line's tax-inclusive flag as the sales grid keeps it: the item's mode
+    -- (1 inclusive, 2 exclusive), else setting 17 "Is Tax Inclusive" of the first point.
     IF @Type = N'GetDetailsByID' OR @Type = N'Select'
     BEGIN
         SELECT ISNULL(p.ID, CAST(d.serial AS int)) AS ID, d.ProductBarcode,
@@ -262,7 +263,9 @@ BEGIN
             d.SellPrice, d.Qty, ISNULL(d.ReurnQty, 0) AS ReurnQty, d.Total, d.TaxPer AS Tax, d.TaxValue, d.Cost,
             d.DiscountPer, d.GroupID, CAST(-1 AS int) AS SInvoiceID, d.SPrintNo, d.SBranchID, d.Price, d.ProductCost,
             d.TaxPer, CAST(d.serial AS int) AS serial, d.PtoductsDesc, d.ServicePer, d.IndexRow, d.OfferQty, d.OfferPrice,
-            d.Recycle, d.DisVal, CAST(dbo.FN_Line_TaxInclusive(p.TaxMode, NULL) AS int) AS TaxMode
+            d.Recycle, d.DisVal, CAST(CASE ISNULL(p.TaxMode, 0) WHEN 1 THEN 1 WHEN 2 THEN 0
+                 ELSE CASE WHEN (SELECT TOP (1) s.Status FROM dbo.Tbl_ProgramSettings s WHERE s.ID = 17 ORDER BY s.PointNumber)
+                                IN (N'1', N'True') THEN 1 ELSE 0 END END AS int) AS TaxMode
         FROM dbo.Tbl_DetailsHold d
         OUTER APPLY (SELECT TOP (1) pp.ID, pp.ProductNameAr, pp.ProductNameEn, pp.TaxMode FROM dbo.Tbl_Products pp
                      WHERE pp.ProductBarcode = d.ProductBarcode) p
