@@ -6,7 +6,8 @@ Imports SELNOLOR
 Imports PointOfSale_System
 
 ' Issue 48 items 1-3, h7: goods receipts of a purchase order through DA_PurchaseDocument, Frm_PurchaseRequest
-' and the invoice save of Frm_Purchase, against the SQL Server stand-in.
+' and the invoice save of Frm_Purchase, against the SQL Server stand-in; issue 52 item 2: a posted receipt cancelled
+' through the workflow, as Frm_PurchaseRequest.PerformAction calls it.
 <Collection("Database")>
 Public Class Part48_ProcurementReceiptTests
     Private Shared _cs As String
@@ -141,5 +142,40 @@ Public Class Part48_ProcurementReceiptTests
         SqlStandIn.Scalar(_cs, "EXEC dbo.SP_Purchase_StockApply @p0, 1", inv)
         Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
         Assert.Equal(7, CInt(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po2)))
+    End Sub
+
+    Private Shared Function Act(id As Integer, type As Integer, action As PurchaseAction, Optional comment As String = Nothing) As String
+        Dim msg As String = Nothing
+        Call New DA_PurchaseWorkflow().Perform(New BR_PurchaseWorkflow With {.InvoiceID = id, .TypeID = type, .ActionID = CInt(action),
+            .UserID = DA_Users.OwnerUserId(), .Comment = comment}, msg)
+        Return msg
+    End Function
+
+    ' Tea and Coffee stock, Tea received on the order, the order's status.
+    Private Shared Function State(po As Integer) As Double()
+        Return {Stock("T"), Stock("C"), CDbl(SqlStandIn.Scalar(_cs, "SELECT ReceivedQty FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @p0 AND ProductBarcode = 'T'", po)),
+            CDbl(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po))}
+    End Function
+
+    ' Issue 52 item 2: order Tea 4, Coffee 2; its receipt of Tea 1 posted, then cancelled (no reason: refused) gives back
+    ' its stock and the order's received Tea, the order approved again; reopened and posted it applies once; the order's
+    ' next receipt takes Tea 3 and Coffee 2 (before: the cancelled receipt's Tea stayed in stock and received, and the
+    ' next receipt took Tea 4).
+    <Fact>
+    Public Sub CancelledPostedReceiptGivesBackItsStockAndReceivedQty()
+        Dim doc As New DA_PurchaseDocument, user = DA_Users.OwnerUserId()
+        Dim po = ApprovedOrder({("T", 4), ("C", 2)})
+        Dim s0 = State(po)
+        Dim grn = SaveDoc(7, doc.ConvertDocument(po, 6, 7, user, Supplier()), {("T", 1)})
+        doc.ReceiptPost(grn, user)
+        Assert.Equal({s0(0) + 1, s0(1), 1, 6}, State(po))
+        Assert.Contains("اكتب سبب الرفض أو الإلغاء.", Act(grn, 7, PurchaseAction.Cancel, " "))
+        Assert.Equal("", Act(grn, 7, PurchaseAction.Cancel, "wrong supplier"))
+        Assert.Equal({s0(0), s0(1), 0, 2}, State(po))
+        Act(grn, 7, PurchaseAction.Reopen)
+        doc.ReceiptPost(grn, user)
+        Assert.Equal({s0(0) + 1, s0(1), 1, 6}, State(po))
+        doc.ReceiptPost(doc.ConvertDocument(po, 6, 7, user, Supplier()), user)
+        Assert.Equal({s0(0) + 4, s0(1) + 2, 4, 7}, State(po))
     End Sub
 End Class
