@@ -28,7 +28,7 @@ Public Class Part39_SalePostingTests
         master.InvoiceID = da.GetMaxID()
         Assert.Equal(1, da.Insert(master))
         Assert.Equal(1, New DA_POS.DA_DetailsInvoice().Insert(New SELNOLOR.BR_DetailsInvoice With {.SInvoiceID = master.InvoiceID, .SBranchID = 1,
-            .ProductBarcode = "4301", .Price = price, .Qty = 1, .SellPrice = price, .Cost = cost, .Total = price, .PtoductsDesc = "Coffee", .IndexRow = 1, .GroupID = 1}))
+            .ProductBarcode = "4301", .Price = price, .Qty = 1, .SellPrice = price, .Cost = cost, .Total = price, .DisVal = 0, .PtoductsDesc = "Coffee", .IndexRow = 1, .GroupID = 1}))
         DA_POS.DA_PaymentMethods.SaveInvoicePayments(DA_POS.DA_MasterInvoice.Con, DA_POS.DA_MasterInvoice.tra, master.InvoiceID, 1, payType, CDec(price), CDec(price), 0D, DA_POS.DA_PaymentMethods.DefaultCardMethodID)
         DA_POS.DA_MasterInvoice.tra.Commit()
         DA_POS.DA_MasterInvoice.Con.Close()
@@ -56,9 +56,9 @@ Public Class Part39_SalePostingTests
     ' (1103) and not the cash box (before: Cr 1101).
     <Fact>
     Public Sub ReturnOfACreditSaleCreditsTheCustomer()
-        Dim id = SaveAndPost(2, 10)
+        Dim id = SaveAndPost(2, 4)
         Dim lines = PointOfSale_System.TaxRepost.NewDetailsTable()
-        lines.Rows.Add(1, "1001", 1.0, 4.0, 0.0, 0.0, 0.0, "Tea", 4.0)
+        lines.Rows.Add(1, "4301", 1.0, 4.0, 0.0, 0.0, 0.0, "Coffee", 4.0)
         Dim rid = PointOfSale_System.ReturnDocumentStore.Create(id, 1, 1, Date.Today, lines)
         PointOfSale_System.AccountingPosting.Post("SALE_RETURN", rid, 1)
         Assert.Equal({4D, 0D}, {Side("SALE_RETURN", rid, "1103", "Credit"), Side("SALE_RETURN", rid, "1101", "Credit")})

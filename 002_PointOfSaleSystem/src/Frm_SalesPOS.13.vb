@@ -530,6 +530,8 @@ Partial Public Class Frm_SalesPOS
     End Sub
 
     Private Sub RB_SalesBills_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles RB_SalesBills.CheckedChanged
+        ' Back from a return, the totals are counted again over every line, with the invoice's own discount.
+        If RB_SalesBills.Checked AndAlso gv_data.Rows.Count > 0 Then SumTotal()
         Txt_Barcode.Focus()
     End Sub
 

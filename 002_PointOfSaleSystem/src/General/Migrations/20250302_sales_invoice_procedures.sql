@@ -416,7 +416,8 @@ BEGIN
         INSERT INTO @tax (K, V)
         SELECT CASE WHEN d.TaxPer = 16 THEN N'SalesTax16Per' WHEN d.TaxPer = 10 THEN N'SalesTax10Per' WHEN d.TaxPer = 4 THEN N'SalesTax4Per'
                     WHEN d.TaxPer = 0 THEN N'SalesTaxZero' ELSE N'SalesTaxElsePer' END,
-            SUM((d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) * d.Price)
+            SUM((d.Qty - CASE WHEN d.IsReturnCheck = 1 THEN d.ReurnQty ELSE 0 END) * (d.Total - d.DisVal - d.TaxValue)
+                / NULLIF(ISNULL(NULLIF(d.ReurnQty, 0), d.Qty), 0))
         FROM dbo.Tbl_DetailsInvoice d
         JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = d.SInvoiceID
         WHERE m.Recycle = 0 AND d.Recycle = 0 AND m.InvoiceDate >= @FromDate AND m.InvoiceDate <= @ToDate

@@ -525,8 +525,13 @@ BEGIN
         SELECT @found = 1, @date = CAST(r.ReturnDate AS date), @br = m.BranchID, @kind = m.PayTypeID
         FROM dbo.Tbl_ReturnDocuments r LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = r.OriginalInvoiceID
         WHERE r.ReturnID = @SourceID;
-        SELECT @total = SUM((Qty * Price - DisVal) * (1 + TaxPer / 100)), @tax = SUM((Qty * Price - DisVal) * TaxPer / 100)
-        FROM dbo.Tbl_ReturnDocumentLines WHERE ReturnID = @SourceID;
+        -- Each returned line at what it was sold for: its share of the sale line's amount after offer and discount
+        -- (Total - DisVal) and of its tax, at the quantity that line's stored values were worked out for.
+        SELECT @total = SUM(rl.Qty * (d.Total - d.DisVal) / x.Q), @tax = SUM(rl.Qty * d.TaxValue / x.Q)
+        FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
+            JOIN dbo.Tbl_DetailsInvoice d ON d.SInvoiceID = r.OriginalInvoiceID AND d.IndexRow = rl.IndexRow AND d.Recycle = 0
+            CROSS APPLY (SELECT NULLIF(ISNULL(NULLIF(d.ReurnQty, 0), d.Qty), 0) AS Q) x
+        WHERE rl.ReturnID = @SourceID;
         -- The returned lines go back to stock at the sale lines' cost, read as the SALE branch reads it.
         SET @cost = ISNULL((SELECT SUM(rl.Qty * d.Cost) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
             JOIN (SELECT SInvoiceID, ProductBarcode, MAX(ISNULL(NULLIF(Cost, 0), ProductCost)) AS Cost FROM dbo.Tbl_DetailsInvoice WHERE Recycle = 0 GROUP BY SInvoiceID, ProductBarcode) d
