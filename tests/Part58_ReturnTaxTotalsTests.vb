@@ -30,11 +30,12 @@ Public Class Part58_ReturnTaxTotalsTests
         AccountingPosting.ForgetMode()
     End Sub
 
-    ' Item 1: Tea 2 x 10 sold inclusive (20.000, tax 2.759) and returned posts Dr returns 17.241, Dr tax 2.759,
-    ' Cr cash 20.000 (before: 20, 3.2 and 23.2, the shelf price taken as the price before tax).
+    ' Item 1: Tea 2 x 10 sold inclusive (20.000, tax 2.759) after Milk, and returned, posts Dr returns 17.241, Dr tax
+    ' 2.759, Cr cash 20.000 (before: 20, 3.2 and 23.2, the shelf price taken as the price before tax). Tea is the
+    ' sale's second line and the return's first.
     <Fact>
     Public Sub ReturnJournalBooksTheLineAsItWasSold()
-        SellAndReturn({"5801", "5801", "5802"}, "5801")
+        SellAndReturn({"5802", "5801", "5801"}, "5801")
         Dim rid = CLng(Scalar("SELECT MAX(ReturnID) FROM dbo.Tbl_ReturnDocuments"))
         Dim lines = _da.Journals(Date.Today, Date.Today, "SALE_RETURN", rid, AppSession.UserID, "").Tables(1)
         Dim side = Function(code As String, column As String) CDec(lines.Compute("SUM(" & column & ")", "Code = '" & code & "'"))

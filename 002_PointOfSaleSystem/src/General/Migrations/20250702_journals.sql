@@ -526,11 +526,14 @@ BEGIN
         FROM dbo.Tbl_ReturnDocuments r LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = r.OriginalInvoiceID
         WHERE r.ReturnID = @SourceID;
         -- Each returned line at what it was sold for: its share of the sale line's amount after offer and discount
-        -- (Total - DisVal) and of its tax, at the quantity that line's stored values were worked out for.
-        SELECT @total = SUM(rl.Qty * (d.Total - d.DisVal) / x.Q), @tax = SUM(rl.Qty * d.TaxValue / x.Q)
+        -- (Total - DisVal) and of its tax, at the quantity that line's stored values were worked out for. The
+        -- return lines are numbered on their own, so they meet their sale line by barcode, as the cost below does.
+        SELECT @total = SUM(rl.Qty * d.Paid / d.Q), @tax = SUM(rl.Qty * d.Tax / d.Q)
         FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
-            JOIN dbo.Tbl_DetailsInvoice d ON d.SInvoiceID = r.OriginalInvoiceID AND d.IndexRow = rl.IndexRow AND d.Recycle = 0
-            CROSS APPLY (SELECT NULLIF(ISNULL(NULLIF(d.ReurnQty, 0), d.Qty), 0) AS Q) x
+            JOIN (SELECT SInvoiceID, ProductBarcode, SUM(Total - DisVal) AS Paid, SUM(TaxValue) AS Tax,
+                         NULLIF(SUM(ISNULL(NULLIF(ReurnQty, 0), Qty)), 0) AS Q
+                  FROM dbo.Tbl_DetailsInvoice WHERE Recycle = 0 GROUP BY SInvoiceID, ProductBarcode) d
+              ON d.SInvoiceID = r.OriginalInvoiceID AND d.ProductBarcode = rl.Barcode
         WHERE rl.ReturnID = @SourceID;
         -- The returned lines go back to stock at the sale lines' cost, read as the SALE branch reads it.
         SET @cost = ISNULL((SELECT SUM(rl.Qty * d.Cost) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
