@@ -526,20 +526,16 @@ BEGIN
         FROM dbo.Tbl_ReturnDocuments r LEFT JOIN dbo.Tbl_MasterInvoice m ON m.InvoiceID = r.OriginalInvoiceID
         WHERE r.ReturnID = @SourceID;
         -- Each returned line at what it was sold for: its share of the sale line's amount after offer and discount
-        -- (Total - DisVal) and of its tax, at the quantity that line's stored values were worked out for. The
-        -- return lines are numbered on their own, so they meet their sale line by barcode, as the cost below does.
-        SELECT @total = SUM(rl.Qty * d.Paid / d.Q), @tax = SUM(rl.Qty * d.Tax / d.Q)
+        -- (Total - DisVal) and of its tax, at the quantity that line's stored values were worked out for. It goes back
+        -- to stock at the sale line's cost, read as the SALE branch reads it. The return lines are numbered on their
+        -- own, so they meet their sale line by barcode.
+        SELECT @total = SUM(rl.Qty * d.Paid / d.Q), @tax = SUM(rl.Qty * d.Tax / d.Q), @cost = ISNULL(SUM(rl.Qty * d.Cost), 0)
         FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
             JOIN (SELECT SInvoiceID, ProductBarcode, SUM(Total - DisVal) AS Paid, SUM(TaxValue) AS Tax,
-                         NULLIF(SUM(ISNULL(NULLIF(ReurnQty, 0), Qty)), 0) AS Q
+                         NULLIF(SUM(ISNULL(NULLIF(ReurnQty, 0), Qty)), 0) AS Q, MAX(ISNULL(NULLIF(Cost, 0), ProductCost)) AS Cost
                   FROM dbo.Tbl_DetailsInvoice WHERE Recycle = 0 GROUP BY SInvoiceID, ProductBarcode) d
               ON d.SInvoiceID = r.OriginalInvoiceID AND d.ProductBarcode = rl.Barcode
         WHERE rl.ReturnID = @SourceID;
-        -- The returned lines go back to stock at the sale lines' cost, read as the SALE branch reads it.
-        SET @cost = ISNULL((SELECT SUM(rl.Qty * d.Cost) FROM dbo.Tbl_ReturnDocumentLines rl JOIN dbo.Tbl_ReturnDocuments r ON r.ReturnID = rl.ReturnID
-            JOIN (SELECT SInvoiceID, ProductBarcode, MAX(ISNULL(NULLIF(Cost, 0), ProductCost)) AS Cost FROM dbo.Tbl_DetailsInvoice WHERE Recycle = 0 GROUP BY SInvoiceID, ProductBarcode) d
-              ON d.SInvoiceID = r.OriginalInvoiceID AND d.ProductBarcode = rl.Barcode
-            WHERE rl.ReturnID = @SourceID), 0);
         SET @desc = N'مرتجع بيع ' + CAST(@SourceID AS nvarchar(20));
     END
     ELSE IF @SourceType IN (N'PURCHASE', N'PURCHASE_RETURN')
