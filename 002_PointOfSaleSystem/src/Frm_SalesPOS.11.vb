@@ -433,14 +433,14 @@ Partial Class Frm_SalesPOS
             ' معالجة خصم الفاتورة (يدوي أو تحميل) — Rawsum الآن صحيح
             If _loadedInvoiceDiscount >= 0 Then
                 ' In returns mode, the loaded discount is scaled by returned value against
-                ' original value. _discountScaled lets a switch back to sales restore the original
-                ' amount.
+                ' original value, both after the offers. _discountScaled lets a switch back to
+                ' sales restore the original amount.
                 If RB_SalesBack.Checked Then
                     ' تحويل مؤقت لنسبة المرتجع
                     Dim origTotal As Double = 0
                     For Each r As DataGridViewRow In gv_data.Rows
                         If r.Cells("Col_Barcode").Value Is Nothing Then Continue For
-                        origTotal += Val(r.Cells("Col_Qty").Value) * Val(r.Cells("Col_SellPrice").Value)
+                        origTotal += Val(r.Cells("Col_Qty").Value) * Val(r.Cells("Col_SellPrice").Value) - Val(Convert.ToString(r.Cells("Col_OfferPrice").Value))
                     Next
                     Discount = PublicCls_Sales.ReturnDiscount(_loadedInvoiceDiscount, Rawsum, origTotal, VarCurrencyDecimalDigit)
                     _discountScaled = True

@@ -108,6 +108,7 @@ Partial Public Class Frm_SalesPOS
         Btn_VisaSure.Visible = False
         Btn_Void.Visible = False
         CustomerPayType = 1
+        Valcash = 0 : Valvisa = 0 : Valcredit = 0
         PosTypeID = 0
         PosVoID = 0
         ' A new invoice restarts pricing on the retail level.

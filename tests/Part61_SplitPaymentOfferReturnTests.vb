@@ -1,0 +1,135 @@
+Imports System.Windows.Forms
+Imports DA_POS
+Imports PointOfSale_System
+Imports SELNOLOR
+
+' Issue 61 items 1-2 through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
+' prices include tax (setting 17), internal accounting; Tea 10 and Bisc 4 under the offer "from 3, 1 free".
+<Collection("Database")>
+Public Class Part61_SplitPaymentOfferReturnTests
+    Private Shared _cs As String
+    Private ReadOnly _da As New DA_Accounting()
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("i61splitofferreturn", _cs,
+            Sub()
+                Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+                SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, TaxMode) VALUES " &
+                       "(N'6101', N'Tea', N'Tea', 1, @p0, 1, 10, 1, 1, 1, 50, '2030-01-01', 0, 0), (N'6102', N'Bisc', N'Bisc', 1, @p0, 1, 4, 1, 1, 1, 50, '2030-01-01', 0, 0); " &
+                       "UPDATE dbo.Tbl_ProgramSettings SET Status = N'1' WHERE ID = 17; UPDATE dbo.Tbl_Gen_Users SET IsActive = 1; " &
+                       "EXEC dbo.SP_Offer_Save @Name = N'Bisc 3+1', @Items = N'6102', @StartDate = @p1, @EndDate = @p2, @Tiers = N'3||3|1'", vat, Date.Today, Date.Today.AddMonths(1))
+                _da.SetMode("Internal", DA_Users.OwnerUserId())
+                _da.SeedTemplate(Date.Today.Year, DA_Users.OwnerUserId())
+                Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
+                AppSession.UserID = DA_Users.OwnerUserId()
+                Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+            End Sub)
+        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
+        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        AppSession.UserID = DA_Users.OwnerUserId()
+        AccountingPosting.ForgetMode()
+    End Sub
+
+    ' Item 1: Tea paid 4 cash + 6 card, then Tea saved by F12 in the same window. The second sale stores no card
+    ' or credit share and its journal debits cash 10 (before: the first sale's 4 / 6 split, 6 debited to the bank).
+    <Fact>
+    Public Sub CashSaleAfterASplitSaleStoresOnlyItsOwnPayment()
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    frm.Show()
+                    Pump()
+                    Scan(frm, "6101")
+                    Invoke(frm, "Btn_Payments_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                    Scan(frm, "6101")
+                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Pump()
+                End Using
+            End Sub, answerWith:=
+            Sub(dialog)
+                If dialog.DialogResult <> DialogResult.None Then Return
+                If TypeOf dialog Is Frm_Payment Then
+                    Invoke(dialog, "AddPaymentFor", 1, 4D)
+                    Invoke(dialog, "AddPaymentFor", 2, 6D)
+                    Invoke(dialog, "ConfirmLines")
+                Else
+                    dialog.DialogResult = DialogResult.Cancel
+                End If
+            End Sub)
+        Dim id = CInt(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
+        Const split = "SELECT CONCAT(PayTypeID, '|', Cash, '|', Visa, '|', Credit) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0"
+        Assert.Equal("4|4|6|0", CStr(Scalar(split, id - 1)))
+        Assert.Equal("1|0|0|0", CStr(Scalar(split, id)))
+        Dim lines = _da.Journals(Date.Today, Date.Today, "SALE", id, AppSession.UserID, "").Tables(1)
+        Assert.Equal(10D, CDec(lines.Compute("SUM(Debit)", "Code = '1101'")))
+        Assert.Empty(lines.Select("Code = '1102'"))
+    End Sub
+
+    ' Item 2: Tea and Bisc x 3 (offer, 8.000) with a discount of 2 (16.000), loaded and all returned: the screen and
+    ' the journal give back the 16.000 paid (before: 16.364, the discount's share taken against 22, the free unit
+    ' counted as sold).
+    <Fact>
+    Public Sub WholeReturnUnderAnOfferGivesBackWhatWasPaid()
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    frm.Show()
+                    Pump()
+                    For Each code In {"6101", "6102", "6102", "6102"}
+                        Scan(frm, code)
+                    Next
+                    DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                    DirectCast(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
+                    Ctl(frm, "txt_Calc").Text = "2"
+                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Pump()
+                End Using
+            End Sub)
+        Dim id = CInt(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
+        Assert.Equal(16D, CDec(Scalar("SELECT TotalValue FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", id)))
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    frm.Show()
+                    Pump()
+                    Invoke(frm, "Btn_SearchInvoice_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                    DirectCast(Ctl(frm, "RB_SalesBack"), RadioButton).Checked = True
+                    Pump()
+                    For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows
+                        row.Cells("Col_Check").Value = True
+                    Next
+                    frm.SumTotal()
+                    shown = Ctl(frm, "Lbl_Total").Text
+                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Pump()
+                End Using
+            End Sub, answerWith:=
+            Sub(dialog)
+                If TypeOf dialog Is Frm_SearchInvoice Then
+                    Dim grid = DirectCast(Ctl(dialog, "gv_data"), DataGridView)
+                    Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("Col_InvoiceID").Value) = id)
+                    grid.CurrentCell = row.Cells("Col_InvoiceID")
+                    Invoke(dialog, "gv_data_CellMouseDoubleClick", grid, New DataGridViewCellMouseEventArgs(0, row.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)))
+                Else
+                    dialog.DialogResult = DialogResult.Cancel
+                End If
+            End Sub)
+        Assert.Equal(16.0, Val(shown))
+        Dim rid = CLng(Scalar("SELECT MAX(ReturnID) FROM dbo.Tbl_ReturnDocuments"))
+        Dim lines = _da.Journals(Date.Today, Date.Today, "SALE_RETURN", rid, AppSession.UserID, "").Tables(1)
+        Assert.Equal(16D, CDec(lines.Compute("SUM(Credit)", "Code = '1101'")))
+    End Sub
+
+    Private Shared Sub Scan(frm As Frm_SalesPOS, code As String)
+        Ctl(frm, "Txt_Barcode").Text = code
+        Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    Private Shared Function Scalar(sqlText As String, ParamArray args As Object()) As Object
+        Return SqlStandIn.Scalar(_cs, sqlText, args)
+    End Function
+End Class
