@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 61 items 1-2 through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
+' Issue 61 items 1-3 through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
 ' prices include tax (setting 17), internal accounting; Tea 10 and Bisc 4 under the offer "from 3, 1 free".
 <Collection("Database")>
 Public Class Part61_SplitPaymentOfferReturnTests
@@ -122,6 +122,42 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Dim rid = CLng(Scalar("SELECT MAX(ReturnID) FROM dbo.Tbl_ReturnDocuments"))
         Dim lines = _da.Journals(Date.Today, Date.Today, "SALE_RETURN", rid, AppSession.UserID, "").Tables(1)
         Assert.Equal(16D, CDec(lines.Compute("SUM(Credit)", "Code = '1101'")))
+    End Sub
+
+    ' Item 3: in a POS window's second sale, a one-line basket takes a 10% discount through the toggles, and the
+    ' e-invoice button stands whole in the discount row, clear of where the toggles stand once the discount hides
+    ' them (before: no current row for the keypad's Done to write to, and the button cut off at the row's end,
+    ' then slid into the toggles' place).
+    <Fact>
+    Public Sub SecondSaleTakesAPercentDiscountWithTheEInvoiceButtonClearOfTheToggles()
+        Dim places As New List(Of Drawing.Rectangle)
+        Dim rowArea As Drawing.Rectangle
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    frm.Show()
+                    Pump()
+                    Scan(frm, "6101")
+                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Pump()
+                    Scan(frm, "6101")
+                    DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                    Pump()
+                    rowArea = Ctl(frm, "btn_SendTax").Parent.ClientRectangle
+                    places.AddRange({"btn_SendTax", "Cb_DisPer", "Cb_DisValue"}.Select(Function(n) Ctl(frm, n).Bounds))
+                    DirectCast(Ctl(frm, "Cb_DisPer"), CheckBox).Checked = True
+                    Ctl(frm, "txt_Calc").Text = "10"
+                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                    places.Add(Ctl(frm, "btn_SendTax").Bounds)
+                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Pump()
+                End Using
+            End Sub)
+        Assert.Equal(1D, CDec(Scalar("SELECT TotalDiscount FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = (SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice)")))
+        Assert.True(rowArea.Contains(places(0)), places(0).ToString() & " in " & rowArea.ToString())
+        Assert.Equal(places(0), places(3))
+        Assert.False(places(3).IntersectsWith(places(1)) OrElse places(3).IntersectsWith(places(2)))
     End Sub
 
     Private Shared Sub Scan(frm As Frm_SalesPOS, code As String)

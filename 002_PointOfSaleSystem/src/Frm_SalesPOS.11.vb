@@ -276,6 +276,9 @@ Partial Class Frm_SalesPOS
                     dt1.Rows.InsertAt(newRow, 0)
 
                     gv_data.DataSource = dt1
+                    ' Under Mono a line added to a table the screen emptied gets no current row, which
+                    ' the keypad's Done writes to; it takes the new line, as a first binding does.
+                    If gv_data.CurrentRow Is Nothing Then gv_data.CurrentCell = gv_data.Rows(0).Cells("Col_ItemName")
                     RowIndex = 0
                     ' SumTotal reads the tax mode from this grid cell, so it must be set after
                     ' binding.

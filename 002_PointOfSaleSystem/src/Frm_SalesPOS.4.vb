@@ -83,7 +83,9 @@ Partial Public Class Frm_SalesPOS
             .BackColor = Color.Transparent,
             .Margin = Padding.Empty
         }
-        For Each toggle As Control In {Cb_Discount, Cb_DisPer, Cb_DisValue, btn_SendTax}
+        ' The e-invoice button comes first, so hiding the two mode toggles at the end moves nothing into
+        ' their place.
+        For Each toggle As Control In {btn_SendTax, Cb_Discount, Cb_DisPer, Cb_DisValue}
             ' Keeps each toggle's own visibility across the move, so one hidden before stays
             ' hidden after.
             Dim wasShown = toggle.Visible
@@ -120,7 +122,7 @@ Partial Public Class Frm_SalesPOS
             modeToggle.ForeColor = ModernTheme.TextPrimary
             modeToggle.BackColor = Color.Transparent
         Next
-        AddColumn(info, FieldBlock(FieldCaption(UiText.T("خصم الفاتورة"), "Invoice discount"), disRow), SizeType.Absolute, 216)
+        AddColumn(info, FieldBlock(FieldCaption(UiText.T("خصم الفاتورة"), "Invoice discount"), disRow), SizeType.Absolute, 366)
     End Sub
 
     ''' <summary>
