@@ -110,7 +110,7 @@ Public Class Part58_ReturnTaxTotalsTests
 
     ' Loads the invoice as the search button does (the search window's double click on its row), runs the steps,
     ' then saves by F12; every other window is cancelled.
-    Private Shared Sub Load(id As Integer, steps As Action(Of Frm_SalesPOS))
+    Friend Shared Sub Load(id As Integer, steps As Action(Of Frm_SalesPOS))
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}

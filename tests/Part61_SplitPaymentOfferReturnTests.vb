@@ -90,34 +90,15 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Dim id = CInt(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
         Assert.Equal(16D, CDec(Scalar("SELECT TotalValue FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", id)))
         Dim shown As String = Nothing
-        DialogRunner.Run(
-            Sub()
-                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
-                    frm.Show()
-                    Pump()
-                    Invoke(frm, "Btn_SearchInvoice_Click", Nothing, EventArgs.Empty)
-                    Pump()
-                    DirectCast(Ctl(frm, "RB_SalesBack"), RadioButton).Checked = True
-                    Pump()
-                    For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows
-                        row.Cells("Col_Check").Value = True
-                    Next
-                    frm.SumTotal()
-                    shown = Ctl(frm, "Lbl_Total").Text
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
-                    Pump()
-                End Using
-            End Sub, answerWith:=
-            Sub(dialog)
-                If TypeOf dialog Is Frm_SearchInvoice Then
-                    Dim grid = DirectCast(Ctl(dialog, "gv_data"), DataGridView)
-                    Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CInt(r.Cells("Col_InvoiceID").Value) = id)
-                    grid.CurrentCell = row.Cells("Col_InvoiceID")
-                    Invoke(dialog, "gv_data_CellMouseDoubleClick", grid, New DataGridViewCellMouseEventArgs(0, row.Index, 1, 1, New MouseEventArgs(MouseButtons.Left, 2, 1, 1, 0)))
-                Else
-                    dialog.DialogResult = DialogResult.Cancel
-                End If
-            End Sub)
+        Part58_ReturnTaxTotalsTests.Load(id, Sub(frm)
+                                                 DirectCast(Ctl(frm, "RB_SalesBack"), RadioButton).Checked = True
+                                                 Pump()
+                                                 For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows
+                                                     row.Cells("Col_Check").Value = True
+                                                 Next
+                                                 frm.SumTotal()
+                                                 shown = Ctl(frm, "Lbl_Total").Text
+                                             End Sub)
         Assert.Equal(16.0, Val(shown))
         Dim rid = CLng(Scalar("SELECT MAX(ReturnID) FROM dbo.Tbl_ReturnDocuments"))
         Dim lines = _da.Journals(Date.Today, Date.Today, "SALE_RETURN", rid, AppSession.UserID, "").Tables(1)
