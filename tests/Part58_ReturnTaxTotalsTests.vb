@@ -72,8 +72,9 @@ Public Class Part58_ReturnTaxTotalsTests
         Assert.Equal(sold, CStr(Scalar(figures, id)))
     End Sub
 
-    ' A sale scanned line by line (Enter), with an invoice discount entered on the calculator, saved by F12.
-    Private Shared Function Sell(codes As String(), Optional discount As Double = 0) As Integer
+    ' A sale scanned line by line (Enter), with an invoice discount entered on the calculator, saved by F12, in the
+    ' program's database of the moment.
+    Friend Shared Function Sell(codes As String(), Optional discount As Double = 0) As Integer
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
@@ -93,7 +94,7 @@ Public Class Part58_ReturnTaxTotalsTests
                     Pump()
                 End Using
             End Sub)
-        Return CInt(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
+        Return CInt(SqlStandIn.Scalar(GeneralApp.Connection.ConnectionString, "SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
     End Function
 
     ' The sale, then its line of this barcode ticked on the return screen and saved by F12.

@@ -71,23 +71,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
     ' counted as sold).
     <Fact>
     Public Sub WholeReturnUnderAnOfferGivesBackWhatWasPaid()
-        DialogRunner.Run(
-            Sub()
-                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
-                    frm.Show()
-                    Pump()
-                    For Each code In {"6101", "6102", "6102", "6102"}
-                        Scan(frm, code)
-                    Next
-                    DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
-                    DirectCast(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
-                    Ctl(frm, "txt_Calc").Text = "2"
-                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
-                    Pump()
-                End Using
-            End Sub)
-        Dim id = CInt(Scalar("SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice"))
+        Dim id = Part58_ReturnTaxTotalsTests.Sell({"6101", "6102", "6102", "6102"}, 2)
         Assert.Equal(16D, CDec(Scalar("SELECT TotalValue FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", id)))
         Dim shown As String = Nothing
         Part58_ReturnTaxTotalsTests.Load(id, Sub(frm)
