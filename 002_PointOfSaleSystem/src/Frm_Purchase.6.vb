@@ -315,6 +315,8 @@ Partial Public Class Frm_Purchase
                 OpenAndCloseConn(DA_MasterPurchase.Con, DA_MasterPurchase.cmd)
                 If DA_MasterPurchase.tra IsNot Nothing Then DA_MasterPurchase.tra.Dispose()
             End Try
+            ' Only a committed document refreshes the home screen (its stock list among the rest).
+            If affectedrows > 0 Then AppEvents.NotifySalesDataChanged()
             'Post the journal only when the document actually saved.
             If affectedrows > 0 AndAlso (SelectedDocType = PurchaseDocType.Purchase OrElse SelectedDocType = PurchaseDocType.PurchaseReturn) Then
                 ' Posting runs after the commit and outside the transaction. An exception here

@@ -494,6 +494,8 @@ Partial Public Class Frm_SalesPOS
                 OpenAndCloseConn(DA_POS.DA_MasterInvoice.Con, DA_POS.DA_MasterInvoice.cmd)
                 DA_POS.DA_MasterInvoice.tra.Dispose()
             End Try
+            ' The sale or return is stored, so the home screen's tiles refresh now.
+            AppEvents.NotifySalesDataChanged()
 
             ' ==========================================================
             ' 8. POST-COMMIT ACTIONS (Non-Critical)

@@ -226,6 +226,8 @@ Partial Public Class Frm_TabletSales
                 OpenAndCloseConn(DA_MasterInvoice.Con, DA_MasterInvoice.cmd)
                 DA_MasterInvoice.tra.Dispose()
             End Try
+            ' Only a committed sale refreshes the home screen's tiles.
+            If TranctionOk > 0 Then AppEvents.NotifySalesDataChanged()
 
             ' A receipt voucher opens only for payment types 2 or 4, and only when ISChecedCredit
             ' is set. It runs after the commit, so the invoice is already stored.
