@@ -20,12 +20,23 @@ Public Class Part58_ReturnTaxTotalsTests
                        "UPDATE dbo.Tbl_ProgramSettings SET Status = N'1' WHERE ID = 17; UPDATE dbo.Tbl_Gen_Users SET IsActive = 1", vat)
                 _da.SetMode("Internal", DA_Users.OwnerUserId())
                 _da.SeedTemplate(Date.Today.Year, DA_Users.OwnerUserId())
-                Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-                AppSession.UserID = DA_Users.OwnerUserId()
-                Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+                OpenTill(_cs)
             End Sub)
-        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        SignIn(_cs)
+    End Sub
+
+    ' In a POS test database's setup: the till is the first point, where the owner opens a cash session of 100.
+    Friend Shared Sub OpenTill(cs As String)
+        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
+        AppSession.UserID = DA_Users.OwnerUserId()
+        Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+    End Sub
+
+    ' Before each POS test: signed in at that till as the first user in the owner's session, the accounting mode
+    ' read afresh from that database.
+    Friend Shared Sub SignIn(cs As String)
+        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
+        Frm_Login.ID = CInt(SqlStandIn.Scalar(cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
         AppSession.UserID = DA_Users.OwnerUserId()
         AccountingPosting.ForgetMode()
     End Sub

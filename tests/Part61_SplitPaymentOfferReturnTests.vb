@@ -20,14 +20,9 @@ Public Class Part61_SplitPaymentOfferReturnTests
                        "EXEC dbo.SP_Offer_Save @Name = N'Bisc 3+1', @Items = N'6102', @StartDate = @p1, @EndDate = @p2, @Tiers = N'3||3|1'", vat, Date.Today, Date.Today.AddMonths(1))
                 _da.SetMode("Internal", DA_Users.OwnerUserId())
                 _da.SeedTemplate(Date.Today.Year, DA_Users.OwnerUserId())
-                Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-                AppSession.UserID = DA_Users.OwnerUserId()
-                Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
-        AppSession.UserID = DA_Users.OwnerUserId()
-        AccountingPosting.ForgetMode()
+        Part58_ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' Item 1: Tea paid 4 cash + 6 card, then Tea saved by F12 in the same window. The second sale stores no card

@@ -1,7 +1,5 @@
 Imports System.Windows.Forms
-Imports DA_POS
 Imports PointOfSale_System
-Imports SELNOLOR
 
 ' Issue 64: a sale saved in the program's own Frm_SalesPOS and a purchase saved in Frm_Purchase tell the home
 ' screen (AppEvents.SalesDataChanged, which Frm_Main's tiles refresh on), against the SQL Server stand-in.
@@ -14,14 +12,9 @@ Public Class Part64_HomeRefreshTests
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'6401', N'Tea', N'Tea', 1, 1, 1, 10, 1, 1, 1, 50, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
-                Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-                AppSession.UserID = DA_Users.OwnerUserId()
-                Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
-        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
-        AppSession.UserID = DA_Users.OwnerUserId()
-        AccountingPosting.ForgetMode()
+        Part58_ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' A sale saved by F12, then a purchase saved by its save button, each raise SalesDataChanged once, after the
