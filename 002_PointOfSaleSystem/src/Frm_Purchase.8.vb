@@ -585,6 +585,18 @@ Partial Public Class Frm_Purchase
       End Try
       e.FormattingApplied = True
     End If
+    ' Mono draws a combo cell's raw value: the tax column shows the tax's rate.
+    If e.ColumnIndex = Col_TaxPer.Index AndAlso DtTax IsNot Nothing AndAlso IsNumeric(e.Value) Then
+      For Each r As DataRow In DtTax.Select("ID = " & CInt(e.Value)) : e.Value = r("TaxName") : e.FormattingApplied = True : Next
+    End If
+  End Sub
+
+  Private Sub gv_data_TaxEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gv_data.EditingControlShowing
+    _taxEditor = Nothing
+    If gv_data.CurrentCell Is Nothing OrElse gv_data.CurrentCell.ColumnIndex <> Col_TaxPer.Index Then Exit Sub
+    _taxEditor = TryCast(e.Control, ComboBox)
+    ' Mono's combo opens on its first tax whatever the line holds: it shows the line's tax.
+    If _taxEditor IsNot Nothing AndAlso gv_data.CurrentCell.Value IsNot Nothing AndAlso Not IsDBNull(gv_data.CurrentCell.Value) Then _taxEditor.SelectedValue = gv_data.CurrentCell.Value
   End Sub
 
   ''' <summary>
@@ -593,6 +605,12 @@ Partial Public Class Frm_Purchase
   ''' </summary>
   Private Sub gv_data_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles gv_data.DataError
     Try
+      ' Mono commits the tax combo's display text (the rate), which the bound int column may
+      ' refuse: the picked tax's ID goes in instead and the edit is closed.
+      If e.ColumnIndex = Col_TaxPer.Index AndAlso _taxEditor IsNot Nothing AndAlso _taxEditor.SelectedValue IsNot Nothing Then
+        gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _taxEditor.SelectedValue
+        gv_data.CancelEdit()
+      End If
     Catch ex As Exception
       MessageBox.Show(ex.Message)
     End Try
@@ -621,6 +639,9 @@ Partial Public Class Frm_Purchase
   ''' follow the grid.
   ''' </summary>
   Private Sub gv_data_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellEndEdit
+    ' Mono commits the tax combo's display text (the rate) into the cell: the picked tax's ID goes
+    ' in instead.
+    If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_TaxPer.Index AndAlso _taxEditor IsNot Nothing AndAlso _taxEditor.SelectedValue IsNot Nothing Then gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _taxEditor.SelectedValue
     ClcTaxAndDiscountGv()
   End Sub
 

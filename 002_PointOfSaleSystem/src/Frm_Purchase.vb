@@ -118,6 +118,7 @@ Partial Public Class Frm_Purchase
     ''' These default to 0 until assigned.
     ''' </summary>
     Private DtTax As DataTable
+    Private _taxEditor As ComboBox
     Private ColIndex As Integer
     Public Property ISChecedCredit As Boolean
 

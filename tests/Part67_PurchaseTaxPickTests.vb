@@ -1,0 +1,57 @@
+Imports System.Windows.Forms
+Imports PointOfSale_System
+
+' Issue 67: a line's tax picked in Frm_Purchase's grid (a combo bound to the active taxes, ID shown by rate) is
+' the tax saved with the line, under Mono, through the program's own screen against the SQL Server stand-in.
+<Collection("Database")>
+Public Class Part67_PurchaseTaxPickTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("i67purchasetaxpick", _cs,
+            Sub()
+                Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1), (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+                SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
+                       "(N'6701', N'Coffee', N'Coffee', 1, @p0, 1, 10, 5, 5, 5, 0, '2030-01-01', 0), (N'6702', N'Water', N'Water', 1, 1, 1, 2, 5, 5, 5, 0, '2030-01-01', 0); " &
+                       "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1", vat)
+                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+            End Sub)
+        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+    End Sub
+
+    ' Coffee (16) is left without a pick, and exempt Water is moved to 7.5 in its tax cell; each line is saved with
+    ' its tax (before, under Mono: the cell showed the ID, the editor opened on the first tax and committed its rate
+    ' text as an ID, or refused 7.5 for the int column, so the save found no such tax and stored nothing).
+    <Fact>
+    Public Sub TaxPickedInTheGridIsSavedWithTheLine()
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Purchase()
+                    frm.Show()
+                    Pump()
+                    DirectCast(Ctl(frm, "RB_InvoiceWithTax"), RadioButton).Checked = True
+                    For Each code In {"6701", "6702"}
+                        Ctl(frm, "Txt_Barcode").Text = code
+                        Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+                        Pump()
+                    Next
+                    Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
+                    For Each row As DataGridViewRow In gv.Rows
+                        gv.CurrentCell = row.Cells("Col_TaxPer")
+                        gv.BeginEdit(True)
+                        Pump()
+                        If CStr(row.Cells("Col_ProductBarcode").Value) = "6702" Then DirectCast(gv.EditingControl, ComboBox).SelectedValue = SqlStandIn.Scalar(_cs, "SELECT ID FROM dbo.Tbl_Tax WHERE TaxValue = 7.5")
+                        gv.EndEdit()
+                        Pump()
+                    Next
+                    shown = String.Join(",", gv.Rows.Cast(Of DataGridViewRow)().OrderBy(Function(r) CStr(r.Cells("Col_ProductBarcode").Value)).Select(Function(r) r.Cells("Col_TaxPer").FormattedValue))
+                    Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                End Using
+            End Sub)
+        Assert.Equal("16,7.5", shown)
+        Assert.Equal(2, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'6701' AND ABS(TaxPer - 0.16) < 0.0001 AND ABS(TaxValue - 0.8) < 0.0001 " &
+            "OR ProductBarcode = N'6702' AND ABS(TaxPer - 0.075) < 0.0001 AND ABS(TaxValue - 0.375) < 0.0001")))
+    End Sub
+End Class
