@@ -42,7 +42,7 @@ Public Class Part44_PurchaseRequestDecimalTests
             "SELECT CAST(Qty AS nvarchar(20)) + N'|' + CAST(UnitPrice AS nvarchar(20)) + N'|' + CAST(Total AS nvarchar(20)) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'4401'")))
     End Sub
 
-    Private Shared Function Field(frm As Form, name As String) As Object
+    Friend Shared Function Field(frm As Form, name As String) As Object
         Return GetType(Frm_PurchaseRequest).GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
     End Function
 

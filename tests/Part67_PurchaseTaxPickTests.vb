@@ -1,8 +1,9 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 67: a line's tax picked in Frm_Purchase's grid (a combo bound to the active taxes, ID shown by rate) is
-' the tax saved with the line, under Mono, through the program's own screen against the SQL Server stand-in.
+' Issue 67: a line's tax picked in Frm_Purchase's grid (a combo bound to the active taxes, ID shown by rate), and a
+' line's store picked in Frm_PurchaseRequest's grid, are what the line saves, under Mono, through the program's own
+' screens against the SQL Server stand-in.
 <Collection("Database")>
 Public Class Part67_PurchaseTaxPickTests
     Private Shared _cs As String
@@ -13,6 +14,7 @@ Public Class Part67_PurchaseTaxPickTests
                 Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1), (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'6701', N'Coffee', N'Coffee', 1, @p0, 1, 10, 5, 5, 5, 0, '2030-01-01', 0), (N'6702', N'Water', N'Water', 1, 1, 1, 2, 5, 5, 5, 0, '2030-01-01', 0); " &
+                       "INSERT INTO dbo.Tbl_Stores (ArName, EnName, IsMasterStore, IsMasterCasher, BranchID) VALUES (N'Store2', N'Store2', 0, 0, 1); " &
                        "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1", vat)
                 Part58_ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
@@ -53,5 +55,40 @@ Public Class Part67_PurchaseTaxPickTests
         Assert.Equal("16,7.5", shown)
         Assert.Equal(2, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'6701' AND ABS(TaxPer - 0.16) < 0.0001 AND ABS(TaxValue - 0.8) < 0.0001 " &
             "OR ProductBarcode = N'6702' AND ABS(TaxPer - 0.075) < 0.0001 AND ABS(TaxValue - 0.375) < 0.0001")))
+    End Sub
+
+    ' A request line of Coffee shows its store by name; Store2 is picked, then the cell is opened again and left without
+    ' a pick; the line saves Store2 (before, under Mono: the cell showed the ID, refused the picked store's name and kept
+    ' the first store, and a second edit opened on the first store).
+    <Fact>
+    Public Sub StorePickedInTheRequestGridIsSavedWithTheLine()
+        Dim shown As New List(Of String)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_PurchaseRequest()
+                    frm.Show()
+                    Pump()
+                    Dim barcode = CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_txtBarcode"), TextBox)
+                    barcode.Text = "6701"
+                    Invoke(frm, "OnBarcodeKeyDown", barcode, New KeyEventArgs(Keys.Enter))
+                    Dim grid = CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_grid"), DataGridView)
+                    Dim cell = grid.Rows(0).Cells("Col_Store")
+                    shown.Add(CStr(cell.FormattedValue))
+                    grid.CurrentCell = cell
+                    For Each pick In {"Store2", Nothing}
+                        grid.BeginEdit(True)
+                        Pump()
+                        If pick IsNot Nothing Then DirectCast(grid.EditingControl, ComboBox).SelectedIndex = 1
+                        grid.EndEdit()
+                        Pump()
+                        shown.Add(CStr(cell.FormattedValue))
+                    Next
+                    CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_txtDepartment"), TextBox).Text = "Kitchen"
+                    CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_actions"), Control).Controls.OfType(Of Button)().First(Function(b) b.Text = UiText.T("حفظ")).PerformClick()
+                    Pump()
+                End Using
+            End Sub)
+        Assert.Equal({"المستودع الرئيسي", "Store2", "Store2"}, shown)
+        Assert.Equal(1, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE LineStoreID = (SELECT ID FROM dbo.Tbl_Stores WHERE ArName = N'Store2')")))
     End Sub
 End Class

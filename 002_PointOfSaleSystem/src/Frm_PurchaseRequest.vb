@@ -51,6 +51,7 @@ Public Class Frm_PurchaseRequest
     Private _products As DataTable = Nothing
     ''' <summary>نسخة عن حقول المستند وقت آخر حفظ/تحميل — لكشف التغييرات قبل الخروج.</summary>
     Private _savedSnapshot As String = Nothing
+    Private _storeEditor As ComboBox
 
     Public Sub New(Optional invoiceId As Integer = -1,
                    Optional docType As PurchaseDocType = PurchaseDocType.PurchaseRequest)
@@ -307,9 +308,14 @@ Public Class Frm_PurchaseRequest
         BuildColumns()
         AddHandler _grid.CellEndEdit, AddressOf OnCellEdited
         AddHandler _grid.CellValueChanged, AddressOf OnCellValueChanged
+        AddHandler _grid.CellFormatting, AddressOf OnStoreCellFormatting
+        AddHandler _grid.EditingControlShowing, AddressOf OnStoreEditorShowing
         ' عمود المستودع قد يأخذ قيمة غير موجودة في الـ DataSource.
         ' الاحتياط: تجاهل خلية مشكوك فيها بدل إيقاف التطبيق.
-        AddHandler _grid.DataError, Sub(s, e) e.ThrowException = False
+        AddHandler _grid.DataError, Sub(s, e)
+                                        e.ThrowException = False
+                                        If CommitStorePick(e.RowIndex, e.ColumnIndex) Then _grid.CancelEdit()
+                                    End Sub
 
         Dim gridHost As New Panel With {
             .Dock = DockStyle.Fill, .Padding = New Padding(10),
@@ -828,6 +834,29 @@ Public Class Frm_PurchaseRequest
     Private Sub OnCellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
         If e.RowIndex < 0 OrElse _loadingData Then Exit Sub
     End Sub
+
+    ' Mono draws a combo cell's raw value: the store column shows the store's name.
+    Private Sub OnStoreCellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
+        Dim stores = TryCast(TryCast(_grid.Columns("Col_Store"), DataGridViewComboBoxColumn)?.DataSource, DataTable)
+        If _grid.Columns(e.ColumnIndex).Name <> "Col_Store" OrElse stores Is Nothing OrElse Not IsNumeric(e.Value) Then Exit Sub
+        For Each r As DataRow In stores.Select("ID = " & CInt(e.Value)) : e.Value = r("ArName") : e.FormattingApplied = True : Next
+    End Sub
+
+    Private Sub OnStoreEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
+        _storeEditor = Nothing
+        If _grid.CurrentCell Is Nothing OrElse _grid.Columns(_grid.CurrentCell.ColumnIndex).Name <> "Col_Store" Then Exit Sub
+        _storeEditor = TryCast(e.Control, ComboBox)
+        ' Mono's combo opens on its first store whatever the line holds: it shows the line's store.
+        If _storeEditor IsNot Nothing AndAlso _grid.CurrentCell.Value IsNot Nothing AndAlso Not IsDBNull(_grid.CurrentCell.Value) Then _storeEditor.SelectedValue = _grid.CurrentCell.Value
+    End Sub
+
+    ' Mono commits the store combo's display text (the store's name), which the cell refuses: the
+    ' picked store's ID goes in instead, and the edit is closed.
+    Private Function CommitStorePick(rowIndex As Integer, columnIndex As Integer) As Boolean
+        If rowIndex < 0 OrElse columnIndex < 0 OrElse _grid.Columns(columnIndex).Name <> "Col_Store" OrElse _storeEditor Is Nothing OrElse _storeEditor.SelectedValue Is Nothing Then Return False
+        _grid.Rows(rowIndex).Cells(columnIndex).Value = _storeEditor.SelectedValue
+        Return True
+    End Function
 
     Private Sub FillFromBarcode(rowIndex As Integer)
         If _products Is Nothing Then Exit Sub
