@@ -21,7 +21,7 @@ Public Class Part67_PurchaseTaxPickTests
         Part58_ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
-    ' Coffee (16) is left without a pick, and exempt Water is moved to 7.5 in its tax cell; each line is saved with
+    ' Coffee (16) is left without a pick, and exempt Water is moved to 7.5 in its tax cell; each line shows and saves
     ' its tax (before, under Mono: the cell showed the ID, the editor opened on the first tax and committed its rate
     ' text as an ID, or refused 7.5 for the int column, so the save found no such tax and stored nothing).
     <Fact>
@@ -39,20 +39,21 @@ Public Class Part67_PurchaseTaxPickTests
                         Pump()
                     Next
                     Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
-                    For Each row As DataGridViewRow In gv.Rows
+                    For Each row In gv.Rows.Cast(Of DataGridViewRow)().OrderBy(Function(r) CStr(r.Cells("Col_ProductBarcode").Value)).ToList()
                         gv.CurrentCell = row.Cells("Col_TaxPer")
                         gv.BeginEdit(True)
                         Pump()
                         If CStr(row.Cells("Col_ProductBarcode").Value) = "6702" Then DirectCast(gv.EditingControl, ComboBox).SelectedValue = SqlStandIn.Scalar(_cs, "SELECT ID FROM dbo.Tbl_Tax WHERE TaxValue = 7.5")
-                        gv.EndEdit()
+                        ' Leaving the cell, as a click on the line's barcode does.
+                        gv.CurrentCell = row.Cells("Col_ProductBarcode")
                         Pump()
                     Next
-                    shown = String.Join(",", gv.Rows.Cast(Of DataGridViewRow)().OrderBy(Function(r) CStr(r.Cells("Col_ProductBarcode").Value)).Select(Function(r) r.Cells("Col_TaxPer").FormattedValue))
+                    shown = String.Join(",", gv.Rows.Cast(Of DataGridViewRow)().OrderBy(Function(r) CStr(r.Cells("Col_ProductBarcode").Value)).Select(Function(r) $"{r.Cells("Col_TaxPer").FormattedValue} {r.Cells("Col_TaxValue").FormattedValue}"))
                     Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
                     Pump()
                 End Using
             End Sub)
-        Assert.Equal("16,7.5", shown)
+        Assert.Equal("16 0.800,7.5 0.375", shown)
         Assert.Equal(2, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'6701' AND ABS(TaxPer - 0.16) < 0.0001 AND ABS(TaxValue - 0.8) < 0.0001 " &
             "OR ProductBarcode = N'6702' AND ABS(TaxPer - 0.075) < 0.0001 AND ABS(TaxValue - 0.375) < 0.0001")))
     End Sub

@@ -606,10 +606,11 @@ Partial Public Class Frm_Purchase
   Private Sub gv_data_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles gv_data.DataError
     Try
       ' Mono commits the tax combo's display text (the rate), which the bound int column may
-      ' refuse: the picked tax's ID goes in instead and the edit is closed.
+      ' refuse: the picked tax's ID goes in instead, the edit is closed and the lines follow it.
       If e.ColumnIndex = Col_TaxPer.Index AndAlso _taxEditor IsNot Nothing AndAlso _taxEditor.SelectedValue IsNot Nothing Then
         gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _taxEditor.SelectedValue
         gv_data.CancelEdit()
+        ClcTaxAndDiscountGv()
       End If
     Catch ex As Exception
       MessageBox.Show(ex.Message)
