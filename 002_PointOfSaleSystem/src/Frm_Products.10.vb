@@ -466,10 +466,8 @@ Partial Public Class Frm_Products
             End Try
             e.FormattingApplied = True
         End If
-        ' Mono draws a combo cell's raw value: the store column shows the store's name.
-        If e.ColumnIndex = Col_Storeid.Index AndAlso _allStores IsNot Nothing AndAlso IsNumeric(e.Value) Then
-            For Each r As DataRow In _allStores.Select("ID = " & CInt(e.Value)) : e.Value = r("StoreName") : e.FormattingApplied = True : Next
-        End If
+        ' The store column shows the store's name.
+        If e.ColumnIndex = Col_Storeid.Index Then ShowListText(e, _allStores, "StoreName")
     End Sub
 
     Private Sub gv_MultiStore_CurrentCellDirtyStateChanged(sender As Object, e As EventArgs) Handles gv_MultiStore.CurrentCellDirtyStateChanged

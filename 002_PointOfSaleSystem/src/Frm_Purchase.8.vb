@@ -585,10 +585,8 @@ Partial Public Class Frm_Purchase
       End Try
       e.FormattingApplied = True
     End If
-    ' Mono draws a combo cell's raw value: the tax column shows the tax's rate.
-    If e.ColumnIndex = Col_TaxPer.Index AndAlso DtTax IsNot Nothing AndAlso IsNumeric(e.Value) Then
-      For Each r As DataRow In DtTax.Select("ID = " & CInt(e.Value)) : e.Value = r("TaxName") : e.FormattingApplied = True : Next
-    End If
+    ' The tax column shows the tax's rate.
+    If e.ColumnIndex = Col_TaxPer.Index Then ShowListText(e, DtTax, "TaxName")
   End Sub
 
   Private Sub gv_data_TaxEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gv_data.EditingControlShowing
@@ -605,10 +603,9 @@ Partial Public Class Frm_Purchase
   ''' </summary>
   Private Sub gv_data_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles gv_data.DataError
     Try
-      ' Mono commits the tax combo's display text (the rate), which the bound int column may
-      ' refuse: the picked tax's ID goes in instead, the edit is closed and the lines follow it.
-      If e.ColumnIndex = Col_TaxPer.Index AndAlso _taxEditor IsNot Nothing AndAlso _taxEditor.SelectedValue IsNot Nothing Then
-        gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _taxEditor.SelectedValue
+      ' The bound int column may refuse the rate as text (7.5): once the picked tax's ID is in, the
+      ' edit is closed and the lines follow it.
+      If CommitTaxPick(e.RowIndex, e.ColumnIndex) Then
         gv_data.CancelEdit()
         ClcTaxAndDiscountGv()
       End If
@@ -640,11 +637,17 @@ Partial Public Class Frm_Purchase
   ''' follow the grid.
   ''' </summary>
   Private Sub gv_data_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellEndEdit
-    ' Mono commits the tax combo's display text (the rate) into the cell: the picked tax's ID goes
-    ' in instead.
-    If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_TaxPer.Index AndAlso _taxEditor IsNot Nothing AndAlso _taxEditor.SelectedValue IsNot Nothing Then gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _taxEditor.SelectedValue
+    CommitTaxPick(e.RowIndex, e.ColumnIndex)
     ClcTaxAndDiscountGv()
   End Sub
+
+  ' Mono commits the tax combo's display text (the rate) into the cell: the picked tax's ID goes in
+  ' instead.
+  Private Function CommitTaxPick(rowIndex As Integer, columnIndex As Integer) As Boolean
+    If rowIndex < 0 OrElse columnIndex <> Col_TaxPer.Index OrElse _taxEditor Is Nothing OrElse _taxEditor.SelectedValue Is Nothing Then Return False
+    gv_data.Rows(rowIndex).Cells(columnIndex).Value = _taxEditor.SelectedValue
+    Return True
+  End Function
 
   Private Sub gv_data_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles gv_data.CellBeginEdit
     ClcTaxAndDiscountGv()

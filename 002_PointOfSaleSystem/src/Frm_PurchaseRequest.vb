@@ -835,11 +835,10 @@ Public Class Frm_PurchaseRequest
         If e.RowIndex < 0 OrElse _loadingData Then Exit Sub
     End Sub
 
-    ' Mono draws a combo cell's raw value: the store column shows the store's name.
+    ' The store column shows the store's name from its own list.
     Private Sub OnStoreCellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs)
-        Dim stores = TryCast(TryCast(_grid.Columns("Col_Store"), DataGridViewComboBoxColumn)?.DataSource, DataTable)
-        If _grid.Columns(e.ColumnIndex).Name <> "Col_Store" OrElse stores Is Nothing OrElse Not IsNumeric(e.Value) Then Exit Sub
-        For Each r As DataRow In stores.Select("ID = " & CInt(e.Value)) : e.Value = r("ArName") : e.FormattingApplied = True : Next
+        Dim column = TryCast(_grid.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+        If column IsNot Nothing AndAlso column.Name = "Col_Store" Then ShowListText(e, TryCast(column.DataSource, DataTable), "ArName")
     End Sub
 
     Private Sub OnStoreEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)

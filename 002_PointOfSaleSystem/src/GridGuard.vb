@@ -23,4 +23,13 @@ Public Module GridGuard
         ' A null grid, a header index of -1, or an index past the last row all give False.
         Return grid IsNot Nothing AndAlso rowIndex >= 0 AndAlso rowIndex < grid.Rows.Count
     End Function
+
+    ''' <summary>
+    ''' Mono draws a combo cell's raw value (an ID): the cell shows the display column of the list's row
+    ''' with that ID instead. A value that is not a number, or not in the list, is left as it is.
+    ''' </summary>
+    Public Sub ShowListText(e As DataGridViewCellFormattingEventArgs, list As DataTable, displayColumn As String)
+        If list Is Nothing OrElse Not IsNumeric(e.Value) Then Exit Sub
+        For Each r As DataRow In list.Select("ID = " & CInt(e.Value)) : e.Value = r(displayColumn) : e.FormattingApplied = True : Next
+    End Sub
 End Module
