@@ -183,6 +183,8 @@ Partial Public Class Frm_Purchase
         lbl_ValChange.Text = "0.000"
         'captured before SaveInvoice, which clears the form
         Dim BeforeInvoice As String = Lbl_ٍSupplierInvoiceNo.Text
+        ' A cell still in edit (a tax just picked) is put in before the lines are read.
+        CommitGridEdits()
         SaveInvoice()
         LinkInvoiceToSelectedOrder(BeforeInvoice)
     End Sub

@@ -1,0 +1,53 @@
+Imports System.Windows.Forms
+Imports PointOfSale_System
+
+' Issue 70: Frm_Purchase's save (حفظ or F12) commits a line's cell still in edit, so a tax picked and saved at once is
+' what the line stores, and the cleared screen then takes a new line.
+<Collection("Database")>
+Public Class Part70_PurchaseSaveOpenEditTests
+    Private Shared _cs As String
+
+    Public Sub New(sql As SqlStandIn)
+        sql.UseMigratedDatabase("i70purchasesaveopenedit", _cs,
+            Sub()
+                SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1); " &
+                       "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
+                       "(N'7001', N'Water', N'Water', 1, 1, 1, 2, 5, 5, 5, 0, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
+                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+            End Sub)
+        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+    End Sub
+
+    ' Exempt Water is moved to 7.5 in its tax cell and saved with the cell's edit still open (before, under Mono: the
+    ' line stored the old tax 0, and the pick landed after the clear, leaving the grid's current cell on a removed row,
+    ' so the next item added nothing).
+    <Fact>
+    Public Sub TaxPickedAndSavedAtOnceIsStoredAndTheScreenTakesANewLine()
+        Dim rowsAfter As Integer
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Purchase()
+                    frm.Show()
+                    Pump()
+                    DirectCast(Ctl(frm, "RB_InvoiceWithTax"), RadioButton).Checked = True
+                    Ctl(frm, "Txt_Barcode").Text = "7001"
+                    Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+                    Pump()
+                    Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
+                    gv.CurrentCell = gv.Rows(0).Cells("Col_TaxPer")
+                    gv.BeginEdit(True)
+                    Pump()
+                    DirectCast(gv.EditingControl, ComboBox).SelectedValue = SqlStandIn.Scalar(_cs, "SELECT ID FROM dbo.Tbl_Tax WHERE TaxValue = 7.5")
+                    Pump()
+                    Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                    Ctl(frm, "Txt_Barcode").Text = "7001"
+                    Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+                    Pump()
+                    rowsAfter = gv.Rows.Count
+                End Using
+            End Sub)
+        Assert.Equal(1, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'7001' AND ABS(TaxPer - 0.075) < 0.0001 AND ABS(TaxValue - 0.375) < 0.0001")))
+        Assert.Equal(1, rowsAfter)
+    End Sub
+End Class
