@@ -18,12 +18,12 @@ Public Class Part70_PurchaseSaveOpenEditTests
         Part58_ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
-    ' Exempt Water is moved to 7.5 in its tax cell and saved with the cell's edit still open (before, under Mono: the
-    ' line stored the old tax 0, and the pick landed after the clear, leaving the grid's current cell on a removed row,
-    ' so the next item added nothing).
+    ' Exempt Water is moved to 7.5 in its tax cell and saved with the cell's edit still open; the line and the saved
+    ' message's total follow the pick (before, under Mono: the line stored the old tax 0, and the pick landed after the
+    ' clear, leaving the grid's current cell on a removed row, so the next item added nothing).
     <Fact>
     Public Sub TaxPickedAndSavedAtOnceIsStoredAndTheScreenTakesANewLine()
-        Dim rowsAfter As Integer
+        Dim rowsAfter As Integer, savedTotal As String = Nothing
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_Purchase()
@@ -41,6 +41,7 @@ Public Class Part70_PurchaseSaveOpenEditTests
                     Pump()
                     Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
                     Pump()
+                    savedTotal = Ctl(frm, "lbl_ValTotal").Text
                     Ctl(frm, "Txt_Barcode").Text = "7001"
                     Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
                     Pump()
@@ -48,6 +49,7 @@ Public Class Part70_PurchaseSaveOpenEditTests
                 End Using
             End Sub)
         Assert.Equal(1, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'7001' AND ABS(TaxPer - 0.075) < 0.0001 AND ABS(TaxValue - 0.375) < 0.0001")))
+        Assert.Equal("5.375", savedTotal)
         Assert.Equal(1, rowsAfter)
     End Sub
 End Class

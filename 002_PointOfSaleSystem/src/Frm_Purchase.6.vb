@@ -177,14 +177,14 @@ Partial Public Class Frm_Purchase
     End Function
     '********************************************add master************************
     Private Sub Btn_Save_Click(sender As Object, e As EventArgs) Handles Btn_Save.Click
+        ' A cell still in edit (a tax just picked) is put in before the total and the lines are read.
+        CommitGridEdits()
         ' The success toast reads lbl_ValTotal, so the total is copied here before the form is
         ' cleared.
         lbl_ValTotal.Text = Lbl_Total.Text
         lbl_ValChange.Text = "0.000"
         'captured before SaveInvoice, which clears the form
         Dim BeforeInvoice As String = Lbl_ٍSupplierInvoiceNo.Text
-        ' A cell still in edit (a tax just picked) is put in before the lines are read.
-        CommitGridEdits()
         SaveInvoice()
         LinkInvoiceToSelectedOrder(BeforeInvoice)
     End Sub
