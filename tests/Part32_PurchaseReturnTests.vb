@@ -132,9 +132,7 @@ Public Class Part32_PurchaseReturnTests
     ' Two lines as the barcode box adds them (Enter).
     Private Shared Function AddLines(frm As Form) As DataGridView
         For Each b In {"3201", "3202"}
-            Ctl(frm, "Txt_Barcode").Text = b
-            Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-            Pump()
+            ScanBarcode(frm, b)
         Next
         Dim grid = DirectCast(Ctl(frm, "gv_data"), DataGridView)
         Assert.Equal(2, grid.Rows.Count)

@@ -33,9 +33,7 @@ Public Class Part64_HomeRefreshTests
                     Using frm As New Frm_Purchase()
                         frm.Show()
                         Pump()
-                        Ctl(frm, "Txt_Barcode").Text = "6401"
-                        Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                        Pump()
+                        ScanBarcode(frm, "6401")
                         Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
                         Pump()
                     End Using

@@ -33,11 +33,8 @@ Public Class Part67_PurchaseTaxPickTests
                     frm.Show()
                     Pump()
                     DirectCast(Ctl(frm, "RB_InvoiceWithTax"), RadioButton).Checked = True
-                    For Each code In {"6701", "6702"}
-                        Ctl(frm, "Txt_Barcode").Text = code
-                        Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                        Pump()
-                    Next
+                    ScanBarcode(frm, "6701")
+                    ScanBarcode(frm, "6702")
                     Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
                     For Each row In gv.Rows.Cast(Of DataGridViewRow)().OrderBy(Function(r) CStr(r.Cells("Col_ProductBarcode").Value)).ToList()
                         gv.CurrentCell = row.Cells("Col_TaxPer")

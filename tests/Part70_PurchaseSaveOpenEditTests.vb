@@ -30,9 +30,7 @@ Public Class Part70_PurchaseSaveOpenEditTests
                     frm.Show()
                     Pump()
                     DirectCast(Ctl(frm, "RB_InvoiceWithTax"), RadioButton).Checked = True
-                    Ctl(frm, "Txt_Barcode").Text = "7001"
-                    Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                    Pump()
+                    ScanBarcode(frm, "7001")
                     Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
                     gv.CurrentCell = gv.Rows(0).Cells("Col_TaxPer")
                     gv.BeginEdit(True)
@@ -42,9 +40,7 @@ Public Class Part70_PurchaseSaveOpenEditTests
                     Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
                     Pump()
                     savedTotal = Ctl(frm, "lbl_ValTotal").Text
-                    Ctl(frm, "Txt_Barcode").Text = "7001"
-                    Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                    Pump()
+                    ScanBarcode(frm, "7001")
                     rowsAfter = gv.Rows.Count
                 End Using
             End Sub)

@@ -61,6 +61,13 @@ Friend Module DialogRunner
             edit.Text.Substring(edit.TextLength - 1), edit.Font, Drawing.Size.Empty, TextFormatFlags.NoPadding).Width - buttons.Left
     End Function
 
+    ' An item scanned into a purchase window's barcode box: its code, then Enter.
+    Public Sub ScanBarcode(frm As Form, code As String)
+        Ctl(frm, "Txt_Barcode").Text = code
+        Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+        Pump()
+    End Sub
+
     ' Calls an object's own method by name, public or not, with as many arguments as it takes.
     Public Function Invoke(target As Object, method As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public) _

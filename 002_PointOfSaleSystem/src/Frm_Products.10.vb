@@ -485,14 +485,11 @@ Partial Public Class Frm_Products
             RemoveHandler _storeEditor.SelectedIndexChanged, AddressOf StoreEditor_Changed
             RemoveHandler _storeEditor.SelectionChangeCommitted, AddressOf StoreEditor_Committed
         End If
-        _storeEditor = Nothing
-        If gv_MultiStore.CurrentCell Is Nothing OrElse gv_MultiStore.CurrentCell.OwningColumn IsNot Col_Storeid Then Exit Sub
-        _storeEditor = TryCast(e.Control, ComboBox)
+        ' The store list opens on the row's store.
+        _storeEditor = ComboEditorOnCell(gv_MultiStore, e, Col_Storeid)
         If _storeEditor Is Nothing Then Exit Sub
         ' Keeps the cell value from before the edit.
         _storeEditorStart = gv_MultiStore.CurrentCell.Value
-        ' Mono's combo opens on its first store whatever the row holds: it shows the row's store.
-        If _storeEditorStart IsNot Nothing AndAlso Not IsDBNull(_storeEditorStart) Then _storeEditor.SelectedValue = _storeEditorStart
         AddHandler _storeEditor.SelectedIndexChanged, AddressOf StoreEditor_Changed
         AddHandler _storeEditor.SelectionChangeCommitted, AddressOf StoreEditor_Committed
     End Sub

@@ -51,7 +51,7 @@ Partial Public Class Frm_Products
         Try
             ' Mono commits the store combo's display text into an unbound cell: the picked store's
             ' id goes in instead.
-            If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_Storeid.Index AndAlso _storeEditor IsNot Nothing AndAlso _storeEditor.SelectedValue IsNot Nothing Then gv_MultiStore.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _storeEditor.SelectedValue
+            CommitComboPick(gv_MultiStore, _storeEditor, e.RowIndex, e.ColumnIndex, Col_Storeid)
             If e.RowIndex >= 0 AndAlso e.ColumnIndex = Col_AddQty.Index Then
                 Dim row = gv_MultiStore.Rows(e.RowIndex)
                 Dim addQty As Double = CellNumber(row.Cells("Col_AddQty").Value)
@@ -186,10 +186,7 @@ Partial Public Class Frm_Products
         Try
             ' Mono commits the store combo's display text (the store name), which the bound int
             ' column refuses: the picked store's id goes in instead and the edit is closed.
-            If e.ColumnIndex = Col_Storeid.Index AndAlso _storeEditor IsNot Nothing AndAlso _storeEditor.SelectedValue IsNot Nothing Then
-                gv_MultiStore.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = _storeEditor.SelectedValue
-                gv_MultiStore.CancelEdit()
-            End If
+            If CommitComboPick(gv_MultiStore, _storeEditor, e.RowIndex, e.ColumnIndex, Col_Storeid) Then gv_MultiStore.CancelEdit()
 
         Catch ex As Exception
             MessageBox.Show(ex.Message)

@@ -590,11 +590,8 @@ Partial Public Class Frm_Purchase
   End Sub
 
   Private Sub gv_data_TaxEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gv_data.EditingControlShowing
-    _taxEditor = Nothing
-    If gv_data.CurrentCell Is Nothing OrElse gv_data.CurrentCell.ColumnIndex <> Col_TaxPer.Index Then Exit Sub
-    _taxEditor = TryCast(e.Control, ComboBox)
-    ' Mono's combo opens on its first tax whatever the line holds: it shows the line's tax.
-    If _taxEditor IsNot Nothing AndAlso gv_data.CurrentCell.Value IsNot Nothing AndAlso Not IsDBNull(gv_data.CurrentCell.Value) Then _taxEditor.SelectedValue = gv_data.CurrentCell.Value
+    ' The tax list opens on the line's tax.
+    _taxEditor = ComboEditorOnCell(gv_data, e, Col_TaxPer)
   End Sub
 
   ''' <summary>
@@ -605,7 +602,7 @@ Partial Public Class Frm_Purchase
     Try
       ' The bound int column may refuse the rate as text (7.5): once the picked tax's ID is in, the
       ' edit is closed and the lines follow it.
-      If CommitTaxPick(e.RowIndex, e.ColumnIndex) Then
+      If CommitComboPick(gv_data, _taxEditor, e.RowIndex, e.ColumnIndex, Col_TaxPer) Then
         gv_data.CancelEdit()
         ClcTaxAndDiscountGv()
       End If
@@ -637,17 +634,10 @@ Partial Public Class Frm_Purchase
   ''' follow the grid.
   ''' </summary>
   Private Sub gv_data_CellEndEdit(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellEndEdit
-    CommitTaxPick(e.RowIndex, e.ColumnIndex)
+    ' The picked tax's ID goes in, not the rate that Mono commits.
+    CommitComboPick(gv_data, _taxEditor, e.RowIndex, e.ColumnIndex, Col_TaxPer)
     ClcTaxAndDiscountGv()
   End Sub
-
-  ' Mono commits the tax combo's display text (the rate) into the cell: the picked tax's ID goes in
-  ' instead.
-  Private Function CommitTaxPick(rowIndex As Integer, columnIndex As Integer) As Boolean
-    If rowIndex < 0 OrElse columnIndex <> Col_TaxPer.Index OrElse _taxEditor Is Nothing OrElse _taxEditor.SelectedValue Is Nothing Then Return False
-    gv_data.Rows(rowIndex).Cells(columnIndex).Value = _taxEditor.SelectedValue
-    Return True
-  End Function
 
   Private Sub gv_data_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles gv_data.CellBeginEdit
     ClcTaxAndDiscountGv()

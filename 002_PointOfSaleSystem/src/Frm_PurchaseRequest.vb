@@ -314,7 +314,8 @@ Public Class Frm_PurchaseRequest
         ' الاحتياط: تجاهل خلية مشكوك فيها بدل إيقاف التطبيق.
         AddHandler _grid.DataError, Sub(s, e)
                                         e.ThrowException = False
-                                        If CommitStorePick(e.RowIndex, e.ColumnIndex) Then _grid.CancelEdit()
+                                        ' Mono commits the picked store's name, which the cell refuses: its ID goes in instead.
+                                        If CommitComboPick(_grid, _storeEditor, e.RowIndex, e.ColumnIndex, _grid.Columns("Col_Store")) Then _grid.CancelEdit()
                                     End Sub
 
         Dim gridHost As New Panel With {
@@ -841,21 +842,10 @@ Public Class Frm_PurchaseRequest
         If column IsNot Nothing AndAlso column.Name = "Col_Store" Then ShowListText(e, TryCast(column.DataSource, DataTable), "ArName")
     End Sub
 
+    ' The store list opens on the line's store.
     Private Sub OnStoreEditorShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
-        _storeEditor = Nothing
-        If _grid.CurrentCell Is Nothing OrElse _grid.Columns(_grid.CurrentCell.ColumnIndex).Name <> "Col_Store" Then Exit Sub
-        _storeEditor = TryCast(e.Control, ComboBox)
-        ' Mono's combo opens on its first store whatever the line holds: it shows the line's store.
-        If _storeEditor IsNot Nothing AndAlso _grid.CurrentCell.Value IsNot Nothing AndAlso Not IsDBNull(_grid.CurrentCell.Value) Then _storeEditor.SelectedValue = _grid.CurrentCell.Value
+        _storeEditor = ComboEditorOnCell(_grid, e, _grid.Columns("Col_Store"))
     End Sub
-
-    ' Mono commits the store combo's display text (the store's name), which the cell refuses: the
-    ' picked store's ID goes in instead, and the edit is closed.
-    Private Function CommitStorePick(rowIndex As Integer, columnIndex As Integer) As Boolean
-        If rowIndex < 0 OrElse columnIndex < 0 OrElse _grid.Columns(columnIndex).Name <> "Col_Store" OrElse _storeEditor Is Nothing OrElse _storeEditor.SelectedValue Is Nothing Then Return False
-        _grid.Rows(rowIndex).Cells(columnIndex).Value = _storeEditor.SelectedValue
-        Return True
-    End Function
 
     Private Sub FillFromBarcode(rowIndex As Integer)
         If _products Is Nothing Then Exit Sub

@@ -32,4 +32,26 @@ Public Module GridGuard
         If list Is Nothing OrElse Not IsNumeric(e.Value) Then Exit Sub
         For Each r As DataRow In list.Select("ID = " & CInt(e.Value)) : e.Value = r(displayColumn) : e.FormattingApplied = True : Next
     End Sub
+
+    ''' <summary>
+    ''' The combo editor shown for a cell of the column, opened on the cell's value (Mono's opens on its list's first
+    ''' item whatever the cell holds); Nothing for a cell of another column.
+    ''' </summary>
+    Public Function ComboEditorOnCell(grid As DataGridView, e As DataGridViewEditingControlShowingEventArgs, column As DataGridViewColumn) As ComboBox
+        If grid.CurrentCell Is Nothing OrElse grid.CurrentCell.OwningColumn IsNot column Then Return Nothing
+        Dim editor = TryCast(e.Control, ComboBox)
+        Dim value = grid.CurrentCell.Value
+        If editor IsNot Nothing AndAlso value IsNot Nothing AndAlso Not IsDBNull(value) Then editor.SelectedValue = value
+        Return editor
+    End Function
+
+    ''' <summary>
+    ''' Mono commits a combo cell's display text, not its value: the value picked in the column's combo editor goes
+    ''' into the cell instead. False for a cell of another column, or with nothing picked.
+    ''' </summary>
+    Public Function CommitComboPick(grid As DataGridView, editor As ComboBox, rowIndex As Integer, columnIndex As Integer, column As DataGridViewColumn) As Boolean
+        If rowIndex < 0 OrElse column Is Nothing OrElse columnIndex <> column.Index OrElse editor Is Nothing OrElse editor.SelectedValue Is Nothing Then Return False
+        grid.Rows(rowIndex).Cells(columnIndex).Value = editor.SelectedValue
+        Return True
+    End Function
 End Module
