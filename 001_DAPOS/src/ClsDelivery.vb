@@ -165,6 +165,7 @@ Public Class ClsDelivery
             ID = Cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
 
         End Try
@@ -206,6 +207,7 @@ Public Class ClsDelivery
             rowaffected = Cmd.ExecuteNonQuery()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
 
         End Try
@@ -234,6 +236,7 @@ Public Class ClsDelivery
             NewID = Cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
 
         End Try
@@ -262,6 +265,7 @@ Public Class ClsDelivery
             NewID = Cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
 
         End Try
@@ -372,6 +376,7 @@ Public Class ClsDelivery
             rowaffected = Cmd.ExecuteNonQuery()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
 
         End Try
