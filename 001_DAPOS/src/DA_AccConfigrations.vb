@@ -56,6 +56,7 @@ Public Class DA_AccConfigrations
             ' a DBNull result throws on conversion to Integer.
             Insert = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -98,6 +99,7 @@ Public Class DA_AccConfigrations
             Con.Open()
             Update = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -123,6 +125,7 @@ Public Class DA_AccConfigrations
             Con.Open()
             Delete = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -225,6 +228,7 @@ Public Class DA_AccConfigrations
             Con.Open()
             UpdateMasterInvoice = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -312,6 +316,7 @@ Public Class DA_AccConfigrations
             GetTransdayByTypeID = Cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -418,8 +423,9 @@ Public Class DA_AccConfigrations
             ' DeleteWithTransaction or UpdateTransWithGroupBy. The connection is opened here only
             ' when it is closed.
             SQLTransaction = ConTrans.BeginTransaction
+            Return True
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 
@@ -432,7 +438,10 @@ Public Class DA_AccConfigrations
                 ConTrans.Close()
             End If
         Catch ex As Exception
-
+            If ConTrans.State = ConnectionState.Open Then
+                ConTrans.Close()
+            End If
+            Throw
         End Try
     End Sub
 
