@@ -97,6 +97,7 @@ Public Class DA_AddExpense
             ' value throws InvalidCastException.
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
@@ -130,6 +131,7 @@ Public Class DA_AddExpense
             Con.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
@@ -159,6 +161,7 @@ Public Class DA_AddExpense
             Con.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
