@@ -57,6 +57,8 @@ Public Class DA_AppointmentSettings
 
 		Catch ex As Exception
 			Throw ex
+		Finally
+			conn.Close()
 		End Try
 	End Function
 
@@ -88,8 +90,9 @@ Public Class DA_AppointmentSettings
 
 		Catch ex As Exception
 			Throw ex
+		Finally
+			GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		End Try
-		GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		Return id
 	End Function
 	Public Function Update(ByVal Obj_BR_AppointmentSettings As SELNOLOR.BR_AppointmentSettings) As Integer
@@ -118,8 +121,9 @@ Public Class DA_AppointmentSettings
 
 		Catch ex As Exception
 			Throw ex
+		Finally
+			GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		End Try
-		GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		Return id
 	End Function
 	Public Function Delete(ByVal Obj_BR_AppointmentSettings As SELNOLOR.BR_AppointmentSettings) As Integer
@@ -145,8 +149,9 @@ Public Class DA_AppointmentSettings
 
 		Catch ex As Exception
 			Throw ex
+		Finally
+			GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		End Try
-		GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
 		Return id
 	End Function
 	Public Function SelectAll() As DataTable
