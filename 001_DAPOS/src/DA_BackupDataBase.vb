@@ -31,6 +31,7 @@ Public Class DA_BackupDataBase
             ' non-numeric value throws InvalidCastException.
             ReturnValue = cmd.ExecuteScalar()
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
@@ -52,6 +53,7 @@ Public Class DA_BackupDataBase
             cmd.ExecuteScalar()
 
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
@@ -71,6 +73,7 @@ Public Class DA_BackupDataBase
             sqlConnection.Open()
             cmd.ExecuteScalar()
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
@@ -99,6 +102,7 @@ Public Class DA_BackupDataBase
             sqlConnection.Open()
             cmd.ExecuteNonQuery()
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
