@@ -29,6 +29,7 @@ Public Class DA_BeginCash
             _retval = _dbcommand.ExecuteScalar()
 
         Catch ex As Exception
+            _dbconnection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_dbconnection, _dbcommand)
@@ -61,6 +62,7 @@ Public Class DA_BeginCash
             _retval = _dbcommand.ExecuteScalar()
 
         Catch ex As Exception
+            _dbconnection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_dbconnection, _dbcommand)
@@ -90,6 +92,7 @@ Public Class DA_BeginCash
             _retval = _dbcommand.ExecuteScalar()
 
         Catch ex As Exception
+            _dbconnection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_dbconnection, _dbcommand)
