@@ -27,6 +27,8 @@ Public Class DA_Branches
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            SqlConnection.Close()
         End Try
     End Function
 
@@ -78,6 +80,7 @@ Public Class DA_Branches
             sqlConnection.Open()
             ReturnValue = cmd.ExecuteScalar()
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
@@ -113,6 +116,7 @@ Public Class DA_Branches
             ReturnValue = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
@@ -136,6 +140,7 @@ Public Class DA_Branches
             sqlConnection.Open()
             ReturnValue = cmd.ExecuteScalar()
         Catch ex As Exception
+            sqlConnection.Close()
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
