@@ -30,6 +30,8 @@ Public Class DA_Coins
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            SQLConn.Close()
         End Try
     End Function
 
@@ -61,7 +63,7 @@ Public Class DA_Coins
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
-
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
@@ -90,6 +92,7 @@ Public Class DA_Coins
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
@@ -113,6 +116,7 @@ Public Class DA_Coins
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
