@@ -45,6 +45,7 @@ Public Class DA_CompanyInformations
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
@@ -82,6 +83,7 @@ Public Class DA_CompanyInformations
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
@@ -105,6 +107,7 @@ Public Class DA_CompanyInformations
             SQLConn.Open()
             ret = SQLComm.ExecuteScalar()
         Catch ex As Exception
+            SQLConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SQLConn, SQLComm)
@@ -205,6 +208,8 @@ Public Class DA_CompanyInformations
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            SQLConn.Close()
         End Try
     End Function
 End Class
