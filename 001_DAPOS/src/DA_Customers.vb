@@ -68,6 +68,8 @@ Public Class DA_Customers
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            ConnectionObj.Close()
         End Try
     End Function
 
@@ -106,6 +108,7 @@ Public Class DA_Customers
             ' becomes 0, while DBNull throws InvalidCastException.
             Insert = CInt(CommandObj.ExecuteScalar)
         Catch ex As Exception
+            ConnectionObj.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(ConnectionObj, CommandObj)
@@ -147,6 +150,7 @@ Public Class DA_Customers
             ConnectionObj.Open()
             Update = CInt(CommandObj.ExecuteScalar)
         Catch ex As Exception
+            ConnectionObj.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(ConnectionObj, CommandObj)
@@ -170,6 +174,7 @@ Public Class DA_Customers
             ConnectionObj.Open()
             Delete = CInt(CommandObj.ExecuteScalar)
         Catch ex As Exception
+            ConnectionObj.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(ConnectionObj, CommandObj)
