@@ -63,6 +63,8 @@ Public Class DA_CustomersGroups
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            Conn.Close()
         End Try
 
 
@@ -88,6 +90,7 @@ Public Class DA_CustomersGroups
             ' The result is the first column of the procedure's first row, converted to Integer.
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -114,6 +117,7 @@ Public Class DA_CustomersGroups
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -152,6 +156,7 @@ Public Class DA_CustomersGroups
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
