@@ -31,6 +31,8 @@ Public Class DA_DefStandardOperations
 
 		Catch ex As Exception
 			Throw ex
+		Finally
+			conn.Close()
 		End Try
 	End Function
 
@@ -69,6 +71,7 @@ Public Class DA_DefStandardOperations
 			id = cmd.ExecuteScalar
 
 		Catch ex As Exception
+			conn.Close()
 			Throw ex
 		End Try
 		' Reached only when the Try block ends without an exception.
@@ -107,6 +110,7 @@ Public Class DA_DefStandardOperations
 			id = cmd.ExecuteScalar
 
 		Catch ex As Exception
+			conn.Close()
 			Throw ex
 		End Try
 		GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
@@ -133,6 +137,7 @@ Public Class DA_DefStandardOperations
 			id = cmd.ExecuteScalar
 
 		Catch ex As Exception
+			conn.Close()
 			Throw ex
 		End Try
 		GeneralApp.Connection.OpenAndCloseConn(conn, cmd)
