@@ -20,6 +20,7 @@ Public Class DA_DetailsHold
             ' Nothing, which converts to 0. A DBNull value fails the Integer conversion.
             Delete = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         ' Reached only when the call succeeded, since the Catch rethrows.
@@ -63,6 +64,7 @@ Public Class DA_DetailsHold
             con.Open()
             Insert = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -103,6 +105,7 @@ Public Class DA_DetailsHold
             con.Open()
             Update = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con, cmd)
