@@ -162,6 +162,7 @@ Public Class DA_DetailsPurchase
             Result = Cmd.ExecuteScalar
 
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
 
