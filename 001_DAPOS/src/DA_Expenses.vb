@@ -58,6 +58,8 @@ Public Class DA_Expenses
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            Con.Close()
         End Try
     End Function
 
@@ -83,6 +85,7 @@ Public Class DA_Expenses
             Con.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
@@ -115,6 +118,7 @@ Public Class DA_Expenses
             Con.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
@@ -145,6 +149,7 @@ Public Class DA_Expenses
             Con.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
