@@ -82,6 +82,7 @@ Public Class DA_GroupItems
             ' gives 0.
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(conn, comm)
@@ -118,6 +119,7 @@ Public Class DA_GroupItems
             conn.Open()
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(conn, comm)
@@ -148,6 +150,7 @@ Public Class DA_GroupItems
             conn.Open()
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(conn, comm)
@@ -291,6 +294,8 @@ Public Class DA_GroupItems
 
         Catch ex As Exception
             Throw ex
+        Finally
+            con.Close()
         End Try
     End Function
 
