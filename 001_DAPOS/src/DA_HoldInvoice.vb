@@ -29,6 +29,7 @@ Public Class DA_HoldInvoice
             ' example 42 becomes "42". If it throws, the invoice row has already been written.
             Call DA_HoldTables.StampBranch(Convert.ToString(Insert))
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Call GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -54,6 +55,7 @@ Public Class DA_HoldInvoice
             con.Open()
             Update = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Call GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -192,6 +194,7 @@ Public Class DA_HoldInvoice
             con.Open()
             UpdateStandardOperation = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Call GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -213,6 +216,7 @@ Public Class DA_HoldInvoice
             con.Open()
             UpdateStandardOperationEndDate = cmd.ExecuteScalar
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Call GeneralApp.Connection.OpenAndCloseConn(con, cmd)
