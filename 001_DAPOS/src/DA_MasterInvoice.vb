@@ -148,19 +148,21 @@ Public Class DA_MasterInvoice
         New System.Collections.Concurrent.ConcurrentDictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
     Friend Shared Function HasProcedure(name As String) As Boolean
         Dim key As String = Connection.ConStr & "|" & name
-        Return _procs.GetOrAdd(key, Function(k)
-                                        Try
-                                            Using c As New SqlClient.SqlConnection(Connection.ConStr)
-                                                Using cmd As New SqlClient.SqlCommand("SELECT OBJECT_ID(@n, N'P')", c)
-                                                    cmd.Parameters.AddWithValue("@n", "dbo." & name)
-                                                    c.Open()
-                                                    Return Not IsDBNull(cmd.ExecuteScalar())
-                                                End Using
-                                            End Using
-                                        Catch
-                                            Return False
-                                        End Try
-                                    End Function)
+        Dim found As Boolean
+        If _procs.TryGetValue(key, found) Then Return found
+        Try
+            Using c As New SqlClient.SqlConnection(Connection.ConStr)
+                Using cmd As New SqlClient.SqlCommand("SELECT OBJECT_ID(@n, N'P')", c)
+                    cmd.Parameters.AddWithValue("@n", "dbo." & name)
+                    c.Open()
+                    found = Not IsDBNull(cmd.ExecuteScalar())
+                End Using
+            End Using
+            _procs(key) = found
+            Return found
+        Catch
+            Return False
+        End Try
     End Function
     ' إجماليات المبيعات (المجموع + العدد) عبر GetInvoiceBySearch
     Public Shared Function SalesSummary(fromAt As DateTime, toAt As DateTime,
@@ -1035,6 +1037,7 @@ Public Class DA_MasterInvoice
             Con.Open()
             GetMaxID = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
@@ -1269,6 +1272,7 @@ Public Class DA_MasterInvoice
             Con.Open()
             Delete = cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Con, cmd)
