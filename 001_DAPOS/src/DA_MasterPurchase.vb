@@ -8,7 +8,7 @@ Public Class DA_MasterPurchase
     ''' The shared tra, cmd and Con fields are one slot for the whole process, across every
     ''' instance. Insert or Update fills them, and ApplyStock and RecycleRemovedLines then write
     ''' through them, so only one save can be in progress at a time. Nothing in this class commits
-    ''' or rolls back tra.
+    ''' tra; Insert and Update roll it back only when their own command fails.
     ''' </summary>
     Public Shared tra As SqlTransaction
     Public Shared cmd As New SqlCommand
@@ -320,6 +320,7 @@ Public Class DA_MasterPurchase
             ' The scalar is converted implicitly to Integer when it is assigned.
             myMaxID = cmd.ExecuteScalar
         Catch ex As Exception
+            myCon.Close()
             Throw ex
         End Try
         'Then, open and close conn
@@ -371,11 +372,14 @@ Public Class DA_MasterPurchase
             'Then, execute
             countFlage = cmd.ExecuteScalar
             ' This overwrites the scalar result, so the method only ever returns 1 (the header ran
-            ' and tra is left open) or 0 (any exception). The procedure's own return value is
-            ' discarded.
+            ' and tra is left open); any exception rolls tra back and is rethrown. The procedure's
+            ' own return value is discarded.
             countFlage = 1
         Catch ex As Exception
             countFlage = 0
+            If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
+            Con.Close()
+            Throw
         End Try
         Return countFlage
     End Function
@@ -425,10 +429,13 @@ Public Class DA_MasterPurchase
             'Then, execute
             countFlage = cmd.ExecuteScalar
             ' As in Insert, the scalar is discarded: 1 means the update ran with tra still open,
-            ' and 0 means an exception occurred.
+            ' and an exception rolls tra back and is rethrown.
             countFlage = 1
         Catch ex As Exception
             countFlage = 0
+            If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
+            Con.Close()
+            Throw
         End Try
         Return countFlage
     End Function
@@ -571,6 +578,7 @@ Public Class DA_MasterPurchase
             ' The scalar result from the Delete branch is returned unchanged.
             countFlage = cmd.ExecuteScalar
         Catch ex As Exception
+            myCon.Close()
             Throw ex
         End Try
         'Then, open and close conn
