@@ -34,6 +34,7 @@ Public Class DA_MultiStore
             If Not inSale Then _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -62,6 +63,7 @@ Public Class DA_MultiStore
             _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -88,6 +90,7 @@ Public Class DA_MultiStore
             _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -111,6 +114,7 @@ Public Class DA_MultiStore
             _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -138,6 +142,7 @@ Public Class DA_MultiStore
             If Not inSale Then _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -165,6 +170,7 @@ Public Class DA_MultiStore
             _Connection.Open()
             result = cmd.ExecuteScalar()
         Catch ex As Exception
+            _Connection.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(_Connection, cmd)
@@ -259,6 +265,8 @@ Public Class DA_MultiStore
             Return 0
         Catch ex As Exception
             Throw ex
+        Finally
+            sqlcon.Close()
         End Try
     End Function
 
