@@ -30,6 +30,8 @@ Public Class DA_OptionsGroup
 
         Catch ex As Exception
             Throw ex
+        Finally
+            con.Close()
         End Try
     End Function
 
@@ -59,6 +61,7 @@ Public Class DA_OptionsGroup
             ' such as a new ID, is set by SP_OptionsGroup.
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(conn, comm)
@@ -90,6 +93,7 @@ Public Class DA_OptionsGroup
             ' The result is the procedure's first scalar value and is passed back as is.
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(conn, comm)
@@ -203,6 +207,7 @@ Public Class DA_OptionsGroup
             conn.Open()
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(conn, comm)
