@@ -28,6 +28,7 @@ Public Class DA_PaymentVouchers
             con.Open()
             Insert = cmd.ExecuteScalar()
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -62,6 +63,7 @@ Public Class DA_PaymentVouchers
             con.Open()
             Update = cmd.ExecuteScalar()
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con, cmd)
@@ -83,6 +85,7 @@ Public Class DA_PaymentVouchers
             con.Open()
             Delete = cmd.ExecuteScalar()
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con, cmd)
