@@ -59,6 +59,8 @@ Public Class DA_Points
             Return 0 ' Not Found
         Catch ex As Exception
             Throw ex
+        Finally
+            cn.Close()
         End Try
     End Function
 
@@ -87,6 +89,7 @@ Public Class DA_Points
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -115,6 +118,7 @@ Public Class DA_Points
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -136,6 +140,7 @@ Public Class DA_Points
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
