@@ -4,7 +4,7 @@ Imports GeneralApp
 Public Class DA_ProductsFlavor
 
     Public Function Insert(ByVal Obj_BR_ProductsFlavor As BR_ProductsFlavor) As Integer
-        ' The cache is invalidated before the write. The prefix covers the keys built in
+        ' The cache is invalidated before and after the write. The prefix covers the keys built in
         ' SelectByBarcodeNo, so any renamed key must keep the "DA_ProductsFlavor." start.
         LookupCache.Invalidate("DA_ProductsFlavor.")
 
@@ -26,10 +26,11 @@ Public Class DA_ProductsFlavor
                 Insert = CInt(sqlcomm.ExecuteScalar)
             End With
         Catch ex As Exception
-
+            SqlConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SqlConn, sqlcomm)
+        LookupCache.Invalidate("DA_ProductsFlavor.")
 
     End Function
     Public Function Delete(ByVal Obj_BR_ProductsFlavor As BR_ProductsFlavor) As Integer
@@ -52,10 +53,11 @@ Public Class DA_ProductsFlavor
                 Delete = CInt(sqlcomm.ExecuteScalar)
             End With
         Catch ex As Exception
-
+            SqlConn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(SqlConn, sqlcomm)
+        LookupCache.Invalidate("DA_ProductsFlavor.")
 
     End Function
 
@@ -204,6 +206,8 @@ Public Class DA_ProductsFlavor
 
             Throw ex
 
+        Finally
+            SqlConn.Close()
         End Try
     End Function
 
