@@ -19,6 +19,7 @@ Public Class DA_PurchaseDetailsHold
             ' CInt turns a missing row into 0, but throws InvalidCastException on a NULL value.
             Delete = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         ' The Catch rethrows, so this line runs only when no exception occurred.
@@ -63,6 +64,7 @@ Public Class DA_PurchaseDetailsHold
             ' CInt turns a missing row into 0, but throws InvalidCastException on a NULL value.
             Insert = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            conn.Close()
             Throw ex
         End Try
         ' The Catch rethrows, so this line runs only when no exception occurred.
