@@ -95,6 +95,7 @@ Public Class DA_PurchaseHoldInvoice
             ' CInt turns into 0, while a DBNull value throws.
             Insert = CInt(CommandObj.ExecuteScalar)
         Catch ex As Exception
+            ConnectionObj.Dispose()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(ConnectionObj, CommandObj)
@@ -119,6 +120,7 @@ Public Class DA_PurchaseHoldInvoice
             ConnectionObj.Open()
             Update = CInt(CommandObj.ExecuteScalar)
         Catch ex As Exception
+            ConnectionObj.Dispose()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(ConnectionObj, CommandObj)
