@@ -34,6 +34,7 @@ Public Class DA_ReceiptVouchers
             ID = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, cmd)
@@ -70,6 +71,7 @@ Public Class DA_ReceiptVouchers
             ID = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, cmd)
@@ -96,6 +98,7 @@ Public Class DA_ReceiptVouchers
             ID = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, cmd)
