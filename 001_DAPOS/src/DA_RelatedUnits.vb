@@ -31,8 +31,9 @@ Public Class DA_RelatedUnits
         Catch ex As Exception
 
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(SqlConn, sqlcomm)
         End Try
-        Connection.OpenAndCloseConn(SqlConn, sqlcomm)
 
     End Function
     Public Function Delete(ByVal Obj_BR_RelatedUnits As BR_RelatedUnits) As Integer
@@ -56,8 +57,9 @@ Public Class DA_RelatedUnits
         Catch ex As Exception
 
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(SqlConn, sqlcomm)
         End Try
-        Connection.OpenAndCloseConn(SqlConn, sqlcomm)
 
     End Function
     Public Function DeleteByBarcode(ByVal Obj_BR_RelatedUnits As BR_RelatedUnits) As Integer
@@ -82,8 +84,9 @@ Public Class DA_RelatedUnits
         Catch ex As Exception
 
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(SqlConn, sqlcomm)
         End Try
-        Connection.OpenAndCloseConn(SqlConn, sqlcomm)
 
     End Function
     Public Function SelectAll() As DataTable
@@ -208,6 +211,8 @@ Public Class DA_RelatedUnits
 
             Throw ex
 
+        Finally
+            SqlConn.Dispose()
         End Try
     End Function
 
