@@ -49,6 +49,8 @@ Public Class DA_ScaleSettings
             Return 0 ' Not Found
         Catch ex As Exception
             Throw ex
+        Finally
+            cn.Close()
         End Try
     End Function
     Public Function Insert(ByVal Obj_BR_ScaleSettings As BR_ScaleSettings) As Integer
@@ -80,6 +82,7 @@ Public Class DA_ScaleSettings
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -111,6 +114,7 @@ Public Class DA_ScaleSettings
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -132,6 +136,7 @@ Public Class DA_ScaleSettings
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
