@@ -28,6 +28,8 @@ Public Class DA_ShiftWork
             Return 0 ' Not Found
         Catch ex As Exception
             Throw ex
+        Finally
+            cn.Close()
         End Try
     End Function
     Public Function Insert(ByVal Obj_BR_ShiftWork As BR_ShiftWork) As Integer
@@ -51,6 +53,7 @@ Public Class DA_ShiftWork
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -77,6 +80,7 @@ Public Class DA_ShiftWork
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
@@ -99,6 +103,7 @@ Public Class DA_ShiftWork
             cn.Open()
             Result = cmd.ExecuteScalar()
         Catch ex As Exception
+            cn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(cn, cmd)
