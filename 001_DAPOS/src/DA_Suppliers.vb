@@ -33,6 +33,8 @@ Public Class DA_Suppliers
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            Conn.Close()
         End Try
 
 
@@ -66,6 +68,7 @@ Public Class DA_Suppliers
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -101,6 +104,7 @@ Public Class DA_Suppliers
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -124,6 +128,7 @@ Public Class DA_Suppliers
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
