@@ -61,6 +61,8 @@ Public Class DA_SuppliersGroup
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            Conn.Close()
         End Try
 
 
@@ -86,6 +88,7 @@ Public Class DA_SuppliersGroup
             ' The result is the first column of the procedure's first row, converted to Integer.
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -113,6 +116,7 @@ Public Class DA_SuppliersGroup
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
@@ -136,6 +140,7 @@ Public Class DA_SuppliersGroup
             Conn.Open()
             RVal = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         OpenAndCloseConn(Conn, Cmd)
