@@ -57,6 +57,7 @@ Public Class DA_Tax
             ' compared, because EnTax is not sent.
             If I > 0 Then Return 1 Else Return 0
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
     End Function
@@ -84,6 +85,7 @@ Public Class DA_Tax
             ' back and throws on DBNull.
             Inserted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -110,6 +112,7 @@ Public Class DA_Tax
             con.Open()
             Updated = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -132,6 +135,7 @@ Public Class DA_Tax
             con.Open()
             Deleted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
