@@ -29,6 +29,8 @@ Public Class DA_Units
             If I > 0 Then Return 1 Else Return 0
         Catch ex As Exception
             Throw ex
+        Finally
+            con.Close()
         End Try
     End Function
     Public Function Insert(Obj_BR_Units As BR_Units) As Integer
@@ -53,6 +55,7 @@ Public Class DA_Units
             ' missing row gives 0.
             Inserted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -77,6 +80,7 @@ Public Class DA_Units
             con.Open()
             Updated = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -99,6 +103,7 @@ Public Class DA_Units
             con.Open()
             Deleted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
