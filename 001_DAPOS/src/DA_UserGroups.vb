@@ -29,6 +29,7 @@ Public Class DA_UserGroups
             ' Any positive count collapses to 1, so callers see only 1 or 0.
             If I > 0 Then Return 1 Else Return 0
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
     End Function
@@ -54,6 +55,7 @@ Public Class DA_UserGroups
             con.Open()
             Inserted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -80,6 +82,7 @@ Public Class DA_UserGroups
             con.Open()
             Updated = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
@@ -103,7 +106,8 @@ Public Class DA_UserGroups
             con.Open()
             Deleted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
-
+            con.Close()
+            Throw ex
         End Try
 
         Connection.OpenAndCloseConn(con, cmd)
