@@ -47,6 +47,7 @@ Public Class DA_UserPermissions
             ' CInt turns Nothing (no rows) into 0 but throws if the first cell is DBNull.
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            scon.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(scon, comm)
@@ -115,6 +116,7 @@ Public Class DA_UserPermissions
             scon.Open()
             result = CInt(comm.ExecuteScalar)
         Catch ex As Exception
+            scon.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(scon, comm)
