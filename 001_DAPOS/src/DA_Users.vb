@@ -47,6 +47,7 @@ Public Class DA_Users
             Insert = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            cn.Dispose()
             Throw ex
         End Try
         OpenAndCloseConn(cn, cmd)
@@ -90,6 +91,7 @@ Public Class DA_Users
             Update = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            cn.Dispose()
             Throw ex
         End Try
         OpenAndCloseConn(cn, cmd)
@@ -112,6 +114,7 @@ Public Class DA_Users
             Delete = cmd.ExecuteScalar()
 
         Catch ex As Exception
+            cn.Dispose()
             Throw ex
         End Try
         OpenAndCloseConn(cn, cmd)
@@ -228,6 +231,8 @@ Public Class DA_Users
 
         Catch ex As Exception
             Throw ex
+        Finally
+            cn.Dispose()
         End Try
     End Function
 
