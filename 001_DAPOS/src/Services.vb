@@ -194,6 +194,8 @@ Public Class DA_Appointment
             Return 0
         Catch ex As Exception
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(Con, Cmd)
         End Try
     End Function
 
@@ -226,8 +228,9 @@ Public Class DA_Appointment
             Value = Cmd.ExecuteScalar
         Catch ex As Exception
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(Con, Cmd)
         End Try
-        Connection.OpenAndCloseConn(Con, Cmd)
         Return Value
     End Function
 
@@ -259,8 +262,9 @@ Public Class DA_Appointment
             Value = Cmd.ExecuteScalar
         Catch ex As Exception
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(Con, Cmd)
         End Try
-        Connection.OpenAndCloseConn(Con, Cmd)
         Return Value
     End Function
 
@@ -286,8 +290,9 @@ Public Class DA_Appointment
             Value = Cmd.ExecuteScalar
         Catch ex As Exception
             Throw ex
+        Finally
+            Connection.OpenAndCloseConn(Con, Cmd)
         End Try
-        Connection.OpenAndCloseConn(Con, Cmd)
         Return Value
     End Function
 
