@@ -265,8 +265,8 @@ Public Class A4PrintDialog
         Run(Sub(doc As A4Document)
                 doc.Print()
                 Notify(Owner, UiText.T("أُرسل «") & _report.Title & UiText.T("» إلى ") & doc.PrinterSettings.PrinterName)
+                DialogResult = DialogResult.OK
             End Sub)
-        DialogResult = DialogResult.OK
     End Sub
 
     Private Sub ToPdf()
