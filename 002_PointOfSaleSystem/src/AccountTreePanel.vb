@@ -693,7 +693,15 @@ Public Class AccountTreePanel : Inherits UserControl
             End If
         Next
         _matches = New HashSet(Of Integer)(hits.Select(Function(r) Convert.ToInt32(r("ID"))))
-        Rebuild(_matches)
+        ' Ancestors of every match are shown too, so each match can be reached from its root.
+        Dim visible As New HashSet(Of Integer)(_matches)
+        For Each r As DataRow In hits
+            Dim n As DataRow = r
+            While Not IsDBNull(n("ParentID")) AndAlso _rows.TryGetValue(Convert.ToInt32(n("ParentID")), n)
+                visible.Add(Convert.ToInt32(n("AccountID")))
+            End While
+        Next
+        Rebuild(visible)
         _tree.ExpandAll()
         _status.Text = _matches.Count.ToString("#,0") & UiText.T(" مطابقاً")
     End Sub
