@@ -28,12 +28,13 @@ Public NotInheritable Class AccountingPosting
         If _mode Is Nothing OrElse (DateTime.Now - _modeAt).TotalSeconds > 60 Then
             Try
                 _mode = New DA_POS.DA_Accounting().Mode()
-            Catch
-                '! an unreadable mode counts as External
-                _mode = "External"
+            Catch ex As Exception
+                PublicFunctions.Log_Error("AccountingPosting", "Mode", ex)
+                '! an unreadable mode counts as External for this call only
+                _mode = Nothing
+                Return "External"
             End Try
-            ' The time is stamped after a failure too. The External fallback therefore holds for a
-            ' full minute, and Post does nothing during it.
+            ' A failure returns before the time is stamped, so the next call reads again.
             _modeAt = DateTime.Now
         End If
         Return _mode
