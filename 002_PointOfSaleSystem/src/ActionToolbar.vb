@@ -276,13 +276,13 @@ Public NotInheritable Class ActionToolbar
     Private Shared Sub MoveToTop(form As Form, bar As Control)
         Dim current As Control = bar.Parent
         ' Toolbars outside tab pages go to the form itself. A GroupBox or
-        ' TableLayoutPanel parent, or any other non-form parent whose
+        ' TableLayoutPanel parent, or any other non-form, non-tab-page parent whose
         ' content is not Dock-laid-out, hands the bar up to the tab page
         ' (when inside one) or to the form.
         Dim host As Control = current
         If TypeOf bar Is ToolStrip AndAlso Not InsideTabPage(bar) Then
             host = form
-        ElseIf (TypeOf current Is GroupBox OrElse TypeOf current Is TableLayoutPanel) OrElse (current IsNot form AndAlso Not IsDockLayout(current, bar)) Then
+        ElseIf (TypeOf current Is GroupBox OrElse TypeOf current Is TableLayoutPanel) OrElse (current IsNot form AndAlso Not TypeOf current Is TabPage AndAlso Not IsDockLayout(current, bar)) Then
             host = If(InsideTabPage(bar), current.Parent, form)
         End If
 
