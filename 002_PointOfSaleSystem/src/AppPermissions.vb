@@ -4,7 +4,7 @@ Public NotInheritable Class AppPermissions
     ' Each user group has a View/Add/Edit/Delete/Print matrix per screen.
     ' Loaded once at logon: every row is fetched into a dictionary, so screens
     ' open with no per-launcher DB hits. Missing row or missing flag = allowed;
-    ' unloaded state = no restriction.
+    ' unloaded state = no restriction; a load that throws denies everything.
     Private NotInheritable Class Rule
         Public View As Boolean = True
         Public Add As Boolean = True
@@ -16,6 +16,8 @@ Public NotInheritable Class AppPermissions
     Private Shared ReadOnly _rules As New Dictionary(Of String, Rule)(StringComparer.OrdinalIgnoreCase)
     Private Shared _loaded As Boolean = False
     Private Shared _rank As Integer = -1   ' user's group rank; 0 / 1 = admin
+    Private Shared _loadFailed As Boolean = False
+    Private Shared ReadOnly _denyAll As New Rule() With {.View = False, .Add = False, .Edit = False, .Delete = False, .Print = False}
 
     Private Sub New()
     End Sub
@@ -25,6 +27,7 @@ Public NotInheritable Class AppPermissions
         _rules.Clear()
         _loaded = False
         _rank = -1
+        _loadFailed = False
         If userID <= 0 Then Exit Sub
 
         Try
@@ -49,6 +52,7 @@ Public NotInheritable Class AppPermissions
             Next
             _loaded = True
         Catch ex As Exception
+            _loadFailed = True
             Log_Error("AppPermissions", "LoadForUser", ex)
         End Try
     End Sub
@@ -60,6 +64,7 @@ Public NotInheritable Class AppPermissions
     End Function
 
     Private Shared Function Find(ByVal screenKey As String) As Rule
+        If _loadFailed Then Return _denyAll
         If String.IsNullOrWhiteSpace(screenKey) Then Return Nothing
         Dim r As Rule = Nothing
         If _rules.TryGetValue(screenKey.Trim(), r) Then Return r
@@ -81,7 +86,7 @@ Public NotInheritable Class AppPermissions
     ''' <summary>True when no restrictions are in effect (not loaded / no rules).</summary>
     Public Shared ReadOnly Property IsUnrestricted As Boolean
         Get
-            Return Not _loaded OrElse _rules.Count = 0
+            Return Not _loadFailed AndAlso (Not _loaded OrElse _rules.Count = 0)
         End Get
     End Property
 
@@ -92,10 +97,11 @@ Public NotInheritable Class AppPermissions
     Public Const DeviceChangeBranchKey As String = "Device_ChangeBranch"
     Public Shared ReadOnly ActionKeys As String() = {CloseOtherShiftsKey, SetUserPinKey, DeviceChangeBranchKey}
 
-    ''' <summary>Final authority for a high-risk action. With no loaded rules,
-    ''' grant. With a loaded matrix, honor an explicit action key; when the key
-    ''' has no rule, grant to admins only.</summary>
+    ''' <summary>Final authority for a high-risk action. If loading threw, deny.
+    ''' With no loaded rules, grant. With a loaded matrix, honor an explicit
+    ''' action key; when the key has no rule, grant to admins only.</summary>
     Public Shared Function IsGranted(ByVal actionKey As String) As Boolean
+        If _loadFailed Then Return False
         If Not _loaded OrElse _rules.Count = 0 Then Return True
         Dim r As Rule = Find(actionKey)
         If r IsNot Nothing Then Return r.View
