@@ -46,8 +46,8 @@ Public NotInheritable Class AppUpdater
         ' used as the display text further down.
         Dim fileVersion = If(manifest.Value(Of String)("fileVersion"), manifest.Value(Of String)("version"))
         Dim remote As Version = Nothing
-        ' A missing or unparsable version returns Nothing, which callers cannot tell apart
-        ' from "no update".
+        ' A missing or unparsable version returns Nothing, which CheckForUpdate reports as
+        ' a failed check.
         If String.IsNullOrWhiteSpace(fileVersion) OrElse Not Version.TryParse(fileVersion, remote) Then Return Nothing
 
         Dim fileName = PackageNameForEdition(mode)
@@ -159,6 +159,7 @@ Public NotInheritable Class AppUpdater
                 ' keeps caches from serving an old manifest.
                 Dim json = http.DownloadString(ManifestUrl & "?t=" & Date.UtcNow.Ticks)
                 Dim info = ParseManifest(json, CurrentEditionMode)
+                If info Is Nothing Then LastCheckFailed = True
                 ' A version that is equal or older returns Nothing without setting
                 ' LastCheckFailed. That flag is what separates "up to date" from "check
                 ' failed".
