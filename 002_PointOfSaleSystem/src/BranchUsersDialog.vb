@@ -127,6 +127,8 @@ Public Class BranchUsersDialog
             For Each r In _rows
                 Dim nm = r.Item2.Text.Trim() : Dim pwd = r.Item3.Text
                 If nm.Length = 0 Then Continue For
+                ' A disabled row was already inserted by an earlier click; count it, don't insert again.
+                If Not r.Item2.Enabled Then made += 1 : Continue For
                 Dim t As DataRow = templates(r.Item1)
                 Dim grp = PublicFunctions.ToInt(t("UserGroup"), -1)
                 ' the new user takes the template's group, language, shift,
