@@ -230,4 +230,22 @@ Public Class Part12_MasterDataTests
         Assert.Single(page.Rows)
         Assert.Equal(CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Suppliers")), CInt(page.Rows(0)("TotalRows")))
     End Sub
+
+    <Fact>
+    Public Sub AStoredGroupPictureWithSmallContentKeepsItsSizeAtEachStart()
+        ' The start-up pass leaves a 512 picture alone when its content is under an eighth of
+        ' the frame and its margin is blank; redrawing it would shrink the content every start.
+        Dim stored As Byte()
+        Using img As New System.Drawing.Bitmap(512, 512, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
+            Using g = System.Drawing.Graphics.FromImage(img)
+                g.Clear(System.Drawing.Color.Transparent)
+                g.FillRectangle(System.Drawing.Brushes.DarkRed, 241, 241, 30, 30)
+            End Using
+            stored = ImageFiles.ToBytes(img)
+        End Using
+        Dim gid = CInt(Scalar("INSERT INTO dbo.Tbl_GroupItems (ArName, GroupImage) VALUES (N'Small logo', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", stored))
+        ImageFiles.NormalizeStored(_cs)
+        ImageFiles.NormalizeStored(_cs)
+        Assert.Equal(stored, DirectCast(Scalar("SELECT GroupImage FROM dbo.Tbl_GroupItems WHERE ID = @p0", gid), Byte()))
+    End Sub
 End Class

@@ -388,6 +388,21 @@ Public NotInheritable Class ImageFiles
         End Using
     End Sub
 
+    ''' <summary>True when every pixel outside the inner square inset by the
+    ''' given band is blank (same rule as <see cref="ContentBounds"/>).</summary>
+    Private Shared Function MarginBandBlank(img As Image, band As Integer) As Boolean
+        Using bmp As New Bitmap(img)
+            For y = 0 To bmp.Height - 1
+                For x = 0 To bmp.Width - 1
+                    If x >= band AndAlso x < bmp.Width - band AndAlso y >= band AndAlso y < bmp.Height - band Then Continue For
+                    Dim c = bmp.GetPixel(x, y)
+                    If c.A >= 24 AndAlso Not (c.R >= 236 AndAlso c.G >= 236 AndAlso c.B >= 236) Then Return False
+                Next
+            Next
+        End Using
+        Return True
+    End Function
+
     ''' <summary>Idempotent pass: re-encodes every stored item picture (menu
     ''' items + category pictures) into the canonical form. An image already at
     ''' the item edge whose content starts within 4 pixels of the canonical
@@ -429,6 +444,9 @@ Public NotInheritable Class ImageFiles
                                     ' is within 4 pixels of the 26-pixel margin, that is, at
                                     ' 22 to 30.
                                     If Math.Abs(Math.Min(b.Left, b.Top) - m) <= 4 Then Continue For
+                                    ' When the content box fell back to the whole frame, an
+                                    ' image whose margin band is blank is already canonical.
+                                    If b = New Rectangle(0, 0, src.Width, src.Height) AndAlso MarginBandBlank(src, m - 4) Then Continue For
                                 End If
                                 ' The own copy detaches the pixels from the memory stream
                                 ' before Normalize reads them.
