@@ -32,7 +32,7 @@ Public NotInheritable Class ButtonIcons
 
     Private Shared ReadOnly _faces As New System.Runtime.CompilerServices.ConditionalWeakTable(Of ToolStripButton, Bitmap)
 
-    Private Shared ReadOnly _composed As New HashSet(Of Image)
+    Private Shared ReadOnly _composed As New ConditionalWeakTable(Of Image, Object)
 
     Private Shared ReadOnly TextRules As (Action, String())() = {
         (Action.Delete, {UiText.T("حذف"), "Delete", "Remove"}),
@@ -170,6 +170,7 @@ Public NotInheritable Class ButtonIcons
             ' the bare icon.
             _faces.Add(tb, icon)
             AddHandler tb.TextChanged, AddressOf OnFaceSourceChanged
+            AddHandler tb.Disposed, AddressOf OnFaceOwnerDisposed
         End If
 
         tb.ImageScaling = ToolStripItemImageScaling.None
@@ -179,6 +180,13 @@ Public NotInheritable Class ButtonIcons
         tb.ImageAlign = ContentAlignment.MiddleCenter
         tb.Padding = New Padding(10, 3, 10, 3)
         Paint(tb, icon)
+    End Sub
+
+    Private Shared Sub OnFaceOwnerDisposed(sender As Object, e As EventArgs)
+        Dim tb = TryCast(sender, ToolStripButton)
+        If tb Is Nothing Then Return
+        Dim face As Image = tb.Image
+        If face IsNot Nothing AndAlso _composed.Remove(face) Then face.Dispose()
     End Sub
 
     Private Shared Sub OnFaceSourceChanged(sender As Object, e As EventArgs)
@@ -252,7 +260,7 @@ Public NotInheritable Class ButtonIcons
                     fg.DrawString(text, font, brush, New RectangleF(textX, yShift, canvasW, canvasH), fmt)
                 End Using
             End Using
-            _composed.Add(face)
+            _composed.Add(face, Nothing)
             Return face
         End Using
     End Function
