@@ -532,6 +532,7 @@ Public Class CollapsibleSection
         ReadOnly _owner As CollapsibleSection
         Private _hover As Boolean
         ReadOnly _hintFont As Font = GetFont(9.0F, FontStyle.Regular)
+        ReadOnly _titleFont As Font = GetFont(9.75F, FontStyle.Bold)
 
         Public Sub New(owner As CollapsibleSection)
             _owner = owner
@@ -542,7 +543,7 @@ Public Class CollapsibleSection
             SetStyle(ControlStyles.Selectable, False)   ' the body holds focusable children, not this header
             TabStop = False
             Cursor = Cursors.Hand
-            Font = GetFont(9.75F, FontStyle.Bold)
+            Font = _titleFont
         End Sub
 
         ''' <summary>Secondary-colour summary at the far edge (e.g. "PKR 1,234.00").</summary>
@@ -556,6 +557,7 @@ Public Class CollapsibleSection
         Protected Overrides Sub Dispose(disposing As Boolean)
             If disposing Then _hintFont.Dispose()
             MyBase.Dispose(disposing)
+            If disposing Then _titleFont.Dispose()
         End Sub
 
         Protected Overrides Sub OnMouseEnter(e As EventArgs)
