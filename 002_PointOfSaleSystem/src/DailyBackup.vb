@@ -30,19 +30,25 @@ Public NotInheritable Class DailyBackup
     End Property
 
     Private Shared Function ReadIni() As Dictionary(Of String, String)
-        Dim m As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Try
-            If File.Exists(IniPath) Then
-                For Each ln As String In File.ReadAllLines(IniPath)
-                    Dim i As Integer = ln.IndexOf("="c)
-                    ' Lines with no '=' or a leading '=' are skipped, and a later duplicate key
-                    ' wins. Only the first '=' splits, so a value may contain '='.
-                    If i > 0 Then m(ln.Substring(0, i).Trim()) = ln.Substring(i + 1).Trim()
-                Next
-            End If
+            Return ParseIni()
         Catch ex As System.Exception
             PublicFunctions.Log_Error("DailyBackup", "ReadIni", ex)
         End Try
+        Return New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    End Function
+
+    ' Reads the ini file; read errors are passed to the caller.
+    Private Shared Function ParseIni() As Dictionary(Of String, String)
+        Dim m As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        If File.Exists(IniPath) Then
+            For Each ln As String In File.ReadAllLines(IniPath)
+                Dim i As Integer = ln.IndexOf("="c)
+                ' Lines with no '=' or a leading '=' are skipped, and a later duplicate key
+                ' wins. Only the first '=' splits, so a value may contain '='.
+                If i > 0 Then m(ln.Substring(0, i).Trim()) = ln.Substring(i + 1).Trim()
+            Next
+        End If
         Return m
     End Function
 
@@ -51,7 +57,8 @@ Public NotInheritable Class DailyBackup
         ' each other's keys. Other processes are not covered.
         SyncLock GetType(DailyBackup)
             Try
-                Dim m = ReadIni()
+                ' A failed read skips the write, so existing keys are never lost.
+                Dim m = ParseIni()
                 For Each p As KeyValuePair(Of String, String) In changes
                     m(p.Key) = p.Value
                 Next
