@@ -29,6 +29,7 @@ Public Class DataTablePanel
     Private _page As Integer = 1
     Private _pageSize As Integer = 100
     Private _storageKey As String = String.Empty
+    Private _layoutLoading As Boolean = False
 
     Public Event RowActivated(sender As Object, row As DataRow)
     Public Event RefreshRequested As EventHandler
@@ -198,7 +199,7 @@ Public Class DataTablePanel
                 Case FilterField.FieldKind.Number, FilterField.FieldKind.Choice
                     ' The value is inserted unquoted as its Convert.ToString text, so it has
                     ' to read as a literal in the filter expression.
-                    clauses.Add("[" & field.Column & "] = " & Convert.ToString(kv.Value))
+                    clauses.Add("[" & field.Column & "] = " & Convert.ToString(kv.Value, CultureInfo.InvariantCulture))
                 Case FilterField.FieldKind.Date
                     Dim d = Convert.ToDateTime(kv.Value)
                     ' RowFilter date literals between # are read in US month/day/year form,
@@ -325,11 +326,16 @@ Public Class DataTablePanel
         For i = startIndex To Math.Min(startIndex + _pageSize - 1, _view.Count - 1)
             page.ImportRow(_view(i).Row)
         Next
-        _grid.DataSource = page
-        UpdateStatus(_view.Count)
-        ' Each new DataSource regenerates the grid columns, so saved widths and visibility are
-        ' applied again after every render.
-        RestoreColumnLayout()
+        _layoutLoading = True
+        Try
+            _grid.DataSource = page
+            UpdateStatus(_view.Count)
+            ' Each new DataSource regenerates the grid columns, so saved widths and visibility are
+            ' applied again after every render.
+            RestoreColumnLayout()
+        Finally
+            _layoutLoading = False
+        End Try
     End Sub
 
     Private Sub UpdateStatus(total As Integer)
@@ -347,6 +353,7 @@ Public Class DataTablePanel
 
     Private Sub OpenColumnMenu(anchorControl As Control)
         Dim menu As New ContextMenuStrip()
+        AddHandler menu.Closed, Sub() BeginInvoke(New MethodInvoker(AddressOf menu.Dispose))
         menu.RightToLeft = If(PublicVariables.LanguageID = 1, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         For Each col As DataGridViewColumn In _grid.Columns
             Dim item As New ToolStripMenuItem(col.HeaderText)
@@ -373,6 +380,7 @@ Public Class DataTablePanel
     Private Sub SaveColumnLayout()
         ' An empty storage key turns layout saving and restoring off.
         If _storageKey.Length = 0 Then Exit Sub
+        If _layoutLoading Then Exit Sub
         Try
             Dim sb As New StringBuilder()
             For Each col As DataGridViewColumn In _grid.Columns
