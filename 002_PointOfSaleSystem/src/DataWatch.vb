@@ -49,16 +49,23 @@ Public NotInheritable Class DataWatch
                                             RemoveHandler DataEvents.Changed, ww.Handler
                                         End Sub
             AddHandler form.VisibleChanged, Sub()
-                                                If ww.Form.Visible Then RunPending(ww)
+                                                If ww.Form.Visible Then
+                                                    ' A closed dialog shown again needs its subscription back.
+                                                    RemoveHandler DataEvents.Changed, ww.Handler
+                                                    AddHandler DataEvents.Changed, ww.Handler
+                                                    RunPending(ww)
+                                                End If
                                             End Sub
             AddHandler form.Activated, Sub() RunPending(ww)
         End If
 
         Dim actions As List(Of Action) = Nothing
-        If Not w.Entities.TryGetValue(entity, actions) Then
-            actions = New List(Of Action)()
-            w.Entities(entity) = actions
-        End If
+        SyncLock w.Pending
+            If Not w.Entities.TryGetValue(entity, actions) Then
+                actions = New List(Of Action)()
+                w.Entities(entity) = actions
+            End If
+        End SyncLock
         ' Registering the same action twice runs it twice per change.
         actions.Add(reload)
     End Sub
