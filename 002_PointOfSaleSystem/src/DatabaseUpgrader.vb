@@ -61,9 +61,9 @@ Partial Public NotInheritable Class DatabaseUpgrader
         Dim asm As Assembly = GetType(DatabaseUpgrader).Assembly
         Dim list As New List(Of Migration)
         ' The sort is ordinal, so the order never depends on the machine culture. For the same
-        ' day prefix, "yyyyMMdd.2_x.sql" sorts before "yyyyMMdd_x.sql" because '.' (0x2E)
-        ' precedes '_' (0x5F).
-        For Each res As String In asm.GetManifestResourceNames().Where(Function(n) n.StartsWith(ResourcePrefix, StringComparison.Ordinal)).OrderBy(Function(n) n, StringComparer.Ordinal)
+        ' day prefix, "yyyyMMdd_x.sql" sorts before "yyyyMMdd.2_x.sql" because the sort key
+        ' turns the first '_' into a space (0x20), which precedes '.' (0x2E).
+        For Each res As String In asm.GetManifestResourceNames().Where(Function(n) n.StartsWith(ResourcePrefix, StringComparison.Ordinal)).OrderBy(Function(n) ApplyOrderKey(n), StringComparer.Ordinal)
             Dim bytes As Byte()
             Using stream As Stream = asm.GetManifestResourceStream(res)
                 Using ms As New MemoryStream()
@@ -76,6 +76,11 @@ Partial Public NotInheritable Class DatabaseUpgrader
             list.Add(FromBytes(res.Substring(ResourcePrefix.Length), bytes))
         Next
         Return list
+    End Function
+
+    Private Shared Function ApplyOrderKey(n As String) As String
+        Dim i As Integer = n.IndexOf("_"c, ResourcePrefix.Length)
+        Return If(i < 0, n, n.Substring(0, i) & " " & n.Substring(i + 1))
     End Function
 
     Public Shared Function FromBytes(name As String, bytes As Byte()) As Migration
