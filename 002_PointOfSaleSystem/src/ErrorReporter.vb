@@ -396,10 +396,12 @@ Public NotInheritable Class ErrorReporter
         Try
             Dim all As List(Of Problem)
             Dim dirty As List(Of Problem)
+            Dim sentCounts As Dictionary(Of Problem, Integer)
             SyncLock _gate
                 EnsureLoaded()
                 all = _problems.Values.ToList()
                 dirty = all.Where(Function(x) x.Dirty).ToList()
+                sentCounts = dirty.ToDictionary(Function(x) x, Function(x) x.Count)
             End SyncLock
 
             ' The index and Markdown are written before posting, so the local files are current
@@ -412,7 +414,8 @@ Public NotInheritable Class ErrorReporter
             If Post(dirty.Take(50).ToList()) Then
                 SyncLock _gate
                     For Each x In dirty.Take(50)
-                        x.Dirty = False
+                        ' A problem that repeated while the request was in flight stays Dirty.
+                        If x.Count = sentCounts(x) Then x.Dirty = False
                     Next
                     ' This takes a fresh snapshot because Record may have added problems while the
                     ' request was in flight.
