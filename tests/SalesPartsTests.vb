@@ -179,6 +179,16 @@ Public Class CardTerminalTests
     End Sub
 
     <Fact>
+    Public Sub LastInvoiceCheckGivesTheTerminalsLastInvoice()
+        ' The POS's "check card payment" button asks the terminal for its last approved invoice.
+        EcrTerminal.Device = Function(req) New JObject From {{"code", "00"}, {"invoice", "000125"}}.ToString(Newtonsoft.Json.Formatting.None)
+        Dim invoice = "", ok As Boolean
+        DialogRunner.Run(Sub() ok = ExecuteVisa.ExecutePaymentVISA(New VisaSettings With {.ComPortName = "COM3"}, 0D, "GetLastInvoice", invoice, "INV-9"))
+        Assert.True(ok)
+        Assert.Equal("000125", invoice)
+    End Sub
+
+    <Fact>
     Public Sub DeclinedOrUnreachableTerminalStopsTheSale()
         Dim ops As New List(Of String)
         EcrTerminal.Device = Function(req)

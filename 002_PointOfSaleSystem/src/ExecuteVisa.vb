@@ -299,6 +299,7 @@ Public Class ExecuteVisa
                                     Dim sIdx As Integer = jStr.IndexOf(invKey) + invKey.Length
                                     Dim eIdx As Integer = jStr.IndexOf("""", sIdx)
                                     getLastInvoiceNumber = jStr.Substring(sIdx, eIdx - sIdx)
+                                    visaInvoiceNumber = getLastInvoiceNumber
                                     Return True
                                 End If
                             Else
