@@ -215,8 +215,12 @@ Public NotInheritable Class FieldCard
             ' Hide plain designer-layout leftovers; keep controls we adopted
             For Each c In container.Controls.Cast(Of Control)().ToList()
                 ' This loop runs before the host is added at the end, so the new host is never
-                ' hidden; a host left by an earlier call is not in keepSet and is hidden here.
-                If Not keepSet.Contains(c) Then c.Visible = False
+                ' hidden; a host left by an earlier call is not in keepSet and is disposed here.
+                If Not keepSet.Contains(c) AndAlso TypeOf c Is Panel AndAlso c.Name = "pnl_FieldCard" Then
+                    c.Dispose()
+                ElseIf Not keepSet.Contains(c) Then
+                    c.Visible = False
+                End If
             Next
 
             ' The width is 640 per column pair, so 1280 for two columns.
@@ -240,11 +244,13 @@ Public NotInheritable Class FieldCard
                 ' it once the rail is docked.
                 extra.Location = New Point(Math.Max(0, rail.ClientSize.Width - extra.Width), 6)
                 AddHandler rail.Resize, Sub() extra.Left = Math.Max(0, rail.ClientSize.Width - extra.Width)
-                AddHandler extra.SizeChanged, Sub() rail.Height = extra.Height + 12
+                Dim railSized As EventHandler = Sub(s, e) rail.Height = extra.Height + 12
+                AddHandler extra.SizeChanged, railSized
+                AddHandler rail.Disposed, Sub() RemoveHandler extra.SizeChanged, railSized
                 cardPanel.Controls.Add(rail)
                 ' Child order decides how the Dock = Top rail and table stack inside the card.
-                cardPanel.Controls.SetChildIndex(rail, 0)
-                cardPanel.Controls.SetChildIndex(grid, 1)
+                cardPanel.Controls.SetChildIndex(grid, 0)
+                cardPanel.Controls.SetChildIndex(rail, 1)
             End If
 
             ' Single host: one pnl_FieldCard carries the header rail, the floating
@@ -282,7 +288,11 @@ Public NotInheritable Class FieldCard
             AddHandler grid.SizeChanged, Sub() recalcHost()
             AddHandler host.Layout, Sub() recalcHost()
             ' This is a second SizeChanged handler on extra, alongside the rail-height one.
-            If extra IsNot Nothing Then AddHandler extra.SizeChanged, Sub() recalcHost()
+            If extra IsNot Nothing Then
+                Dim extraSized As EventHandler = Sub(s, e) recalcHost()
+                AddHandler extra.SizeChanged, extraSized
+                AddHandler host.Disposed, Sub() RemoveHandler extra.SizeChanged, extraSized
+            End If
             container.Controls.Add(host)
             host.BringToFront()
 
