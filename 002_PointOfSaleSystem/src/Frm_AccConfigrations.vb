@@ -377,28 +377,28 @@ Public Class Frm_AccConfigrations
         If dt.Rows.Count > 0 Then
             ' Empty stored fields fall back to -1 for the ID, meaning insert on the next save, and
             ' to 0 for the combos, which is the "Select" row added to each list.
-            _ID = IIf(String.IsNullOrEmpty(dt.Rows(0)("ID")), -1, dt.Rows(0)("ID"))
-            ddl_SalesTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesTypeNo")), 0, dt.Rows(0)("SalesTypeNo"))
-            ddl_SalesAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesAccNo")), 0, dt.Rows(0)("SalesAccNo"))
-            ddl_CustomerAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("CustomerAccNo")), 0, dt.Rows(0)("CustomerAccNo"))
-            ddl_BoxAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("BoxAccNo")), 0, dt.Rows(0)("BoxAccNo"))
-            ddl_SalesRetTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesRetTypeNo")), 0, dt.Rows(0)("SalesRetTypeNo"))
-            ddl_SalesRetAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesRetAccNo")), 0, dt.Rows(0)("SalesRetAccNo"))
-            ddl_ReciptTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("ReciptTypeNo")), 0, dt.Rows(0)("ReciptTypeNo"))
-            ddl_PaymentTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PaymentTypeNo")), 0, dt.Rows(0)("PaymentTypeNo"))
-            ddl_PurchTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchTypeNo")), 0, dt.Rows(0)("PurchTypeNo"))
-            ddl_PurchAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchAccNo")), 0, dt.Rows(0)("PurchAccNo"))
-            ddl_SupplierAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SupplierAccNo")), 0, dt.Rows(0)("SupplierAccNo"))
-            ddl_PurchRetTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchRetTypeNo")), 0, dt.Rows(0)("PurchRetTypeNo"))
-            ddl_PurchRetAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchRetAccNo")), 0, dt.Rows(0)("PurchRetAccNo"))
-            ddl_TaxAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("TaxAccNo")), 0, dt.Rows(0)("TaxAccNo"))
-            ddl_DiscountAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("DiscountAccNo")), 0, dt.Rows(0)("DiscountAccNo"))
+            _ID = IIf(String.IsNullOrEmpty(dt.Rows(0)("ID").ToString()), -1, dt.Rows(0)("ID"))
+            ddl_SalesTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesTypeNo").ToString()), 0, dt.Rows(0)("SalesTypeNo"))
+            ddl_SalesAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesAccNo").ToString()), 0, dt.Rows(0)("SalesAccNo"))
+            ddl_CustomerAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("CustomerAccNo").ToString()), 0, dt.Rows(0)("CustomerAccNo"))
+            ddl_BoxAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("BoxAccNo").ToString()), 0, dt.Rows(0)("BoxAccNo"))
+            ddl_SalesRetTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesRetTypeNo").ToString()), 0, dt.Rows(0)("SalesRetTypeNo"))
+            ddl_SalesRetAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SalesRetAccNo").ToString()), 0, dt.Rows(0)("SalesRetAccNo"))
+            ddl_ReciptTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("ReciptTypeNo").ToString()), 0, dt.Rows(0)("ReciptTypeNo"))
+            ddl_PaymentTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PaymentTypeNo").ToString()), 0, dt.Rows(0)("PaymentTypeNo"))
+            ddl_PurchTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchTypeNo").ToString()), 0, dt.Rows(0)("PurchTypeNo"))
+            ddl_PurchAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchAccNo").ToString()), 0, dt.Rows(0)("PurchAccNo"))
+            ddl_SupplierAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("SupplierAccNo").ToString()), 0, dt.Rows(0)("SupplierAccNo"))
+            ddl_PurchRetTypeNo.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchRetTypeNo").ToString()), 0, dt.Rows(0)("PurchRetTypeNo"))
+            ddl_PurchRetAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("PurchRetAccNo").ToString()), 0, dt.Rows(0)("PurchRetAccNo"))
+            ddl_TaxAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("TaxAccNo").ToString()), 0, dt.Rows(0)("TaxAccNo"))
+            ddl_DiscountAcc.SelectedValue = IIf(String.IsNullOrEmpty(dt.Rows(0)("DiscountAccNo").ToString()), 0, dt.Rows(0)("DiscountAccNo"))
 
 
             ' A stored 1 means SQL authentication. Any other value, including an empty field read
             ' as 0, selects Windows authentication. This matches the 1/2 codes written in
             ' Btn_Add_Click.
-            If IIf(String.IsNullOrEmpty(dt.Rows(0)("SqlAuth")), 0, dt.Rows(0)("SqlAuth")) = 1 Then
+            If IIf(String.IsNullOrEmpty(dt.Rows(0)("SqlAuth").ToString()), 0, dt.Rows(0)("SqlAuth")) = 1 Then
                 RB_SqlAuth.Checked = True
                 RB_WinAuth.Checked = False
             Else
@@ -408,10 +408,10 @@ Public Class Frm_AccConfigrations
             End If
 
 
-            ddl_ServerName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("ServerName")), String.Empty, dt.Rows(0)("ServerName"))
-            ddl_DatabaseName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("DatabaseName")), String.Empty, dt.Rows(0)("DatabaseName"))
-            Txt_UserName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("UserName")), String.Empty, dt.Rows(0)("UserName"))
-            Txt_PasswordSql.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("PasswordSql")), String.Empty, dt.Rows(0)("PasswordSql"))
+            ddl_ServerName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("ServerName").ToString()), String.Empty, dt.Rows(0)("ServerName"))
+            ddl_DatabaseName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("DatabaseName").ToString()), String.Empty, dt.Rows(0)("DatabaseName"))
+            Txt_UserName.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("UserName").ToString()), String.Empty, dt.Rows(0)("UserName"))
+            Txt_PasswordSql.Text = IIf(String.IsNullOrEmpty(dt.Rows(0)("PasswordSql").ToString()), String.Empty, dt.Rows(0)("PasswordSql"))
 
             ' The server details group is shown only when a stored configuration exists for the
             ' branch.
