@@ -283,6 +283,11 @@ Public Class Frm_AccountPermissions
             _loading = False
             Return
         End If
+        ' A save from the prompt rebinds the list, so the new pick is made again from the new rows.
+        If row IsNot Nothing AndAlso row.Table IsNot _principals Then
+            _who.SelectedValue = Convert.ToString(row("Key"))
+            Return
+        End If
         _current = row
         If _current Is Nothing Then Return
         Try
@@ -314,6 +319,8 @@ Public Class Frm_AccountPermissions
             ApplyStateUi()
         Catch ex As Exception
             _loading = False
+            ' Without its rights loaded, no principal is current, so nothing on screen is saved to it.
+            _current = Nothing
             _status.Text = UiText.T("تعذّر قراءة الصلاحيات: ") & ex.Message
         End Try
     End Sub
