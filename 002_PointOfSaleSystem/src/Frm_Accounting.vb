@@ -814,8 +814,10 @@ Public Class Frm_Accounting
             Next
             ' UTF8Encoding(True) writes a byte-order mark so spreadsheet programs read the Arabic
             ' text as UTF-8.
-            System.IO.File.WriteAllText(dialog.FileName, sb.ToString(), New System.Text.UTF8Encoding(True))
-            Toast.Success(Me, UiText.T("تم التصدير"))
+            Act(UiText.T("تصدير CSV"), Sub()
+                System.IO.File.WriteAllText(dialog.FileName, sb.ToString(), New System.Text.UTF8Encoding(True))
+                Toast.Success(Me, UiText.T("تم التصدير"))
+            End Sub)
         End Using
     End Sub
 
