@@ -161,7 +161,7 @@ Public Class Frm_AddProducts
     End Sub
     ''' <summary>
     ''' Reads the first local currency row. Any failure, including no rows or a null column, is
-    ''' swallowed, and the previous values stay, 0 by default.
+    ''' logged and shown, and the previous values stay, 0 by default.
     ''' </summary>
     Sub CoinsDetails()
         Dim ObjDaCore As New DA_POS.DA_Coins
@@ -173,6 +173,8 @@ Public Class Frm_AddProducts
             VarCurrencyDecimalDigit = dt.Rows(0)("NumberOfDecimalPlaces")
 
         Catch ex As Exception
+            Log_Error(Me.Text, "CoinsDetails", ex)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -514,8 +516,8 @@ Public Class Frm_AddProducts
                         Obj_BR_MultiStore.Storeid = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Storeid").Value), -1, gv_MultiStore.Rows(i).Cells("Col_Storeid").Value)
                         Obj_BR_MultiStore.Barcodeno = Me.Txt_ProductBarcode.Text
                         Obj_BR_MultiStore.Quantity = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value), 0, gv_MultiStore.Rows(i).Cells("Col_Quantity").Value)
-                        Obj_BR_MultiStore.Firstcost = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value) * VarCurrencyValue <> 0, 0, gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value * VarCurrencyValue)
-                        Obj_BR_MultiStore.Lastcost = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value * VarCurrencyValue), 0, gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value * VarCurrencyValue)
+                        Obj_BR_MultiStore.Firstcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value)) * VarCurrencyValue)
+                        Obj_BR_MultiStore.Lastcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value)) * VarCurrencyValue)
                         Obj_BR_MultiStore.Cost = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Cost").Value), 0, gv_MultiStore.Rows(i).Cells("Col_Cost").Value)
                         ' Rows with no ID are new and get inserted; existing rows are updated
                         ' under their own stored barcode.
@@ -594,16 +596,16 @@ Public Class Frm_AddProducts
                         ' new-row placeholder.
                         For i As Integer = 0 To gv_MultiStore.Rows.Count - 2
 
-                            Obj_BR_MultiStore.ID = CInt(gv_MultiStore.Rows(i).Cells("Col_ID").Value)
+                            Obj_BR_MultiStore.ID = If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_ID").Value), -1, CInt(gv_MultiStore.Rows(i).Cells("Col_ID").Value))
                             Obj_BR_MultiStore.Storeid = CInt(gv_MultiStore.Rows(i).Cells("Col_Storeid").Value)
                             Obj_BR_MultiStore.Barcodeno = Me.Txt_ProductBarcode.Text
-                            Obj_BR_MultiStore.Quantity = CDbl(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value)
-                            Obj_BR_MultiStore.Firstcost = CDbl(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value * VarCurrencyValue)
-                            Obj_BR_MultiStore.Lastcost = CDbl(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value * VarCurrencyValue)
-                            Obj_BR_MultiStore.Cost = CDbl(gv_MultiStore.Rows(i).Cells("Col_Cost").Value * VarCurrencyValue)
+                            Obj_BR_MultiStore.Quantity = If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value))
+                            Obj_BR_MultiStore.Firstcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value)) * VarCurrencyValue)
+                            Obj_BR_MultiStore.Lastcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value)) * VarCurrencyValue)
+                            Obj_BR_MultiStore.Cost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Cost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Cost").Value)) * VarCurrencyValue)
                             ' Rows whose ID reads as zero or less are inserted. Other rows are
                             ' updated under the barcode held in their own cell.
-                            If Val(gv_MultiStore.Rows(i).Cells("Col_ID").Value) <= 0 Then
+                            If Obj_BR_MultiStore.ID <= 0 Then
                                 MultiStorID = Obj_DA_MultiStore.Insert(Obj_BR_MultiStore, False)
                             Else
                                 Obj_BR_MultiStore.Barcodeno = CStr(gv_MultiStore.Rows(i).Cells("Col_Barcodeno").Value)
@@ -620,6 +622,8 @@ Public Class Frm_AddProducts
                     Frmmessage.ShowDialog()
                     Me.Close()
 
+                Else
+                    Btn_Edit_Click(sender, e)
                 End If
                 Withoutgroup = True
                 IsClear()
@@ -1152,7 +1156,7 @@ Public Class Frm_AddProducts
             Cmb_ScaleKey.Visible = False
         End If
         SafeUI.SelectFirst(Cmb_ScaleKey)
-        Button1_Click(sender, e)
+        If ID = -1 Then Button1_Click(sender, e)
     End Sub
 
     ''' <summary>
