@@ -187,7 +187,7 @@ Public Class Frm_Alternative
                 AllDt.Rows.InsertAt(row, 0)
                 AllDt.AcceptChanges()
                 gv_data.DataSource = AllDt
-                gv_data.Rows(RowIndex).Selected = True
+                gv_data.Rows(0).Selected = True
                 gv_data.FirstDisplayedScrollingRowIndex = 0
 
             Else
@@ -209,6 +209,7 @@ Public Class Frm_Alternative
                 lbl_Error.Text = ResManager.GetString("ItemNameIsNotExsist")
                 Dim frm_msg As New Frm_Message(ResManager.GetString("ItemNameIsNotExsist"), ResManager.GetString("ErrorInIncomeBarcode"), True, Txt_Barcode.Text, False)
                 frm_msg.ShowDialog()
+                frm_msg.Dispose()
                 Txt_Barcode.Clear()
                 Txt_Barcode.Focus()
             End If
