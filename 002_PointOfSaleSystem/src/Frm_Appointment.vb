@@ -401,6 +401,7 @@ Public Class Frm_Appointment
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            Throw
         End Try
     End Sub
 
@@ -506,6 +507,7 @@ Public Class Frm_Appointment
     End Sub
 
     Private Sub Btn_Refresh_Click(sender As Object, e As EventArgs) Handles Btn_Refresh.Click
+        TotalAppointmentMinute = 0
         Clear()
         ' Set to 0 so that the next save's service rows are not attached to the appointment loaded
         ' before.
@@ -570,10 +572,10 @@ Public Class Frm_Appointment
                         Cmb_CustomerID.SelectedValue = IIf(IsDBNull(dt.Rows(0)("CustomerID")), 0, dt.Rows(0)("CustomerID"))
                         Dim aptmentdate As Date = IIf(IsDBNull(dt.Rows(0)("AppointmentDate")), Date.Now, dt.Rows(0)("AppointmentDate"))
 
-                        ' MinDate is moved to the appointment's own date before Value is set. A
+                        ' MinDate is lowered to a past appointment's own date before Value is set. A
                         ' Value earlier than MinDate throws ArgumentOutOfRangeException, so a past
                         ' appointment could not be shown otherwise.
-                        Dtp_AppointmentDate.MinDate = aptmentdate
+                        If aptmentdate < Dtp_AppointmentDate.MinDate Then Dtp_AppointmentDate.MinDate = aptmentdate
                         Dtp_AppointmentDate.Value = aptmentdate
                         Cmb_barberID.SelectedValue = IIf(IsDBNull(dt.Rows(0)("barberID")), 0, dt.Rows(0)("barberID"))
                         _ID = IIf(IsDBNull(dt.Rows(0)("ID")), 0, dt.Rows(0)("ID"))
@@ -624,6 +626,9 @@ Public Class Frm_Appointment
                 gv_data.Rows.RemoveAt(0)
             Next
         End If
+        TotalAppointmentMinute = 0
+        Fill_AvalableTime()
+        Cmb_AvalableTimeID.Text = MasterAppointment
 
 
     End Sub
