@@ -59,6 +59,7 @@ Public Class Frm_AppointmentSettings
                 lbl_Error.Text = resManager.GetString("SaveDone")
                 Dim frm_Msg = New Frm_Message(resManager.GetString("SaveDone"), resManager.GetString("Save"), False, "", False)
                 frm_Msg.ShowDialog()
+                frm_Msg.Dispose()
                 Clear()
             End If
         Catch ex As Exception
@@ -83,6 +84,7 @@ Public Class Frm_AppointmentSettings
                 lbl_Error.Text = resManager.GetString("EditDone")
                 Dim frm_Msg As New Frm_Message(resManager.GetString("EditDone"), resManager.GetString("Edit"), False, "", False)
                 frm_Msg.ShowDialog()
+                frm_Msg.Dispose()
                 Clear()
             End If
         Catch ex As Exception
@@ -101,6 +103,7 @@ Public Class Frm_AppointmentSettings
                 lbl_Error.Text = resManager.GetString("DeleteDone")
                 Dim frm_Msg As New Frm_Message(resManager.GetString("DeleteDone"), resManager.GetString("Delete"), False, "", False)
                 frm_Msg.ShowDialog()
+                frm_Msg.Dispose()
                 Clear()
             Else
                 lbl_Error.ForeColor = Color.Red
@@ -108,6 +111,7 @@ Public Class Frm_AppointmentSettings
                 MessageBox.Show(resManager.GetString("NoDataForDelete"), resManager.GetString("Delete"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Dim frm_Msg As New Frm_Message(resManager.GetString("NoDataForDelete"), resManager.GetString("Delete"), False, "", False)
                 frm_Msg.ShowDialog()
+                frm_Msg.Dispose()
                 Clear()
             End If
         Catch ex As Exception
@@ -243,7 +247,8 @@ Public Class Frm_AppointmentSettings
         ' Painting over the whole box with the form colour and redrawing the title at (10, 0)
         ' replaces the default group box frame.
         e.Graphics.Clear(BackColor)
-        Dim fnt As New Font("Arial", 10, FontStyle.Regular)
-        e.Graphics.DrawString(Me.GroupBox2.Text, fnt, Brushes.Black, New PointF(10, 0))
+        Using fnt As New Font("Arial", 10, FontStyle.Regular)
+            e.Graphics.DrawString(Me.GroupBox2.Text, fnt, Brushes.Black, New PointF(10, 0))
+        End Using
     End Sub
 End Class
