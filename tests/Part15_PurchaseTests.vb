@@ -273,4 +273,34 @@ Public Class Part15_PurchaseTests
         Next
         Assert.True(New DA_ProcurementReports().Run("ByItem", Today.AddYears(-1), Today, -1).Select("ProductBarcode = 'P3'").Length = 1)
     End Sub
+
+    ' Frm_ApprovalRules: after a save the form is left empty, so the next new rule is added beside it
+    ' (rebinding the grid loaded its first rule, which the next save overwrote).
+    <Fact>
+    Public Sub ApprovalRulesScreenAddsEachNewRule()
+        Dim rules As New DA_ApprovalRules
+        Dim before = rules.List().Rows.Count
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_ApprovalRules()
+                        frm.Show()
+                        Pump()
+                        Invoke(frm, "ClearForm")
+                        Dim min = CType(GetType(Frm_ApprovalRules).GetField("_txtMin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(frm), Windows.Forms.TextBox)
+                        For Each amount In {"900000", "950000"}
+                            min.Text = amount
+                            Invoke(frm, "SaveRule")
+                            Pump()
+                        Next
+                    End Using
+                End Sub)
+            Assert.Equal(before + 2, rules.List().Rows.Count)
+        Finally
+            For Each r As DataRow In rules.List().Rows
+                rules.Delete(CInt(r("ID")))
+            Next
+            AdminRules()
+        End Try
+    End Sub
 End Class

@@ -479,8 +479,8 @@ Partial Public Class Frm_ApprovalRules
             ' The message is chosen before ClearForm, which resets _editingId to -1; checking
             ' afterwards would always report an addition.
             Toast.Success(Me, If(_editingId > 0, UiText.T("تم تعديل القاعدة."), UiText.T("تمت إضافة القاعدة.")))
-            ClearForm()
             LoadRules()
+            ClearForm()
 
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "SaveRule", ex)
@@ -501,8 +501,8 @@ Partial Public Class Frm_ApprovalRules
             Dim da As New DA_POS.DA_ApprovalRules()
             da.Delete(_editingId)
             Toast.Success(Me, UiText.T("تم حذف القاعدة."))
-            ClearForm()
             LoadRules()
+            ClearForm()
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "DeleteRule", ex)
             MessageBox.Show(ex.Message, UiText.T("تعذّر الحذف"),
