@@ -41,9 +41,9 @@ Public Class Frm_BarberHistory
     End Sub
 
     Private Sub gv_data_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gv_data.CellMouseClick
-        If e.ColumnIndex = (Col_InvoiceID.Index + 1) Then
+        If e.ColumnIndex = (Col_InvoiceID.Index + 1) AndAlso e.RowIndex >= 0 Then
             Dim Frm As New Frm_InvoiceDetails
-            Frm.IDDetails = gv_data.CurrentRow.Cells("Col_InvoiceID").Value
+            Frm.IDDetails = gv_data.Rows(e.RowIndex).Cells("Col_InvoiceID").Value
             Frm.ShowDialog()
         End If
     End Sub
@@ -152,7 +152,7 @@ Public Class Frm_BarberHistory
 
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click
         ' DT is assigned only by Search, so printing needs a search that has already succeeded.
-        Dim isEnabled As Boolean = DT.Tables(0).Rows.Count > 0
+        Dim isEnabled As Boolean = DT IsNot Nothing AndAlso DT.Tables(0).Rows.Count > 0
         If isEnabled Then
             Dim DS_Sales As New DS_Sales
             Dim DrpRpt As CrystalDecisions.CrystalReports.Engine.ReportDocument = New Rpt_BarberHistory
