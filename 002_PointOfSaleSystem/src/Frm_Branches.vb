@@ -152,7 +152,8 @@ Public Class Frm_Branches
                 End If
             End If
         Catch ex As Exception
-                Log_Error(Me.Text, "IsValid", ex)
+                ShowError(Me.Text, "IsValid", ex)
+                Return False
         End Try
         Return True
     End Function
