@@ -115,9 +115,10 @@ Public Class Frm_Coins
                 End If
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
-        ' An exception in the checks above is logged, and the function still returns True.
+        ' An exception in the checks above is logged and shown, and the function returns False.
         IsValid = True
     End Function
     Private Sub Btn_Edit_Click(sender As Object, e As EventArgs) Handles Btn_Edit.Click
