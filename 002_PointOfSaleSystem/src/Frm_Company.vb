@@ -144,7 +144,8 @@ Public Class Frm_Company
 
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
@@ -203,6 +204,7 @@ Public Class Frm_Company
             If _ID <> -1 Then
                 bll.ID = _ID
                 DA.Delete(bll)
+                AppEvents.NotifyCompanyChanged()
 
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("DeleteDone")
