@@ -341,7 +341,7 @@ Public Class Frm_CustAccountStatement
         Dim Obj_DA_ReceiptVouchers As New DA_ReceiptVouchers
         Try
 
-            Obj_BR_ReceiptVouchers.CustomerID = Cmb_Customers.SelectedValue
+            Obj_BR_ReceiptVouchers.CustomerID = CustID
             Obj_BR_ReceiptVouchers.FromDate = DateTimeText.Combine(FromDat, "00:00:00")
             Obj_BR_ReceiptVouchers.ToDate = DateTimeText.CombineEnd(ToDate, "23:59")
 
@@ -368,12 +368,12 @@ Public Class Frm_CustAccountStatement
         Catch ex As Exception : Log_Error(Text, "Search", ex) : End Try
     End Sub
     ''' <summary>
-    ''' Every rebind of the master grid refreshes the voucher grid. An empty master grid leaves it
-    ''' as it was.
+    ''' Every rebind of the master grid refreshes the voucher grid for the customer picked in the
+    ''' list. An empty master grid leaves it as it was.
     ''' </summary>
     Private Sub gv_data_DataSourceChanged(sender As Object, e As EventArgs) Handles gv_data.DataSourceChanged
         If gv_data.Rows.Count > 0 Then
-            SearchDetails(gv_data.Rows(0).Cells("Col_CustomerID").Value, Dtp_FromDate.Value, Dtp_ToDate.Value)
+            SearchDetails(Cmb_Customers.SelectedValue, Dtp_FromDate.Value, Dtp_ToDate.Value)
         Else
 
         End If
