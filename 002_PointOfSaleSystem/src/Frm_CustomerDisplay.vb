@@ -102,6 +102,7 @@ Public Class Frm_CustomerDisplay
     Property VarCurrencyValue As Double = 0
     Property VarCurrencyDecimalDigit As Integer = 0
     Private RowIndex As Integer = 0
+    Private IsSumming As Boolean = False
     Dim DtPermissions As DataTable
     Public Sub New()
 
@@ -192,7 +193,9 @@ Public Class Frm_CustomerDisplay
         Return DtDetailsInvoice
     End Function
     Sub SumTotal()
-
+        If IsSumming Then Exit Sub
+        IsSumming = True
+        Try
 
         ' This is the count of grid rows, not the sum of quantities.
         Lbl_ProductsNo.Text = gv_data.Rows.Count
@@ -201,9 +204,11 @@ Public Class Frm_CustomerDisplay
         Dim totalTax As Double = 0
 
 
-        ' Each cell write here raises CellValueChanged, which calls SumTotal again. Each change to
-        ' Lbl_Discount.Text also runs CalcDiscountGrid.
+        ' Each cell write here raises CellValueChanged, which IsSumming keeps from running SumTotal
+        ' again. Each change to Lbl_Discount.Text also runs CalcDiscountGrid.
         For i As Integer = 0 To gv_data.Rows.Count - 1
+            SumTotal += Val(gv_data.Rows(i).Cells("Col_Total").Value)
+            totalTax += Val(gv_data.Rows(i).Cells("Col_TaxValue").Value)
             ' The label text is compared as a number here, so it must hold numeric text.
             If Lbl_Discount.Text > 0 Then
                 ' The label total is taken as already net of discount, so adding the discount back
@@ -230,7 +235,9 @@ Public Class Frm_CustomerDisplay
         Lbl_Tax.Text = totalTax
         Lbl_Tax.Text = Val(Lbl_Tax.Text)
 
-
+        Finally
+            IsSumming = False
+        End Try
     End Sub
 
     ''' <summary>
