@@ -137,8 +137,9 @@ Public Class Frm_Customers
 
             End If
         Catch ex As Exception
-            ' An exception in any check is logged, and control falls through to Return True.
-            PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
+            ' An exception in any check is logged and shown, and validation fails.
+            PublicFunctions.ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
 
         Return True
@@ -497,6 +498,7 @@ Public Class Frm_Customers
 
             ' When no search: load groups and show "..." dummy nodes
             If Not hasSearch Then
+                Lbl_SearchInfo.Text = ""
                 ' Load groups from database instead of extracting from dt
                 Dim G As New DA_POS.DA_CustomersGroups
                 ' Without a search, groups come from the active-groups query, so groups with no
