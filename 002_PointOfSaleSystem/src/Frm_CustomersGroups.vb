@@ -47,8 +47,9 @@ Public Class Frm_CustomersGroups
                 lbl_Error.ForeColor = System.Drawing.Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("SaveDone")
                 _message = MessageHandler.ResManager.GetString("SaveDone")
-                Dim f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Save"), False, "", False)
-                f.ShowDialog()
+                Using f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Save"), False, "", False)
+                    f.ShowDialog()
+                End Using
 
                 Clear()
             End If
@@ -64,8 +65,9 @@ Public Class Frm_CustomersGroups
             If Txt_ArName.Text = "" Then
                 lbl_Error.Text = MessageHandler.ResManager.GetString("PleaseEnterArName")
                 lbl_Error.ForeColor = System.Drawing.Color.Red
-                Dim f = New Frm_Message(MessageHandler.ResManager.GetString("PleaseEnterArName"), MessageHandler.ResManager.GetString("Save"), False, "", False)
-                f.ShowDialog()
+                Using f = New Frm_Message(MessageHandler.ResManager.GetString("PleaseEnterArName"), MessageHandler.ResManager.GetString("Save"), False, "", False)
+                    f.ShowDialog()
+                End Using
                 Txt_ArName.Focus()
                 Return False
             Else
@@ -78,8 +80,9 @@ Public Class Frm_CustomersGroups
                     If _Da_CustomersGroups.CheckCustomerGroupIsExsist(_Br_CustomersGroups) Then
                         lbl_Error.Text = MessageHandler.ResManager.GetString("CheckNameIsExsist")
                         lbl_Error.ForeColor = System.Drawing.Color.Red
-                        Dim f = New Frm_Message(MessageHandler.ResManager.GetString("CheckNameIsExsist"), MessageHandler.ResManager.GetString("Save"), False, "", False)
-                        f.ShowDialog()
+                        Using f = New Frm_Message(MessageHandler.ResManager.GetString("CheckNameIsExsist"), MessageHandler.ResManager.GetString("Save"), False, "", False)
+                            f.ShowDialog()
+                        End Using
                         Txt_ArName.Focus()
                         Return False
                     End If
@@ -88,7 +91,8 @@ Public Class Frm_CustomersGroups
             End If
 
         Catch ex As Exception
-            PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
+            PublicFunctions.ShowError(Me.Text, "IsValid", ex)
+            Return False
 
         End Try
         Return True
@@ -111,8 +115,9 @@ Public Class Frm_CustomersGroups
                 lbl_Error.ForeColor = System.Drawing.Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("EditDone")
                 _message = MessageHandler.ResManager.GetString("EditDone")
-                Dim f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Edit"), False, "", False)
-                f.ShowDialog()
+                Using f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Edit"), False, "", False)
+                    f.ShowDialog()
+                End Using
 
                 Clear()
             End If
@@ -150,13 +155,15 @@ Public Class Frm_CustomersGroups
                 lbl_Error.ForeColor = System.Drawing.Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("DeleteDone")
                 _message = MessageHandler.ResManager.GetString("DeleteDone")
-                Dim f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Delete"), False, "", False)
-                f.ShowDialog()
+                Using f = New Frm_Message(_message, MessageHandler.ResManager.GetString("Delete"), False, "", False)
+                    f.ShowDialog()
+                End Using
             Else
                 lbl_Error.ForeColor = System.Drawing.Color.Red
                 lbl_Error.Text = MessageHandler.ResManager.GetString("NoDataForDelete")
-                Dim f = New Frm_Message(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
-                f.ShowDialog()
+                Using f = New Frm_Message(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
+                    f.ShowDialog()
+                End Using
             End If
             ' This runs after a delete and after the no-selection message. Either way it returns
             ' to -1 and reloads the grid.
