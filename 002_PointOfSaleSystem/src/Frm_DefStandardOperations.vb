@@ -398,7 +398,7 @@ Public Class Frm_DefStandardOperations
 
     Private Sub Txt_EnTax_MouseMove(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseMove
         Drag = True
-        EnglishTextMouseDown(Txt_EnDescription)
+        EnglishTextMouseMove(Txt_EnDescription)
     End Sub
 
     Private Sub Txt_EnTax_MouseUp(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseUp
@@ -450,11 +450,12 @@ Public Class Frm_DefStandardOperations
             ' Only the file name is kept. Two sources with the same name map to one destination,
             ' and the copy below overwrites the earlier file.
             Dim newFilePath As String = Path.Combine(destinationPath, Path.GetFileName(selectedFilePath))
-            Me.txtVideoPath.Text = newFilePath 'add this line for VedioPath
-
             Try
                 ' Copy the file to the destination directory
-                File.Copy(selectedFilePath, newFilePath, True)
+                If Not String.Equals(Path.GetFullPath(selectedFilePath), Path.GetFullPath(newFilePath), StringComparison.OrdinalIgnoreCase) Then
+                    File.Copy(selectedFilePath, newFilePath, True)
+                End If
+                Me.txtVideoPath.Text = newFilePath 'add this line for VedioPath
             Catch ex As Exception
                 ' Handle any exceptions that occur during file copying
                 MessageBox.Show($"An error occurred: {ex.Message}", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
