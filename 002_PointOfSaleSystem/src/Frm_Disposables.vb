@@ -71,7 +71,7 @@ Public Class Frm_Disposables
         Dim dtSource As DataTable = TryCast(gv_data.DataSource, DataTable)
         ' Clone copies only the columns, so the names used below must match the grid's
         ' DataPropertyName values.
-        dtDetails = dtSource.Clone
+        dtDetails = If(dtSource Is Nothing, New DataTable, dtSource.Clone)
         For y As Integer = 0 To gv_data.Rows.Count - 1
             If gv_data.Rows(y).Selected = True Then
                 Dim dr = dtDetails.NewRow()
