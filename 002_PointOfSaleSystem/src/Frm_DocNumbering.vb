@@ -235,7 +235,7 @@ Public Class Frm_DocNumbering
                 ' INV- in branch 2 then previews INV-BR2-100.
                 Dim current = Math.Max(start, nextNo.GetValueOrDefault(start))
                 _preview.Text = Convert.ToString(row("Name")) + ":  " +
-                                Ltr(BranchPrefix(Convert.ToString(row("Prefix")), branchId) + current.ToString())
+                                Ltr(BranchPrefix(Strings.Left(Convert.ToString(row("Prefix")).Trim(), 6), branchId) + current.ToString())
             End If
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Name, "UpdatePreview", ex)
