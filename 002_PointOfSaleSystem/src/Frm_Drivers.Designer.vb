@@ -96,7 +96,7 @@ Partial Class Frm_Drivers
         '
         Me.txtPassword.Font = New System.Drawing.Font("Tahoma", 14.0!)
         Me.txtPassword.Location = New System.Drawing.Point(244, 181)
-        Me.txtPassword.Multiline = True
+        Me.txtPassword.Multiline = False
         Me.txtPassword.Name = "txtPassword"
         Me.txtPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
         Me.txtPassword.RightToLeft = System.Windows.Forms.RightToLeft.No
