@@ -50,6 +50,7 @@ Public Class Frm_Drivers
         Dim Info As New Frm_KeyPad
         Info.ShowDialog()
         Dim Val As String = Info.ReturnVlue
+        Info.Dispose()
         ' The keypad result replaces any text already typed.
         txtPassword.Text = Val
     End Sub
