@@ -59,7 +59,8 @@ Public Class Frm_Expense
             End If
 
         Catch ex As Exception
-            Log_Error(Text,"IsValid",ex)
+            ShowError(Text,"IsValid",ex)
+            Return False
         End Try
         Return True
     End Function
