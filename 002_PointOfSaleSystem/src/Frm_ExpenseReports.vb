@@ -210,8 +210,8 @@ Public Partial Class Frm_ExpenseReports
 #End Region
 
     Sub FillColor()
-        ' The settings hold an ARGB integer as text. An exception here also skips loading the
-        ' types and the first report, because the Load handler catches it silently.
+        ' The settings hold an ARGB integer as text. An exception here is logged by the Load
+        ' handler, which still loads the types and the first report.
         Label16.BackColor = Color.FromArgb(CInt(My.Settings("SystemColor").ToString()))
         Btn_SearchInvoice.BackColor = Color.FromArgb(CInt(My.Settings("SystemColor").ToString()))
         Label16.ForeColor = Color.FromArgb(CInt(My.Settings("TextColor").ToString()))
@@ -227,9 +227,14 @@ Public Partial Class Frm_ExpenseReports
         ReportBar.Attach(Me, Btn_SearchInvoice, Nothing)
         Try
             FillColor()
+        Catch ex As Exception
+            Log_Error(Me.Name, "FillColor", ex)
+        End Try
+        Try
             FillExpenseGroup()
             FillReport(Dtp_FromDate.Value, Dtp_ToDate.Value, Cmb_ExpenseID.SelectedValue)
         Catch ex As Exception
+            Log_Error(Me.Name, "Frm_ExpenseReports_Load", ex)
         End Try
     End Sub
 
@@ -287,6 +292,8 @@ Public Partial Class Frm_ExpenseReports
             End If
         Catch ex As Exception
             Log_Error(Me.Text, "FillReport", ex)
+            DT = Nothing
+            gv_data.DataSource = Nothing
             lblTotal.Text = "0.000"
         End Try
     End Sub
@@ -350,11 +357,16 @@ Public Partial Class Frm_ExpenseReports
             ' Declared as Object, so the SetDataSource call below is late-bound.
             Dim Report As Object = New Rpt_Expenses
 
-            Report.SetDataSource(DT)
-            Dim Frm As New Frm_Reports
-            Frm.CRV_Print.ReportSource = Report
-            Frm.WindowState = FormWindowState.Maximized
-            Frm.ShowDialog()
+            Try
+                Report.SetDataSource(DT)
+                Using Frm As New Frm_Reports
+                    Frm.CRV_Print.ReportSource = Report
+                    Frm.WindowState = FormWindowState.Maximized
+                    Frm.ShowDialog()
+                End Using
+            Finally
+                DirectCast(Report, IDisposable).Dispose()
+            End Try
         Catch ex As Exception
             Log_Error(Me.Text, "Btn_Print_Click", ex)
             MessageBox.Show(UiText.T("تعذّرت الطباعة:") & vbCrLf & ex.Message, Me.Text,
