@@ -172,6 +172,7 @@ Public Class Frm_Flavor
                 lbl_Error.Text = MessageHandler.ResManager.GetString("ItemNameIsNotExsist")
                 Dim ObjF_Message As New Frm_Message(MessageHandler.ResManager.GetString("ItemNameIsNotExsist"), MessageHandler.ResManager.GetString("ErrorInIncomeBarcode"), True, Txt_Barcode.Text, False)
                 ObjF_Message.ShowDialog()
+                ObjF_Message.Dispose()
                 Txt_Barcode.Clear()
                 Txt_Barcode.Focus()
             End If
@@ -215,6 +216,7 @@ Public Class Frm_Flavor
             End If
 
         End If
+        ObjF_SearchProduct.Dispose()
         Txt_Barcode.Focus()
         Txt_Barcode.Select()
 
