@@ -269,7 +269,12 @@ Public Class Frm_GettingStarted
             _list.SuspendLayout()
             ' Cards are rebuilt from scratch on every refresh, so each card's colours, glyph and
             ' button text match the latest check result.
+            Dim oldCards(_list.Controls.Count - 1) As Control
+            _list.Controls.CopyTo(oldCards, 0)
             _list.Controls.Clear()
+            For Each oldCard In oldCards
+                oldCard.Dispose()
+            Next
             Dim done = 0
             For Each st In _steps
                 Dim ok = False
