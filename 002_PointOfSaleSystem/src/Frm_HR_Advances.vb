@@ -79,13 +79,15 @@ Partial Public Class Frm_HR_Advances
             _summary.Text = String.Empty
             Exit Sub
         End If
-        ' On failure the error is only logged; the lower grid keeps its previous rows.
+        ' On failure the error is logged and the lower grid and summary are cleared.
         Try
             _installments.DataSource = DA_POS.DA_HR.AdvanceInstallments(Convert.ToInt32(row("ID")))
             _summary.Text = UiText.T("الأصلي ") & Dec(row("Amount")).ToString("N3") &
                 UiText.T("   المسدَّد ") & Dec(row("Paid")).ToString("N3") &
                 UiText.T("   المتبقّي ") & Dec(row("Remaining")).ToString("N3")
         Catch ex As Exception
+            _installments.DataSource = Nothing
+            _summary.Text = String.Empty
             PublicFunctions.Log_Error(Text, "LoadInstallments", ex)
         End Try
     End Sub
