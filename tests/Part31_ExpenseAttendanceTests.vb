@@ -77,6 +77,32 @@ Public Class Part31_ExpenseAttendanceTests
         Assert.Equal({"08:30:00|16:45:00", "08:30:00|16:45:00"}, saved)
     End Sub
 
+    ' H3: two rows typed, the later with a time that can't be read, one Save: nothing is saved (before: the
+    ' earlier row was saved before the error stopped the batch).
+    <Fact>
+    Public Sub BadTimeOnALaterRowSavesNoRowOfTheBatch()
+        Dim ids = {"Omar 31", "Huda 31"}.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
+                                                                               Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_HR_Attendance()
+                    frm.Show()
+                    Pump()
+                    Dim grid = frm.Controls.OfType(Of DataGridView)().Single()
+                    Dim rows = grid.Rows.Cast(Of DataGridViewRow)().Where(Function(r) ids.Contains(CInt(r.Cells("EmployeeID").Value))).OrderBy(Function(r) r.Index).ToArray()
+                    For Each t In {({rows(0), "08:30"}), ({rows(1), "8h30"})}
+                        grid.CurrentCell = DirectCast(t(0), DataGridViewRow).Cells("In")
+                        grid.BeginEdit(True)
+                        grid.EditingControl.Text = CStr(t(1))
+                        grid.EndEdit()
+                    Next
+                    frm.GetType().GetMethod("SaveChanges", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+                    Pump()
+                End Using
+            End Sub)
+        Assert.Equal(0, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Attendance WHERE EmployeeID IN (@p0, @p1) AND WorkDate = @p2", ids(0), ids(1), Date.Today)))
+    End Sub
+
     Private Shared Function Leaves(nodes As TreeNodeCollection) As IEnumerable(Of TreeNode)
         Return nodes.Cast(Of TreeNode)().SelectMany(Function(n) If(n.Nodes.Count = 0, {n}, Leaves(n.Nodes)))
     End Function

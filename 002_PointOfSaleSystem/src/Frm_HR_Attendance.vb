@@ -101,10 +101,18 @@ Partial Public Class Frm_HR_Attendance
                                For Each r As DataRow In dirty
                                    Dim tin As TimeSpan?
                                    Dim tout As TimeSpan?
-                                   ' A bad time throws mid-loop; rows earlier in the loop have
-                                   ' already been saved by then.
+                                   ' A bad time throws here, before any row has been saved.
                                    If Not ParseTime(Convert.ToString(r("In")), tin) OrElse Not ParseTime(Convert.ToString(r("Out")), tout) Then _
                                        Throw New ApplicationException("وقت غير صالح للموظف «" & Convert.ToString(r("Name")) & "» — اكتب الوقت هكذا: 08:30")
+                                   ' The procedure refuses an out before the in; that too is caught here.
+                                   If tin.HasValue AndAlso tout.HasValue AndAlso tout.Value < tin.Value Then _
+                                       Throw New ApplicationException("وقت الخروج قبل وقت الدخول للموظف «" & Convert.ToString(r("Name")) & "».")
+                               Next
+                               For Each r As DataRow In dirty
+                                   Dim tin As TimeSpan?
+                                   Dim tout As TimeSpan?
+                                   ParseTime(Convert.ToString(r("In")), tin)
+                                   ParseTime(Convert.ToString(r("Out")), tout)
                                    DA_POS.DA_HR.SaveAttendance(Convert.ToInt32(r("EmployeeID")), _day.Value.Date, tin, tout,
                                                                Convert.ToBoolean(r("IsAbsent")), Convert.ToString(r("Note")), AppSession.UserID, True)
                                    saved += 1
