@@ -42,4 +42,36 @@ Public Class Part47_HoldRecallTaxTests
             End Sub)
         Assert.Equal(10.32, Math.Round(Val(total), 2))
     End Sub
+
+    ' S4: a POS cart with an invoice discount of 1 on Tea 5, Sugar 3 and Milk 2 (10 percent) is held: each held line
+    ' keeps the money the cart took off it, 0.5 + 0.3 + 0.2 = 1 (before: the percent times 100, 1000 a line).
+    <Fact>
+    Public Sub HeldPosCartKeepsEachLinesDiscountValue()
+        Dim i = 0
+        For Each l In {({"4701", 5}), ({"4702", 3}), ({"4703", 2})}
+            i += 1
+            Call New DA_DetailsHold().Insert(New BR_DetailsHold With {.SInvoiceID = "H47D", .SPrintNo = 0, .SBranchID = 1, .ProductBarcode = CStr(l(0)),
+                .Price = CDbl(l(1)), .Qty = 1, .ProductCost = 0, .DiscountPer = 0, .TaxPer = 16, .TaxValue = 0, .serial = 0, .PtoductsDesc = "",
+                .ServicePer = 0, .GroupID = 1, .SellPrice = CDbl(l(1)), .IndexRow = i, .OfferQty = 0, .OfferPrice = 0, .Total = CDbl(l(1)),
+                .Cost = 0, .ReurnQty = 0, .DisVal = 0})
+        Next
+        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Dim held As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                    Dim h = frm.Handle
+                    Dim cart = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "H47D"})
+                    DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).DataSource = cart
+                    DialogRunner.Ctl(frm, "Lbl_Discount").Text = "1"
+                    frm.SumTotal()
+                    Using hold As New Frm_HoldInvoice With {.DtDetailsInvoice = cart, .Total = 9, .StoreID = 1, .CustomerID = 1}
+                        hold.HoldWithoutWindow(frm)
+                        held = hold.PrintTablID
+                    End Using
+                End Using
+            End Sub)
+        Assert.NotEqual("-1", held)
+        Assert.Equal(1.0, Math.Round(CDbl(SqlStandIn.Scalar(_cs, "SELECT SUM(DisVal) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = @p0", held)), 3))
+    End Sub
 End Class

@@ -117,7 +117,7 @@ Public Class Frm_HoldInvoice
             objBRDetailsHold.Qty = dRow("Qty")
             objBRDetailsHold.ProductCost = 0
             objBRDetailsHold.DiscountPer = dRow("DiscountPer")
-            objBRDetailsHold.DisVal = dRow("DiscountPer") * 100
+            objBRDetailsHold.DisVal = dRow("DisVal")
             objBRDetailsHold.TaxPer = dRow("TaxPer")
             objBRDetailsHold.TaxValue = dRow("TaxValue")
             objBRDetailsHold.serial = dRow("serial")
@@ -141,11 +141,12 @@ Public Class Frm_HoldInvoice
         If Me.DtPermissions Is Nothing OrElse Me.DtPermissions.Rows.Count = 0 Then Return True
         If Not CBool(Me.DtPermissions.Rows(0)("AllowHold")) Then Return True
 
-        Dim dig As New Frm_KeyPad
-        dig.IsPass = True
-        dig.ShowDialog()
+        Using dig As New Frm_KeyPad
+            dig.IsPass = True
+            dig.ShowDialog()
 
-        Return Convert.ToString(Me.DtPermissions.Rows(0)("Hold")) = Convert.ToString(dig.ReturnVlue)
+            Return Convert.ToString(Me.DtPermissions.Rows(0)("Hold")) = Convert.ToString(dig.ReturnVlue)
+        End Using
     End Function
 
     Public Sub ScreenPermissions()
