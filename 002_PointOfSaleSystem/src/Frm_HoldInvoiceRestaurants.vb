@@ -69,11 +69,10 @@ Public Class Frm_HoldInvoiceRestaurants
             Table.Image = CType(TableImage, System.Drawing.Image)
 
             If Not IsNothing(Table.Image) Then
-
+                Table.TextAlign = ContentAlignment.BottomCenter
             Else
                 Table.TextAlign = ContentAlignment.MiddleCenter
             End If
-            Table.TextAlign = ContentAlignment.BottomCenter
             ' Red marks a table that holds an order, green a free one.
             If DtHold.Rows(i)("HoldStatus") = True Then
                 Table.ForeColor = Color.Red
@@ -201,6 +200,8 @@ Public Class Frm_HoldInvoiceRestaurants
                 Return
             End If
             If IsUsed = False Then
+                If DtPermissions Is Nothing Then ScreenPermissions()
+                If DtPermissions Is Nothing Then Return
                 If DtPermissions.Rows(0)("AllowHold") Then
                     Dim _KeyPad As New Frm_KeyPad
                     _KeyPad.IsPass = True
