@@ -238,7 +238,13 @@ Public Class Frm_HoldInvoiceRestaurantsNew
     Public Sub CreatDynamicHold()
 
 
+        Dim OldCards As Control() = Pnl_Hold.Controls.Cast(Of Control)().ToArray()
         Pnl_Hold.Controls.Clear()
+        For Each OldCard As Control In OldCards
+            Dim OldFont As Font = OldCard.Font
+            OldCard.Dispose()
+            If OldFont IsNot Control.DefaultFont Then OldFont.Dispose()
+        Next
         Dim _DaHoldInvoice As New DA_POS.DA_HoldInvoice
         Dim DtInvoice As DataTable = _DaHoldInvoice.SelectAll
         Dim Images = DA_POS.DA_HoldTables.Images()
@@ -777,7 +783,7 @@ Public Class Frm_HoldInvoiceRestaurantsNew
                     BrHoldInvoiceDetails.Qty = DtDetailsInvoice.Rows(i).Item("Qty")
                     BrHoldInvoiceDetails.ProductCost = 0
                     BrHoldInvoiceDetails.DiscountPer = DtDetailsInvoice.Rows(i).Item("DiscountPer")
-                    BrHoldInvoiceDetails.DisVal = DtDetailsInvoice.Rows(i).Item("DiscountPer") * 100
+                    BrHoldInvoiceDetails.DisVal = DtDetailsInvoice.Rows(i).Item("DisVal")
                     BrHoldInvoiceDetails.TaxPer = DtDetailsInvoice.Rows(i).Item("TaxPer")
                     BrHoldInvoiceDetails.TaxValue = DtDetailsInvoice.Rows(i).Item("TaxValue")
                     BrHoldInvoiceDetails.serial = DtDetailsInvoice.Rows(i).Item("serial")
