@@ -169,9 +169,9 @@ Public Class Frm_HoldTables
                 End If
             Next
         End If
+        ShowSelected()
         ' A suggested name is pre-filled only when there was no earlier selection.
         If _grid.Rows.Count > 0 AndAlso keep Is Nothing Then _name.Text = DA_POS.DA_HoldTables.NextName()
-        ShowSelected()
     End Sub
 
     ''' <summary>اسم الطاولة المحدّدة من العمود "ID"، أو Nothing إن لم يُحدَّد شيء.</summary>
@@ -191,8 +191,8 @@ Public Class Frm_HoldTables
         ' shows a disposed image.
         Dim old = _preview.Image
         _preview.Image = If(blob IsNot Nothing, PublicFunctions.StreamToImage(blob, Text), My.Resources.Table)
-        ' نتخلّص من الصورة السابقة (ليست المدمجة).
-        If old IsNot Nothing AndAlso Not (old Is _preview.Image) AndAlso Not (old Is My.Resources.Table) Then old.Dispose()
+        ' نتخلّص من الصورة السابقة.
+        If old IsNot Nothing AndAlso Not (old Is _preview.Image) Then old.Dispose()
     End Sub
 
     Private Function Allowed(can As Boolean, what As String) As Boolean
