@@ -58,8 +58,9 @@ Public Class Frm_InvoiceDetails
                 ' Profit is the line total minus unit cost times quantity, e.g. total 50, cost 8,
                 ' qty 5 gives 10. Val turns empty or non-numeric cells into 0.
                 gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value = (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Tot").Value) - (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value)))
-                ' ProfitPer is the profit divided by 100, so a profit of 10 shows as 0.1.
-                gv_DetailsInvoice.Rows(i).Cells("Col_ProfitPer").Value = (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value) / 100)
+                ' ProfitPer is the profit as a percent of the cost, as SelectBySInvoiceID gives it, so cost 8
+                ' and qty 5 with profit 10 shows as 25. No cost shows 0.
+                gv_DetailsInvoice.Rows(i).Cells("Col_ProfitPer").Value = If(Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value) = 0, 0, Val(gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value) * 100 / (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value)))
                 If gv_DetailsInvoice.Rows(i).Cells("IsReturnCheck").Value Then
 
                     gv_DetailsInvoice.Rows(i).DefaultCellStyle.ForeColor = Color.Red
