@@ -31,6 +31,9 @@ Public Class Frm_ItemMovementReport
     Private _printTotals As DataRow
     Private _printIndex As Integer
 
+    ' italic font for rows dated from their invoice, created once and released with the form
+    Private _italicFont As Font
+
     Public Sub New()
         If CDbl(My.Settings.LanguagID) = enumLanguage.Arabic Then
             PublicVariables.LanguageID = enumLanguage.Arabic
@@ -46,6 +49,7 @@ Public Class Frm_ItemMovementReport
         ' BeginInvoke then defers the first Reload until Load has returned, so it reads bound
         ' filters.
         AddHandler Load, Sub() BeginInvoke(New Action(Sub() Reload(1)))
+        AddHandler Disposed, Sub() If _italicFont IsNot Nothing Then _italicFont.Dispose()
     End Sub
 
     ' ------------------------------------------------------------------ build
@@ -885,7 +889,8 @@ Public Class Frm_ItemMovementReport
         ' DateApprox marks a row whose date was taken from its invoice; the whole row is
         ' italic grey.
         If Not IsDBNull(row("DateApprox")) AndAlso CBool(row("DateApprox")) Then
-            e.CellStyle.Font = New Font(ModernTheme.BodyFont, FontStyle.Italic)
+            If _italicFont Is Nothing Then _italicFont = New Font(ModernTheme.BodyFont, FontStyle.Italic)
+            e.CellStyle.Font = _italicFont
             e.CellStyle.ForeColor = ModernTheme.TextSecondary
         End If
         If colName = "QtyIn" AndAlso Convert.ToDecimal(row("QtyIn")) > 0 Then
@@ -1130,6 +1135,8 @@ Public Class Frm_ItemMovementReport
         ' _printIndex carries across PrintPage calls, so each page resumes at the first row
         ' not yet drawn; printing continues until every row has been drawn.
         e.HasMorePages = _printIndex < _printRows.Rows.Count
+        cellFont.Dispose() : bold.Dispose() : title.Dispose()
+        rtlCenter.Dispose() : rtl.Dispose()
     End Sub
 
 End Class
