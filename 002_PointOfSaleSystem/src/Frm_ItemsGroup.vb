@@ -328,6 +328,7 @@ Public Class Frm_ItemsGroup
 
         Catch ex As Exception
             Log_Error(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
@@ -519,6 +520,7 @@ Public Class Frm_ItemsGroup
             gv_data.AutoGenerateColumns = False
             gv_data.DataSource = dt
         Catch ex As Exception
+            Log_Error(Me.Text, "FillGV", ex)
         End Try
     End Sub
     Private Sub gv_data_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellClick
