@@ -51,14 +51,15 @@ Public Class Frm_Jard
         Call ScreenFit.ReflowRow(GroupBox1, 36, Nothing)
         gv_data.AutoGenerateColumns = False
         FillColor()
-        FillWarehouses()
-        FillItemsGroup()
 
         Dim Odj As New DA_RelatedUnits
-        ' dtRelated is set only after the warehouse binding may already have called FillGV. That
-        ' first calc runs with dtRelated Nothing and skips no rows.
+        ' dtRelated is set before the warehouse binding may call FillGV, so that first calc
+        ' already skips related-unit rows.
         dtRelated = New DataTable
         dtRelated = Odj.SelectAll
+
+        FillWarehouses()
+        FillItemsGroup()
 
         ' CB_StartBal starts checked, so FillGV still copies ActualQty into the hidden
         ' start-balance column.
@@ -138,9 +139,12 @@ Public Class Frm_Jard
                 ' the Original versions that ValueAtLoad and ChangedValue compare against later.
                 DT.AcceptChanges()
                 ' This only warns when filtering emptied a non-empty result for a typed barcode.
-                ' Exit Sub leaves the grid on its previous source while DT now holds the empty
-                ' table, and Btn_Edit reads DT.
+                ' The grid is bound to the now empty DT before Exit Sub, because Btn_Edit reads
+                ' DT.
                 If hadRows AndAlso DT.Rows.Count = 0 AndAlso Txt_Barcode.Text.Trim() <> "" Then
+                    gv_data.DataSource = DT
+                    lbl_Count.Text = 0
+                    calc()
                     MessageBox.Show(Me, UiText.T("المادة غير فعّالة"), Me.Text,
                                     MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1, UiText.MsgRtl)
                     Exit Sub
