@@ -871,8 +871,10 @@ Partial Public Class Frm_JournalEntry
                                                            MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then Return
                                         ' After a delete the list is reloaded and the dialog stays
                                         ' open; nothing is picked.
-                                        _da.TemplateDelete(Convert.ToInt32(grid.CurrentRow.Cells("TemplateID").Value), AppSession.UserID)
-                                        grid.DataSource = _da.TemplateList()
+                                        Try
+                                            _da.TemplateDelete(Convert.ToInt32(grid.CurrentRow.Cells("TemplateID").Value), AppSession.UserID)
+                                            grid.DataSource = _da.TemplateList()
+                                        Catch ex As Exception : MessageBox.Show(frm, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation) : End Try
                                     End Sub
             AddHandler frm.KeyDown, Sub(s, e)
                                         If e.KeyCode = Keys.Enter Then useIt.PerformClick() : e.Handled = True
