@@ -471,7 +471,7 @@ Public Class Frm_Payment
     Private Function BuildDynamicMethods(ByRef rows As Integer) As Control
         Dim t = MethodTable()
         Dim list As New List(Of CheckBox)()
-        If t Is Nothing Then
+        If t Is Nothing OrElse t.Rows.Count = 0 Then
             list.Add(MethodButton(CB_Cash, Says("نقدي", "Cash"), Nothing))
             list.Add(MethodButton(Cb_Visa, Says("فيزا", "Card"), Nothing))
             list.Add(MethodButton(Cb_Delayed, Says("آجل", "Credit"), Nothing))
@@ -1736,10 +1736,11 @@ Public Class Frm_Payment
     Private Sub txt_Calc_MouseClick(sender As Object, e As MouseEventArgs) Handles txt_Calc.MouseClick
 
 
-        Dim keyPad As New Frm_KeyPad
+        Using keyPad As New Frm_KeyPad
 
-        keyPad.ShowDialog()
-        txt_Calc.Text = keyPad.ReturnVlue
+            keyPad.ShowDialog()
+            txt_Calc.Text = keyPad.ReturnVlue
+        End Using
 
     End Sub
 
