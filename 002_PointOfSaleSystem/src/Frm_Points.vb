@@ -323,6 +323,7 @@ Public Class Frm_Points
             End If
         Catch ex As Exception
             Log_Error(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
