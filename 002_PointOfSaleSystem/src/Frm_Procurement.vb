@@ -218,9 +218,14 @@ Public Class Frm_Procurement
             Return
         End If
 
-        ' Clear removes controls without disposing them. _dashboard is kept in a field and
-        ' re-added, while lists built earlier are rebuilt from scratch on each visit.
+        ' Clear removes controls without disposing them, so lists built earlier are disposed here.
+        ' _dashboard is kept in a field and re-added, while lists are rebuilt from scratch on each visit.
+        Dim previous(_content.Controls.Count - 1) As System.Windows.Forms.Control
+        _content.Controls.CopyTo(previous, 0)
         _content.Controls.Clear()
+        For Each old As System.Windows.Forms.Control In previous
+            If old IsNot _dashboard Then old.Dispose()
+        Next
 
         If String.Equals(key, "dashboard", StringComparison.OrdinalIgnoreCase) Then
             _content.Controls.Add(_dashboard)
