@@ -113,8 +113,8 @@ Public Class Frm_ProcurementReports
     ' ----- data -----
 
     Private Sub LoadReport()
-        ' A request made while a load is still running is dropped, not queued. This includes a tab
-        ' click, which has already changed _current.
+        ' A request made while a load is still running is dropped, not queued. A tab click has
+        ' already changed _current, so OnLoaded starts the load for the new tab when this one ends.
         If _loading Then Return
         _loading = True
         _skeleton.Visible = True : _skeleton.BringToFront()
@@ -148,6 +148,10 @@ Public Class Frm_ProcurementReports
         ' OnLoaded runs on the UI thread through Invoke. The flag is cleared first so that every
         ' return path below allows the next load.
         _loading = False
+        If Not String.Equals(type, _current, StringComparison.OrdinalIgnoreCase) Then
+            LoadReport()
+            Return
+        End If
         _skeleton.Visible = False
         If failure IsNot Nothing Then
             _empty.Title = UiText.T("تعذّر تحميل التقرير") : _empty.Description = failure : _empty.Visible = True : _empty.BringToFront()
