@@ -189,6 +189,7 @@ Partial Public Class Frm_Products
             End If
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
@@ -336,7 +337,8 @@ Partial Public Class Frm_Products
                 End If
             End If
         Catch ex As Exception
-
+            PublicFunctions.ShowError(Me.Text, "FillProductInfo", ex, UiText.T("تحميل المادة"))
+            IsClear()
         End Try
         ' This runs even when loading failed or no item was found.
         ScheduleCleanSnapshot()
