@@ -494,8 +494,8 @@ Partial Public Class Frm_Products
         BaecodeStyle()
 
         ' Printing needs both barcode and item name. With only one of them checked, the button
-        ' keeps its previous state.
-        If Not CB_Barcode.Checked And Not CB_ItemName.Checked Then
+        ' is disabled.
+        If Not CB_Barcode.Checked Or Not CB_ItemName.Checked Then
             Btn_PrintBarcodee.Enabled = False
         ElseIf CB_Barcode.Checked And CB_ItemName.Checked Then
             Btn_PrintBarcodee.Enabled = True
@@ -626,7 +626,9 @@ Partial Public Class Frm_Products
             ElseIf RB_PrintBarcode.Checked Then
             End If
         Catch ex As Exception
-
+            Timer1.Enabled = False
+            PublicFunctions.Log_Error(Me.Text, "Button4_Click", ex)
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
     Sub PrintItemBarcode(IsPreview As Boolean)
@@ -639,7 +641,7 @@ Partial Public Class Frm_Products
         DR1("CompanyName") = txt_Company.Text : DR1("Barcode") = "*" & txt_Code.Text & "*"
         DR1("Code") = txt_Code.Text : DR1("ItemName") = txt_ItemName.Text : DR1("Telephone") = txt_Tel.Text
         DR1("Price") = Txt_SellPrice.Text : DR1 = Nothing
-        Dim ReportDocument As New ReportDocument
+        Dim ReportDocument As ReportDocument
         Dim cryRpt As New CR_PrintBarcode
         cryRpt.SetDataSource(DS_Vouchers)
         ReportDocument = cryRpt
@@ -650,15 +652,21 @@ Partial Public Class Frm_Products
         ReportDocument.SetParameterValue("IsItemName", CB_ItemName.Checked)
         ReportDocument.SetParameterValue("IsPrice", CB_Price.Checked)
         Dim frm As New Frm_Reports
-        frm.CRV_Print.ReportSource = ReportDocument
-        If IsPreview Then
-            frm.WindowState = FormWindowState.Maximized
-            frm.ShowDialog()
-        Else
-            ReportDocument.PrintOptions.PrinterName = PublicVariables.BarcodePrinterName
-            ' NumericUpDown1 gives the number of copies, uncollated, printing page 1 only.
-            ReportDocument.PrintToPrinter(NumericUpDown1.Value, False, 1, 1)
-        End If
+        Try
+            frm.CRV_Print.ReportSource = ReportDocument
+            If IsPreview Then
+                frm.WindowState = FormWindowState.Maximized
+                frm.ShowDialog()
+            Else
+                ReportDocument.PrintOptions.PrinterName = PublicVariables.BarcodePrinterName
+                ' NumericUpDown1 gives the number of copies, uncollated, printing page 1 only.
+                ReportDocument.PrintToPrinter(NumericUpDown1.Value, False, 1, 1)
+            End If
+        Finally
+            frm.Dispose()
+            ReportDocument.Close()
+            ReportDocument.Dispose()
+        End Try
 
     End Sub
 
