@@ -22,6 +22,9 @@ Partial Public Class Frm_Products
             ElseIf RB_PrintRF.Checked = True Then
             End If
         Catch ex As Exception
+            Timer1.Enabled = False
+            Log_Error(Me.Text, "Btn_View_Click", ex)
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End Try
     End Sub
 
@@ -93,8 +96,8 @@ Partial Public Class Frm_Products
         ' Only the extension after the last dot is checked, lower-cased. "Products.XLSX" gives
         ' "xlsx" and Excel 12.0; any other extension gets Excel 8.0.
         Dim Extend As String = IIf(excelExe = "xlsx", "Excel 12.0", "Excel 8.0")
-        ' HDR=YES makes the provider treat the first sheet row as a header, not data.
-        Dim HDR2 As String = "YES"
+        ' HDR=NO makes the provider read the first sheet row as data and name the columns F1, F2 and so on.
+        Dim HDR2 As String = "NO"
         Dim conStr As String = String.Format("Provider={0};Data Source={1};" & "Extended Properties=""{2};HDR={3}"";", excelConnectionString, fileName, Extend, HDR2)
         Using myConn As New OleDbConnection(conStr)
             Try
@@ -167,6 +170,9 @@ Partial Public Class Frm_Products
 
 #Region "Export to Excel"
     Private Sub Btn_ExportToExcel_Click(sender As Object, e As EventArgs) Handles Btn_ExportToExcel.Click
+        Dim xls As Microsoft.Office.Interop.Excel.Application = Nothing
+        Dim wb As Microsoft.Office.Interop.Excel.Workbook = Nothing
+        Dim xlsSheet As Microsoft.Office.Interop.Excel.Worksheet = Nothing
         Try
             ProgressBar2.Visible = True
             ProgressBar2.Minimum = 0
@@ -179,9 +185,9 @@ Partial Public Class Frm_Products
             Dim result As DialogResult = dialog.ShowDialog
             If result = Windows.Forms.DialogResult.OK Then
                 Dim objMissing As Object = System.Reflection.Missing.Value
-                Dim xls As New Microsoft.Office.Interop.Excel.Application
-                Dim wb = xls.Workbooks.Add(objMissing)
-                Dim xlsSheet As Microsoft.Office.Interop.Excel.Worksheet = wb.Sheets("sheet1")
+                xls = New Microsoft.Office.Interop.Excel.Application
+                wb = xls.Workbooks.Add(objMissing)
+                xlsSheet = wb.Sheets("sheet1")
 
                 lbl_Error.Text = UiText.T("الرجاء الانتظار حتى يكتمل التصدير........")
                 lbl_Error.ForeColor = Color.Red
@@ -208,6 +214,14 @@ Partial Public Class Frm_Products
                 lbl_Error.ForeColor = Color.Green
             End If
         Catch ex As Exception
+            If xls IsNot Nothing Then
+                xls.DisplayAlerts = False
+                xls.Quit()
+            End If
+            releaseObject(xlsSheet)
+            releaseObject(wb)
+            releaseObject(xls)
+            ProgressBar2.Visible = False
             MessageBox.Show("Failed to save !!!", "Error Message", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return
         End Try
@@ -242,11 +256,13 @@ Partial Public Class Frm_Products
             fDiag.FileName = "Products"
 
             If fDiag.ShowDialog = DialogResult.OK Then
-                fName = fDiag.FileName
-                cnStr = "Provider=Microsoft.ace.OLEDB.12.0;Data Source=" & fName & ";Extended Properties=Excel 12.0"
+                fName = IO.Path.GetFileNameWithoutExtension(fDiag.FileName)
+                cnStr = "Provider=Microsoft.ace.OLEDB.12.0;Data Source=" & fDiag.FileName & ";Extended Properties=Excel 12.0"
+            Else
+                Return
             End If
 
-            Dim cn As New OleDb.OleDbConnection(cnStr)
+            Using cn As New OleDb.OleDbConnection(cnStr)
             cn.Open()
 
             Dim cmdTeacher As New OleDb.OleDbCommand("select * from [" & fName & "$]", cn)
@@ -259,7 +275,10 @@ Partial Public Class Frm_Products
             If dsetTeacher.Tables!EmpInfo.Rows.Count > 0 Then
             End If
             cn.Close()
+            End Using
         Catch ex As Exception
+            Log_Error(Me.Text, "BtnImports1", ex)
+            MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
         End Try
     End Sub
@@ -277,7 +296,6 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Function NewRelatedUnitsEditor() As Frm_RelatedUnits
-        IsRelated = False
         Dim Obj As New Frm_RelatedUnits(Txt_ProductBarcode.Text.Trim)
 
         Dim objBR As New SELNOLOR.BR_RelatedUnits
@@ -331,7 +349,6 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Function NewFlavorEditor() As Frm_Flavor
-        isflavor = False
         Dim Obj As New Frm_Flavor(Txt_ProductBarcode.Text.Trim)
 
         Dim objBR As New SELNOLOR.BR_ProductsFlavor

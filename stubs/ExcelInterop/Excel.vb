@@ -7,6 +7,7 @@ Namespace Microsoft.Office.Interop.Excel
 
     Public Class Application
         Public ReadOnly Property Workbooks As New Workbooks()
+        Public Property DisplayAlerts As Boolean = True
 
         Public Sub Quit()
             Workbooks.CloseAll()
