@@ -156,10 +156,11 @@ Partial Public Class Frm_Products
 
             Dim rel As Frm_RelatedUnits = TryCast(child, Frm_RelatedUnits)
             If rel IsNot Nothing Then
-                ' CType throws on text that is not a number. These boxes must have passed
-                ' ValidateSections before this runs.
-                rel.Min = CType(rel.txt_Min.Text, Double)
-                rel.Max = CType(rel.Txt_Max.Text, Double)
+                ' Text that is not a number keeps the previous factor. ValidateSections rejects
+                ' such text whenever the grid has rows.
+                Dim factor As Double
+                If Double.TryParse(rel.txt_Min.Text, factor) Then rel.Min = factor
+                If Double.TryParse(rel.Txt_Max.Text, factor) Then rel.Max = factor
                 TakeRelatedUnits(rel)
             End If
         Next
@@ -220,6 +221,7 @@ Partial Public Class Frm_Products
         For Each s As CollapsibleSection In _editors.Keys
             If rebuildEditors Then
                 s.ClearContent()
+                If _editorDirty.ContainsKey(s) Then _editorDirty(s) = False
                 ' Only expanded sections are rebuilt now. Collapsed ones stay empty until they are
                 ' hosted again.
                 If s.Expanded Then HostEditor(s)
