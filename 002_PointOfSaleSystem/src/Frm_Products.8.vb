@@ -152,12 +152,12 @@ Partial Public Class Frm_Products
             ' Prefer the preloaded currency row from ParallelData.Take,
             ' falling back to querying the currency details directly.
             Dim dt As DataTable = ParallelData.Take(_pre, "coins", Function() Coiins.GetLocalCoins)
-            ' Only the first row is read. An empty table throws, and the empty Catch leaves the
+            ' Only the first row is read. An empty table throws, and the Catch logs it and leaves the
             ' previous currency values in place.
             VarCurrencyValue = dt.Rows(0)("ConversionFactor")
             VarCurrencyDecimalDigit = dt.Rows(0)("NumberOfDecimalPlaces")
         Catch ex As Exception
-
+            PublicFunctions.Log_Error(Me.Text, "CoinsDetails", ex)
         End Try
 
     End Sub
