@@ -48,4 +48,24 @@ Public Class Part70_PurchaseSaveOpenEditTests
         Assert.Equal("5.375", savedTotal)
         Assert.Equal(1, rowsAfter)
     End Sub
+
+    ' A click on a line's discount opens the keypad empty; Done at once sets the discount to 0 (before: the empty text
+    ' was converted to Decimal and the click threw).
+    <Fact>
+    Public Sub DoneOnTheEmptyKeypadSetsTheDiscountToZero()
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Purchase()
+                    frm.Show()
+                    Pump()
+                    ScanBarcode(frm, "7001")
+                    Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
+                    Invoke(frm, "gv_data_CellClick_1", gv, New DataGridViewCellEventArgs(gv.Columns("Col_DiscountPer").Index, 0))
+                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                    shown = $"{gv.Rows(0).Cells("Col_DiscountPer").Value} {Ctl(frm, "Lbl_Total").Text}"
+                End Using
+            End Sub)
+        Assert.Equal("0 5.000", shown)
+    End Sub
 End Class

@@ -460,18 +460,18 @@ Partial Public Class Frm_Purchase
                 ElseIf ColIndex = 8 Then
                     ' Percent and value discounts exclude each other, so setting one clears the
                     ' other.
-                    gv_data.CurrentRow.Cells("Col_DiscountPer").Value = Math.Round(CDec(txt_Calc.Text), VarCurrencyDecimalDigit)
+                    gv_data.CurrentRow.Cells("Col_DiscountPer").Value = Math.Round(CDec(If(txt_Calc.Text = "", "0", txt_Calc.Text)), VarCurrencyDecimalDigit)
                     gv_data.CurrentRow.Cells("Col_DiscountValue").Value = 0
                 ElseIf ColIndex = 9 Then
                     ' The value discount is rounded to 2 places here. When the value is nonzero,
                     ' it is rounded again below with the currency's digits.
-                    gv_data.CurrentRow.Cells("Col_DiscountValue").Value = Val(Math.Round(CDec(txt_Calc.Text), 2))
+                    gv_data.CurrentRow.Cells("Col_DiscountValue").Value = Val(Math.Round(CDec(If(txt_Calc.Text = "", "0", txt_Calc.Text)), 2))
                     gv_data.CurrentRow.Cells("Col_DiscountPer").Value = 0
                 ElseIf ColIndex = 10 Then
                 ElseIf ColIndex = 12 Then
-                    gv_data.CurrentRow.Cells("Col_SellPrice").Value = Math.Round(CDec(txt_Calc.Text), VarCurrencyDecimalDigit)
+                    gv_data.CurrentRow.Cells("Col_SellPrice").Value = Math.Round(CDec(If(txt_Calc.Text = "", "0", txt_Calc.Text)), VarCurrencyDecimalDigit)
                 ElseIf ColIndex = 13 Then
-                    gv_data.CurrentRow.Cells("Col_Bouns").Value = Math.Round(CDec(txt_Calc.Text), VarCurrencyDecimalDigit)
+                    gv_data.CurrentRow.Cells("Col_Bouns").Value = Math.Round(CDec(If(txt_Calc.Text = "", "0", txt_Calc.Text)), VarCurrencyDecimalDigit)
                 End If
             End If
 
