@@ -27,7 +27,8 @@ Partial Public Class Frm_Purchase
                 End If
             Next
         Catch ex As Exception
-
+            Log_Error(Me.Text, "CheckCost", ex)
+            Throw
         End Try
     End Sub
 
@@ -120,7 +121,7 @@ Partial Public Class Frm_Purchase
         If RB_InvoiceWithTax.Checked Then
             ' Col_TaxPer holds a tax ID. The rate itself is read from the TaxName column of the
             ' matching DtTax row. When no row matches, the tax is 0.
-            Dim dr As DataRow() = DtTax.Select("ID = " & CInt(Val(row.Cells("Col_TaxPer").Value)), "")
+            Dim dr As DataRow() = DtTax.Select("ID = " & CInt(Val(Convert.ToString(row.Cells("Col_TaxPer").Value))), "")
             If dr.Length > 0 Then taxVal = base * Val(dr(0)("TaxName")) / 100
         End If
         row.Cells("Col_TaxValue").Value = taxVal
@@ -190,8 +191,8 @@ Partial Public Class Frm_Purchase
             ' When RefuseInactive returns True, nothing is added and the barcode box is not
             ' cleared here.
             If RefuseInactive(DT_Products) Then Return
-            DT_Products.Rows(0)("Cost") = DT_Products.Rows(0)("Cost") * VarCurrencyValue
             If DT_Products.Rows.Count > 0 Then
+                DT_Products.Rows(0)("Cost") = DT_Products.Rows(0)("Cost") * VarCurrencyValue
 
                 Dim Itemrow As Boolean = False
 
