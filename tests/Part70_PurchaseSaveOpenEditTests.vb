@@ -49,6 +49,28 @@ Public Class Part70_PurchaseSaveOpenEditTests
         Assert.Equal(1, rowsAfter)
     End Sub
 
+    ' Add-row on the grid a scan has filled takes a blank line; the same item scanned next joins its line and the
+    ' lines still add up (before: the data-bound grid refused the added row and the click threw).
+    <Fact>
+    Public Sub AddRowAfterAScanTakesABlankLineAndTheLinesStillAddUp()
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Purchase()
+                    frm.Show()
+                    Pump()
+                    ScanBarcode(frm, "7001")
+                    Invoke(frm, "Btn_AddRow_Click", Nothing, EventArgs.Empty)
+                    ScanBarcode(frm, "7001")
+                    ' As a click in the grid does.
+                    Invoke(frm, "ClcTaxAndDiscountGv")
+                    Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
+                    shown = String.Join(",", gv.Rows.Cast(Of DataGridViewRow)().Select(Function(r) $"{r.Cells("Col_ProductBarcode").Value}:{r.Cells("Col_Qty").Value}")) & " " & Ctl(frm, "Lbl_Total").Text
+                End Using
+            End Sub)
+        Assert.Equal("7001:2,:0 10.000", shown)
+    End Sub
+
     ' A click on a line's discount opens the keypad empty; Done at once sets the discount to 0 (before: the empty text
     ' was converted to Decimal and the click threw).
     <Fact>

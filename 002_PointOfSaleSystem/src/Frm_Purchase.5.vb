@@ -201,7 +201,7 @@ Partial Public Class Frm_Purchase
 
         btn_DeleteInvoice.Visible = False
 
-        Pnl_Items.Controls.Clear()
+        DisposeChildren(Pnl_Items)
 
         PaymentType = 1
 

@@ -186,7 +186,7 @@ Partial Public Class Frm_Purchase
   Public Sub CreatDynamicGroup()
 
     Pnl_GroupItems.SuspendLayout()
-    Pnl_GroupItems.Controls.Clear()
+    DisposeChildren(Pnl_GroupItems)
 
     Dim DA As New DA_POS.DA_GroupItems
     Dim Dt As DataTable
@@ -275,7 +275,7 @@ Partial Public Class Frm_Purchase
   Public Sub CreatDynamicItems(GroupID As Object)
 
     Pnl_Items.SuspendLayout()
-    Pnl_Items.Controls.Clear()
+    DisposeChildren(Pnl_Items)
 
     ' Lists only active products of type 2 in the chosen group.
     Dim dt = (New DA_POS.DA_Products).GetProductsByProductsGroup(
@@ -488,7 +488,19 @@ Partial Public Class Frm_Purchase
     ' A new line is added only when the first line has both a barcode and a description. Cell 4 is
     ' the barcode column.
     If Not IsNothing(gv_data.Rows(0).Cells("Col_ProductBarcode").Value) And Not (IsNothing(gv_data.Rows(0).Cells("Col_PtoductsDesc").Value)) Then
-      gv_data.Rows.AddCopy(0)
+      Dim boundTable As DataTable = TryCast(gv_data.DataSource, DataTable)
+      If boundTable IsNot Nothing Then
+        ' Numbers start at 0 and texts empty, as on an unbound blank line, so the line sums and
+        ' the next scan's barcode match and line number do not meet DBNull.
+        Dim newLine As DataRow = boundTable.NewRow()
+        For Each col As DataColumn In boundTable.Columns
+          If col.DataType Is GetType(Double) OrElse col.DataType Is GetType(Integer) Then newLine(col) = 0
+          If col.DataType Is GetType(String) Then newLine(col) = ""
+        Next
+        boundTable.Rows.Add(newLine)
+      Else
+        gv_data.Rows.AddCopy(0)
+      End If
       gv_data.Rows(0).Cells(4).Selected = True
     End If
   End Sub
@@ -616,6 +628,7 @@ Partial Public Class Frm_Purchase
 
       ' Enter on the last column (14) starts a new line. Enter on barcode (4) or description (5)
       ' opens the product search with the typed text.
+      If gv_data.CurrentCell Is Nothing Then Exit Sub
       If gv_data.CurrentCell.ColumnIndex = 14 Then
         Me.Btn_AddRow_Click(sender, e)
       End If
@@ -680,5 +693,22 @@ Partial Public Class Frm_Purchase
     If Double.IsNaN(v) OrElse Double.IsInfinity(v) Then Return 0
     Return v
   End Function
+
+  Private Sub DisposeChildren(ByVal owner As Control)
+    Dim old(owner.Controls.Count - 1) As Control
+    owner.Controls.CopyTo(old, 0)
+    owner.Controls.Clear()
+    For Each c As Control In old
+      DisposeChildren(c)
+      Dim bg As Image = c.BackgroundImage
+      Dim cp As CoverPicture = TryCast(c, CoverPicture)
+      Dim pic As Image = If(cp IsNot Nothing, cp.Image, Nothing)
+      Dim fnt As Font = If(TypeOf c Is Label AndAlso Not ReferenceEquals(c.Font, owner.Font), c.Font, Nothing)
+      c.Dispose()
+      If bg IsNot Nothing Then bg.Dispose()
+      If pic IsNot Nothing Then pic.Dispose()
+      If fnt IsNot Nothing Then fnt.Dispose()
+    Next
+  End Sub
 
 End Class
