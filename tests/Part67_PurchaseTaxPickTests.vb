@@ -89,4 +89,31 @@ Public Class Part67_PurchaseTaxPickTests
         Assert.Equal({"المستودع الرئيسي", "Store2", "Store2"}, shown)
         Assert.Equal(1, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE LineStoreID = (SELECT ID FROM dbo.Tbl_Stores WHERE ArName = N'Store2')")))
     End Sub
+
+    ' An item with no tax on a with-tax invoice, scanned twice: its line is taxed at 0 and the invoice saves it (before:
+    ' the tax filter "ID = " threw, so the lines were not worked out and the save stored nothing).
+    <Fact>
+    Public Sub ItemWithoutTaxIsTaxedAtZeroAndSaved()
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
+                          "(N'6703', N'Bread', N'Bread', 1, NULL, 1, 2, 4, 4, 4, 0, '2030-01-01', 0)")
+        Dim shown As String = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Purchase()
+                    frm.Show()
+                    Pump()
+                    DirectCast(Ctl(frm, "RB_InvoiceWithTax"), RadioButton).Checked = True
+                    ScanBarcode(frm, "6703")
+                    ScanBarcode(frm, "6703")
+                    ' As a click in the grid does.
+                    Invoke(frm, "ClcTaxAndDiscountGv")
+                    Dim row = DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows(0)
+                    shown = $"{row.Cells("Col_Qty").Value} {row.Cells("Col_TaxValue").Value} {row.Cells("Col_Total").Value}"
+                    Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
+                    Pump()
+                End Using
+            End Sub)
+        Assert.Equal("2 0 8", shown)
+        Assert.Equal(1, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DetailsPurchase WHERE ProductBarcode = N'6703' AND Qty = 2 AND TaxPer = 0 AND Total = 8")))
+    End Sub
 End Class
