@@ -30,6 +30,8 @@ Public Class Frm_QuotationComparison
     Private _btnAuto As Button
     Private _btnAddSupplier As Button
     Private _hint As Label
+    ' قيمة الخلية قبل بدء التعديل، لإعادتها إن رُفض الإدخال.
+    Private _editOriginal As Object
 
     Public Sub New(ByVal rfqId As Integer)
         ' A language setting of 1 selects Arabic and right-to-left layout. Any other value selects
@@ -77,6 +79,7 @@ Public Class Frm_QuotationComparison
         AddHandler _grid.CellPainting, AddressOf OnCellPainting
         AddHandler _grid.CellDoubleClick, AddressOf OnCellAward
         AddHandler _grid.CellEndEdit, AddressOf OnPriceEdited
+        AddHandler _grid.CellBeginEdit, Sub(s, e) _editOriginal = _grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
         ' This suppresses the grid's default error dialog. Typed prices are checked in
         ' OnPriceEdited instead.
         AddHandler _grid.DataError, Sub(s, e) e.ThrowException = False
@@ -476,7 +479,7 @@ Public Class Frm_QuotationComparison
         ' Negative or non-numeric input is rejected. A zero price is accepted and saved.
         If Not TryReadPrice(cellText, price) OrElse price < 0 Then
             Toast.Warn(Me, UiText.T("أدخل سعراً رقمياً موجباً."))
-            _grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = "—"
+            _grid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = If(_editOriginal Is Nothing, CObj("—"), _editOriginal)
             Return
         End If
         Try
