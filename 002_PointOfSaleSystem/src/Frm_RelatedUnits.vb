@@ -227,6 +227,7 @@ Public Class Frm_RelatedUnits
                 AllDt.Rows.InsertAt(Rows, 0)
                 AllDt.AcceptChanges()
                 gv_data.DataSource = AllDt
+                RowIndex = 0
                 gv_data.Rows(RowIndex).Selected = True
 
 
@@ -307,15 +308,15 @@ Public Class Frm_RelatedUnits
     End Sub
 
     ''' <summary>
-    ''' Column 0 is the Col_Item image column, which acts as the remove button for its row. The grid
-    ''' row index is used directly as the AllDt row index, which holds only while the grid shows
-    ''' rows in table order.
+    ''' Column 0 is the Col_Item image column, which acts as the remove button for its row. The
+    ''' DataRow bound to the clicked grid row is removed from AllDt, so the grid's sort order does
+    ''' not matter.
     ''' </summary>
     Private Sub gv_data_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellClick
         If GridGuard.IsDataRow(sender, e) Then
             If e.RowIndex >= 0 Then
                 If e.ColumnIndex = 0 Then
-                    AllDt.Rows.RemoveAt(e.RowIndex)
+                    AllDt.Rows.Remove(CType(gv_data.Rows(e.RowIndex).DataBoundItem, DataRowView).Row)
                     AllDt.AcceptChanges()
                     gv_data.DataSource = AllDt
                     Txt_Barcode.Clear()
