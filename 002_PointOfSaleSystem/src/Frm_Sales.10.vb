@@ -448,18 +448,23 @@ ee:
         End If
     End Sub
 
+    Private groupZoomFont As Font
+
     Private Sub ResizeGroupItems()
         ' Only the height scales, so group buttons keep their width.
         Dim newHeight = CInt(baseGroupButtonHeight * groupZoom)
+        Dim oldGroupFont As Font = groupZoomFont
+        groupZoomFont = New Font("Tahoma", CSng(10 + (groupZoom * 2)), FontStyle.Bold)
         For Each ctrl As Control In Pnl_GroupItems.Controls
             If TypeOf ctrl Is Button Then
                 Dim btn = DirectCast(ctrl, Button)
                 btn.Height = newHeight
                 ' The font grows with the zoom. For example, zoom 1.8 gives 10 + 3.6 = 13.6 pt,
                 ' and zoom 1.0 gives 12 pt.
-                btn.Font = New Font("Tahoma", CSng(10 + (groupZoom * 2)), FontStyle.Bold)
+                btn.Font = groupZoomFont
             End If
         Next
+        If oldGroupFont IsNot Nothing Then oldGroupFont.Dispose()
     End Sub
 
     ' --- زوم الدبل كليك للمجموعات ---
