@@ -46,7 +46,7 @@ Partial Public Class Frm_Sales
 
 
     ''' <summary>
-    ''' A failure anywhere, such as no row for the selected ID or a DBNull column, is swallowed. The
+    ''' A failure anywhere, such as no row for the selected ID or a DBNull column, is shown to the user. The
     ''' currency fields then keep their previous values, and the first group is not opened.
     ''' </summary>
     Sub CoinsDetails()
@@ -56,7 +56,7 @@ Partial Public Class Frm_Sales
             BR.ID = Cmb_CurrancyID.SelectedValue
             Dim dtbl As DataTable = DA.SelectByID(BR)
             ' The conversion from the row's Object to Double, Integer or String throws on DBNull.
-            ' That lands in the empty Catch, and the later fields are not updated.
+            ' That lands in the Catch, which shows the error, and the later fields are not updated.
             VarCurrencyValue = dtbl.Rows(0)("ConversionFactor")
             VarCurrencyDecimalDigit = dtbl.Rows(0)("NumberOfDecimalPlaces")
             VarCurrencySymbol = dtbl.Rows(0)("CurrencySymbol")
@@ -72,7 +72,7 @@ Partial Public Class Frm_Sales
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
