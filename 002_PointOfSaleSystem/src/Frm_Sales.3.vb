@@ -85,8 +85,8 @@ Partial Public Class Frm_Sales
         End If
         ScreenPermissions() 'Prevent User To Open Screen  Unauthorized
 
-        Me.MaximumSize = Me.Size
-        Me.MinimumSize = Me.Size
+        Me.MaximumSize = Screen.PrimaryScreen.WorkingArea.Size
+        Me.MinimumSize = Screen.PrimaryScreen.WorkingArea.Size
 
         ' The opening cash count is required before selling. If it is cancelled, admins only lose
         ' this screen, while other users get an application restart.
@@ -281,7 +281,7 @@ Partial Public Class Frm_Sales
         If DT.Rows.Count > 0 Then
             ' When any invoice is on hold (status 1), the hold button turns red. If the system
             ' color is already red it turns blue instead, so it still stands out.
-            Btn_HoldInvoice.BackColor = IIf(Color.Red = Color.FromArgb(My.Settings("SystemColor").ToString), Color.Blue, Color.Red)
+            Btn_HoldInvoice.BackColor = IIf(Color.Red.ToArgb() = Color.FromArgb(My.Settings("SystemColor").ToString).ToArgb(), Color.Blue, Color.Red)
         Else
             Btn_HoldInvoice.BackColor = Color.FromArgb(My.Settings("SystemColor").ToString)
         End If
@@ -477,6 +477,8 @@ Partial Public Class Frm_Sales
                         If gv_data.Rows.Count = 0 Then
                             IsClear()
                         End If
+                        Gb_Calc.Visible = False
+                        Exit Sub
                     ' Column 1 toggles the check used to pick lines for a return.
                     Case 1
                         If gv_data.Rows(e.RowIndex).Cells("Col_Check").Value = True Then
