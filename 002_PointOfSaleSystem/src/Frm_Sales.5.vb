@@ -79,6 +79,8 @@ Partial Public Class Frm_Sales
                 Result = ObjDA.Update(ObjBR)
             Else
                 Result = ObjDA.Insert(ObjBR)
+                ' Insert sets InvoiceID to the number the database gave the invoice.
+                Me.Lbl_InvoiceNo.Text = ObjBR.InvoiceID.ToString()
 
             End If
 
@@ -150,7 +152,11 @@ Partial Public Class Frm_Sales
                             Else
                                 Dim objBRMS As New BR_MultiStore
                                 Dim objDAMS As New DA_MultiStore
-                                objBRMS.SaleQty = gv_data.Rows(i).Cells("Col_Qty").Value
+                                Obj_BR_Products = New BR_Products
+                                Obj_DA_Products = New DA_Products
+                                Obj_BR_Products.ProductBarcode = gv_data.Rows(i).Cells("Col_Barcode").Value
+                                Obj_BR_Products.InvoiceNo = Me.Lbl_InvoiceNo.Text.Trim
+                                objBRMS.SaleQty = gv_data.Rows(i).Cells("Col_Qty").Value - Obj_DA_Products.GetOldQtyFromSale(Obj_BR_Products)
                                 objBRMS.Barcodeno = gv_data.Rows(i).Cells("Col_Barcode").Value
                                 objBRMS.Storeid = Me.Cmb_Warehouse.SelectedValue
                                 ' When the check returns a row for this barcode and store, that
@@ -237,8 +243,8 @@ Partial Public Class Frm_Sales
                 DA_POS.DA_MasterInvoice.tra.Dispose()
             End Try
             ' Payment types 2 and 4 open the receipt voucher only when credit is ticked. This step
-            ' does not look at Result.
-            If PaymentType = 2 Or PaymentType = 4 Then
+            ' runs only when Result is above 0.
+            If Result > 0 AndAlso (PaymentType = 2 Or PaymentType = 4) Then
                 If ISChecedCredit = True Then
                     Dim Frm_Rece As New Frm_ReceiptVoucher
                     Frm_Rece.InvoiceNo = Me.Lbl_InvoiceNo.Text
@@ -249,7 +255,7 @@ Partial Public Class Frm_Sales
             End If
             ' Printing needs the first permission row to allow PrintBills and the print-after-save
             ' box to be ticked.
-            If DtPermissions.Rows.Count > 0 Then
+            If Result > 0 AndAlso DtPermissions.Rows.Count > 0 Then
                 If CBool(DtPermissions.Rows(0)("PrintBills")) = True Then
                     If Cb_PrintAfterSave.Checked = True Then
                         ' The customer's phone and address are placed in PublicVariables before
@@ -260,7 +266,7 @@ Partial Public Class Frm_Sales
                     End If
                 End If
             End If
-            IsClear()
+            If Result > 0 Then IsClear()
             ' With no grid rows, Result is the master save. Otherwise it is the last detail save,
             ' or 0 after a failed commit.
             If Result > 0 Then
@@ -278,6 +284,7 @@ Partial Public Class Frm_Sales
             Txt_Barcode.Focus()
 
         Catch ex As Exception
+            DA_POS.DA_MasterInvoice.AbortSave()
             MessageBox.Show(ex.ToString)
         End Try
     End Sub
