@@ -60,10 +60,13 @@ Partial Public Class Frm_Sales
             ' otherwise.
             Dim ResultMasterSelectByID As DataTable = Obj_DA_MasterInvoice.SelectByInvoiceID(Obj_BR_MasterInvoice)
             Dim ResultMaster As Integer
+            Dim ResultDetails As Integer
             If ResultMasterSelectByID.Rows.Count > 0 Then
                 ResultMaster = Obj_DA_MasterInvoice.Update(Obj_BR_MasterInvoice)
             Else
                 ResultMaster = Obj_DA_MasterInvoice.Insert(Obj_BR_MasterInvoice)
+                ' Insert sets InvoiceID to the number the database gave the invoice.
+                Lbl_InvoiceNo.Text = Obj_BR_MasterInvoice.InvoiceID.ToString()
             End If
 
 
@@ -123,7 +126,11 @@ Partial Public Class Frm_Sales
 
                                 Dim Obj_BR_multiStore As New BR_MultiStore
                                 Dim Obj_DA_multiStore As New DA_MultiStore
-                                Obj_BR_multiStore.SaleQty = Me.gv_data.Rows(i).Cells("Col_Qty").Value
+                                Obj_BR_Products = New BR_Products()
+                                Obj_DA_Products = New DA_Products()
+                                Obj_BR_Products.ProductBarcode = Me.gv_data.Rows(i).Cells("Col_Barcode").Value
+                                Obj_BR_Products.InvoiceNo = Lbl_InvoiceNo.Text.Trim
+                                Obj_BR_multiStore.SaleQty = Me.gv_data.Rows(i).Cells("Col_Qty").Value - Obj_DA_Products.GetOldQtyFromSale(Obj_BR_Products)
                                 Obj_BR_multiStore.Barcodeno = Me.gv_data.Rows(i).Cells("Col_Barcode").Value
                                 Obj_BR_multiStore.Storeid = Cmb_Warehouse.SelectedValue
                                 ' When this lookup returns rows, the existing store row is
@@ -161,9 +168,13 @@ Partial Public Class Frm_Sales
 
                             Dim Obj_BR_multiStore As New BR_MultiStore
                             Dim Obj_DA_multiStore As New DA_MultiStore
-                            ' Returns in a store without IsMasterCasher take the whole return qty
-                            ' as a negative sale, with no offset for amounts returned earlier.
-                            Obj_BR_multiStore.SaleQty = Me.gv_data.Rows(i).Cells("Col_ReurnQty").Value * -1
+                            ' Returns in a store without IsMasterCasher also apply only the newly
+                            ' returned amount as a negative sale.
+                            Obj_BR_Products = New BR_Products()
+                            Obj_DA_Products = New DA_Products()
+                            Obj_BR_Products.ProductBarcode = Me.gv_data.Rows(i).Cells("Col_Barcode").Value
+                            Obj_BR_Products.InvoiceNo = Lbl_InvoiceNo.Text.Trim
+                            Obj_BR_multiStore.SaleQty = (Me.gv_data.Rows(i).Cells("Col_ReurnQty").Value - Obj_DA_Products.GetOldQtyFromRSale(Obj_BR_Products)) * -1
                             Obj_BR_multiStore.Barcodeno = Me.gv_data.Rows(i).Cells("Col_Barcode").Value
                             Obj_BR_multiStore.Storeid = Cmb_Warehouse.SelectedValue
                             Obj_DA_multiStore.UpdateSaleQty(Obj_BR_multiStore, False)
@@ -177,9 +188,9 @@ Partial Public Class Frm_Sales
                 ' loaded from a held order (holdID not "-1") are always inserted, even if they
                 ' carry an ID.
                 If Me.gv_data.Rows(i).Cells("Col_SInvoiceID").Value <> "-1" And holdID = "-1" Then
-                    ResultMaster = Obj_DA_DetailsInvoice.Update(Obj_BR_DetailsInvoice)
+                    ResultDetails = Obj_DA_DetailsInvoice.Update(Obj_BR_DetailsInvoice)
                 Else
-                    ResultMaster = Obj_DA_DetailsInvoice.Insert(Obj_BR_DetailsInvoice)
+                    ResultDetails = Obj_DA_DetailsInvoice.Insert(Obj_BR_DetailsInvoice)
                 End If
             Next
             ' A failure recording held-order history is ignored so that it cannot stop the commit
@@ -221,35 +232,37 @@ Partial Public Class Frm_Sales
 
             End If
 
-            ' Printing needs a permissions row with PrintBills set and the print-after-save box
-            ' checked.
-            If DtPermissions.Rows.Count > 0 Then
-                If CBool(DtPermissions.Rows(0)("PrintBills")) Then
-                    If Me.Cb_PrintAfterSave.Checked = True Then
-                        PublicVariables.CustPhone = lbl_Phone.Text
-                        PublicVariables.CustAddress = lbl_adress.Text
-                        PublicCls_Sales.PrintInvoice(Me.Lbl_InvoiceNo.Text, holdID)
+            If ResultMaster > 0 Then
+                ' Printing needs a permissions row with PrintBills set and the print-after-save box
+                ' checked.
+                If DtPermissions.Rows.Count > 0 Then
+                    If CBool(DtPermissions.Rows(0)("PrintBills")) Then
+                        If Me.Cb_PrintAfterSave.Checked = True Then
+                            PublicVariables.CustPhone = lbl_Phone.Text
+                            PublicVariables.CustAddress = lbl_adress.Text
+                            PublicCls_Sales.PrintInvoice(Me.Lbl_InvoiceNo.Text, holdID)
+                        End If
                     End If
                 End If
-            End If
 
-            ' Only sales are posted through AccountingPosting. Returns are not posted here.
-            If RB_SalesBills.Checked Then
-                AccountingPosting.Post("SALE", Obj_BR_MasterInvoice.InvoiceID, Obj_BR_MasterInvoice.BranchID)
-            End If
-
-            ' When external posting is enabled, both sales and returns also write a journal
-            ' transaction.
-            If AccountingPosting.UseExternal() Then
+                ' Only sales are posted through AccountingPosting. Returns are not posted here.
                 If RB_SalesBills.Checked Then
-                    SaveTransaction()
-                Else
-                    SaveTransactionReturn()
+                    AccountingPosting.Post("SALE", Obj_BR_MasterInvoice.InvoiceID, Obj_BR_MasterInvoice.BranchID)
                 End If
+
+                ' When external posting is enabled, both sales and returns also write a journal
+                ' transaction.
+                If AccountingPosting.UseExternal() Then
+                    If RB_SalesBills.Checked Then
+                        SaveTransaction()
+                    Else
+                        SaveTransactionReturn()
+                    End If
+                End If
+                IsClear()
             End If
-            IsClear()
-            ' By this point ResultMaster holds the result of the last detail save, or 0 after a
-            ' failed commit, not the master save result.
+            ' By this point ResultMaster holds the master save result, or 0 after a failed
+            ' commit.
             If ResultMaster > 0 Then
                 TotalAndChangeVisible(True)
                 lbl_Error.ForeColor = Color.Green
@@ -263,6 +276,7 @@ Partial Public Class Frm_Sales
             End If
             Me.Txt_Barcode.Focus()
         Catch ex As Exception
+            DA_MasterInvoice.AbortSave()
             MessageBox.Show(ex.ToString)
         End Try
     End Sub
