@@ -4,7 +4,7 @@ Partial Public Class Frm_Sales
     Inherits PointOfSale_System.Frm_Design
 
     Public Sub SaveTransactionReturn()
-        ' Any exception is swallowed, so the caller cannot tell whether the entry was committed.
+        ' Any exception is logged and not rethrown, so the caller cannot tell whether the entry was committed.
         Try
             Dim br3 As New SELNOLOR.BR_AccConfigrations
             br3.BranchNo = Frm_Login.BranchNo
@@ -57,7 +57,7 @@ Partial Public Class Frm_Sales
                 da3.CommitTransaction()
             End If
         Catch ex As Exception
-
+            Log_Error(Text, "SaveTransactionReturn", ex)
         End Try
     End Sub
     Public Sub DeleteTransaction()
@@ -82,7 +82,7 @@ Partial Public Class Frm_Sales
                 da3.CommitTransaction()
             End If
         Catch ex As Exception
-
+            Log_Error(Text, "DeleteTransaction", ex)
         End Try
     End Sub
     Sub OpenAndCloseConn(Con, Cmd)
@@ -207,6 +207,8 @@ Partial Public Class Frm_Sales
                         ' 1.250. In price mode the quantity is that amount divided by the unit
                         ' sell price.
                         QTY = ((CDbl(BarcodeNo.Substring(7, 5) * 0.001) / Val(dt.Rows(0).Item("SellPrice").ToString))).ToString("N3")
+                        dt(0).Item("Qty") = QTY
+                        IsScaleQty = True
                     End If
 
                 Else
@@ -321,7 +323,7 @@ Partial Public Class Frm_Sales
                     dr("ReurnQty") = 1
                     dr("Total") = drow("SellPrice") * dr("Qty")
                     dr("Tax") = drow("Tax")
-                    dr("TaxValue") = drow("Tax") * drow("SellPrice")
+                    dr("TaxValue") = drow("Tax") * dr("Total")
                     dr("Cost") = drow("Cost")
                     dr("DiscountPer") = 0
                     dr("GroupID") = drow("ProductsGroup")
