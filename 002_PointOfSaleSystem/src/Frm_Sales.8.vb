@@ -13,6 +13,7 @@ Partial Public Class Frm_Sales
         Lbl_ProductsNo.Text = gv_data.Rows.Count()
         Dim xTotal As Double = 0
         Dim xVatTotal As Double = 0
+        Dim xInvoiceDiscount As Double = CDbl(Lbl_Discount.Text)
 
         For x = 0 To gv_data.Rows.Count() - 1
 
@@ -42,16 +43,7 @@ Partial Public Class Frm_Sales
                 End If
             End If
 
-            If Lbl_Discount.Text > 0 Then
-                ' Spreads the invoice discount over the rows by each row's share of the
-                ' pre-discount total. Lbl_Total holds the total after discount, so adding the
-                ' discount back gives the gross. With Total 90, Discount 10 and a row of 45, the
-                ' row gets 10/100*45 = 4.5.
-                gv_data.Rows(x).Cells("Col_DisVal").Value = (Lbl_Discount.Text / (CDbl(Lbl_Total.Text) + CDbl(Lbl_Discount.Text))) * gv_data.Rows(x).Cells("Col_Total").Value
-                ' DiscountPer holds DisVal / 100, and UpdateHoldDetails multiplies it back by 100
-                ' to get DisVal. The two must change together.
-                gv_data.Rows(x).Cells("Col_DiscountPer").Value = gv_data.Rows(x).Cells("Col_DisVal").Value / 100
-            Else
+            If xInvoiceDiscount <= 0 Then
                 ' With no invoice discount on the label, the label is built up from each row's own
                 ' DisVal.
                 Lbl_Discount.Text = Math.Round(CDbl(Lbl_Discount.Text) + gv_data.Rows(x).Cells("Col_DisVal").Value, VarCurrencyDecimalDigit)
@@ -73,6 +65,18 @@ Partial Public Class Frm_Sales
             End Try
 
         Next
+
+        If xInvoiceDiscount > 0 AndAlso xTotal > 0 Then
+            For x = 0 To gv_data.Rows.Count() - 1
+                ' Spreads the invoice discount over the rows by each row's share of the
+                ' pre-discount total of this run (xTotal). With Total 100, Discount 10 and a
+                ' row of 45, the row gets 10/100*45 = 4.5.
+                gv_data.Rows(x).Cells("Col_DisVal").Value = (xInvoiceDiscount / xTotal) * gv_data.Rows(x).Cells("Col_Total").Value
+                ' DiscountPer holds DisVal / 100, and UpdateHoldDetails multiplies it back by 100
+                ' to get DisVal. The two must change together.
+                gv_data.Rows(x).Cells("Col_DiscountPer").Value = gv_data.Rows(x).Cells("Col_DisVal").Value / 100
+            Next
+        End If
 
         If gv_data.Rows.Count = 0 Then
             Lbl_Discount.Text = 0
@@ -159,6 +163,13 @@ Partial Public Class Frm_Sales
             Dim Obj As Frm_SearchInvoice = New Frm_SearchInvoice
             Obj.ShowDialog()
             If Obj.DialogResult = Windows.Forms.DialogResult.OK Then
+                ' The rows must be loaded before SumTotal runs, or it totals the previous grid.
+                Dim PrevSource As Object = gv_data.DataSource
+                Search(CStr(Obj.InvoiceID).Trim())
+                If gv_data.DataSource Is PrevSource Then
+                    Txt_Barcode.Focus()
+                    Exit Sub
+                End If
                 Cmb_PointNo.SelectedValue = Obj.PointNo
                 Cmb_Customers.SelectedValue = Obj.CustomerID
                 Cmb_Users.SelectedValue = Obj.UserID
@@ -172,8 +183,6 @@ Partial Public Class Frm_Sales
                 PosTypeID = Obj.TypeID
                 PosVoID = Obj.VoID
 
-                ' The rows must be loaded before SumTotal runs, or it totals the previous grid.
-                Search(Lbl_InvoiceNo.Text.Trim())
                 ' InvoiceType 1 is loaded as a sale. Any other value is loaded in return mode.
                 If Obj.InvoiceType = 1 Then
                     RB_SalesBills.Checked = True
