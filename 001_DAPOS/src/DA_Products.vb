@@ -56,6 +56,7 @@ Public Class DA_Products
             ' returns no row, ID stays 0.
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -94,7 +95,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
-
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -148,6 +149,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -174,6 +176,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -199,6 +202,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -228,6 +232,7 @@ Public Class DA_Products
             If Not inSale Then Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -260,6 +265,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -282,6 +288,7 @@ Public Class DA_Products
             Con.Open()
             ID = Cmd.ExecuteScalar()
         Catch ex As Exception
+            Con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Con, Cmd)
@@ -383,6 +390,8 @@ Public Class DA_Products
         Catch ex As Exception
 
             Throw ex
+        Finally
+            Con.Close()
         End Try
     End Function
 
