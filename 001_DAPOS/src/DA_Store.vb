@@ -65,6 +65,7 @@ Public Class DA_Store
             result = CInt(Cmd.ExecuteScalar)
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Conn, Cmd)
@@ -98,6 +99,7 @@ Public Class DA_Store
             result = CInt(Cmd.ExecuteScalar)
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Conn, Cmd)
@@ -122,6 +124,7 @@ Public Class DA_Store
             result = CInt(Cmd.ExecuteScalar)
 
         Catch ex As Exception
+            Conn.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(Conn, Cmd)
