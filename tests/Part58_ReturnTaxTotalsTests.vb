@@ -83,6 +83,22 @@ Public Class Part58_ReturnTaxTotalsTests
         Assert.Equal(sold, CStr(Scalar(figures, id)))
     End Sub
 
+    ' A sale of Tea x 2 loaded and saved again, with no store flagged as the cashier store (IsMasterCasher): the
+    ' stores' stock of Tea goes down by 2 once (before: by 4, the second save deducting the lines again).
+    <Fact>
+    Public Sub SaleSavedAgainOutsideTheCashierStoreTakesItsStockOnce()
+        Dim cashier = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Stores WHERE IsMasterCasher = 1"))
+        Const stock = "SELECT ISNULL(SUM(Quantity), 0) FROM dbo.Tbl_MultiStore WHERE BarcodeNo = N'5801'"
+        Scalar("UPDATE dbo.Tbl_Stores SET IsMasterCasher = 0 WHERE ID = @p0", cashier)
+        Try
+            Dim before = CDbl(Scalar(stock))
+            Load(Sell({"5801", "5801"}), Sub(frm) Pump())
+            Assert.Equal(before - 2, CDbl(Scalar(stock)))
+        Finally
+            Scalar("UPDATE dbo.Tbl_Stores SET IsMasterCasher = 1 WHERE ID = @p0", cashier)
+        End Try
+    End Sub
+
     ' A sale scanned line by line (Enter), with an invoice discount entered on the calculator, saved by F12, in the
     ' program's database of the moment.
     Friend Shared Function Sell(codes As String(), Optional discount As Double = 0) As Integer

@@ -384,7 +384,9 @@ Partial Public Class Frm_SalesPOS
                                 Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                             End With
                         Else ' لكل الاصناف في المخزن
-                            objBr_Mastore.SaleQty = qtyVal
+                            ' As above, only the change since the last save of this invoice is deducted.
+                            objBr_Mastore.SaleQty = qtyVal - If(IsNewInvoice AndAlso StockDeducted.Add(barcodeInvoice), 0,
+                                New DA_POS.DA_Products().GetOldQtyFromSale(New SELNOLOR.BR_Products With {.ProductBarcode = barcodeInvoice, .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)}))
                             objBr_Mastore.Barcodeno = barcodeInvoice
                             objBr_Mastore.Storeid = ToInt(Cmb_Warehouse.SelectedValue, 0)
 
