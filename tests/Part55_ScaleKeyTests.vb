@@ -43,4 +43,31 @@ Public Class Part55_ScaleKeyTests
             End Sub)
         Assert.Equal(0.5, Val(qty))
     End Sub
+
+    ' Cheese at 6 on a scale whose labels carry the price (ScalePrice): its label of 3.000 sells 0.5 (before: 1).
+    <Fact>
+    Public Sub PriceLabelSellsItsPriceOverTheUnitPrice()
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_ScaleSettings (ClassType, ScaleName, ScalePrice) VALUES (23, N'Price scale', 1); " &
+                          "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, IsScale) " &
+                          "VALUES (N'2300001', N'Cheese', N'Cheese', 1, 1, 6, 1, 1, 1, 20, '2030-01-01', 0, 1)")
+        ' The till is opened here only when the other case has not opened it, and closed again after.
+        Dim opened = CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_BeginCash")) = 0
+        If opened Then Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+        Dim qty As Object = Nothing
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using pos As New Frm_SalesPOS()
+                        pos.Show()
+                        Pump()
+                        Ctl(pos, "Txt_Barcode").Text = "2300001030000"
+                        Invoke(pos, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+                        qty = DirectCast(Ctl(pos, "gv_data"), DataGridView).Rows(0).Cells("Col_Qty").Value
+                    End Using
+                End Sub)
+        Finally
+            If opened Then SqlStandIn.Scalar(_cs, "DELETE FROM dbo.Tbl_BeginCash")
+        End Try
+        Assert.Equal(0.5, Val(qty))
+    End Sub
 End Class

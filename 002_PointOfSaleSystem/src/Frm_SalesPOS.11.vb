@@ -73,6 +73,8 @@ Partial Class Frm_SalesPOS
                         ' read. For example, "01500" gives 1.5, and a sell price of 3 gives 0.500.
                         ' The N3 string round-trip rounds to three decimals.
                         Qty = (BarcodeNo.Substring(7, 5) * 0.001 / Val(dt.Rows(0)("SellPrice").ToString)).ToString("N" & 3)
+                        dt(0)("Qty") = Qty
+                        IsScaleQty = True
                     End If
                 Else
                     'Price Barcode
