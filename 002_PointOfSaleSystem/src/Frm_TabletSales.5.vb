@@ -79,6 +79,8 @@ Partial Public Class Frm_TabletSales
                 TranctionOk = Obj_DA_MasterInvoice.Update(Obj)
             Else
                 TranctionOk = Obj_DA_MasterInvoice.Insert(Obj)
+                ' Insert sets InvoiceID to the number the database gave the invoice.
+                Lbl_InvoiceNo.Text = Obj.InvoiceID.ToString()
 
             End If
 
@@ -151,7 +153,7 @@ Partial Public Class Frm_TabletSales
                                 Dim Obj_BR_MultiStore As New BR_MultiStore
                                 Dim Obj_DA_MultiStore As New DA_MultiStore
                                 Dim dtCheckStore As DataTable
-                                Obj_BR_MultiStore.SaleQty = gv_data.Rows(i).Cells("Col_Qty").Value
+                                Obj_BR_MultiStore.SaleQty = gv_data.Rows(i).Cells("Col_Qty").Value - New DA_Products().GetOldQtyFromSale(New BR_Products With {.ProductBarcode = gv_data.Rows(i).Cells("Col_Barcode").Value, .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)})
                                 Obj_BR_MultiStore.Barcodeno = gv_data.Rows(i).Cells("Col_Barcode").Value
                                 Obj_BR_MultiStore.Storeid = Cmb_Warehouse.SelectedValue
                                 dtCheckStore = Obj_DA_MultiStore.CheckStorQtyLessThanOREqualQty(Obj_BR_MultiStore, False)
@@ -192,7 +194,7 @@ Partial Public Class Frm_TabletSales
                                 If gv_data.Rows(i).Cells("Col_Check").Value Then
                                     Dim Obj_BR_MultiStore As New BR_MultiStore
                                     Dim Obj_DA_MultiStore As New DA_MultiStore
-                                    Obj_BR_MultiStore.SaleQty = gv_data.Rows(i).Cells("Col_ReurnQty").Value * -1
+                                    Obj_BR_MultiStore.SaleQty = (gv_data.Rows(i).Cells("Col_ReurnQty").Value - New DA_Products().GetOldQtyFromRSale(New BR_Products With {.ProductBarcode = gv_data.Rows(i).Cells("Col_Barcode").Value, .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)})) * -1
                                     Obj_BR_MultiStore.Barcodeno = gv_data.Rows(i).Cells("Col_Barcode").Value
                                     Obj_BR_MultiStore.Storeid = Cmb_Warehouse.SelectedValue
                                     Obj_DA_MultiStore.UpdateSaleQty(Obj_BR_MultiStore, True)
