@@ -39,6 +39,8 @@ Partial Public Class Frm_TabletSales
                 If BarcodeNo.Substring(1, 7) <> "0000000" Then
                     If dt.Rows.Count > 0 Then
                         VarQTY = (BarcodeNo.Substring(7, 5) * 0.001 / Val(dt.Rows(0).Item("SellPrice").ToString)).ToString("N3")
+                        dt(0).Item("Qty") = VarQTY
+                        IsScaleQty = True
                     End If
                 Else
                     If dt.Rows.Count > 0 Then
@@ -154,7 +156,7 @@ Partial Public Class Frm_TabletSales
                     dRow("ReurnQty") = 1
                     dRow("Total") = dt.Rows(0).Item("SellPrice") * dRow("Qty")
                     dRow("Tax") = dt.Rows(0).Item("Tax")
-                    dRow("TaxValue") = dt.Rows(0).Item("Tax") * dt.Rows(0).Item("SellPrice")
+                    dRow("TaxValue") = dt.Rows(0).Item("Tax") * dRow("Total")
                     dRow("Cost") = dt.Rows(0).Item("Cost")
                     dRow("DiscountPer") = 0
                     dRow("GroupID") = dt.Rows(0).Item("ProductsGroup")
