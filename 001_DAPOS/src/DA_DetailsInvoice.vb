@@ -316,6 +316,7 @@ Public Class DA_DetailsInvoice
             Delete = cmd.ExecuteScalar
 
         Catch ex As Exception
+            con1.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
@@ -398,6 +399,7 @@ Public Class DA_DetailsInvoice
             DeleteAppointment = cmd.ExecuteScalar
 
         Catch ex As Exception
+            con1.Close()
             Throw ex
         End Try
         GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
