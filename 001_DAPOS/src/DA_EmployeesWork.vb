@@ -29,6 +29,7 @@ Public Class DA_EmployeesWork
             con.Open()
             Inserted = CInt(cmd.ExecuteScalar())
         Catch ex As Exception
+            con.Close()
             Throw ex
         End Try
         Connection.OpenAndCloseConn(con, cmd)
