@@ -157,7 +157,7 @@ Partial Public Class Frm_SalesPOS
             Obj_BR_DetailsHold.Qty = DtDetailsInvoice.Rows(index).Item("Qty")
             Obj_BR_DetailsHold.ProductCost = 0
             Obj_BR_DetailsHold.DiscountPer = DtDetailsInvoice.Rows(index).Item("DiscountPer")
-            Obj_BR_DetailsHold.DisVal = DtDetailsInvoice.Rows(index).Item("DiscountPer") * 100
+            Obj_BR_DetailsHold.DisVal = DtDetailsInvoice.Rows(index).Item("DisVal")
             Obj_BR_DetailsHold.TaxPer = DtDetailsInvoice.Rows(index).Item("TaxPer")
             Obj_BR_DetailsHold.TaxValue = DtDetailsInvoice.Rows(index).Item("TaxValue")
             Obj_BR_DetailsHold.serial = DtDetailsInvoice.Rows(index).Item("serial")
