@@ -260,13 +260,14 @@ Partial Public Class Frm_Purchase
                 Obj_BR_DetailsPurchase.Qty = gv_data.Rows(i).Cells("Col_Qty").Value
                 Obj_BR_DetailsPurchase.Cost = IIf(IsDBNull(gv_data.Rows(i).Cells("Col_Cost").Value), -1, gv_data.Rows(i).Cells("Col_Cost").Value)
                 Obj_BR_DetailsPurchase.DiscountPer = gv_data.Rows(i).Cells("Col_DiscountPer").Value
-                ' The tax ID is concatenated into the filter and rows(0) assumes a match. If no
-                ' DtTax row matches, the IndexOutOfRange goes to the outer catch and the whole
-                ' save is rolled back.
-                Dim rows() As DataRow = DtTax.Select("ID = " & gv_data.Rows(i).Cells("Col_TaxPer").Value, "")
+                ' The rate comes from the DtTax row of the line's tax ID; a line without a match
+                ' is stored at 0, as ClcTaxAndDiscountGv taxes it.
+                Dim rows() As DataRow = {}
+                Dim TaxID As Long
+                If Long.TryParse(Convert.ToString(gv_data.Rows(i).Cells("Col_TaxPer").Value), TaxID) Then rows = DtTax.Select("ID = " & TaxID, "")
                 ' TaxName holds a percentage that is stored as a fraction. For example, 15 becomes
                 ' 0.15.
-                Obj_BR_DetailsPurchase.TaxPer = rows(0)("TaxName") / 100
+                Obj_BR_DetailsPurchase.TaxPer = If(rows.Length = 0, 0, rows(0)("TaxName") / 100)
                 Obj_BR_DetailsPurchase.serial = gv_data.Rows(i).Cells("Col_ID").Value
                 Obj_BR_DetailsPurchase.PtoductsDesc = gv_data.Rows(i).Cells("Col_PtoductsDesc").Value
                 Obj_BR_DetailsPurchase.GroupID = gv_data.Rows(i).Cells("Col_GroupID").Value
