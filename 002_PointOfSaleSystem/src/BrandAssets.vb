@@ -331,9 +331,11 @@ Public NotInheritable Class ImageFiles
     ''' <summary>The picture's real content: the bounding box of everything that
     ''' is not near-transparent and not near-white. A box narrower or shorter
     ''' than an eighth of the frame is treated as "no content" (whole
-    ''' frame).</summary>
-    Public Shared Function ContentBounds(img As Image) As Rectangle
+    ''' frame). ink gets the box before that fallback (empty when nothing is
+    ''' drawn).</summary>
+    Public Shared Function ContentBounds(img As Image, Optional ByRef ink As Rectangle = Nothing) As Rectangle
         Dim full As New Rectangle(0, 0, img.Width, img.Height)
+        ink = Rectangle.Empty
         Try
             ' Redrawing onto a 32bpp ARGB copy gives one known byte layout, whatever the
             ' source format.
@@ -367,6 +369,7 @@ Public NotInheritable Class ImageFiles
                 End Try
                 If maxX < 0 Then Return full ' fully empty image: keep it whole
                 Dim r = Rectangle.FromLTRB(minX, minY, maxX + 1, maxY + 1)
+                ink = r
                 ' Example: in a 512 frame, content under 64 pixels in either direction is
                 ' ignored and the whole frame is used.
                 If r.Width < img.Width \ 8 OrElse r.Height < img.Height \ 8 Then Return full
@@ -387,21 +390,6 @@ Public NotInheritable Class ImageFiles
             WriteTo(ms, norm)
         End Using
     End Sub
-
-    ''' <summary>True when every pixel outside the inner square inset by the
-    ''' given band is blank (same rule as <see cref="ContentBounds"/>).</summary>
-    Private Shared Function MarginBandBlank(img As Image, band As Integer) As Boolean
-        Using bmp As New Bitmap(img)
-            For y = 0 To bmp.Height - 1
-                For x = 0 To bmp.Width - 1
-                    If x >= band AndAlso x < bmp.Width - band AndAlso y >= band AndAlso y < bmp.Height - band Then Continue For
-                    Dim c = bmp.GetPixel(x, y)
-                    If c.A >= 24 AndAlso Not (c.R >= 236 AndAlso c.G >= 236 AndAlso c.B >= 236) Then Return False
-                Next
-            Next
-        End Using
-        Return True
-    End Function
 
     ''' <summary>Idempotent pass: re-encodes every stored item picture (menu
     ''' items + category pictures) into the canonical form. An image already at
@@ -438,15 +426,17 @@ Public NotInheritable Class ImageFiles
                             Using src = Image.FromStream(ms)
                                 ' Already in the canonical form: leave it alone.
                                 If src.Width = ImageFiles.ItemSide AndAlso src.Height = ImageFiles.ItemSide Then
-                                    Dim b = ImageFiles.ContentBounds(src)
+                                    Dim ink As Rectangle
+                                    Dim b = ImageFiles.ContentBounds(src, ink)
                                     Dim m = ImageFiles.Margin(ImageFiles.ItemSide)
                                     ' A stored image is skipped when its nearest content edge
                                     ' is within 4 pixels of the 26-pixel margin, that is, at
                                     ' 22 to 30.
                                     If Math.Abs(Math.Min(b.Left, b.Top) - m) <= 4 Then Continue For
                                     ' When the content box fell back to the whole frame, an
-                                    ' image whose margin band is blank is already canonical.
-                                    If b = New Rectangle(0, 0, src.Width, src.Height) AndAlso MarginBandBlank(src, m - 4) Then Continue For
+                                    ' image whose drawn pixels all lie inside the margin band
+                                    ' (or that is blank) is already canonical.
+                                    If b = New Rectangle(0, 0, src.Width, src.Height) AndAlso (ink.IsEmpty OrElse Rectangle.Inflate(b, 4 - m, 4 - m).Contains(ink)) Then Continue For
                                 End If
                                 ' The own copy detaches the pixels from the memory stream
                                 ' before Normalize reads them.
