@@ -262,12 +262,10 @@ Partial Public Class Frm_Purchase
                 Obj_BR_DetailsPurchase.DiscountPer = gv_data.Rows(i).Cells("Col_DiscountPer").Value
                 ' The rate comes from the DtTax row of the line's tax ID; a line without a match
                 ' is stored at 0, as ClcTaxAndDiscountGv taxes it.
-                Dim rows() As DataRow = {}
-                Dim TaxID As Long
-                If Long.TryParse(Convert.ToString(gv_data.Rows(i).Cells("Col_TaxPer").Value), TaxID) Then rows = DtTax.Select("ID = " & TaxID, "")
+                Dim tax As DataRow = LineTaxRow(gv_data.Rows(i).Cells("Col_TaxPer").Value)
                 ' TaxName holds a percentage that is stored as a fraction. For example, 15 becomes
                 ' 0.15.
-                Obj_BR_DetailsPurchase.TaxPer = If(rows.Length = 0, 0, rows(0)("TaxName") / 100)
+                Obj_BR_DetailsPurchase.TaxPer = If(tax Is Nothing, 0, tax("TaxName") / 100)
                 Obj_BR_DetailsPurchase.serial = gv_data.Rows(i).Cells("Col_ID").Value
                 Obj_BR_DetailsPurchase.PtoductsDesc = gv_data.Rows(i).Cells("Col_PtoductsDesc").Value
                 Obj_BR_DetailsPurchase.GroupID = gv_data.Rows(i).Cells("Col_GroupID").Value

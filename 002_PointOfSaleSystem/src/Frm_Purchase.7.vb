@@ -121,12 +121,22 @@ Partial Public Class Frm_Purchase
         If RB_InvoiceWithTax.Checked Then
             ' Col_TaxPer holds a tax ID. The rate itself is read from the TaxName column of the
             ' matching DtTax row. When no row matches, the tax is 0.
-            Dim dr As DataRow() = DtTax.Select("ID = " & CInt(Val(Convert.ToString(row.Cells("Col_TaxPer").Value))), "")
-            If dr.Length > 0 Then taxVal = base * Val(dr(0)("TaxName")) / 100
+            Dim tax As DataRow = LineTaxRow(row.Cells("Col_TaxPer").Value)
+            If tax IsNot Nothing Then taxVal = base * Val(tax("TaxName")) / 100
         End If
         row.Cells("Col_TaxValue").Value = taxVal
         row.Cells("Col_Total").Value = base + taxVal
     End Sub
+
+    ''' <summary>
+    ''' The DtTax row of a line's tax ID (the Col_TaxPer value), or Nothing when the line has no
+    ''' tax or its tax is not in DtTax (DtTax holds only active taxes).
+    ''' </summary>
+    Private Function LineTaxRow(taxId As Object) As DataRow
+        Dim id As Long
+        If Not Long.TryParse(Convert.ToString(taxId), id) Then Return Nothing
+        Return DtTax.Select("ID = " & id, "").FirstOrDefault()
+    End Function
 #End Region
 #Region "Fill data in girdview"
 

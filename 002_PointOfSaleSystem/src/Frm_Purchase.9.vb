@@ -46,13 +46,11 @@ Partial Public Class Frm_Purchase
                 gv_data.Rows(I).Cells("Col_DiscountPer").Value = SafePercent(Val(gv_data.Rows(I).Cells("Col_DiscountValue").Value), (Val(gv_data.Rows(I).Cells("Col_ItemCost").Value) * Val(gv_data.Rows(I).Cells("Col_Qty").Value)))
             End If
             If RB_InvoiceWithTax.Checked = True Then
-                Dim foundRows() As DataRow = {}
-                Dim TaxID As Long
-                If Long.TryParse(Convert.ToString(gv_data.Rows(I).Cells("Col_TaxPer").Value), TaxID) Then foundRows = DtTax.Select("ID = " & TaxID, "")
+                Dim tax As DataRow = LineTaxRow(gv_data.Rows(I).Cells("Col_TaxPer").Value)
                 ' The tax rate is read from the "TaxName" column of the DtTax row whose ID matches
                 ' the line's tax combo value; a line without a match is taxed at 0. Example:
                 ' cost 10, qty 3, discount 3, rate 15 gives (30 - 3) × 15 / 100 = 4.05.
-                gv_data.Rows(I).Cells(11).Value = ((((gv_data.Rows(I).Cells("Col_ItemCost").Value * gv_data.Rows(I).Cells("Col_Qty").Value) - gv_data.Rows(I).Cells("Col_DiscountValue").Value) * If(foundRows.Length = 0, 0, foundRows(0)("TaxName"))) / 100)
+                gv_data.Rows(I).Cells(11).Value = ((((gv_data.Rows(I).Cells("Col_ItemCost").Value * gv_data.Rows(I).Cells("Col_Qty").Value) - gv_data.Rows(I).Cells("Col_DiscountValue").Value) * If(tax Is Nothing, 0, tax("TaxName"))) / 100)
             Else
                 ' Cell 11 is addressed by position, so moving columns changes which cell receives
                 ' the tax.
