@@ -60,7 +60,7 @@ Public Class Frm_InvoiceDetails
                 gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value = (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Tot").Value) - (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value)))
                 ' ProfitPer is the profit as a percent of the cost, as SelectBySInvoiceID gives it, so cost 8
                 ' and qty 5 with profit 10 shows as 25. No cost shows 0.
-                gv_DetailsInvoice.Rows(i).Cells("Col_ProfitPer").Value = If(Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value) = 0, 0, Val(gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value) * 100 / (Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value)))
+                gv_DetailsInvoice.Rows(i).Cells("Col_ProfitPer").Value = SafePercent(Val(gv_DetailsInvoice.Rows(i).Cells("Col_Profit").Value), Val(gv_DetailsInvoice.Rows(i).Cells("Col_Cost").Value) * Val(gv_DetailsInvoice.Rows(i).Cells("Col_Qty").Value))
                 If gv_DetailsInvoice.Rows(i).Cells("IsReturnCheck").Value Then
 
                     gv_DetailsInvoice.Rows(i).DefaultCellStyle.ForeColor = Color.Red

@@ -685,15 +685,6 @@ Partial Public Class Frm_Purchase
     End Try
 
   End Sub
-  ' Safe percentage helper
-  Private Shared Function SafePercent(part As Double, whole As Double) As Double
-    ' Returns 0 for a zero, NaN or infinite whole. For example, part 15 of whole 60 gives 25.
-    If whole = 0 OrElse Double.IsNaN(whole) OrElse Double.IsInfinity(whole) Then Return 0
-    Dim v As Double = (part / whole) * 100.0
-    If Double.IsNaN(v) OrElse Double.IsInfinity(v) Then Return 0
-    Return v
-  End Function
-
   Private Sub DisposeChildren(ByVal owner As Control)
     Dim old(owner.Controls.Count - 1) As Control
     owner.Controls.CopyTo(old, 0)

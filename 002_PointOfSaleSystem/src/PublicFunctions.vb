@@ -133,6 +133,15 @@ Public Module PublicFunctions
         Return Not (Double.IsNaN(result) OrElse Double.IsInfinity(result))
     End Function
 
+    ' Safe percentage helper
+    Public Function SafePercent(part As Double, whole As Double) As Double
+        ' Returns 0 for a zero, NaN or infinite whole. For example, part 15 of whole 60 gives 25.
+        If whole = 0 OrElse Double.IsNaN(whole) OrElse Double.IsInfinity(whole) Then Return 0
+        Dim v As Double = (part / whole) * 100.0
+        If Double.IsNaN(v) OrElse Double.IsInfinity(v) Then Return 0
+        Return v
+    End Function
+
     ''' <summary>True for text made of digits only, or a plain number.</summary>
     Public Function IsNumaric(ByVal text As String) As Boolean
         Dim s As String = If(text, "").Trim()
