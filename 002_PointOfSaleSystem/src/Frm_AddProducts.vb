@@ -516,8 +516,8 @@ Public Class Frm_AddProducts
                         Obj_BR_MultiStore.Storeid = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Storeid").Value), -1, gv_MultiStore.Rows(i).Cells("Col_Storeid").Value)
                         Obj_BR_MultiStore.Barcodeno = Me.Txt_ProductBarcode.Text
                         Obj_BR_MultiStore.Quantity = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value), 0, gv_MultiStore.Rows(i).Cells("Col_Quantity").Value)
-                        Obj_BR_MultiStore.Firstcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value)) * VarCurrencyValue)
-                        Obj_BR_MultiStore.Lastcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value)) * VarCurrencyValue)
+                        Obj_BR_MultiStore.Firstcost = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value) * VarCurrencyValue
+                        Obj_BR_MultiStore.Lastcost = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value) * VarCurrencyValue
                         Obj_BR_MultiStore.Cost = IIf(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Cost").Value), 0, gv_MultiStore.Rows(i).Cells("Col_Cost").Value)
                         ' Rows with no ID are new and get inserted; existing rows are updated
                         ' under their own stored barcode.
@@ -596,13 +596,13 @@ Public Class Frm_AddProducts
                         ' new-row placeholder.
                         For i As Integer = 0 To gv_MultiStore.Rows.Count - 2
 
-                            Obj_BR_MultiStore.ID = If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_ID").Value), -1, CInt(gv_MultiStore.Rows(i).Cells("Col_ID").Value))
+                            Obj_BR_MultiStore.ID = ToInt(gv_MultiStore.Rows(i).Cells("Col_ID").Value, -1)
                             Obj_BR_MultiStore.Storeid = CInt(gv_MultiStore.Rows(i).Cells("Col_Storeid").Value)
                             Obj_BR_MultiStore.Barcodeno = Me.Txt_ProductBarcode.Text
-                            Obj_BR_MultiStore.Quantity = If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value))
-                            Obj_BR_MultiStore.Firstcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value)) * VarCurrencyValue)
-                            Obj_BR_MultiStore.Lastcost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value)) * VarCurrencyValue)
-                            Obj_BR_MultiStore.Cost = CDbl(If(IsDBNull(gv_MultiStore.Rows(i).Cells("Col_Cost").Value), 0, CDbl(gv_MultiStore.Rows(i).Cells("Col_Cost").Value)) * VarCurrencyValue)
+                            Obj_BR_MultiStore.Quantity = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Quantity").Value)
+                            Obj_BR_MultiStore.Firstcost = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Firstcost").Value) * VarCurrencyValue
+                            Obj_BR_MultiStore.Lastcost = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Lastcost").Value) * VarCurrencyValue
+                            Obj_BR_MultiStore.Cost = ToDouble(gv_MultiStore.Rows(i).Cells("Col_Cost").Value) * VarCurrencyValue
                             ' Rows whose ID reads as zero or less are inserted. Other rows are
                             ' updated under the barcode held in their own cell.
                             If Obj_BR_MultiStore.ID <= 0 Then
