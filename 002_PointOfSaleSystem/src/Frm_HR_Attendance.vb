@@ -98,6 +98,7 @@ Partial Public Class Frm_HR_Attendance
         If dirty.Any(Function(r) Convert.ToInt32(r("Saved")) = 0) AndAlso Not Require(CanAdd(), "إضافة") Then Return
         Act("حفظ الحضور", Sub()
                                Dim saved As Integer = 0
+                               Dim times As New List(Of (Row As DataRow, TimeIn As TimeSpan?, TimeOut As TimeSpan?))
                                For Each r As DataRow In dirty
                                    Dim tin As TimeSpan?
                                    Dim tout As TimeSpan?
@@ -107,14 +108,11 @@ Partial Public Class Frm_HR_Attendance
                                    ' The procedure refuses an out before the in; that too is caught here.
                                    If tin.HasValue AndAlso tout.HasValue AndAlso tout.Value < tin.Value Then _
                                        Throw New ApplicationException("وقت الخروج قبل وقت الدخول للموظف «" & Convert.ToString(r("Name")) & "».")
+                                   times.Add((r, tin, tout))
                                Next
-                               For Each r As DataRow In dirty
-                                   Dim tin As TimeSpan?
-                                   Dim tout As TimeSpan?
-                                   ParseTime(Convert.ToString(r("In")), tin)
-                                   ParseTime(Convert.ToString(r("Out")), tout)
-                                   DA_POS.DA_HR.SaveAttendance(Convert.ToInt32(r("EmployeeID")), _day.Value.Date, tin, tout,
-                                                               Convert.ToBoolean(r("IsAbsent")), Convert.ToString(r("Note")), AppSession.UserID, True)
+                               For Each t In times
+                                   DA_POS.DA_HR.SaveAttendance(Convert.ToInt32(t.Row("EmployeeID")), _day.Value.Date, t.TimeIn, t.TimeOut,
+                                                               Convert.ToBoolean(t.Row("IsAbsent")), Convert.ToString(t.Row("Note")), AppSession.UserID, True)
                                    saved += 1
                                Next
                                ' Reloading resets row states, so the same edits are not saved
