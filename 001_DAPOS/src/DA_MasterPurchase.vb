@@ -376,7 +376,6 @@ Public Class DA_MasterPurchase
             ' own return value is discarded.
             countFlage = 1
         Catch ex As Exception
-            countFlage = 0
             If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
             Con.Close()
             Throw
@@ -432,7 +431,6 @@ Public Class DA_MasterPurchase
             ' and an exception rolls tra back and is rethrown.
             countFlage = 1
         Catch ex As Exception
-            countFlage = 0
             If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
             Con.Close()
             Throw
