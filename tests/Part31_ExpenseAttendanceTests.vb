@@ -48,12 +48,17 @@ Public Class Part31_ExpenseAttendanceTests
         Assert.Equal(fuel & "|2026-11-20", SqlStandIn.Scalar(_cs, saved, b))
     End Sub
 
+    ' Employees of branch 1 at a basic salary of 500, one per name; their IDs.
+    Private Shared Function NewEmployees(ParamArray names() As String) As Integer()
+        Return names.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
+                                                          Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
+    End Function
+
     ' H3: In and Out typed for each of two employees and Save pressed while still on that row save
     ' each at once; the first is the row the screen opens on.
     <Fact>
     Public Sub TimesTypedOnTheCurrentRowAreSaved()
-        Dim ids = {"Ali 31", "Rana 31"}.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
-                                                                              Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
+        Dim ids = NewEmployees("Ali 31", "Rana 31")
         Dim saved As New List(Of String)
         DialogRunner.Run(
             Sub()
@@ -81,8 +86,7 @@ Public Class Part31_ExpenseAttendanceTests
     ' earlier row was saved before the error stopped the batch).
     <Fact>
     Public Sub BadTimeOnALaterRowSavesNoRowOfTheBatch()
-        Dim ids = {"Omar 31", "Huda 31"}.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
-                                                                               Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
+        Dim ids = NewEmployees("Omar 31", "Huda 31")
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_HR_Attendance()

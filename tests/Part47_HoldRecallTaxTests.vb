@@ -18,18 +18,23 @@ Public Class Part47_HoldRecallTaxTests
             End Sub)
     End Sub
 
-    ' S4: the held cart is recalled as Btn_HoldInvoice_Click binds it: 5 + 3 + 2 * 1.16 = 10.32 (before: 5.8 + 3 + 2 = 10.8).
-    <Fact>
-    Public Sub RecalledHoldKeepsTheHeldCartsTotal()
+    ' Held lines Tea 5, Sugar 3 and Milk 2 (one each, tax 16) under a hold ID, and the first user signed in.
+    Private Sub HoldTeaSugarMilk(holdId As String)
         Dim i = 0
         For Each l In {({"4701", 5}), ({"4702", 3}), ({"4703", 2})}
             i += 1
-            Call New DA_DetailsHold().Insert(New BR_DetailsHold With {.SInvoiceID = "H47", .SPrintNo = 0, .SBranchID = 1, .ProductBarcode = CStr(l(0)),
+            Call New DA_DetailsHold().Insert(New BR_DetailsHold With {.SInvoiceID = holdId, .SPrintNo = 0, .SBranchID = 1, .ProductBarcode = CStr(l(0)),
                 .Price = CDbl(l(1)), .Qty = 1, .ProductCost = 0, .DiscountPer = 0, .TaxPer = 16, .TaxValue = 0, .serial = 0, .PtoductsDesc = "",
                 .ServicePer = 0, .GroupID = 1, .SellPrice = CDbl(l(1)), .IndexRow = i, .OfferQty = 0, .OfferPrice = 0, .Total = CDbl(l(1)),
                 .Cost = 0, .ReurnQty = 0, .DisVal = 0})
         Next
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+    End Sub
+
+    ' S4: the held cart is recalled as Btn_HoldInvoice_Click binds it: 5 + 3 + 2 * 1.16 = 10.32 (before: 5.8 + 3 + 2 = 10.8).
+    <Fact>
+    Public Sub RecalledHoldKeepsTheHeldCartsTotal()
+        HoldTeaSugarMilk("H47")
         Dim total As String = Nothing
         DialogRunner.Run(
             Sub()
@@ -47,15 +52,7 @@ Public Class Part47_HoldRecallTaxTests
     ' keeps the money the cart took off it, 0.5 + 0.3 + 0.2 = 1 (before: the percent times 100, 1000 a line).
     <Fact>
     Public Sub HeldPosCartKeepsEachLinesDiscountValue()
-        Dim i = 0
-        For Each l In {({"4701", 5}), ({"4702", 3}), ({"4703", 2})}
-            i += 1
-            Call New DA_DetailsHold().Insert(New BR_DetailsHold With {.SInvoiceID = "H47D", .SPrintNo = 0, .SBranchID = 1, .ProductBarcode = CStr(l(0)),
-                .Price = CDbl(l(1)), .Qty = 1, .ProductCost = 0, .DiscountPer = 0, .TaxPer = 16, .TaxValue = 0, .serial = 0, .PtoductsDesc = "",
-                .ServicePer = 0, .GroupID = 1, .SellPrice = CDbl(l(1)), .IndexRow = i, .OfferQty = 0, .OfferPrice = 0, .Total = CDbl(l(1)),
-                .Cost = 0, .ReurnQty = 0, .DisVal = 0})
-        Next
-        Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        HoldTeaSugarMilk("H47D")
         Dim held As String = Nothing
         DialogRunner.Run(
             Sub()
