@@ -166,14 +166,20 @@ Partial Public Class Frm_Sales
 
             Try
                 ' Deletion is refused when the shown number equals GetMaxID. CDbl throws on a
-                ' non-numeric label, and any exception here lands in the empty Catch with no
-                ' message shown.
+                ' non-numeric label, and any exception here lands in the Catch, which shows its
+                ' message.
                 If CDbl(Lbl_InvoiceNo.Text) <> Obj_DA_MasterInvoice.GetMaxID Then
                     If MessageBox.Show(MessageHandler.ResManager.GetString("SureOfTheDelete"), MessageHandler.ResManager.GetString("ConfirmDeletion"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) = System.Windows.Forms.DialogResult.Yes Then
 
                         Obj_BR_MasterInvoice.InvoiceID = CInt(Lbl_InvoiceNo.Text)
 
                         Obj_DA_MasterInvoice.Delete(Obj_BR_MasterInvoice)
+                        ' This reversal, and the external DeleteTransaction below, run only after a
+                        ' confirmed and completed delete, and before IsClear zeroes PosTypeID and PosVoID.
+                        AccountingPosting.ReverseSource("SALE", Obj_BR_MasterInvoice.InvoiceID, Frm_Login.BranchNumber)
+                        If AccountingPosting.UseExternal = True Then
+                            DeleteTransaction()
+                        End If
                         lbl_Error.ForeColor = Color.Green
                         lbl_Error.Text = MessageHandler.ResManager.GetString("DeleteDone")
                         Dim FrmMessage As New Frm_Message(MessageHandler.ResManager.GetString("DeleteDone"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
@@ -189,14 +195,9 @@ Partial Public Class Frm_Sales
                 End If
                 Txt_Barcode.Focus()
             Catch ex As Exception
+                MessageBox.Show(ex.Message, MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
-        End If
-        ' This reversal, and the external DeleteTransaction below, run on every click, outside
-        ' both the row check and the confirmation answer.
-        AccountingPosting.ReverseSource("SALE", Obj_BR_MasterInvoice.InvoiceID, Frm_Login.BranchNumber)
-        If AccountingPosting.UseExternal = True Then
-            DeleteTransaction()
         End If
 
     End Sub
@@ -233,6 +234,7 @@ Partial Public Class Frm_Sales
                 .BackgroundImageLayout = ImageLayout.Stretch
                 Dim Labeltext As New Label
                 Labeltext.Text = RowGroup("ItemsGroupName").ToString()
+                Labeltext.Name = GroupID
                 Labeltext.Dock = DockStyle.Bottom
                 Labeltext.Height = 25
                 Labeltext.TextAlign = ContentAlignment.MiddleCenter
@@ -250,9 +252,8 @@ Partial Public Class Frm_Sales
                     End If
                     btnNew.Controls.Add(Labeltext)
                     AddHandler btnNew.Click, AddressOf Pnl_GroupItems_Click
-                    ' Labeltext has no Name, so Val("") is 0 in Pnl_GroupItems_Click and a click
-                    ' on the caption loads nothing. Only clicks on the rest of the button reach
-                    ' CreatDynamicItems.
+                    ' Labeltext carries the same Name as the button, so a click on the caption
+                    ' also reaches CreatDynamicItems with the group ID.
                     AddHandler Labeltext.Click, AddressOf Pnl_GroupItems_Click
                 End With
 
@@ -278,7 +279,11 @@ Partial Public Class Frm_Sales
     End Sub
     Public Sub CreatDynamicItems(GroupID As String)
         Pnl_Items.SuspendLayout()
+        Dim oldItems As Control() = Pnl_Items.Controls.Cast(Of Control)().ToArray()
         Me.Pnl_Items.Controls.Clear()
+        For Each oldItem As Control In oldItems
+            DisposeItemControl(oldItem)
+        Next
 
 
         Dim objDA_Products As New DA_Products
@@ -383,6 +388,18 @@ Partial Public Class Frm_Sales
 
         ' --- Continue image loading in background ---
         Task.Run(Sub() LoadImages(Data))
+    End Sub
+
+    Private Sub DisposeItemControl(ctrl As Control)
+        Dim fonts As New List(Of Font)
+        For Each child As Control In ctrl.Controls
+            If TypeOf child Is Label Then fonts.Add(child.Font)
+        Next
+        If ctrl Is SelectedItem Then SelectedItem = Nothing
+        ctrl.Dispose()
+        For Each f As Font In fonts
+            f.Dispose()
+        Next
     End Sub
 
     ''' <summary>
@@ -511,7 +528,11 @@ Partial Public Class Frm_Sales
         If SelectedItem IsNot Nothing Then
             SelectedItem.BackColor = Color.White
             For Each c As Control In SelectedItem.Controls
-                c.ForeColor = Color.Red
+                If c.Dock = DockStyle.Top Then
+                    c.ForeColor = Color.FromArgb(My.Settings("TextColor").ToString)
+                Else
+                    c.ForeColor = Color.Black
+                End If
             Next
         End If
 
