@@ -445,6 +445,16 @@ Public Class DA_AccConfigrations
         End Try
     End Sub
 
+    ' Undoes the open transaction after a failure in the caller's own code, and closes ConTrans.
+    ' A failed SaveWithTransactionOtherSystem, DeleteWithTransaction or UpdateTransWithGroupBy has
+    ' already rolled back and closed it, so then there is nothing to undo.
+    Sub RollbackTransaction()
+        If ConTrans.State = ConnectionState.Open Then
+            SQLTransaction.Rollback()
+            ConTrans.Close()
+        End If
+    End Sub
+
     ''' <summary>
     ''' This runs inside the open transaction, so it sees the lines posted earlier in it even though
     ''' they are not yet committed.

@@ -134,10 +134,11 @@ Partial Public Class Frm_SalesPOS
         End If
     End Sub
     Sub SaveTransaction()
+        Dim DA_Accounting As DA_POS.DA_AccConfigrations = Nothing
         Try
             Dim ObjAccConfigrations As New SELNOLOR.BR_AccConfigrations
             ObjAccConfigrations.BranchNo = Frm_Login.BranchNo
-            Dim DA_Accounting As New DA_POS.DA_AccConfigrations
+            DA_Accounting = New DA_POS.DA_AccConfigrations
             Dim DTAccounting As DataTable = DA_Accounting.SelectByID(ObjAccConfigrations)
             If DTAccounting.Rows.Count > 0 Then
                 DA_Accounting.BeginTransaction()
@@ -219,13 +220,17 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error("Frm_SalesPOS", "SaveTransaction", ex)
+            If DA_Accounting IsNot Nothing Then
+                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error("Frm_SalesPOS", "SaveTransaction", rbEx) : End Try
+            End If
         End Try
     End Sub
     Sub SaveTransactionReturn()
+        Dim DA_Accounting As DA_POS.DA_AccConfigrations = Nothing
         Try
             Dim ObjAccConfigrations As New SELNOLOR.BR_AccConfigrations
             ObjAccConfigrations.BranchNo = Frm_Login.BranchNo
-            Dim DA_Accounting As New DA_POS.DA_AccConfigrations
+            DA_Accounting = New DA_POS.DA_AccConfigrations
             Dim DTAccounting As DataTable = DA_Accounting.SelectByID(ObjAccConfigrations)
             If DTAccounting.Rows.Count > 0 Then
                 DA_Accounting.BeginTransaction()
@@ -292,14 +297,18 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error("Frm_SalesPOS", "SaveTransactionReturn", ex)
+            If DA_Accounting IsNot Nothing Then
+                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error("Frm_SalesPOS", "SaveTransactionReturn", rbEx) : End Try
+            End If
         End Try
     End Sub
 
     Sub DeleteTransaction()
+        Dim DA_Accounting As DA_POS.DA_AccConfigrations = Nothing
         Try
             Dim ObjAccConfigrations As New SELNOLOR.BR_AccConfigrations
             ObjAccConfigrations.BranchNo = Frm_Login.BranchNo
-            Dim DA_Accounting As New DA_POS.DA_AccConfigrations
+            DA_Accounting = New DA_POS.DA_AccConfigrations
             Dim DTAccounting As DataTable = DA_Accounting.SelectByID(ObjAccConfigrations)
             ' With no accounting configuration for the branch, nothing is deleted and no
             ' transaction starts.
@@ -323,6 +332,9 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error(Me.Text, "DeleteTransaction", ex)
+            If DA_Accounting IsNot Nothing Then
+                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Me.Text, "DeleteTransaction", rbEx) : End Try
+            End If
         End Try
     End Sub
 
