@@ -52,4 +52,38 @@ Public Class Part51_FirstSaleCustomerTests
             End Sub)
         Assert.Equal("1", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT CustomerID FROM dbo.Tbl_MasterInvoice")))
     End Sub
+
+    ' Frm_SalesPOS.13: Rana, a credit customer (pay type 2) saved with no address or phone, is picked in the POS: her
+    ' blank details show and her pay type is taken (before: the null address could not be made text and the pick threw).
+    <Fact>
+    Public Sub CustomerWithNoAddressOrPhoneIsPicked()
+        Dim id = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Customers (CustName, GroupID, PriceType, PayType, Discount, IsActive, RegisterDate, MaxLimit, CustBalance) " &
+                                        "VALUES (N'Rana', 1, 1, 2, 0, 1, @p0, 0, 0); SELECT CAST(SCOPE_IDENTITY() AS int)", Date.Today))
+        Dim opened = CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_BeginCash")) = 0
+        If opened Then Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+        GeneralApp.LookupCache.Clear()
+        Dim shown As String = Nothing, failure As Exception = Nothing
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_SalesPOS()
+                        frm.Show()
+                        Pump()
+                        Try
+                            DirectCast(Ctl(frm, "Cmb_Customers"), ComboBox).SelectedValue = id
+                        Catch ex As Exception
+                            failure = ex
+                        End Try
+                        shown = Ctl(frm, "lbl_adress").Text & "|" & Ctl(frm, "lbl_Phone").Text & "|" & frm.CustomerPayType
+                    End Using
+                End Sub)
+        Finally
+            ' The other case counts the customers its POS lists, so Rana and the till go again.
+            SqlStandIn.Scalar(_cs, "DELETE FROM dbo.Tbl_Customers WHERE ID = @p0", id)
+            If opened Then SqlStandIn.Scalar(_cs, "DELETE FROM dbo.Tbl_BeginCash")
+            GeneralApp.LookupCache.Clear()
+        End Try
+        Assert.Null(failure)
+        Assert.Equal("||2", shown)
+    End Sub
 End Class

@@ -14,6 +14,7 @@ Partial Public Class Frm_SalesPOS
     Public Sub CreatDynamicGroup()
         ' Layout is suspended and the old cards are cleared, so the rebuild is laid out once.
         Pnl_GroupItems.SuspendLayout()
+        DisposeCards(Pnl_GroupItems)
         Pnl_GroupItems.Controls.Clear()
 
         Dim dt As DataTable = Prefetched(_preGroups, Function() SaleCatalog.Groups().Result)
@@ -87,6 +88,7 @@ Partial Public Class Frm_SalesPOS
     Public Sub CreatDynamicItems(ByVal GroupID As String)
         _shownGroup = GroupID
         Pnl_Items.SuspendLayout()
+        DisposeCards(Pnl_Items)
         Pnl_Items.Controls.Clear()
 
 
@@ -204,6 +206,20 @@ Partial Public Class Frm_SalesPOS
         Return New Font("Segoe UI", baseSize * scale, FontStyle.Regular)
     End Function
 
+    ' Disposes the cards in a panel together with the fonts their labels own. Images are
+    ' shared through the caches and are kept for reuse.
+    Private Sub DisposeCards(ByVal pnl As Control)
+        For Each card As Control In pnl.Controls.OfType(Of Control)().ToList()
+            For Each lbl As Label In card.Controls.OfType(Of Label)().ToList()
+                Dim f As Font = lbl.Font
+                Dim ownFont As Boolean = f IsNot card.Font
+                lbl.Dispose()
+                If ownFont Then f.Dispose()
+            Next
+            card.Dispose()
+        Next
+    End Sub
+
     Private Sub LoadImages(ByVal dt As DataTable)
         Try
             For Each row As DataRow In dt.Rows
@@ -238,14 +254,16 @@ Partial Public Class Frm_SalesPOS
                 Me.BeginInvoke(New Action(Sub()
                                               ' Buttons are matched to images by Name, which holds
                                               ' the product barcode.
-                                              For Each btn As Button In Pnl_Items.Controls.OfType(Of Button)()
-                                                  If ImageCache.ContainsKey(btn.Name) Then
-                                                      Dim pb As PictureBox = btn.Controls.OfType(Of PictureBox)().FirstOrDefault()
-                                                      If pb IsNot Nothing Then
-                                                          pb.Image = ImageCache(btn.Name)
+                                              SyncLock CacheLock
+                                                  For Each btn As Button In Pnl_Items.Controls.OfType(Of Button)()
+                                                      If ImageCache.ContainsKey(btn.Name) Then
+                                                          Dim pb As PictureBox = btn.Controls.OfType(Of PictureBox)().FirstOrDefault()
+                                                          If pb IsNot Nothing Then
+                                                              pb.Image = ImageCache(btn.Name)
+                                                          End If
                                                       End If
-                                                  End If
-                                              Next
+                                                  Next
+                                              End SyncLock
                                           End Sub))
             End If
         Catch ex As Exception
@@ -563,7 +581,7 @@ Partial Public Class Frm_SalesPOS
                 ' the gross amount. Example: discount 10 and total 90 give a ratio of 10 / 100 =
                 ' 0.1, so a line of 40 gets 4.
                 gv_data.Rows(i).Cells("Col_DisVal").Value = CDbl(Lbl_Discount.Text) / (CDbl(Lbl_Total.Text) + CDbl(Lbl_Discount.Text)) * gv_data.Rows(i).Cells("Col_Total").Value
-                gv_data.Rows(i).Cells("Col_DiscountPer").Value = gv_data.Rows(i).Cells("Col_DisVal").Value / 100
+                gv_data.Rows(i).Cells("Col_DiscountPer").Value = CDbl(Lbl_Discount.Text) / (CDbl(Lbl_Total.Text) + CDbl(Lbl_Discount.Text)) * 100
             Next
         End If
     End Sub
@@ -628,8 +646,8 @@ Partial Public Class Frm_SalesPOS
                 Dim foundRows As DataRow() = Dt_Customers.Select("ID=" & Cmb_Customers.SelectedValue)
                 If foundRows.Length > 0 Then
                     If foundRows(0)("ID") <> 1 Then
-                        lbl_adress.Text = foundRows(0)("address1")
-                        lbl_Phone.Text = foundRows(0)("phone1")
+                        lbl_adress.Text = foundRows(0)("address1").ToString()
+                        lbl_Phone.Text = foundRows(0)("phone1").ToString()
                         CustomerPayType = Integer.Parse(foundRows(0)("PayType").ToString())
                     End If
 
