@@ -120,6 +120,25 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Assert.False(places(3).IntersectsWith(places(1)) OrElse places(3).IntersectsWith(places(2)))
     End Sub
 
+    ' Frm_SalesPOS.14: the keypad opened by the discount toggle on an empty basket is hidden again by its close button
+    ' without an error, and the discount toggle is cleared (before: no current row to select, a null reference).
+    <Fact>
+    Public Sub KeypadHiddenOnAnEmptyBasket()
+        Dim discountOn As Boolean = True
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesPOS()
+                    frm.Show()
+                    Pump()
+                    DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                    Pump()
+                    Invoke(frm, "Btn_HideCalc_Click", Nothing, EventArgs.Empty)
+                    discountOn = DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked
+                End Using
+            End Sub)
+        Assert.False(discountOn)
+    End Sub
+
     Private Shared Sub Scan(frm As Frm_SalesPOS, code As String)
         Ctl(frm, "Txt_Barcode").Text = code
         Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))

@@ -94,7 +94,7 @@ Partial Public Class Frm_SalesPOS
         Gb_Calc.Hide()
         Txt_Barcode.Focus()
         gv_data.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-        gv_data.Rows(gv_data.CurrentRow.Index).Selected = True
+        If gv_data.CurrentRow IsNot Nothing Then gv_data.Rows(gv_data.CurrentRow.Index).Selected = True
     End Sub
 
     Private Sub Btn_CloseCash_Click(sender As Object, e As EventArgs) Handles Btn_CloseCash.Click
@@ -567,17 +567,17 @@ Partial Public Class Frm_SalesPOS
     Private Sub CleanupBackgroundWorkers()
         Try
             If fillDataWorker IsNot Nothing Then
-                If fillDataWorker.IsBusy Then fillDataWorker.CancelAsync()
+                If fillDataWorker.IsBusy AndAlso fillDataWorker.WorkerSupportsCancellation Then fillDataWorker.CancelAsync()
                 fillDataWorker.Dispose()
             End If
 
             If soundWorker IsNot Nothing Then
-                If soundWorker.IsBusy Then soundWorker.CancelAsync()
+                If soundWorker.IsBusy AndAlso soundWorker.WorkerSupportsCancellation Then soundWorker.CancelAsync()
                 soundWorker.Dispose()
             End If
 
             If holdInvoiceWorker IsNot Nothing Then
-                If holdInvoiceWorker.IsBusy Then holdInvoiceWorker.CancelAsync()
+                If holdInvoiceWorker.IsBusy AndAlso holdInvoiceWorker.WorkerSupportsCancellation Then holdInvoiceWorker.CancelAsync()
                 holdInvoiceWorker.Dispose()
             End If
 
