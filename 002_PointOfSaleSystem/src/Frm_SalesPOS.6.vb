@@ -99,7 +99,7 @@ Partial Public Class Frm_SalesPOS
     Private tt As New ToolTip With {
         .ShowAlways = True,
         .AutoPopDelay = 5000,
-        .InitialDelay = CACHE_DURATION_SECONDS,
+        .InitialDelay = SystemInformation.MouseHoverTime,
         .ReshowDelay = 100
     }
 
