@@ -120,6 +120,37 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Assert.False(places(3).IntersectsWith(places(1)) OrElse places(3).IntersectsWith(places(2)))
     End Sub
 
+    ' Frm_SalesPOS.8: the cashier's group limited only by an amount of 5, Tea 10 takes a 10% discount, 1, within it
+    ' (before: the cap read 5 / 10 = 0.5%, so the 10% was refused and the sale saved no discount).
+    <Fact>
+    Public Sub PercentDiscountWithinAnAmountLimitIsGiven()
+        Const group = " WHERE GroupUserID = (SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = @p0)"
+        Dim was = CStr(Scalar("SELECT CONCAT(DiscountLimit, '|', DiscountLimitVal) FROM dbo.Tbl_UserPermissions" & group, Frm_Login.ID)).Split("|"c)
+        Const limits = "UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = @p1, DiscountLimitVal = @p2" & group
+        Scalar(limits, Frm_Login.ID, 0, 5)
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
+                        frm.Show()
+                        Pump()
+                        Scan(frm, "6101")
+                        DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                        Pump()
+                        DirectCast(Ctl(frm, "Cb_DisPer"), CheckBox).Checked = True
+                        Ctl(frm, "txt_Calc").Text = "10"
+                        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                        Pump()
+                        Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                        Pump()
+                    End Using
+                End Sub)
+        Finally
+            Scalar(limits, Frm_Login.ID, Val(was(0)), Val(was(1)))
+        End Try
+        Assert.Equal(1D, CDec(Scalar("SELECT TotalDiscount FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = (SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice)")))
+    End Sub
+
     ' Frm_SalesPOS.14: the keypad opened by the discount toggle on an empty basket is hidden again by its close button
     ' without an error, and the discount toggle is cleared (before: no current row to select, a null reference).
     <Fact>

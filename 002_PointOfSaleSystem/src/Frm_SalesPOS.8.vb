@@ -64,9 +64,9 @@ Partial Public Class Frm_SalesPOS
                         End If
                     ElseIf DtPermissions.Rows(0)("DiscountLimitVal") > 0 Then
                         If Cb_DisPer.Checked = True Then
-                            If Val(txt_Calc.Text) > DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text Then
-                                ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text & " %")
-                                Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text & " %", ResManager.GetString("ErrorInValue"), False, "", False)
+                            If Val(txt_Calc.Text) > DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 Then
+                                ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 & " %")
+                                Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 & " %", ResManager.GetString("ErrorInValue"), False, "", False)
                                 Frm.ShowDialog()
                                 txt_Calc.Focus()
                                 Exit Sub
