@@ -34,6 +34,7 @@ Partial Public Class Frm_SalesPOS
             ' With no alternatives no menu is built, and the lock below is never released by a
             ' Closed event.
             If dtAlts.Rows.Count = 0 Then Exit Sub
+            _offeringAlternatives = True
 
             Dim isEnglish As Boolean = (LanguageID = 2)
 
@@ -83,6 +84,7 @@ Partial Public Class Frm_SalesPOS
             ' The menu opens directly under the barcode box.
             menu.Show(Txt_Barcode, New Point(0, Txt_Barcode.Height))
         Catch ex As Exception
+            _offeringAlternatives = False
             Log_Error(Text, "OfferAlternatives", ex)
         End Try
     End Sub
@@ -601,9 +603,9 @@ Partial Public Class Frm_SalesPOS
             '   A) we failed before the commit → nothing was saved.
             '   B) we failed after the commit → only the rest didn't complete; the invoice was saved.
             ' We distinguish them and tell the cashier exactly what happened.
-            If visaStarted Then
-                ' This is checked before masterCommitted, so it is shown whenever the card step
-                ' succeeded, whether the failure came before or after the commit.
+            If visaStarted AndAlso Not masterCommitted Then
+                ' This is shown when the card step succeeded but the failure came before the
+                ' commit.
                 Dim msg As String =
                     String.Format("تنبيه حرج جداً للـكـاشـيـر!{0}{1}", vbCrLf, vbCrLf) &
                     String.Format("تم سحب المبلغ بنجاح عبر جهاز الفيزا (رقم المرجع: {0}) ولكن حـدث خـطـأ مـفـاجـئ مـنـع حـفـظ الـفـاتـورة عـلـى الـنـظـام!{1}{2}", VisaRefNo, vbCrLf, vbCrLf) &
