@@ -198,7 +198,7 @@ Public Class Frm_Scale
             MSG.ShowDialog()
 
         Catch ex As Exception
-
+            Call ShowError(Me.Text, "Btn_Edit_Click", ex, MessageHandler.ResManager.GetString("Save"))
         End Try
 
     End Sub
