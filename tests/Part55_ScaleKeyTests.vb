@@ -70,4 +70,22 @@ Public Class Part55_ScaleKeyTests
         End Try
         Assert.Equal(0.5, Val(qty))
     End Sub
+
+    ' Issue 76: a scale added with its class type left empty says why nothing was saved (before:
+    ' the error was only logged and the screen stayed silent).
+    <Fact>
+    Public Sub ScaleAddedWithoutAClassTypeSaysWhyNothingWasSaved()
+        Dim shown = DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_ScaleSettings()
+                    frm.Show()
+                    Pump()
+                    Ctl(frm, "Txt_ScaleName").Text = "Deli"
+                    Ctl(frm, "Txt_ClassType").Text = ""
+                    Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
+                End Using
+            End Sub)
+        Assert.Single(shown)
+        Assert.Equal(0, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_ScaleSettings WHERE ScaleName = N'Deli'")))
+    End Sub
 End Class

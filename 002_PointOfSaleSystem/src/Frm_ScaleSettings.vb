@@ -40,8 +40,8 @@ Public Class Frm_ScaleSettings
                 ' back into SelectedIndex, so reordering the Cmb_ScaleModel items changes the
                 ' meaning of saved rows.
                 Record.ScaleModel = Cmb_ScaleModel.SelectedIndex
-                ' An empty or non-numeric class type makes CInt throw. The Catch logs it and
-                ' nothing is inserted.
+                ' An empty or non-numeric class type makes CInt throw. The Catch logs and shows it,
+                ' and nothing is inserted.
                 Record.ClassType = CInt(Txt_ClassType.Text)
                 Record.ScaleName = Txt_ScaleName.Text
                 Record.ExportPath = Txt_ScaleExportFile.Text
@@ -64,7 +64,7 @@ Public Class Frm_ScaleSettings
             End If
 
         Catch ex As Exception
-            Call PublicFunctions.Log_Error(Me.Text, "Btn_Save_Click", ex)
+            Call PublicFunctions.ShowError(Me.Text, "Btn_Save_Click", ex)
         End Try
     End Sub
 
@@ -97,7 +97,7 @@ Public Class Frm_ScaleSettings
             End If
 
         Catch ex As Exception
-            Call PublicFunctions.Log_Error(Me.Text, "Btn_Edit_Click", ex)
+            Call PublicFunctions.ShowError(Me.Text, "Btn_Edit_Click", ex)
         End Try
     End Sub
 
@@ -119,7 +119,6 @@ Public Class Frm_ScaleSettings
             Else
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = MessageHandler.ResManager.GetString("NoDataForDelete")
-                MessageBox.Show(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Dim Message As Frm_Message = New Frm_Message(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                 Message.ShowDialog()
                 Clear()
