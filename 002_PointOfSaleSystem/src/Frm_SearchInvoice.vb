@@ -997,6 +997,7 @@ Partial Public Class Frm_SearchInvoice
                 End If
             End If
         Catch ex As System.Exception
+            PublicFunctions.Log_Error(Me.Text, "gv_data_CellMouseDoubleClick", ex)
         End Try
     End Sub
 
@@ -1011,6 +1012,7 @@ Partial Public Class Frm_SearchInvoice
                 Dim frm_InvoiceDetails As Frm_InvoiceDetails = New Frm_InvoiceDetails()
                 frm_InvoiceDetails.IDDetails = gv_data.CurrentRow.Cells("Col_InvoiceID").Value
                 frm_InvoiceDetails.ShowDialog()
+                frm_InvoiceDetails.Dispose()
             End If
         End If
     End Sub
@@ -1030,6 +1032,7 @@ Partial Public Class Frm_SearchInvoice
                     Dim frm_InvoiceDetails As Frm_InvoiceDetails = New Frm_InvoiceDetails()
                     frm_InvoiceDetails.IDDetails = gv_data.CurrentRow.Cells("Col_InvoiceID").Value
                     frm_InvoiceDetails.ShowDialog()
+                    frm_InvoiceDetails.Dispose()
                 End If
             End If
         Catch ex As System.Exception
@@ -1050,6 +1053,7 @@ Partial Public Class Frm_SearchInvoice
         Frm.ShowDialog()
         ' Assigning the keypad result raises TextChanged, which runs the search.
         Txt_InvoiceNoSearch.Text = Frm.ReturnVlue
+        Frm.Dispose()
     End Sub
 
     Private Sub Btn_CloseSol_Click(sender As Object, e As EventArgs) Handles Btn_CloseSol.Click
