@@ -104,4 +104,28 @@ Public Class Part36_ReturnSearchTests
         Assert.Equal("البحث عن صنف", caption)
         Assert.Equal(caption, title)
     End Sub
+
+    ' Issue 76: the item search opened without a name or barcode (as the purchase and item screens
+    ' open it) with one active item stays open for the user's pick (before: it picked that item and
+    ' closed at once).
+    <Fact>
+    Public Sub ItemSearchOpenedWithoutTextWaitsForThePick()
+        Dim open As Boolean, result As DialogResult
+        SqlStandIn.Scalar(_cs, "UPDATE dbo.Tbl_Products SET IsActive = 0 WHERE ProductBarcode = N'3602'")
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_SearchProducts(True, "-1")
+                        frm.Show()
+                        Pump()
+                        open = frm.Visible
+                        result = frm.DialogResult
+                    End Using
+                End Sub)
+        Finally
+            SqlStandIn.Scalar(_cs, "UPDATE dbo.Tbl_Products SET IsActive = 1 WHERE ProductBarcode = N'3602'")
+        End Try
+        Assert.True(open)
+        Assert.NotEqual(DialogResult.OK, result)
+    End Sub
 End Class

@@ -242,7 +242,7 @@ Partial Public Class Frm_SearchProducts
         ' When the dialog is opened with text, zero matches closes it without an OK result.
         ' Exactly one match confirms that match immediately. Several matches select the first
         ' row and wait for the user.
-        If SearchAll <> "-1" Then
+        If Not String.IsNullOrWhiteSpace(SearchAll) AndAlso SearchAll <> "-1" Then
             If gv_data.Rows.Count = 0 Then
                 Me.Close()
             ElseIf gv_data.Rows.Count = 1 Then
