@@ -62,6 +62,7 @@ Public Class Frm_ShiftWork
                 lbl_Error.Text = ResManager.GetString("PleaseEnterArName")
                 Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterArName"), ResManager.GetString("Save"), False, "", False)
                 Frm.ShowDialog()
+                Frm.Dispose()
                 Txt_ArName.Focus()
                 Return False
             End If
@@ -77,14 +78,16 @@ Public Class Frm_ShiftWork
                     lbl_Error.Text = ResManager.GetString("CheckNameIsExsist")
                     Dim Frm As New Frm_Message(ResManager.GetString("CheckNameIsExsist"), ResManager.GetString("Save"), False, "", False)
                     Frm.ShowDialog()
+                    Frm.Dispose()
                     Txt_ArName.Focus()
                     Return False
                 End If
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
-        ' If any check above throws, the error is logged and the input still counts as valid.
+        ' If any check above throws, the error is logged and shown, and the input is not valid.
         Return True
     End Function
     Private Sub Btn_Edit_Click(sender As Object, e As EventArgs) Handles Btn_Edit.Click
@@ -109,6 +112,7 @@ Public Class Frm_ShiftWork
                 lbl_Error.Text = ResManager.GetString("EditDone")
                 Dim Frm As New Frm_Message(ResManager.GetString("EditDone"), ResManager.GetString("Edit"), False, "", False)
                 Frm.ShowDialog()
+                Frm.Dispose()
                 Clear()
             End If
         Catch ex As Exception
@@ -129,11 +133,13 @@ Public Class Frm_ShiftWork
                 lbl_Error.Text = ResManager.GetString("DeleteDone")
                 Dim Frm As New Frm_Message(ResManager.GetString("DeleteDone"), ResManager.GetString("Delete"), False, "", False)
                 Frm.ShowDialog()
+                Frm.Dispose()
             Else
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = ResManager.GetString("NoDataForDelete")
                 Dim Frm As New Frm_Message(ResManager.GetString("NoDataForDelete"), ResManager.GetString("Delete"), False, "", False)
                 Frm.ShowDialog()
+                Frm.Dispose()
             End If
             ' Runs after both branches, so the grid is reloaded and the selection cleared whether
             ' or not a row was deleted.
