@@ -116,6 +116,33 @@ Public Class Part40_ReadableGridsTests
         Assert.Empty(cut)
     End Sub
 
+    ' Issue 76: in the split dialog, a line clicked, every line moved to the new table, and the
+    ' source grid clicked again leaves both lines moved (before: the click read the moved line's
+    ' old row and threw).
+    <Fact>
+    Public Sub SplitSourceClickedAfterItsLinesMovedThrowsNothing()
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_HoldInvoice (ID, HoldStatus, StoreID, CustomerID, Total, BranchID) VALUES (N'P40T2', 1, 1, 1, 28.5, 1); " &
+                          "INSERT INTO dbo.Tbl_DetailsHold (SInvoiceID, ProductBarcode, PtoductsDesc, Price, SellPrice, Qty, Total, DiscountPer, TaxPer, TaxValue, serial, GroupID, Cost, IndexRow) VALUES " &
+                          "(N'P40T2', N'4001', N'Tea', 4.5, 4.5, 1, 4.5, 0, 0, 0, 0, 1, 2, 1), (N'P40T2', N'4002', N'Coffee', 12, 12, 2, 24, 0, 0, 0, 0, 1, 6, 2); SELECT 1")
+        Dim moved As Integer
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SplitTables()
+                    frm.HoldID = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "P40T2"})
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim source = DirectCast(DialogRunner.Ctl(frm, "GV_From"), DataGridView)
+                    source.CurrentCell = source.Rows(1).Cells(0)
+                    DialogRunner.Invoke(frm, "gvOrders_CellMouseDown", source, New DataGridViewCellMouseEventArgs(0, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+                    DialogRunner.Invoke(frm, "gvOrders_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    DialogRunner.Invoke(frm, "Btn_FromAll_Click", Nothing, EventArgs.Empty)
+                    DialogRunner.Invoke(frm, "gvOrders_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    moved = DirectCast(DialogRunner.Ctl(frm, "GV_To"), DataGridView).Rows.Count
+                End Using
+            End Sub)
+        Assert.Equal(2, moved)
+    End Sub
+
     ' B1: two services added to an appointment read whole in its services grid.
     <Fact>
     Public Sub AppointmentServicesAreReadable()

@@ -121,11 +121,13 @@ Public Class Frm_SplitTables
                 Frm.ShowDialog()
                 ' A Nothing result from the keypad ends the handler with no change.
                 If IsNothing(Frm.ReturnVlue) Then
+                    Frm.Dispose()
                     Exit Sub
                 End If
 
                 ' Non-numeric keypad input converts to 0, and the next check rejects it.
                 softSelectedQty = ToDouble(Frm.ReturnVlue, 0)
+                Frm.Dispose()
                 If softSelectedQty <= 0 Then Exit Sub
 
                 ' Walks backwards because RemoveAt(i) below shifts every later row up; going from
@@ -232,6 +234,7 @@ Public Class Frm_SplitTables
         ' empties the list first.
         If IsLeav = True Then Table1.Clear()
         For i As Integer = 0 To Table1.Rows.Count - 1
+            If CInt(Table1.Rows(i)("Name")) >= GV_From.Rows.Count Then Continue For
             If GV_From.Rows(Table1.Rows(i)("Name")).Selected = True Then
                 GV_From.Rows(Table1.Rows(i)("Name")).Selected = False
             Else
@@ -244,6 +247,7 @@ Public Class Frm_SplitTables
     Private Sub GV_To_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_To.MouseClick
         If IsLeav2 = True Then Table2.Clear()
         For i As Integer = 0 To Table2.Rows.Count - 1
+            If CInt(Table2.Rows(i)("Name")) >= GV_To.Rows.Count Then Continue For
             If GV_To.Rows(Table2.Rows(i)("Name")).Selected = True Then
                 GV_To.Rows(Table2.Rows(i)("Name")).Selected = False
             Else
