@@ -146,11 +146,13 @@ Public Class Frm_StandardOperations
                     ' 170. Width 400 with hight null gives 400 x 170.
                     cx = IIf(IsDBNull(StandardOperationsDataTable.Rows(i)("Width")), 0, StandardOperationsDataTable.Rows(i)("Width"))
                     cy = IIf(IsDBNull(StandardOperationsDataTable.Rows(i)("hight")), 0, StandardOperationsDataTable.Rows(i)("hight"))
+                    Dim fullImage As Image = btn.Image
                     If cx + cy = 0 Then
                         btn.Image = btn.Image.GetThumbnailImage(250, 170, Nothing, New IntPtr())
                     Else
                         btn.Image = btn.Image.GetThumbnailImage(IIf(cx = 0, 250, cx), IIf(cy = 0, 170, cy), Nothing, New IntPtr())
                     End If
+                    fullImage.Dispose()
                 Else
                     ' Without an image the text is centred, overriding LocationText.
                     btn.TextAlign = ContentAlignment.MiddleCenter
