@@ -99,6 +99,31 @@ Public Class Part27_StockTests
         AssertLedgerClean(a)
     End Sub
 
+    ' The integrity check screen: a branch store edited below zero is found by two checks; on
+    ' opening, the details list only the selected first check's rows (before: every check's rows).
+    <Fact>
+    Public Sub IntegrityScreenOpensWithTheDetailsOfTheSelectedCheck()
+        Dim b5 = NewBranch("P27 West")
+        Dim s5 = CInt(New DA_Branches().Provision(b5).Rows(0)("StoreID"))
+        Dim a = NewItem(25)
+        Send(DA_MultiStore.MasterStoreId().Value, s5, a, 3, b5)
+        Scalar("UPDATE dbo.Tbl_MultiStore SET Quantity = -2 WHERE BarcodeNo = @p0 AND StoreID = @p1", a, s5)
+        Dim selected As String = Nothing, listed As New List(Of String)
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_StockIntegrity(-1)
+                    frm.Show()
+                    Pump()
+                    Dim grid = Function(n As String) DirectCast(GetType(Frm_StockIntegrity).GetField(n, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm), DataGridView)
+                    selected = CStr(grid("_checks").CurrentRow.Cells("CheckName").Value)
+                    listed.AddRange(grid("_details").Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("CheckName").Value)))
+                End Using
+            End Sub)
+        Assert.Equal("BOOK_VS_LEDGER", selected)
+        Assert.NotEmpty(listed)
+        Assert.All(listed, Sub(n) Assert.Equal(selected, n))
+    End Sub
+
     ' Reconcile (I16) and the integrity check (I17) list nothing for the item.
     Private Sub AssertLedgerClean(code As String)
         Assert.Equal(0, _da.Reconcile(Nothing, Nothing, code, -1, True).Rows.Count)

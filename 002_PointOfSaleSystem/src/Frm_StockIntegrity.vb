@@ -98,6 +98,7 @@ Partial Public Class Frm_StockIntegrity
             ' Wrapping in a DataView lets FilterDetails apply RowFilter, and its TryCast expects
             ' exactly this type.
             _details.DataSource = New DataView(_data.Tables(1))
+            FilterDetails()
             ' رؤوس عربية لأعمدة التفاصيل
             Dim dm = New Dictionary(Of String, String) From {
                 {"CheckName", UiText.T("الفحص")}, {"Barcode", UiText.T("الباركود")},
