@@ -99,6 +99,29 @@ Public Class Part27_StockTests
         AssertLedgerClean(a)
     End Sub
 
+    ' The stores screen: a new store ticked main and cashier store for a branch that has its main
+    ' store, the move confirmed, is refused as a second cashier store and the branch keeps its main
+    ' store (before: that store had already lost its flag, and the branch was left without one).
+    <Fact>
+    Public Sub StoreRefusedAsASecondCashierStoreLeavesTheBranchItsMainStore()
+        Dim b4 = NewBranch("P27 East")
+        Dim s4 = CInt(New DA_Branches().Provision(b4).Rows(0)("StoreID"))
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Store()
+                    frm.Show()
+                    Pump()
+                    Ctl(frm, "Txt_ArName").Text = "P27 East 2"
+                    DirectCast(Ctl(frm, "Cmb_BranchID"), ComboBox).SelectedValue = b4
+                    DirectCast(Ctl(frm, "Cb_IsMasterStore"), CheckBox).Checked = True
+                    DirectCast(Ctl(frm, "Cb_IsMasterCasher"), CheckBox).Checked = True
+                    DialogRunner.Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
+                End Using
+            End Sub, answerWith:=Sub(f) f.DialogResult = DialogResult.OK)
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Stores WHERE ArName = N'P27 East 2'")))
+        Assert.Equal(s4, DA_MultiStore.BranchMainStoreId(b4))
+    End Sub
+
     ' The integrity check screen: a branch store edited below zero is found by two checks; on
     ' opening, the details list only the selected first check's rows (before: every check's rows).
     <Fact>

@@ -98,6 +98,7 @@ Public Class Frm_Store
 
             ' عند جعل هذا المستودع رئيسياً لفرعه، نخفض العلامة عن أي منافس آخر
             ' على نفس الفرع — بعد تأكيد خفيف.
+            Dim _clearMain As Integer = 0
             If Cb_IsMasterStore.Checked AndAlso Cmb_BranchID.SelectedValue IsNot Nothing Then
                 ' The second argument is the store to leave out of the search, so a store already
                 ' marked main is not counted against itself. A new store has _ID = -1, which
@@ -107,10 +108,9 @@ Public Class Frm_Store
                     If Not DialogParts.AskAction(Me, ModernRtl.Says("المستودع الرئيسي", "Main store"), ModernRtl.Says("لهذا الفرع مستودع رئيسي آخر. نقل صفة الرئيسي إلى هذا المستودع؟", "This branch already has a main store. Make this store the main store instead?"), ModernRtl.Says("نقل الصفة", "Move"), ModernRtl.Says("إلغاء", "Cancel")) Then
                         Cb_IsMasterStore.Focus() : Return False
                     End If
-                    ' The previous main store loses its flag here, while validation is still
-                    ' running. This happens before the cashier check below and before the caller
-                    ' inserts or updates.
-                    DA_POS.DA_MultiStore.ClearMainStore(_oldMain)
+                    ' The previous main store loses its flag once the cashier check below has
+                    ' passed, before the caller inserts or updates.
+                    _clearMain = _oldMain
                 End If
             End If
 
@@ -128,8 +128,12 @@ Public Class Frm_Store
                     Cb_IsMasterCasher.Focus() : Return False
                 End If
             End If
+            If _clearMain > 0 Then
+                DA_POS.DA_MultiStore.ClearMainStore(_clearMain)
+            End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
