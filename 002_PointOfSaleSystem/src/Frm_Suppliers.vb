@@ -141,7 +141,8 @@ Public Class Frm_Suppliers
                 End If
             End If
         Catch ex As Exception
-            PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
+            PublicFunctions.ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
