@@ -50,6 +50,7 @@ Public Class Frm_SuppliersGroup
                 Dim frm_m As Frm_Message
                 frm_m = New Frm_Message(MessageHandler.ResManager.GetString("SaveDone"), MessageHandler.ResManager.GetString("Save"), False, "", False)
                 frm_m.ShowDialog()
+                frm_m.Dispose()
                 Clear()
 
             End If
@@ -72,6 +73,7 @@ Public Class Frm_SuppliersGroup
                 Dim frm_m As Frm_Message
                 frm_m = New Frm_Message(MessageHandler.ResManager.GetString("PleaseEnterArName"), MessageHandler.ResManager.GetString("Save"), False, "", False)
                 frm_m.ShowDialog()
+                frm_m.Dispose()
                 Txt_ArName.Focus()
                 Return False
             End If
@@ -89,16 +91,18 @@ Public Class Frm_SuppliersGroup
                     Dim frm_m As Frm_Message
                     frm_m = New Frm_Message(MessageHandler.ResManager.GetString("CheckNameIsExsist"), MessageHandler.ResManager.GetString("Save"), False, "", False)
                     frm_m.ShowDialog()
+                    frm_m.Dispose()
                     Txt_ArName.Focus()
                     Return False
                 End If
             End If
 
         Catch ex As Exception
-            Call PublicFunctions.Log_Error(Me.Text, "IsValid", ex)
+            Call PublicFunctions.ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
-        ' An exception inside the checks is logged, and True is still returned, so the caller goes
-        ' on saving.
+        ' An exception inside the checks is logged and shown, and False is returned, so the caller
+        ' does not save.
         Return True
     End Function
 #End Region
@@ -121,6 +125,7 @@ Public Class Frm_SuppliersGroup
                 Dim frm_m As Frm_Message
                 frm_m = New Frm_Message(MessageHandler.ResManager.GetString("EditDone"), MessageHandler.ResManager.GetString("Edit"), False, "", False)
                 frm_m.ShowDialog()
+                frm_m.Dispose()
                 Clear()
             End If
         Catch ex As Exception
@@ -144,12 +149,14 @@ Public Class Frm_SuppliersGroup
                 Dim frm_m As Frm_Message
                 frm_m = New Frm_Message(MessageHandler.ResManager.GetString("DeleteDone"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                 frm_m.ShowDialog()
+                frm_m.Dispose()
             Else
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = MessageHandler.ResManager.GetString("NoDataForDelete")
                 Dim frm_m As Frm_Message
                 frm_m = New Frm_Message(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                 frm_m.ShowDialog()
+                frm_m.Dispose()
             End If
             ' Clear runs on both branches, so the grid is reloaded even when nothing was deleted.
             Clear()
@@ -315,7 +322,7 @@ Public Class Frm_SuppliersGroup
 
     Private Sub Txt_EnName_MouseMove(sender As Object, e As MouseEventArgs) Handles Txt_EnName.MouseMove
         PublicFunctions.Drag = True
-        PublicFunctions.EnglishTextMouseDown(Txt_EnName)
+        PublicFunctions.EnglishTextMouseMove(Txt_EnName)
     End Sub
 
     Private Sub Txt_EnName_MouseUp(sender As Object, e As MouseEventArgs) Handles Txt_EnName.MouseUp
