@@ -41,11 +41,12 @@ Partial Public Class Frm_TabletSales
         Try
             Obj_BR_Coins.ID = Cmb_CurrancyID.SelectedValue
             Dt_Coins = Obj_DA_Coins.SelectByID(Obj_BR_Coins)
-            ' Rows(0) throws on an empty result. The empty Catch then leaves VarCurrencyValue and
-            ' VarCurrencyDecimalDigit at their previous values.
+            ' Rows(0) throws on an empty result. The Catch then logs the error and keeps the
+            ' previous VarCurrencyValue and VarCurrencyDecimalDigit.
             VarCurrencyValue = Dt_Coins.Rows(0)("ConversionFactor")
             VarCurrencyDecimalDigit = Dt_Coins.Rows(0)("NumberOfDecimalPlaces")
         Catch ex As Exception
+            Log_Error(Me.Text, "CoinsDetails", ex)
         End Try
     End Sub
 
@@ -55,10 +56,11 @@ Partial Public Class Frm_TabletSales
             Dim Obj_BR_Users As New SELNOLOR.BR_Users
             Dim Obj_Da_Users As New DA_POS.DA_Users
             Obj_BR_Users.ID = Frm_Login.ID
-            ' Any error is swallowed, so DtPermissions keeps whatever it held before.
+            ' Any error is logged, and DtPermissions keeps whatever it held before.
             DtPermissions = Obj_Da_Users.GetUserbyUserPermitionandGroub(Obj_BR_Users)
 
         Catch ex As Exception
+            Log_Error(Me.Text, "ScreenPermissions", ex)
         End Try
     End Sub
     Public Sub FillColor()
@@ -200,11 +202,11 @@ Partial Public Class Frm_TabletSales
         End If
         ScreenPermissions()
 
+        Me.Location = New Point(0, 0)
+        Me.Size = Screen.PrimaryScreen.WorkingArea.Size
         Me.MaximumSize = Me.Size ' To prevent the user from maximizing the form
         Me.MinimumSize = Me.Size ' To prevent the user from minimizing the form
         Me.KeyPreview = True 'prevent miss escape key
-        Me.Location = New Point(0, 0)
-        Me.Size = Screen.PrimaryScreen.WorkingArea.Size
 
         FillPoints()
         FillCustomers()
