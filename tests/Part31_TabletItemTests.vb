@@ -76,6 +76,70 @@ Public Class Part31_TabletItemTests
         Assert.Equal("COUNT_ADJUST 5", Scalar(moves & "= (SELECT MAX(ID) FROM dbo.Tbl_StockMoves WHERE Barcode = @p0)", code, cashier))
     End Sub
 
+    ' Done on the keypad in discount mode with nothing typed, while the cashier's group has a discount
+    ' limit of 10 %: the empty entry is no discount, in value and in percent mode (before: the handler threw).
+    <Fact>
+    Public Sub AnEmptyDiscountEntryUnderALimitIsNoDiscount()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim group = "WHERE GroupUserID = (SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = @p0)"
+        Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = 10 " & group, Frm_Login.ID)
+        Dim seen As New List(Of String)
+        Try
+            Dim shown = DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_TabletSales()
+                        frm.Show()
+                        Application.DoEvents()
+                        frm.FillData("3101")
+                        frm.FillData("3102")
+                        For Each mode In {"Cb_DisValue", "Cb_DisPer"}
+                            CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                            CType(Ctl(frm, mode), CheckBox).Checked = True
+                            Ctl(frm, "txt_Calc").Text = ""
+                            Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                            seen.Add(mode & " " & CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text))
+                        Next
+                    End Using
+                End Sub)
+            Assert.Empty(shown)
+        Finally
+            Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = 0 " & group, Frm_Login.ID)
+        End Try
+        Assert.Equal({"Cb_DisValue 0 8", "Cb_DisPer 0 8"}, seen)
+    End Sub
+
+    ' 10 % off two services (8) while the cashier's group has only a value limit of 4: the discount of
+    ' 0.8 is within the limit (50 %) and taken (before: the limit was 4 / 8 = 0.5 %, and 10 % was refused).
+    <Fact>
+    Public Sub APercentDiscountUnderAValueLimitIsTaken()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim group = "WHERE GroupUserID = (SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE ID = @p0)"
+        Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = 0, DiscountLimitVal = 4 " & group, Frm_Login.ID)
+        Dim seen As String = Nothing
+        Try
+            Dim shown = DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_TabletSales()
+                        frm.Show()
+                        Application.DoEvents()
+                        frm.FillData("3101")
+                        frm.FillData("3102")
+                        CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                        CType(Ctl(frm, "Cb_DisPer"), CheckBox).Checked = True
+                        Ctl(frm, "txt_Calc").Text = "10"
+                        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                        seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text)
+                    End Using
+                End Sub)
+            Assert.Empty(shown)
+        Finally
+            Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimitVal = 0 " & group, Frm_Login.ID)
+        End Try
+        Assert.Equal("0.8 7.2", seen)
+    End Sub
+
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sql, args)
     End Function

@@ -145,6 +145,7 @@ Partial Public Class Frm_TabletSales
                         If gv_data.Rows.Count = 0 Then
                             IsClear()
                         End If
+                        Exit Sub
                     Case Else
                 End Select
                 Dim BR As New BR_Products
@@ -152,7 +153,7 @@ Partial Public Class Frm_TabletSales
                 Dim DA As New DA_Products
                 Dim Dt_DA As DataTable = DA.SelectByBarcodeNo(BR)
                 If Dt_DA.Rows.Count > 0 Then
-                    lbl_Error.Visible = False
+                    lbl_Error.Visible = True
                     lbl_Error.ForeColor = Color.Green
                     lbl_Error.Text = ResManager.GetString("BalanceCurrentQty") & " " & Dt_DA.Rows(0).Item("Qty")
                 Else
@@ -313,7 +314,7 @@ Partial Public Class Frm_TabletSales
                     ' only when DiscountLimit is not above zero.
                     If DtPermissions.Rows(0)("DiscountLimit") > 0 Then
                         If Cb_DisPer.Checked = True Then
-                            If txt_Calc.Text > DtPermissions.Rows(0)("DiscountLimit") Then
+                            If Val(txt_Calc.Text) > DtPermissions.Rows(0)("DiscountLimit") Then
                                 ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimit") & " %")
                                 Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimit") & " %", ResManager.GetString("ErrorInValue"), False, "", False)
                                 Frm.ShowDialog()
@@ -323,7 +324,7 @@ Partial Public Class Frm_TabletSales
                         Else
                             ' A value discount is capped at that percentage of the total. For
                             ' example, a limit of 10 on a total of 500 allows up to 50.
-                            If txt_Calc.Text > Lbl_Total.Text * (DtPermissions.Rows(0)("DiscountLimit") / 100) Then
+                            If Val(txt_Calc.Text) > Lbl_Total.Text * (DtPermissions.Rows(0)("DiscountLimit") / 100) Then
                                 ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & Lbl_Total.Text * (DtPermissions.Rows(0)("DiscountLimit") / 100))
                                 Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & Lbl_Total.Text * (DtPermissions.Rows(0)("DiscountLimit") / 100), ResManager.GetString("ErrorInValue"), False, "", False)
                                 Frm.ShowDialog()
@@ -335,15 +336,15 @@ Partial Public Class Frm_TabletSales
                     ElseIf DtPermissions.Rows(0)("DiscountLimitVal") > 0 Then
 
                         If Cb_DisPer.Checked = True Then
-                            If txt_Calc.Text > DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text Then
-                                ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text & " %")
-                                Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text & " %", ResManager.GetString("ErrorInValue"), False, "", False)
+                            If Val(txt_Calc.Text) > DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 Then
+                                ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 & " %")
+                                Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisPer") & " " & DtPermissions.Rows(0)("DiscountLimitVal") / Lbl_Total.Text * 100 & " %", ResManager.GetString("ErrorInValue"), False, "", False)
                                 Frm.ShowDialog()
                                 txt_Calc.Focus()
                                 Exit Sub
                             End If
                         Else
-                            If txt_Calc.Text > DtPermissions.Rows(0)("DiscountLimitVal") Then
+                            If Val(txt_Calc.Text) > DtPermissions.Rows(0)("DiscountLimitVal") Then
                                 ErrorControls.SetError(Btn_Delete, ResManager.GetString("PleaseEnterLimitDisValue") & " " & DtPermissions.Rows(0)("DiscountLimitVal"))
                                 Dim Frm As New Frm_Message(ResManager.GetString("PleaseEnterLimitDisValue") & " " & DtPermissions.Rows(0)("DiscountLimitVal"), ResManager.GetString("ErrorInValue"), False, "", False)
                                 Frm.ShowDialog()
