@@ -26,6 +26,7 @@ Partial Public Class Frm_TabletSales
             Dim Obj As BR_MasterInvoice = New BR_MasterInvoice
             Dim Obj_DA_MasterInvoice = New DA_MasterInvoice
             Dim TranctionOk As Integer
+            Dim MasterOk As Integer
 
             Obj.InvoiceID = Val(Lbl_InvoiceNo.Text)
             ' A new invoice takes its ID from GetMaxID, which replaces the label value read above.
@@ -83,6 +84,7 @@ Partial Public Class Frm_TabletSales
                 Lbl_InvoiceNo.Text = Obj.InvoiceID.ToString()
 
             End If
+            MasterOk = TranctionOk
 
             For i As Integer = 0 To gv_data.Rows.Count - 1
                 Obj_BR_DetailsInvoice.SInvoiceID = Obj.InvoiceID
@@ -117,10 +119,9 @@ Partial Public Class Frm_TabletSales
                     Obj_BR_DetailsInvoice.IsReturnCheck = gv_data.Rows(i).Cells("Col_Check").Value
                 End If
                 Obj_BR_DetailsInvoice.DisVal = gv_data.Rows(i).Cells("Col_DisVal").Value
-                ' TranctionOk is reassigned by each detail save below, so stock for row i is
-                ' adjusted only when the previous row's detail save returned a positive count. For
-                ' the first row it depends on the master insert or update.
-                If TranctionOk > 0 Then
+                ' Stock for each row is adjusted only when the master insert or update returned a
+                ' positive count.
+                If MasterOk > 0 Then
                     Dim Obj_BR_Store As New BR_Store
                     Obj_BR_Store.ID = Cmb_Warehouse.SelectedValue
 
@@ -264,11 +265,13 @@ Partial Public Class Frm_TabletSales
                     End If
                 End If
             End If
-            ' Accounting posting runs after the commit block whatever TranctionOk holds. It must
+            ' Accounting posting runs after the commit block only when TranctionOk is positive. It must
             ' come before IsClear, because it reads the invoice and branch IDs from Obj.
-            AccountingPosting.Post("SALE", Obj.InvoiceID, Obj.BranchID)
-            If AccountingPosting.UseExternal Then
-                SaveTransaction()
+            If TranctionOk > 0 Then
+                AccountingPosting.Post("SALE", Obj.InvoiceID, Obj.BranchID)
+                If AccountingPosting.UseExternal Then
+                    SaveTransaction()
+                End If
             End If
 
             ' The form is cleared before the result message is set, so the message stays visible
@@ -291,7 +294,9 @@ Partial Public Class Frm_TabletSales
 
 
         Catch ex As Exception
-            ' Any exception in the save shows its full text and skips the remaining steps.
+            ' Any exception in the save rolls back the open invoice transaction, shows its full text
+            ' and skips the remaining steps.
+            DA_MasterInvoice.AbortSave()
             MessageBox.Show(ex.ToString())
 
         End Try
