@@ -343,6 +343,10 @@ Partial Public Class Frm_TabletSales
                 End If
                 Txt_Barcode.Focus()
             Catch ex As Exception
+                PublicFunctions.Log_Error(Me.Text, "btn_DeleteInvoice_Click", ex)
+                lbl_Error.ForeColor = Color.Red
+                lbl_Error.Text = ex.Message
+                Txt_Barcode.Focus()
             End Try
         End If
     End Sub
