@@ -99,11 +99,25 @@ Partial Public Class Frm_TabletSales
         ' corners are joined by straight segments.
         btn.Region = New Region(CurvePath)
     End Sub
+
+    ' One tooltip serves every product tile and is released with the form.
+    Private ReadOnly ItemsTileToolTip As New ToolTip()
+
+    Private Sub ItemsTileToolTip_Release(sender As Object, e As EventArgs) Handles Me.Disposed
+        ItemsTileToolTip.Dispose()
+    End Sub
     ''' <summary>
     ''' Rebuilds the product tiles for GroupID. An empty group leaves the panel empty and focus
     ''' where it was.
     ''' </summary>
     Public Sub CreatDynamicItems(ByVal GroupID As Object)
+        ItemsTileToolTip.RemoveAll()
+        For idx As Integer = Pnl_Items.Controls.Count - 1 To 0 Step -1
+            Dim oldTile As Control = Pnl_Items.Controls(idx)
+            Dim oldImage As Image = If(TypeOf oldTile Is Button, DirectCast(oldTile, Button).Image, Nothing)
+            oldTile.Dispose()
+            If oldImage IsNot Nothing Then oldImage.Dispose()
+        Next
         Pnl_Items.Controls.Clear()
         Dim BRProduct As New BR_Products
         Dim DAProduct As New DA_Products
@@ -129,7 +143,7 @@ Partial Public Class Frm_TabletSales
                 BTNProducts.ImageAlign = ContentAlignment.TopCenter
                 BTNProducts.Image = StreamToImage(IIf(IsDBNull(dtProducts.Rows(i).Item("Items")), Nothing, dtProducts.Rows(i).Item("Items")), Text)
                 ' Add a ToolTip to display the full text
-                Dim toolTip As New ToolTip()
+                Dim toolTip As ToolTip = ItemsTileToolTip
 
                 toolTip.SetToolTip(BTNProducts, dtProducts.Rows(i).Item("ProductName"))
                 If Not IsNothing(BTNProducts.Image) Then
