@@ -73,8 +73,9 @@ Public Class Frm_Tax
             End If
 
         Catch ex As Exception
-            ' After a logged exception, control falls through to Return True below.
-            Log_Error(Me.Text, "IsValid", ex)
+            ' After a logged and shown exception, the input counts as not valid.
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
 
         Return True
@@ -168,7 +169,6 @@ Public Class Frm_Tax
                 lbl_Error.ForeColor = Color.Red
 
                 lbl_Error.Text = ResManager.GetString("NoDataForDelete")
-                MessageBox.Show(ResManager.GetString("NoDataForDelete"), ResManager.GetString("Delete"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Dim Frm_Msg As New Frm_Message(ResManager.GetString("NoDataForDelete"), ResManager.GetString("Delete"), False, "", False)
                 Frm_Msg.ShowDialog()
                 Clear()
