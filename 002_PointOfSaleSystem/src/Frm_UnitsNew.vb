@@ -75,7 +75,8 @@ Public Class Frm_UnitsNew
                 End If
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
 
         End Try
         Return True
