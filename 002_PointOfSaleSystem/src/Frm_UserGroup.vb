@@ -93,7 +93,8 @@ Public Class Frm_UserGroup
                 End If
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
@@ -188,6 +189,7 @@ Public Class Frm_UserGroup
             Cmd_GroupsType.DisplayMember = "Name"
             Cmd_GroupsType.DataSource = _dt
         Catch ex As Exception
+            ShowError(Me.Text, "FillCmdGroupsType", ex)
         End Try
     End Sub
     Private Sub Frm_UserGroup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
