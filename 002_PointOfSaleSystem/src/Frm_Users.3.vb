@@ -177,7 +177,8 @@ Partial Public Class Frm_Users
 
             FillTreeUsers()
         Catch ex As Exception
-            PublicFunctions.Log_Error(Me.Text, "Btn_Delete_Click", ex)
+            PublicFunctions.ShowError(Me.Text, "Btn_Delete_Click", ex, UiText.T("حذف المستخدم"))
+            FillTreeUsers()
         End Try
     End Sub
 
