@@ -207,7 +207,9 @@ Partial Public Class Frm_Users
             LimitLegacyPermissions()
 
         Catch ex As Exception
-
+            ShowError(Me.Text, "GetUserroup", ex)
+            Me.Clear()
+            LimitLegacyPermissions()
         End Try
     End Sub
 
