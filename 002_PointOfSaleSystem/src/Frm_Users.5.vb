@@ -4,6 +4,9 @@
 Partial Public Class Frm_Users
     Inherits Frm_Design
 
+    ' The group whose rules the grid and _permSaved hold, or Nothing when none is loaded.
+    Private _permShownGroup As Integer?
+
     Private Sub LoadPermissions()
         If _permLoading OrElse _
             _permGroup.SelectedValue Is Nothing Then Exit Sub
@@ -22,6 +25,7 @@ Partial Public Class Frm_Users
             saved = New DA_POS.DA_ScreenPermissions().List(groupId)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "LoadPermissions", ex)
+            _permShownGroup = Nothing
             MessageBox.Show(UiText.T("تعذّر قراءة الصلاحيات.") & vbCrLf & ex.Message, _
                             UiText.T("تنبيه"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
@@ -34,6 +38,7 @@ Partial Public Class Frm_Users
         ' Kept for RestoreLockedCells and for the carry-along in SavePermissions. It must belong
         ' to the group that is saved.
         _permSaved = saved
+        _permShownGroup = groupId
 
         ' Only screens this user may open can be reconfigured. A screen the
         ' editor is denied is hidden outright, so its own settings cannot be
@@ -132,6 +137,7 @@ Partial Public Class Frm_Users
         Dim allAllowed As Boolean = True
         For Each row As DataGridViewRow In _permGrid.Rows
             If row.IsNewRow Then Continue For
+            If row.Cells(column).ReadOnly Then Continue For
             If Not BoolOf(row.Cells(column).Value) Then
                 allAllowed = False
                 Exit For
@@ -153,6 +159,7 @@ Partial Public Class Frm_Users
         Dim row As DataGridViewRow = _permGrid.Rows(e.RowIndex)
         Dim allAllowed As Boolean = True
         For Each key In PermissionColumns()
+            If row.Cells(key).ReadOnly Then Continue For
             If Not BoolOf(row.Cells(key).Value) Then
                 allAllowed = False
                 Exit For
@@ -312,6 +319,12 @@ Partial Public Class Frm_Users
             Dim groupId As Integer = Convert.ToInt32(_permGroup.SelectedValue)
             ' Refused before any rule is built, so nothing is written for that group.
             If Not GuardGroupEdit(groupId) Then Exit Sub
+            ' The grid must hold the selected group's own rules.
+            If Not _permShownGroup.HasValue OrElse _permShownGroup.Value <> groupId Then
+                MessageBox.Show(UiText.T("تعذّر قراءة الصلاحيات."), _
+                                UiText.T("تنبيه"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                Exit Sub
+            End If
 
             Dim rules As DataTable = DA_POS.DA_ScreenPermissions.CreateRowsTable()
             For Each row As DataGridViewRow In _permGrid.Rows
