@@ -25,9 +25,11 @@ Partial Public Class Frm_Users
             If Not isNew Then
                 Try
                     ' For an existing user, the stored state replaces the pending value. If the
-                    ' lookup throws, hasPin keeps the value taken from _pendingPin.
+                    ' lookup throws, the error is shown and the dialog is not opened.
                     hasPin = DA_Users.HasPin(_ID)
-                Catch
+                Catch ex As Exception
+                    MessageBox.Show(Me, ex.Message, pinForm.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return
                 End Try
             End If
 
