@@ -109,8 +109,8 @@ Public Class Invoice2
         Catch ex As Exception
             Debug.Print(ex.Message)
         End Try
-        ' Reads Tables(0), so this line depends on Fill having created a table.
-        Debug.Print(DS.Tables(0).Rows.Count)
+        ' Reads Tables(0) only when Fill has created a table.
+        If DS.Tables.Count > 0 Then Debug.Print(DS.Tables(0).Rows.Count)
         Return DS
     End Function
 
@@ -220,7 +220,7 @@ Public Class Invoice2
     End Function
 
     ''' <summary>
-    ''' Rows are matched on Slave_No and BranchNo. On error the function returns Nothing.
+    ''' Rows are matched on Slave_No, CompID and BranchNo. On error the function returns Nothing.
     ''' </summary>
     Public Shared Function GetInvoiceSlaveReturnInformationByInvNO2(invoiceNo As Integer, ByVal compID As Integer, BranchID As Integer) As DataTable
         Dim Con As New SqlClient.SqlConnection(ConStr)
@@ -230,9 +230,10 @@ Public Class Invoice2
         Dim ds As New DataTable
         Try
             Com.Connection = Con
-            strsql = "SELECT * FROM  SlaveReturnsProduct WHERE Slave_No = @InvoiceId and  BranchNo= @BranchID  "
+            strsql = "SELECT * FROM  SlaveReturnsProduct WHERE Slave_No = @InvoiceId and CompID = @CompID and  BranchNo= @BranchID  "
             Com.CommandText = strsql
             Com.Parameters.AddWithValue("@InvoiceId", invoiceNo)
+            Com.Parameters.AddWithValue("@CompID", compID)
             Com.Parameters.AddWithValue("@BranchID", BranchID)
             Con.Open()
             DT.SelectCommand = Com
