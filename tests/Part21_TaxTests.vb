@@ -162,4 +162,35 @@ Public Class Part21_TaxTests
         Assert.True(ok, String.Join(";", shown))
         Assert.False(TaxRepost.IsUnposted(sale.InvoiceID))
     End Sub
+
+    ' The tax field of the QR value the gateway returned for an accepted invoice (tag 5 of its tag-length-value fields).
+    Private Shared Function QrTax(invoiceId As Integer) As String
+        Dim b = Convert.FromBase64String(CStr(Scalar("SELECT QR_Code FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", invoiceId)))
+        Dim i = 0
+        While b(i) <> 5
+            i += 2 + b(i + 1)
+        End While
+        Return Text.Encoding.UTF8.GetString(b, i + 2, b(i + 1))
+    End Function
+
+    ' A line taxed at 1 percent (TaxPer 1, as the grid stores 16 for 16 percent) goes out with a tax of 1 on 100 (before: 100).
+    <Fact>
+    Public Sub OnePercentLineIsSentAsOnePercent()
+        Dim sale = SaveSale()
+        Dim lines = TaxRepost.NewDetailsTable()
+        lines.Rows.Add(1, "2001", 1, 100, 1, 1, 0, "Soap", 100)
+        Assert.True(JordanTaxService.TransferInvoicesToTax(enInvoiceTypeTransfer.InvoiceNew, sale, lines, Points(), New DA_Customers().GetCustomerIsActive(), 1, 1), JordanTaxService.Messages)
+        Assert.Equal(1D, Decimal.Parse(QrTax(sale.InvoiceID), Globalization.CultureInfo.InvariantCulture))
+    End Sub
+
+    ' With no customer row the invoice can't be filled: nothing is sent and the fill's error is the message (before: a
+    ' half-filled invoice without lines was sent and accepted).
+    <Fact>
+    Public Sub InvoiceThatCannotBeFilledIsNotSent()
+        Dim sale = SaveSale()
+        Dim noCustomer = New DA_Customers().GetCustomerIsActive().Clone()
+        Assert.False(JordanTaxService.TransferInvoicesToTax(enInvoiceTypeTransfer.InvoiceNew, sale, SaleLines(), Points(), noCustomer, 1, 1))
+        Assert.NotEqual("", JordanTaxService.Messages)
+        Assert.True(TaxRepost.IsUnposted(sale.InvoiceID))
+    End Sub
 End Class

@@ -7,7 +7,8 @@ Public Class JordanTaxService
 
     ''' <summary>
     ''' This returns True when an accepted result is reused. Otherwise it returns the send result,
-    ''' which stays False for any other ModeRequest or when the XML could not be prepared.
+    ''' which stays False for any other ModeRequest, when the object could not be filled or when
+    ''' the XML could not be prepared.
     ''' </summary>
     Public Shared Function TransferInvoicesToTax(ModeRequest As enInvoiceTypeTransfer, Obj_BR_MasterInvoice As SELNOLOR.BR_MasterInvoice, dtDetails As DataTable, DtPoints As DataTable, Dt_Customers As DataTable, Optional CompID As Integer = 1, Optional BranchID As Integer = 1)
         Dim da As New DA_POS.DA_CompanyInformations
@@ -17,7 +18,9 @@ Public Class JordanTaxService
         Dim xmlString = False
         Dim dt_MainCompanyInfo As DataTable = da.SelectFirstCompany()
 
+        Messages = ""
         Obj_TransferInvoiceToTax = FillObjectTransferTax(Obj_BR_MasterInvoice, dtDetails, dt_MainCompanyInfo, Dt_Customers, DtPoints, CompID, BranchID)
+        Dim fillError As String = Messages
 
         ' Si un intento previo de la misma factura ya fue aceptado, NO volvemos a llamar a la API
         ' (un reintento accidental = factura duplicada o rechazo). Reutilizamos el QR aceptado
@@ -48,6 +51,10 @@ Public Class JordanTaxService
             PublicFunctions.Log_Error("JordanTaxService", "TransferInvoicesToTax", Messages)
             Return False
         End Try
+        If fillError <> "" Then
+            Messages = fillError
+            Return False
+        End If
         Obj_TransferInvoiceToTax.Uuid = Uuid
 
         If ModeRequest = enInvoiceTypeTransfer.InvoiceNew Then
@@ -66,9 +73,8 @@ Public Class JordanTaxService
             End If
         ElseIf ModeRequest = enInvoiceTypeTransfer.InvoiceRetrunWithoutInvoiceReference Then
 
-            ' The object built earlier is replaced here. This builder sets neither buyerTaxFree
-            ' nor IncomeInvoice, so every field set on the earlier object must be set again after
-            ' this call.
+            ' The object built earlier is replaced here, so every field set on the earlier object
+            ' outside its builder must be set again after this call.
             Obj_TransferInvoiceToTax = FillObjectTransferTaxForReturnInvoice(Obj_BR_MasterInvoice, dtDetails, dt_MainCompanyInfo, DtPoints, Dt_Customers, CompID, BranchID)
             ' Re-stamp the rebuilt object with the persisted uuid so a retried no-reference
             ' return submits the same uuid.
@@ -125,6 +131,8 @@ Public Class JordanTaxService
             ' Credit notes always fill CompID and BranchID as 1, whatever the caller uses for
             ' invoices.
             Dim obj = CType(FillObjectTransferTax(cnm, rd.Lines, dt_MainCompanyInfo, Dt_Customers, DtPoints, 1, 1), TransferInvoiceToTax)
+            ' A credit note that could not be filled is not sent; Messages holds the fill's error.
+            If Messages <> "" Then Return False
             obj.Uuid = rd.UUID
             obj.CreditNoteId = returnId
             obj.OriginalInvoiceNo = rd.OriginalInvoiceID
@@ -174,9 +182,9 @@ Public Class JordanTaxService
             newDetailsRow("Qty") = Val(FieldOrDefault(dr, "Qty", "0"))
             newDetailsRow("Price") = Val(FieldOrDefault(dr, "Price", "0"))
             Dim lineTax = Val(FieldOrDefault(dr, "TaxPer", "0"))
-            ' Values of 1 or less are taken as fractions already, so 0.16 stays 0.16 and 1 stays
-            ' 1.
-            If lineTax > 1 Then lineTax = lineTax / 100 ' TaxPer stored as percentage (e.g. 16) → fraction
+            ' Values below 1 are taken as fractions already, so 0.16 stays 0.16 and 1 becomes
+            ' 0.01.
+            If lineTax >= 1 Then lineTax = lineTax / 100 ' TaxPer stored as percentage (e.g. 16) → fraction
             newDetailsRow("TaxPerc") = lineTax
             newDetailsRow("TaxVal") = Val(FieldOrDefault(dr, "TaxValue", "0"))
             newDetailsRow("DiscountVal") = Val(FieldOrDefault(dr, "DisVal", "0"))
@@ -267,6 +275,7 @@ Public Class JordanTaxService
             Obj_Transfer_Invoice_To_Tax.paymentType = Obj_BR_MasterInvoice.PayTypeID
 
             Obj_Transfer_Invoice_To_Tax.buyerName = Dt_Customers.Rows(0)("CustName")
+            Obj_Transfer_Invoice_To_Tax.buyerTaxFree = False
             Obj_Transfer_Invoice_To_Tax.Notes = "Notes"
 
             Obj_Transfer_Invoice_To_Tax.counterInvoice = Obj_BR_MasterInvoice.InvoiceID
@@ -274,6 +283,7 @@ Public Class JordanTaxService
 
             Obj_Transfer_Invoice_To_Tax.CompId = CompID
             Obj_Transfer_Invoice_To_Tax.BranchId = BranchID
+            Obj_Transfer_Invoice_To_Tax.IncomeInvoice = Not dtMainCompanyInfo.Rows(0)("UnderTax")
 
             BuildDetailRows(Obj_Transfer_Invoice_To_Tax, dtDetails)
 
