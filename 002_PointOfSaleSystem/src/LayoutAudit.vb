@@ -214,10 +214,10 @@ Public NotInheritable Class LayoutAudit
         Dim porzadana As Size = TextRenderer.MeasureText(text, c.Font, New Size(Math.Max(1, klient.Width - imgW), Integer.MaxValue), fl)
         Dim szeroko As Size = TextRenderer.MeasureText(text, c.Font, Size.Empty, TextFormatFlags.NoPrefix)
 
-        ' With TextImageRelation.ImageAboveText the image takes height
-        ' above the text, not width next to it.
+        ' With TextImageRelation.ImageAboveText or TextAboveImage the image takes height
+        ' above or below the text, not width next to it.
         Dim imgH As Integer = If(btn IsNot Nothing AndAlso btn.Image IsNot Nothing _
-                                AndAlso btn.TextImageRelation = TextImageRelation.ImageAboveText, btn.Image.Height + 2, 0)
+                                AndAlso (btn.TextImageRelation = TextImageRelation.ImageAboveText OrElse btn.TextImageRelation = TextImageRelation.TextAboveImage), btn.Image.Height + 2, 0)
         ' Words are split on spaces and line feeds only; DefaultIfEmpty keeps Max from
         ' throwing on an empty sequence.
         Dim najszerszeSlowo As Integer = (From w In text.Split(New Char() {" "c, ControlChars.Lf},
