@@ -43,7 +43,7 @@ Namespace Licensing
 
             Try
                 Using cn As New SqlConnection(GeneralApp.Connection.ConStr)
-                    Using cmd As New SqlCommand("DECLARE @id INT = (SELECT TOP 1 ID FROM Tbl_Gen_Users WHERE UserName IN (@name, N'مدير')                    ORDER BY CASE WHEN UserName = @name THEN 0 ELSE 1 END, ID);IF @id IS NULL SET @id = (SELECT MIN(ID) FROM Tbl_Gen_Users);IF @id IS NOT NULL UPDATE Tbl_Gen_Users SET UserName = @name, UserPass = @pass, IsActive = 1    WHERE ID = @id AND (UserName <> @name OR UserPass <> @pass OR IsActive <> 1);SELECT ISNULL(@id, -1);", cn)
+                    Using cmd As New SqlCommand("DECLARE @id INT = (SELECT TOP 1 ID FROM Tbl_Gen_Users WHERE UserName IN (@name, N'مدير')                    ORDER BY CASE WHEN UserName = @name THEN 0 ELSE 1 END, ID);IF @id IS NULL SET @id = (SELECT MIN(ID) FROM Tbl_Gen_Users);IF @id IS NOT NULL UPDATE Tbl_Gen_Users SET UserName = @name, UserPass = @pass, IsActive = 1    WHERE ID = @id AND (UserName IS NULL OR UserName <> @name OR UserPass IS NULL OR UserPass <> @pass OR ISNULL(IsActive, 0) <> 1);SELECT ISNULL(@id, -1);", cn)
                         cmd.Parameters.Add("@name", SqlDbType.NVarChar, 100).Value = UserName
                         ' UserPass is compared with the EncryptXl output, so the stored value must
                         ' be in that form.
