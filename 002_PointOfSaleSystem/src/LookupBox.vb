@@ -317,6 +317,7 @@ Public Class LookupBox
             Try : _cts.Cancel() : Catch : End Try
             _cts.Dispose()
             _cts = Nothing
+            _seq += 1
         End If
         ' Clearing the flag lets Enter pick from the list again after a cancel.
         _searching = False
