@@ -22,5 +22,6 @@ Module MessageHandler
         F.BackColor = cc
         ' Modal, so the caller waits until the alert closes.
         F.ShowDialog()
+        F.Dispose()
     End Sub
 End Module
