@@ -193,7 +193,7 @@ Public NotInheritable Class ModernSkinCards
         If tabs.RightToLeft = RightToLeft.Yes Then f = f Or TextFormatFlags.RightToLeft
         Using tf As Font = ModernTheme.GetFont(9.75F, CType(If(selected, FontStyle.Bold, FontStyle.Regular), FontStyle))
             TextRenderer.DrawText(g, tabs.TabPages(e.Index).Text, tf,
-                New Rectangle(tabRect.X, tabRect.Y, tabRect.Width, tabRect.Height - 2),
+                New Rectangle(drawRect.X, drawRect.Y, drawRect.Width, drawRect.Height - 2),
                 If(selected, ModernTheme.Accent, ModernTheme.TextSecondary), f)
         End Using
     End Sub
