@@ -128,7 +128,7 @@ Public NotInheritable Class MultiItemPicker
                                                If e.RowIndex >= 0 AndAlso e.ColumnIndex = 0 Then Toggle(e.RowIndex)
                                            End Sub
         AddHandler _grid.CellDoubleClick, Sub(s, e)
-                                              If e.RowIndex >= 0 Then Toggle(e.RowIndex)
+                                              If e.RowIndex >= 0 AndAlso e.ColumnIndex <> 0 Then Toggle(e.RowIndex)
                                           End Sub
         ' مفتاح Space أيضاً
         AddHandler _grid.KeyDown, Sub(s, e)
