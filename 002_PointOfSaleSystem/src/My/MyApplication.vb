@@ -133,6 +133,8 @@ Namespace My
                     My.Settings.Save()
                     GeneralApp.Connection.UpgradeSettingsFromPreviousVersion()
                     CrashLog.Trace("Settings: upgraded from previous version")
+                    My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(Convert.ToString(My.Settings.SystemColor))
+                    My.Settings.TextColor = ModernTheme.NormalizeTextColor(Convert.ToString(My.Settings.TextColor))
                 End If
             Catch ex As Exception
                 CrashLog.Write("Settings upgrade", ex)
