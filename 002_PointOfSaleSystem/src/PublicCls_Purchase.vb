@@ -80,6 +80,8 @@ Public Class PublicCls_Purchase
         FRC.CRV_Print.ReportSource = RPT
         FRC.WindowState = FormWindowState.Maximized
         FRC.ShowDialog()
+        FRC.Dispose()
+        RPT.Dispose()
     End Function
 
 End Class
