@@ -75,6 +75,7 @@ Public Class PublicCls_Sales
         Dim rtn As Integer = 0
         Dim RptDoc As New CrystalDecisions.CrystalReports.Engine.ReportDocument
         If PublicVariables.IsCashPrinter = False And PublicVariables.IsKitchenbySetting = False And PublicVariables.IsDistrbuteOrderbyGroup = False Then
+            RptDoc.Dispose()
             Return 0
         Else
             Try
@@ -190,6 +191,7 @@ Public Class PublicCls_Sales
                         doc = New Rpt_InvoiceArOrderDeleviry
                     End If
                     doc.SetDataSource(dsRpt)
+                    RptDoc.Dispose()
                     RptDoc = doc
                     RptDoc.PrintOptions.PrinterName = GetValidPrinterName(PublicVariables.CashPrinterName)
                     RptDoc.SetParameterValue("HeaderName", "")
@@ -211,7 +213,7 @@ Public Class PublicCls_Sales
                     ' lines are skipped. This only happens for a direct sale (holdID "-1").
                     For i As Integer = 0 To dtGroups.Rows.Count - 1
                         If holdID.ToString() = "-1" Then
-                            Dim rowFound = dt.Tables(1).Select("GroupID=" & dtGroups.Rows(i)("ID"))
+                            Dim rowFound = dt.Tables(1).Select("GroupID=" & dtGroups.Rows(i)("ID") & If(isReturn, " AND IsReturnCheck = true", ""))
                             ' Cleared before each group so that a ticket holds only that group's
                             ' lines and none from the previous group.
                             dsRpt.Tables("DetailsInvoice").Clear()
@@ -220,7 +222,7 @@ Public Class PublicCls_Sales
                                 ' column order of DetailsInvoice in DS_Sales exactly. Adding,
                                 ' removing or reordering a column in the dataset shifts every
                                 ' later value into the wrong field.
-                                dsRpt.Tables("DetailsInvoice").Rows.Add(rtn, rowFound(row)("SPrintNo"), rowFound(row)("SBranchID"), rowFound(row)("ProductBarcode"), rowFound(row)("Price"), rowFound(row)("Qty"), rowFound(row)("ProductCost"), rowFound(row)("DiscountPer"), rowFound(row)("TaxPer"), rowFound(row)("TaxValue"), rowFound(row)("serial"), rowFound(row)("PtoductsDesc"), rowFound(row)("ServicePer"), rowFound(row)("GroupID"), rowFound(row)("SellPrice"), rowFound(row)("IndexRow"), rowFound(row)("OfferQty"), rowFound(row)("OfferPrice"), rowFound(row)("Total"), rowFound(row)("Recycle"), rowFound(row)("Cost"), rowFound(row)("ReurnQty"), rowFound(row)("PrinterName"))
+                                dsRpt.Tables("DetailsInvoice").Rows.Add(rtn, rowFound(row)("SPrintNo"), rowFound(row)("SBranchID"), rowFound(row)("ProductBarcode"), rowFound(row)("Price"), If(isReturn, rowFound(row)("ReurnQty"), rowFound(row)("Qty")), rowFound(row)("ProductCost"), rowFound(row)("DiscountPer"), rowFound(row)("TaxPer"), rowFound(row)("TaxValue"), rowFound(row)("serial"), rowFound(row)("PtoductsDesc"), rowFound(row)("ServicePer"), rowFound(row)("GroupID"), rowFound(row)("SellPrice"), rowFound(row)("IndexRow"), rowFound(row)("OfferQty"), rowFound(row)("OfferPrice"), rowFound(row)("Total"), rowFound(row)("Recycle"), rowFound(row)("Cost"), rowFound(row)("ReurnQty"), rowFound(row)("PrinterName"))
                             Next
                             If dsRpt.Tables("DetailsInvoice").Rows.Count > 0 Then
                                 Using rptGroup As New Rpt_Order
@@ -240,11 +242,14 @@ Public Class PublicCls_Sales
                             End If
                         End If
                     Next
-                    ' The table is refilled with all lines for the cash receipt after the group
-                    ' tickets are printed.
+                    ' The table is refilled for the cash receipt after the group tickets are
+                    ' printed: all lines on a sale, only returned lines with ReurnQty on a return.
                     dsRpt.Tables("DetailsInvoice").Clear()
                     For Row As Integer = 0 To dt.Tables(1).Rows.Count - 1
-                        dsRpt.Tables("DetailsInvoice").Rows.Add(rtn, dt.Tables(1).Rows(Row)("SPrintNo"), dt.Tables(1).Rows(Row)("SBranchID"), dt.Tables(1).Rows(Row)("ProductBarcode"), dt.Tables(1).Rows(Row)("Price"), dt.Tables(1).Rows(Row)("Qty"), dt.Tables(1).Rows(Row)("ProductCost"), dt.Tables(1).Rows(Row)("DiscountPer"), dt.Tables(1).Rows(Row)("TaxPer"), dt.Tables(1).Rows(Row)("TaxValue"), dt.Tables(1).Rows(Row)("serial"), dt.Tables(1).Rows(Row)("PtoductsDesc"), dt.Tables(1).Rows(Row)("ServicePer"), dt.Tables(1).Rows(Row)("GroupID"), dt.Tables(1).Rows(Row)("SellPrice"), dt.Tables(1).Rows(Row)("IndexRow"), dt.Tables(1).Rows(Row)("OfferQty"), dt.Tables(1).Rows(Row)("OfferPrice"), dt.Tables(1).Rows(Row)("Total"), dt.Tables(1).Rows(Row)("Recycle"), dt.Tables(1).Rows(Row)("Cost"), dt.Tables(1).Rows(Row)("ReurnQty"), dt.Tables(1).Rows(Row)("PrinterName"))
+                        Dim rowRet As Boolean = Not (TypeOf dt.Tables(1).Rows(Row)("IsReturnCheck") Is System.DBNull) AndAlso Convert.ToBoolean(dt.Tables(1).Rows(Row)("IsReturnCheck"))
+                        If Not isReturn OrElse rowRet Then
+                        dsRpt.Tables("DetailsInvoice").Rows.Add(rtn, dt.Tables(1).Rows(Row)("SPrintNo"), dt.Tables(1).Rows(Row)("SBranchID"), dt.Tables(1).Rows(Row)("ProductBarcode"), dt.Tables(1).Rows(Row)("Price"), If(isReturn, dt.Tables(1).Rows(Row)("ReurnQty"), dt.Tables(1).Rows(Row)("Qty")), dt.Tables(1).Rows(Row)("ProductCost"), dt.Tables(1).Rows(Row)("DiscountPer"), dt.Tables(1).Rows(Row)("TaxPer"), dt.Tables(1).Rows(Row)("TaxValue"), dt.Tables(1).Rows(Row)("serial"), dt.Tables(1).Rows(Row)("PtoductsDesc"), dt.Tables(1).Rows(Row)("ServicePer"), dt.Tables(1).Rows(Row)("GroupID"), dt.Tables(1).Rows(Row)("SellPrice"), dt.Tables(1).Rows(Row)("IndexRow"), dt.Tables(1).Rows(Row)("OfferQty"), dt.Tables(1).Rows(Row)("OfferPrice"), dt.Tables(1).Rows(Row)("Total"), dt.Tables(1).Rows(Row)("Recycle"), dt.Tables(1).Rows(Row)("Cost"), dt.Tables(1).Rows(Row)("ReurnQty"), dt.Tables(1).Rows(Row)("PrinterName"))
+                        End If
                     Next
                     Dim doc As Object
                     If Not PublicVariables.ISDelevery Then
@@ -253,6 +258,7 @@ Public Class PublicCls_Sales
                         doc = New Rpt_InvoiceArOrderDeleviry
                     End If
                     doc.SetDataSource(dsRpt)
+                    RptDoc.Dispose()
                     RptDoc = doc
                     RptDoc.PrintOptions.PrinterName = GetValidPrinterName(PublicVariables.CashPrinterName)
                     RptDoc.SetParameterValue("HeaderName", "")
@@ -271,6 +277,7 @@ Public Class PublicCls_Sales
                         rpt = New Rpt_InvoiceArA4
                     End If
                     rpt.SetDataSource(dsRpt)
+                    RptDoc.Dispose()
                     RptDoc = rpt
                     RptDoc.PrintOptions.PrinterName = GetValidPrinterName(PublicVariables.CashPrinterName)
                     RptDoc.SetParameterValue("HeaderName", UiText.T("فاتورة مبيعات"))
@@ -300,6 +307,11 @@ Public Class PublicCls_Sales
                     RptDoc.PrintToPrinter(1, True, 1, 5)
                 Catch ex2 As Exception
 
+                End Try
+                Try
+                    RptDoc.Close()
+                    RptDoc.Dispose()
+                Catch
                 End Try
             End Try
             GC.Collect()
@@ -447,6 +459,7 @@ Public Class PublicCls_Sales
             If PublicVariables.IsCashPrinter And PublicVariables.IsKitchenbySetting And PublicVariables.IsDistrbuteOrderbyGroup = False Then
                 Dim rpt = New Rpt_InvoiceArOrder()
                 rpt.SetDataSource(dsRpt)
+                RptDoc.Dispose()
                 RptDoc = rpt
                 ' Printer names in this method are used as configured, without checking that they
                 ' are installed.
@@ -477,6 +490,7 @@ Public Class PublicCls_Sales
                     doc = New Rpt_InvoiceArOrderDeleviry
                 End If
                 doc.SetDataSource(dsRpt)
+                RptDoc.Dispose()
                 RptDoc = doc
                 RptDoc.PrintOptions.PrinterName = PublicVariables.CashPrinterName
                 If PublicVariables.ISDelevery Then
@@ -491,6 +505,7 @@ Public Class PublicCls_Sales
                     rpt = New Rpt_InvoiceArA4
                 End If
                 rpt.SetDataSource(dsRpt)
+                RptDoc.Dispose()
                 RptDoc = rpt
                 RptDoc.PrintOptions.PrinterName = PublicVariables.CashPrinterName
             End If
@@ -525,6 +540,9 @@ Public Class PublicCls_Sales
             Frm.CRV_Print.ReportSource = RptDoc
             Frm.WindowState = FormWindowState.Maximized
             Frm.ShowDialog()
+            RptDoc.Close()
+            RptDoc.Dispose()
+            Frm.Dispose()
             Exit Function
         End If
         RptDoc.PrintToPrinter(1, True, 1, 5)
@@ -679,6 +697,7 @@ Public Class PublicCls_Sales
             If PublicVariables.IsCashPrinter And PublicVariables.IsKitchenbySetting And PublicVariables.IsDistrbuteOrderbyGroup = False Then
                 Dim rpt = New Rpt_TableOrder
                 rpt.SetDataSource(dsRpt)
+                RptDoc.Dispose()
                 RptDoc = rpt
                 RptDoc.PrintOptions.PrinterName = PublicVariables.KitchenPrinterName
                 RptDoc.PrintToPrinter(1, True, 1, 5)
@@ -702,7 +721,7 @@ Public Class PublicCls_Sales
                             dsRpt.Tables("DetailsInvoice").Rows.Add(rtn, rowFound(row)("SPrintNo"), rowFound(row)("SBranchID"), rowFound(row)("ProductBarcode"), rowFound(row)("Price"), rowFound(row)("Qty"), rowFound(row)("ProductCost"), rowFound(row)("DiscountPer"), rowFound(row)("TaxPer"), rowFound(row)("TaxValue"), rowFound(row)("serial"), rowFound(row)("PtoductsDesc"), rowFound(row)("ServicePer"), rowFound(row)("GroupID"), rowFound(row)("SellPrice"), rowFound(row)("IndexRow"), rowFound(row)("OfferQty"), rowFound(row)("OfferPrice"), rowFound(row)("Total"), rowFound(row)("Recycle"), rowFound(row)("Cost"), rowFound(row)("ReurnQty"))
                         Next
                         If dsRpt.Tables("DetailsInvoice").Rows.Count > 0 Then
-                            Dim rptGr As New CrystalDecisions.CrystalReports.Engine.ReportDocument
+                            Dim rptGr As CrystalDecisions.CrystalReports.Engine.ReportDocument
                             Dim rptGrOr = New Rpt_TableOrder
                             rptGrOr.SetDataSource(dsRpt)
                             rptGr = rptGrOr
@@ -725,8 +744,10 @@ Public Class PublicCls_Sales
                 For Each printer In printers
                     RptDoc.PrintOptions.PrinterName = CType(printer.Item("name"), String)
                 Next
+                RptDoc.PrintToPrinter(1, True, 1, 5)
             Catch ex2 As Exception
             End Try
         End Try
+        RptDoc.Dispose()
     End Function
 End Class
