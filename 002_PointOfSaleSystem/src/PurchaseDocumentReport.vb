@@ -56,7 +56,7 @@ Public NotInheritable Class PurchaseDocumentReport
             ' نفس إعداد الطباعة المستخدم في المستند الافرنجي الأساسي.
             ApplyPrinter(rpt)
 
-            Dim win As New Frm_Reports()
+            Using win As New Frm_Reports()
             win.CRV_Print.ReportSource = rpt
             win.WindowState = FormWindowState.Maximized
             ' The title uses the formatted document number from PurchaseDocTypeInfo.FormatNumber.
@@ -65,6 +65,7 @@ Public NotInheritable Class PurchaseDocumentReport
             ' actually printed.
             win.ShowDialog(owner)
             Return True
+            End Using
         Catch ex As Exception
             ' The full exception goes to the log; the user sees only its message.
             PublicFunctions.Log_Error("PurchaseDocumentReport", "Show", ex.ToString())
