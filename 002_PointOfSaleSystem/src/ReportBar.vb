@@ -250,7 +250,7 @@ Public NotInheritable Class ReportBar
         End If
         ' The default file name is the form title plus today's date as yyyy-MM-dd.
         Using sfd As New SaveFileDialog() With {.Filter = "Excel (*.csv)|*.csv",
-                                                .FileName = form.Text & " " &
+                                                .FileName = String.Join("_", form.Text.Split(Path.GetInvalidFileNameChars())) & " " &
                                                             Date.Now.ToString("yyyy-MM-dd")}
             If sfd.ShowDialog(form) <> DialogResult.OK Then Exit Sub
             Try
