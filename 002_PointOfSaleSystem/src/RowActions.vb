@@ -57,8 +57,8 @@ Public NotInheritable Class RowActions
                 ' Loose buttons are searched only when there is no toolbar and exactly one listing
                 ' grid. With several grids and no toolbar, both actions stay unset and Apply
                 ' returns below.
-                Dim delButton = Buttons(form).FirstOrDefault(Function(b) b.Text.Trim().StartsWith("حذف"))
-                Dim editButton = Buttons(form).FirstOrDefault(Function(b) b.Text.Trim().StartsWith("تعديل"))
+                Dim delButton = Buttons(form).FirstOrDefault(Function(b) b.Text.Trim().StartsWith(UiText.T("حذف")))
+                Dim editButton = Buttons(form).FirstOrDefault(Function(b) b.Text.Trim().StartsWith(UiText.T("تعديل")))
                 If editButton IsNot Nothing Then
                     withEdit = Sub()
                                End Sub
