@@ -324,6 +324,8 @@ Public NotInheritable Class ScreenChrome
         ' is uniform regardless of previous coordinates.
         child.StartPosition = FormStartPosition.Manual
         child.Bounds = bounds
+        ' A form prepared before keeps the frame and handlers added the first time.
+        If alreadyBorderless IsNot Nothing Then Return
         AddFrame(child)
         ' Re-apply size and position once shown, so the result stays centered
         ' and in size every time.
