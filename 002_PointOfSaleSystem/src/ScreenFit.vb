@@ -78,11 +78,16 @@ Public NotInheritable Class ScreenFit
         If form Is Nothing Then Return
         ' ConditionalWeakTable.Add throws on a key already present, so the old entry is
         ' removed first and a second call replaces the minimum.
+        Dim known As Object = Nothing
+        Dim hooked As Boolean = _minHeights.TryGetValue(form, known)
         _minHeights.Remove(form)
         _minHeights.Add(form, minHeight)
-        AddHandler form.Resize, Sub()
-                                    FitMinHeight(form, minHeight)
-                                End Sub
+        If Not hooked Then
+            AddHandler form.Resize, Sub()
+                                        Dim current As Object = Nothing
+                                        If _minHeights.TryGetValue(form, current) Then FitMinHeight(form, CInt(current))
+                                    End Sub
+        End If
         FitMinHeight(form, minHeight)
     End Sub
 
@@ -348,8 +353,10 @@ Public NotInheritable Class ScreenFit
                 Dim header = grid.ColumnHeadersDefaultCellStyle.Font
                 ' Without a header font, the width is measured with a bold copy of the grid
                 ' font.
-                If header Is Nothing Then header = New Font(grid.Font, FontStyle.Bold)
+                Dim ownHeader As Boolean = header Is Nothing
+                If ownHeader Then header = New Font(grid.Font, FontStyle.Bold)
                 Dim headerWidth As Integer = TextRenderer.MeasureText(col.HeaderText, header).Width + 24
+                If ownHeader Then header.Dispose()
                 ' E.g. header text 80 wide gives 104, content 150 wide gives 162; want is 162,
                 ' never below 56.
                 Dim want As Integer = Math.Max(56, Math.Max(headerWidth, col.GetPreferredWidth(DataGridViewAutoSizeColumnMode.AllCells, True) + 12))
@@ -448,7 +455,7 @@ Public NotInheritable Class ScreenFit
             If need <= 0 Then Exit For
             ' E.g. a 300 wide panel with need 150 would drop to 150, so it stops at ListFloor,
             ' 190.
-            c.Width = Math.Max(ListFloor, c.Width - need)
+            c.Width = Math.Min(c.Width, Math.Max(ListFloor, c.Width - need))
         Next
     End Sub
 
