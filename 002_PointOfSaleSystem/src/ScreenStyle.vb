@@ -219,9 +219,9 @@ Public NotInheritable Class ScreenStyle
                 gb.Controls.Cast(Of Control)().Where(Function(c) c.Visible OrElse c.Text.Trim().Length > 0).ToList()
 
             Dim oldTitle As Label = visibleContent.OfType(Of Label)().FirstOrDefault(Function(l) l.Text.Trim().Length > 0)
-            ' Groups holding inputs or a grid are data areas, not titles, and are left
+            ' Groups holding inputs, buttons or a grid are data areas, not titles, and are left
             ' unchanged.
-            If oldTitle Is Nothing OrElse visibleContent.Any(Function(c) TypeOf c Is TextBoxBase OrElse TypeOf c Is ComboBox OrElse TypeOf c Is DataGridView) Then Continue For
+            If oldTitle Is Nothing OrElse visibleContent.Any(Function(c) TypeOf c Is TextBoxBase OrElse TypeOf c Is ComboBox OrElse TypeOf c Is DataGridView OrElse TypeOf c Is DateTimePicker OrElse TypeOf c Is UpDownBase OrElse TypeOf c Is ButtonBase) Then Continue For
 
             Dim header As New Panel() With {
                 .Name = "pnl_ScreenHeader",
