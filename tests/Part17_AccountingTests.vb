@@ -316,4 +316,34 @@ Public Class Part17_AccountingTests
         Assert.Equal("POSTED", CStr(post(300)))
         Assert.Equal(300D, _da.AccountBalance(Acc("5103"), AppSession.UserID))
     End Sub
+
+    ' A4: a new payment voucher keeps the supplier it opened with when text that names no supplier is typed
+    ' and left, and a voucher opened from the list keeps its supplier when Escape is pressed in the
+    ' supplier box (before: the box knew only a supplier picked by hand, and both emptied it).
+    <Fact>
+    Public Sub PaymentVoucherKeepsItsSupplierOnEscape()
+        Dim supplierId = CInt(Scalar("INSERT INTO dbo.Tbl_Suppliers (GroupID, SuppName, RegisterDate) VALUES (1, N'مورد الورق', GETDATE()); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim pid = New DA_PaymentVouchers().Insert(New BR_PaymentVouchers With {.RDate = Date.Today, .JD = 15, .Fils = 0, .Total = 15, .SupplierID = supplierId,
+            .TextValue = "خمسة عشر ديناراً", .VoucherType = 1, .CheckNumber = "", .Bank = "", .Statment = "ورق", .InvoiceID = 0, .UserID = AppSession.UserID})
+        SupplierCombo.Invalidate()
+        Dim kept As Object = Nothing, first As Object = Nothing, keptFirst As Object = Nothing
+        DialogRunner.Run(Sub()
+                             Using frm As New Frm_PaymentVoucher()
+                                 frm.Show()
+                                 DialogRunner.Pump()
+                                 Dim box = DirectCast(DialogRunner.Ctl(frm, "Cmb_Supplier"), System.Windows.Forms.ComboBox)
+                                 first = box.SelectedValue
+                                 box.Text = "xyz"
+                                 DialogRunner.Invoke(box, "OnLeave", EventArgs.Empty)
+                                 keptFirst = box.SelectedValue
+                                 frm.LoadVoucher(CInt(pid))
+                                 box.Focus()
+                                 DialogRunner.Invoke(box, "OnKeyDown", New System.Windows.Forms.KeyEventArgs(System.Windows.Forms.Keys.Escape))
+                                 kept = box.SelectedValue
+                             End Using
+                         End Sub)
+        Assert.NotNull(first)
+        Assert.Equal(first, keptFirst)
+        Assert.Equal(supplierId, CInt(kept))
+    End Sub
 End Class

@@ -115,6 +115,14 @@ Public NotInheritable Class SearchableCombo
                                                        lastSelectedValue = combo.SelectedValue
                                                        RestoreFullList(combo, view, lastSelectedValue, isRestoring)
                                                    End Sub
+        ' A selection set from code is remembered too, so a later restore shows it again; rows
+        ' passed with the arrow keys in the open list are not, so Escape still goes back.
+        AddHandler combo.SelectedIndexChanged, Sub()
+                                                   If isRestoring Then Exit Sub
+                                                   If combo.SelectedIndex >= 0 AndAlso Not combo.DroppedDown Then lastSelectedValue = combo.SelectedValue
+                                               End Sub
+        ' The row that binding selected before these handlers existed is remembered as well.
+        If combo.SelectedIndex >= 0 Then lastSelectedValue = combo.SelectedValue
         ' Blank text clears the selection. Text that exactly matches a name after normalizing
         ' adopts that row. Any other text is dropped, and the previous selection is shown
         ' again. The search uses view.Table, so rows hidden by the filter still count.
