@@ -275,12 +275,12 @@ Public NotInheritable Class StationIdentity
     Private Shared Function CreatePoint(con As SqlConnection, name As String, branchId As Integer) As Integer
 
         Using cmd As New SqlCommand(
-            "DECLARE @id int; " &
+            "DECLARE @id int; SET XACT_ABORT ON; " &
           "IF COLUMNPROPERTY(OBJECT_ID(N'dbo.Tbl_Points'), N'ID', N'IsIdentity') = 1 " &
           "BEGIN INSERT INTO dbo.Tbl_Points (BranchID, ArName, EnName) VALUES (@b, @n, @n); " &
-          "SET @id = SCOPE_IDENTITY(); END ELSE BEGIN " &
+          "SET @id = SCOPE_IDENTITY(); END ELSE BEGIN BEGIN TRAN; " &
           "SELECT @id = ISNULL(MAX(ID), 0) + 1 FROM dbo.Tbl_Points WITH (TABLOCKX, HOLDLOCK);   " &
-          "INSERT INTO dbo.Tbl_Points (ID, BranchID, ArName, EnName) VALUES (@id, @b, @n, @n); END " &
+          "INSERT INTO dbo.Tbl_Points (ID, BranchID, ArName, EnName) VALUES (@id, @b, @n, @n); COMMIT TRAN; END " &
           "SELECT @id;", con)
             ' A branch below 1 is stored as 1.
             cmd.Parameters.Add("@b", SqlDbType.Int).Value = Math.Max(1, branchId)
