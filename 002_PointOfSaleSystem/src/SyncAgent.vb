@@ -12,6 +12,7 @@ Public NotInheritable Class SyncAgent
     Private Shared _busy As Integer
     Private Shared _online As Boolean? ' null unknown, true/false last result
     Private Shared _last As String = ""
+    Private Shared _tip As ToolTip
 
     ''' <summary>
     ''' Private so the class is never instantiated; every member is Shared.
@@ -357,8 +358,8 @@ Public NotInheritable Class SyncAgent
                                     " · " & UiText.T("معلّق ") & pending,
                                     If(_online.HasValue AndAlso _online.Value, ModernTheme.Success, ModernTheme.Danger))
                         End If
-                        Dim tip = New ToolTip()
-                        tip.SetToolTip(_label, _last & vbCrLf & UiText.T("نقرة: مزامنة الآن — نقرة يمنى: الإعداد") &
+                        If _tip Is Nothing Then _tip = New ToolTip()
+                        _tip.SetToolTip(_label, _last & vbCrLf & UiText.T("نقرة: مزامنة الآن — نقرة يمنى: الإعداد") &
                                  If(IsDBNull(r("LastError")), "", vbCrLf & Convert.ToString(r("LastError"))))
                     End Using
                 End Using
