@@ -25,6 +25,7 @@ Public Class TableLayoutDesigner
     Public Sub RegisterControl(ctrl As Control)
         AddHandler ctrl.MouseDown, AddressOf Table_MouseDown
         AddHandler ctrl.MouseMove, AddressOf Table_MouseMove
+        AddHandler ctrl.MouseUp, AddressOf Panel_MouseUp
     End Sub
 
     Public Sub EnableDesignMode(state As Boolean)
@@ -117,6 +118,9 @@ Public Class TableLayoutDesigner
     ' END DRAG
     Private Sub Panel_MouseUp(sender As Object, e As MouseEventArgs)
         IsDragging = False
+        GuideX = -1
+        GuideY = -1
+        _panel.Invalidate()
     End Sub
 
     Private Sub Panel_Paint(sender As Object, e As PaintEventArgs)
@@ -124,11 +128,15 @@ Public Class TableLayoutDesigner
 
         ' A guide value of -1 means no guide on that axis.
         If GuideX <> -1 Then
-            e.Graphics.DrawLine(New Pen(Color.Red, 2), GuideX, 0, GuideX, _panel.Height)
+            Using guidePen As New Pen(Color.Red, 2)
+                e.Graphics.DrawLine(guidePen, GuideX, 0, GuideX, _panel.Height)
+            End Using
         End If
 
         If GuideY <> -1 Then
-            e.Graphics.DrawLine(New Pen(Color.Red, 2), 0, GuideY, _panel.Width, GuideY)
+            Using guidePen As New Pen(Color.Red, 2)
+                e.Graphics.DrawLine(guidePen, 0, GuideY, _panel.Width, GuideY)
+            End Using
         End If
     End Sub
 
