@@ -77,7 +77,7 @@ Public NotInheritable Class TouchSplit
 
             If reset IsNot Nothing Then
                 SyncLock _resets
-                    _resets(key) = reset
+                    _resets(If(first, key, existing)) = reset
                 End SyncLock
             End If
 
@@ -104,7 +104,10 @@ Public NotInheritable Class TouchSplit
                                              Save(key, Fraction(c))
                                          End Sub
 
-            OnDoublePress(sc, Sub() RestoreDefault(sc, key))
+            OnDoublePress(sc, Sub()
+                                  dragging = False
+                                  RestoreDefault(sc, key)
+                              End Sub)
 
             AddHandler sc.HandleCreated, Sub()
 
