@@ -1489,7 +1489,8 @@ Public Class TransferInvoiceToTax
 
 #Region "Convert String to Base64"
     ''' <summary>
-    ''' On an exception the error is only printed and the function returns Nothing.
+    ''' If writing the output.json copy fails, the error is only printed and the request body is
+    ''' still returned. On any other exception the error is printed and the function returns Nothing.
     ''' </summary>
     Private Function CreateJsonFileFromBase64String(base64String As String) As String
         Try
@@ -1500,7 +1501,11 @@ Public Class TransferInvoiceToTax
             ' output.json keeps only the most recent request body and is overwritten on each send.
             Dim filePath As String = TaxSubmissionStore.TaxFileFolder & "\output.json"
             'Save Json File
-            IO.File.WriteAllText(filePath, jsonString)
+            Try
+                IO.File.WriteAllText(filePath, jsonString)
+            Catch ioEx As Exception
+                Debug.Print("Create JsonFile From Base64String :  " & ioEx.Message)
+            End Try
             Return jsonString
         Catch ex As Exception
             Debug.Print("Create JsonFile From Base64String :  " & ex.Message)
@@ -1509,7 +1514,7 @@ Public Class TransferInvoiceToTax
 
     ''' <summary>
     ''' The whole saved file is sent byte for byte, including the UTF-8 declaration. On a read error
-    ''' the exception is only printed and the function returns Nothing.
+    ''' the exception is printed and rethrown to the caller.
     ''' </summary>
     Private Function EncodingXMLData(XMLFilePath As String) As String
         Try
@@ -1518,6 +1523,7 @@ Public Class TransferInvoiceToTax
             Return base64String
         Catch ex As Exception
             Debug.Print("Encoding XML Data :  " & ex.Message)
+            Throw
         End Try
     End Function
 #End Region
