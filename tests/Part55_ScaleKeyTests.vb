@@ -50,25 +50,19 @@ Public Class Part55_ScaleKeyTests
         SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_ScaleSettings (ClassType, ScaleName, ScalePrice) VALUES (23, N'Price scale', 1); " &
                           "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, IsScale) " &
                           "VALUES (N'2300001', N'Cheese', N'Cheese', 1, 1, 6, 1, 1, 1, 20, '2030-01-01', 0, 1)")
-        ' The till is opened here only when the other case has not opened it, and closed again after.
-        Dim opened = CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_BeginCash")) = 0
-        If opened Then Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
-        Dim qty As Object = Nothing
-        Try
-            DialogRunner.Run(
-                Sub()
-                    Using pos As New Frm_SalesPOS()
-                        pos.Show()
-                        Pump()
-                        Ctl(pos, "Txt_Barcode").Text = "2300001030000"
-                        Invoke(pos, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                        qty = DirectCast(Ctl(pos, "gv_data"), DataGridView).Rows(0).Cells("Col_Qty").Value
-                    End Using
-                End Sub)
-        Finally
-            If opened Then SqlStandIn.Scalar(_cs, "DELETE FROM dbo.Tbl_BeginCash")
-        End Try
+        Dim qty = ScanInFreshPos("2300001030000", Function(grid) grid.Rows(0).Cells("Col_Qty").Value)
         Assert.Equal(0.5, Val(qty))
+    End Sub
+
+    ' Olive oil on an ordinary 13-digit barcode (no scale label) is scanned into a fresh POS: it sells one of it (before:
+    ' looked up by its first seven digits, no product found).
+    <Fact>
+    Public Sub OrdinaryThirteenDigitBarcodeSellsItsProduct()
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) " &
+                          "VALUES (N'6291041500213', N'Olive oil', N'Olive oil', 1, 1, 5, 1, 1, 1, 20, '2030-01-01', 0)")
+        Dim line = ScanInFreshPos("6291041500213", Function(grid) String.Join("|", grid.Rows.Cast(Of DataGridViewRow)().
+            Select(Function(r) Convert.ToString(r.Cells("Col_Barcode").Value) & "x" & Val(r.Cells("Col_Qty").Value))))
+        Assert.Equal("6291041500213x1", line)
     End Sub
 
     ' Issue 76: a scale added with its class type left empty says why nothing was saved (before:
@@ -88,4 +82,27 @@ Public Class Part55_ScaleKeyTests
         Assert.Single(shown)
         Assert.Equal(0, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_ScaleSettings WHERE ScaleName = N'Deli'")))
     End Sub
+
+    ' Scans one barcode into a fresh POS and reads its grid. The till is opened here only when the first case has not
+    ' opened it, and closed again after.
+    Private Shared Function ScanInFreshPos(Of T)(barcode As String, read As Func(Of DataGridView, T)) As T
+        Dim opened = CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_BeginCash")) = 0
+        If opened Then Call New DA_BeginCash().Insert(New BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = Frm_Login.SavedUserId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+        Dim result As T = Nothing
+        Try
+            DialogRunner.Run(
+                Sub()
+                    Using pos As New Frm_SalesPOS()
+                        pos.Show()
+                        Pump()
+                        Ctl(pos, "Txt_Barcode").Text = barcode
+                        Invoke(pos, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
+                        result = read(DirectCast(Ctl(pos, "gv_data"), DataGridView))
+                    End Using
+                End Sub)
+        Finally
+            If opened Then SqlStandIn.Scalar(_cs, "DELETE FROM dbo.Tbl_BeginCash")
+        End Try
+        Return result
+    End Function
 End Class

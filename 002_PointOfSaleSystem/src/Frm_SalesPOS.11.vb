@@ -138,6 +138,7 @@ Partial Class Frm_SalesPOS
             ' and the cache use it.
             If BarcodeNo.Length = 13 Then
                 Dim ProductsBarcode As String = BarcodeNo.Substring(0, 7)
+                Dim FullBarcode As String = Obj_BR_Products.ProductBarcode
                 Obj_BR_Products.ProductBarcode = ProductsBarcode
                 Dim dtscale = Obj_DA_Products.GetProductsByBarcode(Obj_BR_Products)
                 If dtscale IsNot Nothing AndAlso dtscale.Rows.Count > 0 Then
@@ -147,6 +148,7 @@ Partial Class Frm_SalesPOS
                         IsScaleBarcode = True
                     End If
                 End If
+                If Not IsScaleBarcode Then Obj_BR_Products.ProductBarcode = FullBarcode
             End If
             ' The cached lookup comes first. The database is used only when it returns Nothing,
             ' and that result is then cached.
