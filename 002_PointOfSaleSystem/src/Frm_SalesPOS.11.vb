@@ -471,9 +471,9 @@ Partial Class Frm_SalesPOS
                 If Row.Cells("Col_Barcode").Value Is Nothing Then Continue For
                 FilledIdx += 1
                 IsLastRow = (FilledIdx = FilledCount)
-                ' In returns mode, this is sold minus returned quantity. It is used only for the
+                ' In returns mode, this is the returned quantity. It is used only for the
                 ' unit price, and zero is divided as 1.
-                Dim Qty As Double = IIf(RB_SalesBack.Checked, Val(Row.Cells("Col_Qty").Value) - Val(Row.Cells("Col_ReurnQty").Value), Val(Row.Cells("Col_Qty").Value))
+                Dim Qty As Double = IIf(RB_SalesBack.Checked, Val(Row.Cells("Col_ReurnQty").Value), Val(Row.Cells("Col_Qty").Value))
                 Dim TaxPer = Val(Row.Cells("Col_TaxPer").Value)
 
                 Dim Total = Val(Row.Cells("Col_Total").Value)
