@@ -5,10 +5,11 @@ Partial Public Class Frm_Sales
 
     Public Sub SaveTransactionReturn()
         ' Any exception is logged and not rethrown, so the caller cannot tell whether the entry was committed.
+        Dim da3 As DA_POS.DA_AccConfigrations = Nothing
         Try
             Dim br3 As New SELNOLOR.BR_AccConfigrations
             br3.BranchNo = Frm_Login.BranchNo
-            Dim da3 As New DA_POS.DA_AccConfigrations
+            da3 = New DA_POS.DA_AccConfigrations
             Dim dt3 As DataTable
             dt3 = da3.SelectByID(br3)
             ' If the branch has no account configuration row, nothing is posted and no message is
@@ -58,13 +59,17 @@ Partial Public Class Frm_Sales
             End If
         Catch ex As Exception
             Log_Error(Text, "SaveTransactionReturn", ex)
+            If da3 IsNot Nothing Then
+                Try : da3.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "SaveTransactionReturn", rbEx) : End Try
+            End If
         End Try
     End Sub
     Public Sub DeleteTransaction()
+        Dim da3 As DA_POS.DA_AccConfigrations = Nothing
         Try
             Dim br3 As New SELNOLOR.BR_AccConfigrations
             br3.BranchNo = Frm_Login.BranchNo
-            Dim da3 As New DA_POS.DA_AccConfigrations
+            da3 = New DA_POS.DA_AccConfigrations
             Dim dt3 As DataTable
             dt3 = da3.SelectByID(br3)
             If dt3.Rows.Count > 0 Then
@@ -83,6 +88,9 @@ Partial Public Class Frm_Sales
             End If
         Catch ex As Exception
             Log_Error(Text, "DeleteTransaction", ex)
+            If da3 IsNot Nothing Then
+                Try : da3.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "DeleteTransaction", rbEx) : End Try
+            End If
         End Try
     End Sub
     Sub OpenAndCloseConn(Con, Cmd)
