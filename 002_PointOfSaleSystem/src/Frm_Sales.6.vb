@@ -288,10 +288,11 @@ Partial Public Class Frm_Sales
     Public Sub SaveTransaction()
         ' Any exception skips CommitTransaction and is swallowed, so the journal is left unposted
         ' with no message.
+        Dim Da_Param As DA_AccConfigrations = Nothing
         Try
             Dim FilterParam As New BR_AccConfigrations
             FilterParam.BranchNo = Frm_Login.BranchNo
-            Dim Da_Param As New DA_AccConfigrations
+            Da_Param = New DA_AccConfigrations
             Dim paramDt As DataTable = Da_Param.SelectByID(FilterParam)
             ' Without an accounting configuration row for this branch, no journal entry is
             ' written.
@@ -360,6 +361,9 @@ Partial Public Class Frm_Sales
                 Da_Param.CommitTransaction()
             End If
         Catch ex As Exception
+            If Da_Param IsNot Nothing Then
+                Try : Da_Param.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "SaveTransaction", rbEx) : End Try
+            End If
         End Try
 
     End Sub
