@@ -306,10 +306,11 @@ Partial Public Class Frm_TabletSales
     ''' branch has no configuration row. Exceptions are caught without any message.
     ''' </summary>
     Public Sub SaveTransaction()
+        Dim daAccConfigrations As DA_AccConfigrations = Nothing
         Try
             Dim objAccConfigrations As New BR_AccConfigrations
             objAccConfigrations.BranchNo = Frm_Login.BranchNo
-            Dim daAccConfigrations As New DA_AccConfigrations
+            daAccConfigrations = New DA_AccConfigrations
             Dim dt As DataTable = daAccConfigrations.SelectByID(objAccConfigrations)
             If dt.Rows.Count > 0 Then
                 daAccConfigrations.BeginTransaction()
@@ -362,6 +363,9 @@ Partial Public Class Frm_TabletSales
             End If
 
         Catch ex As Exception
+            If daAccConfigrations IsNot Nothing Then
+                Try : daAccConfigrations.RollbackTransaction() : Catch rbEx As Exception : PublicFunctions.Log_Error(Text, "SaveTransaction", rbEx) : End Try
+            End If
 
         End Try
     End Sub
