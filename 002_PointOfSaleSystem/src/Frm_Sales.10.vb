@@ -142,8 +142,8 @@ ee:
                         If gv_data.Rows.Count > 0 And IsCheckAppointment Then
                             Btn_Bookanappointment.Visible = True
                         End If
-                        lbl_adress.Text = dts(0)("address1")
-                        lbl_Phone.Text = dts(0)("phone1")
+                        lbl_adress.Text = dts(0)("address1").ToString()
+                        lbl_Phone.Text = dts(0)("phone1").ToString()
                         ' PayType must hold integer text, or Integer.Parse throws.
                         CustomerPayType = Integer.Parse(dts(0)("PayType").ToString)
                     Else
