@@ -428,8 +428,8 @@ Partial Public Class Frm_TabletSales
                 If drs.Length > 0 Then
                     ' Customer ID 1 shows no address or phone.
                     If drs(0).Item("ID") <> 1 Then
-                        lbl_adress.Text = drs(0).Item("address1")
-                        lbl_Phone.Text = drs(0).Item("phone1")
+                        lbl_adress.Text = drs(0).Item("address1").ToString()
+                        lbl_Phone.Text = drs(0).Item("phone1").ToString()
                     End If
                 End If
             End If
