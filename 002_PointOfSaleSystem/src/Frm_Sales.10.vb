@@ -320,8 +320,8 @@ ee:
         ' Switching back to full-row selection drops the selection, so the current row is selected
         ' again.
         gv_data.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-        ' CurrentRow must exist. On an empty grid this line throws.
-        gv_data.Rows(gv_data.CurrentRow.Index).Selected = True
+        ' On an empty grid there is no current row and nothing is selected.
+        If gv_data.CurrentRow IsNot Nothing Then gv_data.Rows(gv_data.CurrentRow.Index).Selected = True
     End Sub
 
     Private Sub Btn_CloseCash_Click(sender As Object, e As EventArgs) Handles Btn_CloseCash.Click
