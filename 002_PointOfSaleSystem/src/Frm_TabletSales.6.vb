@@ -53,7 +53,7 @@ Partial Public Class Frm_TabletSales
 
             Else    'Calc  Qty
                 Dim VarQTY1 As String = ""
-                If BarcodeNo.Substring(1, 7) <> "0000000" Then
+                If BarcodeNo.Substring(0, 7) <> "0000000" Then
                     ' The five digits after the seven-character product code are the weight in
                     ' thousandths, so "01250" gives 1.250. The last digit is not read.
                     VarQTY = (BarcodeNo.Substring(7, 5) * 0.001).ToString("N3")
