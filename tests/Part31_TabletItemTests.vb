@@ -109,6 +109,30 @@ Public Class Part31_TabletItemTests
         Assert.Equal({"Cb_DisValue 0 8", "Cb_DisPer 0 8"}, seen)
     End Sub
 
+    ' A weight label (21, item 2100001, 1.250 kg) for an item with 100 in stock and a reorder limit
+    ' of 5: the line takes 1.25 and no reorder warning shows (before: the weight replaced the stock,
+    ' and 1.25 <= 5 raised the warning).
+    <Fact>
+    Public Sub AWeightLabelLeavesTheStockForTheReorderWarning()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, Qty, LimitsDemand, IsScale, ProductsGroup) " &
+               "VALUES (N'2100001', N'جبنة', N'Cheese', 4, 0, 100, 5, 1, 1)")
+        Dim qty As Object = Nothing, warned As Boolean
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_TabletSales()
+                    frm.Show()
+                    Application.DoEvents()
+                    frm.FillData("2100001012505")
+                    qty = CType(Ctl(frm, "gv_data"), DataGridView).Rows(0).Cells("Col_Qty").Value
+                    warned = Ctl(frm, "lbl_AlarmMsg").Visible
+                End Using
+            End Sub)
+        Assert.Equal(1.25D, CDec(qty))
+        Assert.False(warned)
+    End Sub
+
     ' 10 % off two services (8) while the cashier's group has only a value limit of 4: the discount of
     ' 0.8 is within the limit (50 %) and taken (before: the limit was 4 / 8 = 0.5 %, and 10 % was refused).
     <Fact>

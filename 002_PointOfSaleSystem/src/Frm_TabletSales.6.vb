@@ -4,12 +4,15 @@ Imports DA_POS
 Partial Public Class Frm_TabletSales
     Inherits Frm_Design
 
+    Private ScannedScaleQty As Double = 0
+
 #Region "Function"
     'check scale barcode 
     Public Function ChkIsScale(ByVal BarcodeNo As String, ByVal dt As DataTable) As Boolean
         ' Returns True whenever the prefix, the 13-character length and the product's IsScale flag
-        ' all match, even if the settings lookup failed. The decoded quantity or price is written
-        ' into dt's first row, and IsScaleQty or IsScalePrice is raised for FillData.
+        ' all match, even if the settings lookup failed. The decoded price is written into dt's
+        ' first row, the decoded quantity into ScannedScaleQty, and IsScaleQty or IsScalePrice is
+        ' raised for FillData.
         ChkIsScale = Nothing
 
         ' dt must hold at least one row, and FillData only calls this after checking that.
@@ -39,7 +42,7 @@ Partial Public Class Frm_TabletSales
                 If BarcodeNo.Substring(1, 7) <> "0000000" Then
                     If dt.Rows.Count > 0 Then
                         VarQTY = (BarcodeNo.Substring(7, 5) * 0.001 / Val(dt.Rows(0).Item("SellPrice").ToString)).ToString("N3")
-                        dt(0).Item("Qty") = VarQTY
+                        ScannedScaleQty = VarQTY
                         IsScaleQty = True
                     End If
                 Else
@@ -61,8 +64,8 @@ Partial Public Class Frm_TabletSales
                         VarQTY = IIf(BarcodeNo.IndexOf("*") = -1, IIf(VarQTY1 = "", 1, VarQTY1), Val(BarcodeNo.Split("*")(0)))
                         IsScale = False
                     End If
-                    dt(0).Item("Qty") = VarQTY
-                    ' FillData takes the row's Qty instead of 1 while this is set, and clears it
+                    ScannedScaleQty = VarQTY
+                    ' FillData takes ScannedScaleQty instead of 1 while this is set, and clears it
                     ' after use.
                     IsScaleQty = True
                 Else
@@ -147,7 +150,7 @@ Partial Public Class Frm_TabletSales
                     dRow("SellPrice") = dt.Rows(0).Item("SellPrice")
 
                     If IsScaleQty = True Then
-                        dRow("Qty") = dt.Rows(0).Item("Qty")
+                        dRow("Qty") = ScannedScaleQty
                         ' Cleared so the next scan defaults to a quantity of 1.
                         IsScaleQty = False
                     Else
@@ -222,7 +225,7 @@ HereInCaseNO:
                             gv_data.Rows(RowIndex).Cells("Col_Qty").Value = PlusQty
                         Else
                             If IsScaleQty = True Then 'Scale 
-                                gv_data.Rows(RowIndex).Cells("Col_Qty").Value = Val(gv_data.Rows(RowIndex).Cells("Col_Qty").Value) + dt.Rows(0).Item("Qty")
+                                gv_data.Rows(RowIndex).Cells("Col_Qty").Value = Val(gv_data.Rows(RowIndex).Cells("Col_Qty").Value) + ScannedScaleQty
                             Else
                                 gv_data.Rows(RowIndex).Cells("Col_Qty").Value = Val(gv_data.Rows(RowIndex).Cells("Col_Qty").Value) + 1
                             End If
