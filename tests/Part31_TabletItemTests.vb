@@ -164,6 +164,46 @@ Public Class Part31_TabletItemTests
         Assert.Equal("0.8 7.2", seen)
     End Sub
 
+    ' A cart of 5 and 3 with a value discount of 1 is parked and recalled as the hold button does it: the
+    ' screen shows 1 off and 7 to pay again, and the lines keep 0.625 and 0.375 (before: the first line's
+    ' discount alone went to the label, which spread it over the lines: 0.625 off, lines 5 and 3).
+    <Fact>
+    Public Sub ARecalledHoldKeepsItsLinesDiscounts()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim seen As String = Nothing
+        Dim held As String = Nothing
+        Try
+            Dim shown = DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_TabletSales()
+                        frm.Show()
+                        Application.DoEvents()
+                        frm.FillData("3101")
+                        frm.FillData("3102")
+                        CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                        CType(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
+                        Ctl(frm, "txt_Calc").Text = "1"
+                        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                        Dim gv = CType(Ctl(frm, "gv_data"), DataGridView)
+                        Using hold As New Frm_HoldInvoice With {.DtDetailsInvoice = gv.DataSource, .Total = CDbl(Ctl(frm, "Lbl_Total").Text), .StoreID = 1, .CustomerID = 1}
+                            hold.HoldWithoutWindow(frm)
+                            held = hold.PrintTablID
+                        End Using
+                        frm.IsClear()
+                        gv.DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = held})
+                        frm.SumTotal()
+                        seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text) & " " & String.Join(" ",
+                            From r In gv.Rows.Cast(Of DataGridViewRow)() Select CDbl(r.Cells("Col_DisVal").Value))
+                    End Using
+                End Sub)
+            Assert.Empty(shown)
+        Finally
+            Scalar("UPDATE dbo.Tbl_HoldInvoice SET HoldStatus = 0 WHERE ID = @p0", held)
+        End Try
+        Assert.Equal("1 7 0.625 0.375", seen)
+    End Sub
+
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sql, args)
     End Function

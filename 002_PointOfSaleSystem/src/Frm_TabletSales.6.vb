@@ -339,6 +339,7 @@ HereInCaseNO:
         Lbl_ProductsNo.Text = gv_data.Rows.Count
         Dim Total As Double = 0
         Dim Tax As Double = 0
+        Dim RowsDiscount As Double = 0
         For i As Integer = 0 To gv_data.Rows.Count - 1
 
 
@@ -372,8 +373,9 @@ HereInCaseNO:
                 gv_data.Rows(i).Cells("Col_DisVal").Value = (CDbl(Lbl_Discount.Text) / (CDbl(Lbl_Total.Text) + CDbl(Lbl_Discount.Text))) * gv_data.Rows(i).Cells("Col_Total").Value
                 gv_data.Rows(i).Cells("Col_DiscountPer").Value = gv_data.Rows(i).Cells("Col_DisVal").Value / 100
             Else
-                ' With no discount shown, the label is rebuilt from the rows' own discount values.
-                Lbl_Discount.Text = Math.Round(CDbl(Lbl_Discount.Text) + gv_data.Rows(i).Cells("Col_DisVal").Value, VarCurrencyDecimalDigit)
+                ' With no discount shown, the label is rebuilt after the loop from the rows' own
+                ' discount values.
+                RowsDiscount = RowsDiscount + gv_data.Rows(i).Cells("Col_DisVal").Value
             End If
 
             If RB_SalesBills.Checked = True Then
@@ -396,6 +398,11 @@ HereInCaseNO:
         Next
         ' An empty grid also clears the discount, so a stale value is not subtracted.
         If gv_data.Rows.Count = 0 Then Lbl_Discount.Text = 0
+        If RowsDiscount > 0 Then
+            ' The net total goes in first, because the label's change spreads the discount by it.
+            Lbl_Total.Text = Total - RowsDiscount
+            Lbl_Discount.Text = Math.Round(RowsDiscount, VarCurrencyDecimalDigit)
+        End If
         Lbl_Total.Text = Total
 
         Lbl_Total.Text = Val(Lbl_Total.Text) - Val(Lbl_Discount.Text)
