@@ -133,6 +133,25 @@ Public Class Part31_TabletItemTests
         Assert.False(warned)
     End Sub
 
+    ' A scanned service shows its stock balance on the message line (before: the line was hidden,
+    ' and stayed hidden for the messages after it).
+    <Fact>
+    Public Sub AScannedItemShowsItsBalance()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim shown As Boolean
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_TabletSales()
+                    frm.Show()
+                    Application.DoEvents()
+                    frm.FillData("3101")
+                    shown = Ctl(frm, "lbl_Error").Visible
+                End Using
+            End Sub)
+        Assert.True(shown)
+    End Sub
+
     ' 10 % off two services (8) while the cashier's group has only a value limit of 4: the discount of
     ' 0.8 is within the limit (50 %) and taken (before: the limit was 4 / 8 = 0.5 %, and 10 % was refused).
     <Fact>

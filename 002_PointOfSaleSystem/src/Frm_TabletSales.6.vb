@@ -283,7 +283,7 @@ HereInCaseNO:
                 Dim DA As New DA_Products
                 Dim result As DataTable = DA.SelectByBarcodeNo(BR)
                 If result.Rows.Count > 0 Then
-                    lbl_Error.Visible = (False)
+                    lbl_Error.Visible = (True)
                     lbl_Error.ForeColor = (Color.Green)
                     lbl_Error.Text = (MessageHandler.ResManager.GetString("BalanceCurrentQty") & " " & result.Rows(0).Item("Qty"))
                 Else
