@@ -229,7 +229,7 @@ Partial Public Class Frm_Sales
                 IsScalePrice = True
             Else
                 Dim value As String = ""
-                If BarcodeNo.Substring(1, 7) <> "0000000" Then
+                If BarcodeNo.Substring(0, 7) <> "0000000" Then
                     ' Weight mode writes the weight into the product row and raises IsScaleQty, so
                     ' FillData uses it instead of 1.
                     QTY = (BarcodeNo.Substring(7, 5) * 0.001).ToString("N3")
