@@ -87,7 +87,7 @@ Partial Class Frm_SalesPOS
                 IsScalePrice = True
             Else
                 Dim Scales As String = ""
-                If BarcodeNo.Substring(1, 7) <> "0000000" Then
+                If BarcodeNo.Substring(0, 7) <> "0000000" Then
                     ' The weight is read the same way, so "01250" gives 1.25.
                     Qty = (BarcodeNo.Substring(7, 5) * 0.001).ToString("N" & 3)
                     If dt.Rows.Count = 0 Then
