@@ -71,7 +71,8 @@ Public Class Frm_Units
                 End If
             End If
         Catch ex As Exception
-            Log_Error(Me.Text, "IsValid", ex)
+            ShowError(Me.Text, "IsValid", ex)
+            Return False
         End Try
         Return True
     End Function
