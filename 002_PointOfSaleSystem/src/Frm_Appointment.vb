@@ -493,7 +493,6 @@ Public Class Frm_Appointment
             Else
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = MessageHandler.ResManager.GetString("NoDataForDelete")
-                MessageBox.Show(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Dim newfrm As New Frm_Message(MessageHandler.ResManager.GetString("NoDataForDelete"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                 newfrm.ShowDialog()
                 Clear()
