@@ -152,6 +152,33 @@ Public Class Part31_TabletItemTests
         Assert.True(shown)
     End Sub
 
+    ' A value discount of 1 accepted on two services (5, then 3 above it): the screen shows 1 off and 7 to pay,
+    ' and the lines carry 0.375 and 0.625 of it (before: each line's share raised the grid's change event,
+    ' which summed the totals again without end).
+    <Fact>
+    Public Sub AValueDiscountOnTwoServicesIsSpreadOverTheLines()
+        Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Frm_Login.PointNo = "1"
+        Dim seen As String = Nothing
+        Dim shown = DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_TabletSales()
+                    frm.Show()
+                    Application.DoEvents()
+                    frm.FillData("3101")
+                    frm.FillData("3102")
+                    CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                    CType(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
+                    Ctl(frm, "txt_Calc").Text = "1"
+                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+                    seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text) & " " & String.Join(" ",
+                        From r In CType(Ctl(frm, "gv_data"), DataGridView).Rows.Cast(Of DataGridViewRow)() Select CDbl(r.Cells("Col_DisVal").Value))
+                End Using
+            End Sub)
+        Assert.Empty(shown)
+        Assert.Equal("1 7 0.375 0.625", seen)
+    End Sub
+
     ' 10 % off two services (8) while the cashier's group has only a value limit of 4: the discount of
     ' 0.8 is within the limit (50 %) and taken (before: the limit was 4 / 8 = 0.5 %, and 10 % was refused).
     <Fact>

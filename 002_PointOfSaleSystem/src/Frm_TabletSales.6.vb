@@ -5,6 +5,7 @@ Partial Public Class Frm_TabletSales
     Inherits Frm_Design
 
     Private ScannedScaleQty As Double = 0
+    Private IsLoop As Boolean = False
 
 #Region "Function"
     'check scale barcode 
@@ -336,6 +337,17 @@ HereInCaseNO:
         End Try
     End Sub
     Sub SumTotal()
+        ' The discount shares set below raise CellValueChanged, which calls here again; IsLoop ends
+        ' that re-entry, as in Frm_SalesPOS, and is cleared even when the sum throws.
+        If IsLoop Then Exit Sub
+        IsLoop = True
+        Try
+            SumTotalRows()
+        Finally
+            IsLoop = False
+        End Try
+    End Sub
+    Private Sub SumTotalRows()
         Lbl_ProductsNo.Text = gv_data.Rows.Count
         Dim Total As Double = 0
         Dim Tax As Double = 0
