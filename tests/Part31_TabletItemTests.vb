@@ -86,21 +86,12 @@ Public Class Part31_TabletItemTests
         Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = 10 " & group, Frm_Login.ID)
         Dim seen As New List(Of String)
         Try
-            Dim shown = DialogRunner.Run(
-                Sub()
-                    Using frm As New Frm_TabletSales()
-                        frm.Show()
-                        Application.DoEvents()
-                        frm.FillData("3101")
-                        frm.FillData("3102")
-                        For Each mode In {"Cb_DisValue", "Cb_DisPer"}
-                            CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
-                            CType(Ctl(frm, mode), CheckBox).Checked = True
-                            Ctl(frm, "txt_Calc").Text = ""
-                            Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
-                            seen.Add(mode & " " & CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text))
-                        Next
-                    End Using
+            Dim shown = OnTwoServices(
+                Sub(frm)
+                    For Each mode In {"Cb_DisValue", "Cb_DisPer"}
+                        EnterDiscount(frm, mode, "")
+                        seen.Add(mode & " " & Totals(frm, False))
+                    Next
                 End Sub)
             Assert.Empty(shown)
         Finally
@@ -160,20 +151,10 @@ Public Class Part31_TabletItemTests
         Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
         Frm_Login.PointNo = "1"
         Dim seen As String = Nothing
-        Dim shown = DialogRunner.Run(
-            Sub()
-                Using frm As New Frm_TabletSales()
-                    frm.Show()
-                    Application.DoEvents()
-                    frm.FillData("3101")
-                    frm.FillData("3102")
-                    CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
-                    CType(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
-                    Ctl(frm, "txt_Calc").Text = "1"
-                    Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
-                    seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text) & " " & String.Join(" ",
-                        From r In CType(Ctl(frm, "gv_data"), DataGridView).Rows.Cast(Of DataGridViewRow)() Select CDbl(r.Cells("Col_DisVal").Value))
-                End Using
+        Dim shown = OnTwoServices(
+            Sub(frm)
+                EnterDiscount(frm, "Cb_DisValue", "1")
+                seen = Totals(frm, True)
             End Sub)
         Assert.Empty(shown)
         Assert.Equal("1 7 0.375 0.625", seen)
@@ -189,19 +170,10 @@ Public Class Part31_TabletItemTests
         Scalar("UPDATE dbo.Tbl_UserPermissions SET DiscountLimit = 0, DiscountLimitVal = 4 " & group, Frm_Login.ID)
         Dim seen As String = Nothing
         Try
-            Dim shown = DialogRunner.Run(
-                Sub()
-                    Using frm As New Frm_TabletSales()
-                        frm.Show()
-                        Application.DoEvents()
-                        frm.FillData("3101")
-                        frm.FillData("3102")
-                        CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
-                        CType(Ctl(frm, "Cb_DisPer"), CheckBox).Checked = True
-                        Ctl(frm, "txt_Calc").Text = "10"
-                        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
-                        seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text)
-                    End Using
+            Dim shown = OnTwoServices(
+                Sub(frm)
+                    EnterDiscount(frm, "Cb_DisPer", "10")
+                    seen = Totals(frm, False)
                 End Sub)
             Assert.Empty(shown)
         Finally
@@ -220,28 +192,18 @@ Public Class Part31_TabletItemTests
         Dim seen As String = Nothing
         Dim held As String = Nothing
         Try
-            Dim shown = DialogRunner.Run(
-                Sub()
-                    Using frm As New Frm_TabletSales()
-                        frm.Show()
-                        Application.DoEvents()
-                        frm.FillData("3101")
-                        frm.FillData("3102")
-                        CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
-                        CType(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
-                        Ctl(frm, "txt_Calc").Text = "1"
-                        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
-                        Dim gv = CType(Ctl(frm, "gv_data"), DataGridView)
-                        Using hold As New Frm_HoldInvoice With {.DtDetailsInvoice = gv.DataSource, .Total = CDbl(Ctl(frm, "Lbl_Total").Text), .StoreID = 1, .CustomerID = 1}
-                            hold.HoldWithoutWindow(frm)
-                            held = hold.PrintTablID
-                        End Using
-                        frm.IsClear()
-                        gv.DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = held})
-                        frm.SumTotal()
-                        seen = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text) & " " & String.Join(" ",
-                            From r In gv.Rows.Cast(Of DataGridViewRow)() Select CDbl(r.Cells("Col_DisVal").Value))
+            Dim shown = OnTwoServices(
+                Sub(frm)
+                    EnterDiscount(frm, "Cb_DisValue", "1")
+                    Dim gv = CType(Ctl(frm, "gv_data"), DataGridView)
+                    Using hold As New Frm_HoldInvoice With {.DtDetailsInvoice = gv.DataSource, .Total = CDbl(Ctl(frm, "Lbl_Total").Text), .StoreID = 1, .CustomerID = 1}
+                        hold.HoldWithoutWindow(frm)
+                        held = hold.PrintTablID
                     End Using
+                    frm.IsClear()
+                    gv.DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = held})
+                    frm.SumTotal()
+                    seen = Totals(frm, True)
                 End Sub)
             Assert.Empty(shown)
         Finally
@@ -249,6 +211,35 @@ Public Class Part31_TabletItemTests
         End Try
         Assert.Equal("1 7 0.625 0.375", seen)
     End Sub
+
+    ' Opens the tablet screen with the two services (5 and 3) and runs the case's steps on it; returns the dialogs shown.
+    Private Shared Function OnTwoServices(steps As Action(Of Frm_TabletSales)) As List(Of String)
+        Return DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_TabletSales()
+                    frm.Show()
+                    Application.DoEvents()
+                    frm.FillData("3101")
+                    frm.FillData("3102")
+                    steps(frm)
+                End Using
+            End Sub)
+    End Function
+
+    ' Types a discount on the keypad in the given mode (Cb_DisValue or Cb_DisPer) and presses Done.
+    Private Shared Sub EnterDiscount(frm As Frm_TabletSales, mode As String, entry As String)
+        CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+        CType(Ctl(frm, mode), CheckBox).Checked = True
+        Ctl(frm, "txt_Calc").Text = entry
+        Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
+    End Sub
+
+    ' The discount and the total shown, and with lines the lines' discount shares, as "discount total [share ...]".
+    Private Shared Function Totals(frm As Frm_TabletSales, lines As Boolean) As String
+        Dim shown = CDbl(Ctl(frm, "Lbl_Discount").Text) & " " & CDbl(Ctl(frm, "Lbl_Total").Text)
+        If Not lines Then Return shown
+        Return shown & " " & String.Join(" ", From r In CType(Ctl(frm, "gv_data"), DataGridView).Rows.Cast(Of DataGridViewRow)() Select CDbl(r.Cells("Col_DisVal").Value))
+    End Function
 
     Private Shared Function Scalar(sql As String, ParamArray args() As Object) As Object
         Return SqlStandIn.Scalar(_cs, sql, args)
