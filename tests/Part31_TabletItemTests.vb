@@ -143,9 +143,10 @@ Public Class Part31_TabletItemTests
         Assert.True(shown)
     End Sub
 
-    ' A value discount of 1 accepted on two services (5, then 3 above it): the screen shows 1 off and 7 to pay,
-    ' and the lines carry 0.375 and 0.625 of it (before: each line's share raised the grid's change event,
-    ' which summed the totals again without end).
+    ' A value discount of 1 pressed on the keypad and accepted on two services (5, then 3 above it): the screen
+    ' shows 1 off and 7 to pay, and the lines carry 0.375 and 0.625 of it (before: the keypad's length cap was 0,
+    ' so its digits entered nothing, and each line's share raised the grid's change event, which summed the
+    ' totals again without end).
     <Fact>
     Public Sub AValueDiscountOnTwoServicesIsSpreadOverTheLines()
         Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
@@ -153,7 +154,11 @@ Public Class Part31_TabletItemTests
         Dim seen As String = Nothing
         Dim shown = OnTwoServices(
             Sub(frm)
-                EnterDiscount(frm, "Cb_DisValue", "1")
+                CType(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
+                CType(Ctl(frm, "Cb_DisValue"), CheckBox).Checked = True
+                Ctl(frm, "txt_Calc").Text = ""
+                Invoke(frm, "Btn_One_Click", Nothing, EventArgs.Empty)
+                Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
                 seen = Totals(frm, True)
             End Sub)
         Assert.Empty(shown)

@@ -66,7 +66,7 @@ Partial Public Class Frm_Sales
     Dim Dt_Customers As DataTable
 #Region "SewingMachine"
     Dim ColIndex As Integer
-    Public oklength As Integer
+    Public oklength As Integer = 8
 
     Dim IsUpdate As Boolean
 #End Region

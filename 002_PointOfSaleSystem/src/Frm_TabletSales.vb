@@ -61,7 +61,7 @@ Partial Class Frm_TabletSales
     ''' <summary>
     ''' Public and an Integer, so it starts at 0 and other classes can write it.
     ''' </summary>
-    Public oklength As Integer
+    Public oklength As Integer = 8
     ''' <summary>
     ''' These flags all start as False until assigned.
     ''' </summary>
