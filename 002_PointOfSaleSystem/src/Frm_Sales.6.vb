@@ -361,9 +361,7 @@ Partial Public Class Frm_Sales
                 Da_Param.CommitTransaction()
             End If
         Catch ex As Exception
-            If Da_Param IsNot Nothing Then
-                Try : Da_Param.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "SaveTransaction", rbEx) : End Try
-            End If
+            RollbackPosting(Da_Param, Text, "SaveTransaction")
         End Try
 
     End Sub

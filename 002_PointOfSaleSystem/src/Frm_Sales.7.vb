@@ -59,9 +59,7 @@ Partial Public Class Frm_Sales
             End If
         Catch ex As Exception
             Log_Error(Text, "SaveTransactionReturn", ex)
-            If da3 IsNot Nothing Then
-                Try : da3.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "SaveTransactionReturn", rbEx) : End Try
-            End If
+            RollbackPosting(da3, Text, "SaveTransactionReturn")
         End Try
     End Sub
     Public Sub DeleteTransaction()
@@ -88,9 +86,7 @@ Partial Public Class Frm_Sales
             End If
         Catch ex As Exception
             Log_Error(Text, "DeleteTransaction", ex)
-            If da3 IsNot Nothing Then
-                Try : da3.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Text, "DeleteTransaction", rbEx) : End Try
-            End If
+            RollbackPosting(da3, Text, "DeleteTransaction")
         End Try
     End Sub
     Sub OpenAndCloseConn(Con, Cmd)

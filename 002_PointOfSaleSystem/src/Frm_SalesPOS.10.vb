@@ -220,9 +220,7 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error("Frm_SalesPOS", "SaveTransaction", ex)
-            If DA_Accounting IsNot Nothing Then
-                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error("Frm_SalesPOS", "SaveTransaction", rbEx) : End Try
-            End If
+            RollbackPosting(DA_Accounting, "Frm_SalesPOS", "SaveTransaction")
         End Try
     End Sub
     Sub SaveTransactionReturn()
@@ -297,9 +295,7 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error("Frm_SalesPOS", "SaveTransactionReturn", ex)
-            If DA_Accounting IsNot Nothing Then
-                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error("Frm_SalesPOS", "SaveTransactionReturn", rbEx) : End Try
-            End If
+            RollbackPosting(DA_Accounting, "Frm_SalesPOS", "SaveTransactionReturn")
         End Try
     End Sub
 
@@ -332,9 +328,7 @@ Partial Public Class Frm_SalesPOS
             End If
         Catch ex As Exception
             Log_Error(Me.Text, "DeleteTransaction", ex)
-            If DA_Accounting IsNot Nothing Then
-                Try : DA_Accounting.RollbackTransaction() : Catch rbEx As Exception : Log_Error(Me.Text, "DeleteTransaction", rbEx) : End Try
-            End If
+            RollbackPosting(DA_Accounting, Me.Text, "DeleteTransaction")
         End Try
     End Sub
 

@@ -363,9 +363,7 @@ Partial Public Class Frm_TabletSales
             End If
 
         Catch ex As Exception
-            If daAccConfigrations IsNot Nothing Then
-                Try : daAccConfigrations.RollbackTransaction() : Catch rbEx As Exception : PublicFunctions.Log_Error(Text, "SaveTransaction", rbEx) : End Try
-            End If
+            PublicFunctions.RollbackPosting(daAccConfigrations, Text, "SaveTransaction")
 
         End Try
     End Sub

@@ -34,6 +34,19 @@ Public Module PublicFunctions
         CrashLog.Trace("Error [" & formName & "] " & procName & ": " & message)
     End Sub
 
+    ''' <summary>
+    ''' Rolls back the accounting transaction that a failed posting left open, when the DA object was
+    ''' made; a rollback that fails too is logged under the same form and procedure.
+    ''' </summary>
+    Public Sub RollbackPosting(ByVal da As DA_POS.DA_AccConfigrations, ByVal formName As String, ByVal procName As String)
+        If da Is Nothing Then Return
+        Try
+            da.RollbackTransaction()
+        Catch ex As Exception
+            Log_Error(formName, procName, ex)
+        End Try
+    End Sub
+
     ''' <summary>Logs the exception and tells the user in plain words what could not be done.</summary>
     Public Sub ShowError(ByVal formName As String, ByVal procName As String, ByVal ex As Exception,
                          Optional ByVal action As String = "")
