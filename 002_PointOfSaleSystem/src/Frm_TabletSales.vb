@@ -59,7 +59,7 @@ Partial Class Frm_TabletSales
     ''' </summary>
     Private ColIndex As Integer
     ''' <summary>
-    ''' Public and an Integer, so it starts at 0 and other classes can write it.
+    ''' The keypad's buttons add characters only below this length, 8 as in Frm_SalesPOS. It is Public, so other classes can write it.
     ''' </summary>
     Public oklength As Integer = 8
     ''' <summary>
