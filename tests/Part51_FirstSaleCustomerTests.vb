@@ -53,7 +53,7 @@ Public Class Part51_FirstSaleCustomerTests
         Assert.Equal("1", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT CustomerID FROM dbo.Tbl_MasterInvoice")))
     End Sub
 
-    ' Frm_SalesPOS.13: Rana, a credit customer (pay type 2) saved with no address or phone, is picked in the POS: her
+    ' Frm_SalesPOS.CardsAndHandlers: Rana, a credit customer (pay type 2) saved with no address or phone, is picked in the POS: her
     ' blank details show and her pay type is taken (before: the null address could not be made text and the pick threw).
     <Fact>
     Public Sub CustomerWithNoAddressOrPhoneIsPicked()

@@ -120,7 +120,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Assert.False(places(3).IntersectsWith(places(1)) OrElse places(3).IntersectsWith(places(2)))
     End Sub
 
-    ' Frm_SalesPOS.8: the cashier's group limited only by an amount of 5, Tea 10 takes a 10% discount, 1, within it
+    ' Frm_SalesPOS.DiscountAndValidation: the cashier's group limited only by an amount of 5, Tea 10 takes a 10% discount, 1, within it
     ' (before: the cap read 5 / 10 = 0.5%, so the 10% was refused and the sale saved no discount).
     <Fact>
     Public Sub PercentDiscountWithinAnAmountLimitIsGiven()
@@ -151,7 +151,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
         Assert.Equal(1D, CDec(Scalar("SELECT TotalDiscount FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = (SELECT MAX(InvoiceID) FROM dbo.Tbl_MasterInvoice)")))
     End Sub
 
-    ' Frm_SalesPOS.14: the keypad opened by the discount toggle on an empty basket is hidden again by its close button
+    ' Frm_SalesPOS.SessionAndWorkers: the keypad opened by the discount toggle on an empty basket is hidden again by its close button
     ' without an error, and the discount toggle is cleared (before: no current row to select, a null reference).
     <Fact>
     Public Sub KeypadHiddenOnAnEmptyBasket()
