@@ -78,7 +78,7 @@ Public Class Part19_ReportTests
         Return Convert.ToDecimal(dt.Rows(0)(col))
     End Function
 
-    ' RP2: the sales report's grid, totals, cash box and Crystal data (Frm_SalesRep.5/.6/.7/.8).
+    ' RP2: the sales report's grid, totals, cash box and Crystal data (Frm_SalesRep.ListsAndInvoices, .PaymentMethods, .TotalsAndClose, .ReportsAndRepost).
     <Fact>
     Public Sub SalesReportFiguresFollowTheDocuments()
         Dim da As New DA_MasterInvoice
