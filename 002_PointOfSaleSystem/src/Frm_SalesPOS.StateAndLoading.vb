@@ -104,7 +104,7 @@ Partial Public Class Frm_SalesPOS
     }
 
     Private _ISChecedCredit As Boolean = False
-    Private OldSplitterDistance As Integer = EntryNarrowBelow
+    Private OldSplitterDistance As Integer = 700
 
     Public CustomerPayType As Integer = 1  ' 0 كاش , 1 كريدت , 2 فيزا
     Public IsAppointment As Boolean = False
