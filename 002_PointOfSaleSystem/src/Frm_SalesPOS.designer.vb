@@ -275,7 +275,7 @@ Partial Class Frm_SalesPOS
         'txt_Calc
         '
         resources.ApplyResources(Me.txt_Calc, "txt_Calc")
-        Me.txt_Calc.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.txt_Calc.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.txt_Calc.Name = "txt_Calc"
         '
         'Btn_Seven
@@ -753,7 +753,7 @@ Partial Class Frm_SalesPOS
         Me.Cmb_Customers.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_Customers.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
         resources.ApplyResources(Me.Cmb_Customers, "Cmb_Customers")
-        Me.Cmb_Customers.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_Customers.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_Customers.FormattingEnabled = True
         Me.Cmb_Customers.Name = "Cmb_Customers"
         '
@@ -770,7 +770,7 @@ Partial Class Frm_SalesPOS
         resources.ApplyResources(Me.Cmb_Branch, "Cmb_Branch")
         Me.Cmb_Branch.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_Branch.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.Cmb_Branch.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_Branch.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_Branch.FormattingEnabled = True
         Me.Cmb_Branch.Name = "Cmb_Branch"
         '
@@ -795,7 +795,7 @@ Partial Class Frm_SalesPOS
         resources.ApplyResources(Me.Cmb_Users, "Cmb_Users")
         Me.Cmb_Users.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_Users.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.Cmb_Users.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_Users.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_Users.FormattingEnabled = True
         Me.Cmb_Users.Name = "Cmb_Users"
         '
@@ -804,7 +804,7 @@ Partial Class Frm_SalesPOS
         resources.ApplyResources(Me.Cmb_PointNo, "Cmb_PointNo")
         Me.Cmb_PointNo.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_PointNo.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.Cmb_PointNo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_PointNo.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_PointNo.FormattingEnabled = True
         Me.Cmb_PointNo.Name = "Cmb_PointNo"
         '
@@ -819,7 +819,7 @@ Partial Class Frm_SalesPOS
         'Txt_Barcode
         '
         resources.ApplyResources(Me.Txt_Barcode, "Txt_Barcode")
-        Me.Txt_Barcode.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Txt_Barcode.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Txt_Barcode.Name = "Txt_Barcode"
         '
         'RB_SalesBack
@@ -1018,7 +1018,7 @@ Partial Class Frm_SalesPOS
         resources.ApplyResources(Me.Cmb_CurrancyID, "Cmb_CurrancyID")
         Me.Cmb_CurrancyID.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_CurrancyID.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.Cmb_CurrancyID.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_CurrancyID.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_CurrancyID.FormattingEnabled = True
         Me.Cmb_CurrancyID.Name = "Cmb_CurrancyID"
         '
@@ -1035,7 +1035,7 @@ Partial Class Frm_SalesPOS
         resources.ApplyResources(Me.Cmb_Warehouse, "Cmb_Warehouse")
         Me.Cmb_Warehouse.AutoCompleteMode = System.Windows.Forms.AutoCompleteMode.SuggestAppend
         Me.Cmb_Warehouse.AutoCompleteSource = System.Windows.Forms.AutoCompleteSource.ListItems
-        Me.Cmb_Warehouse.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), PanelHeight)
+        Me.Cmb_Warehouse.ForeColor = System.Drawing.Color.FromArgb(CType(CType(150, Byte), Integer), CType(CType(25, Byte), Integer), CType(CType(72, Byte), Integer))
         Me.Cmb_Warehouse.FormattingEnabled = True
         Me.Cmb_Warehouse.Name = "Cmb_Warehouse"
         '
