@@ -17,7 +17,7 @@ Partial Public Class Frm_Sales
         Dim dtSetting = objDA_Settings.SelectAll(1)
         ' Setting 11 picks the hold dialog: 0 or a null value uses Frm_HoldInvoice, any other
         ' value Frm_HoldInvoiceRestaurants. Both branches otherwise follow the same steps.
-        Select Case IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, 11)), 0, PublicFunctions.Selectby(dtSetting, 11))
+        Select Case IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, ProgramSettings.ReceivedInInvoice)), 0, PublicFunctions.Selectby(dtSetting, ProgramSettings.ReceivedInInvoice))
             Case 0
                 If gv_data.Rows.Count > 0 Then
                     Dim FrmHoldInvoice As New Frm_HoldInvoice
@@ -60,7 +60,7 @@ Partial Public Class Frm_Sales
                         FrmHoldInvoice.StoreID = Cmb_Warehouse.SelectedValue
                         FrmHoldInvoice.CustomerID = Cmb_Customers.SelectedValue
                         ' Setting 14 drives AutoHold; a null value means False.
-                        FrmHoldInvoice.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, 14)), False, PublicFunctions.Selectby(dtSetting, 14))
+                        FrmHoldInvoice.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, ProgramSettings.AutoHold)), False, PublicFunctions.Selectby(dtSetting, ProgramSettings.AutoHold))
                         FrmHoldInvoice.ShowDialog()
                         If FrmHoldInvoice.DialogResult = DialogResult.OK Then
                             PublicCls_Sales.PrintHoldInvoice(FrmHoldInvoice.PrintTablID)
@@ -127,7 +127,7 @@ Partial Public Class Frm_Sales
                         FrmHoldInvoice.Total = Lbl_Total.Text
                         FrmHoldInvoice.StoreID = Cmb_Warehouse.SelectedValue
                         FrmHoldInvoice.CustomerID = Cmb_Customers.SelectedValue
-                        FrmHoldInvoice.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, 14)), False, PublicFunctions.Selectby(dtSetting, 14))
+                        FrmHoldInvoice.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(dtSetting, ProgramSettings.AutoHold)), False, PublicFunctions.Selectby(dtSetting, ProgramSettings.AutoHold))
                         FrmHoldInvoice.ShowDialog()
                         If FrmHoldInvoice.DialogResult = DialogResult.OK Then
                             PublicCls_Sales.PrintHoldInvoice(FrmHoldInvoice.PrintTablID)
