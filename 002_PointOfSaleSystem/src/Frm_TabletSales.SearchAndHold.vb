@@ -183,7 +183,7 @@ Partial Public Class Frm_TabletSales
         Dim DtProgramSettings As DataTable = DA_ProgramSettings.SelectAll(1)
         ' Setting 11 selects the hold screen: 0 or DBNull uses the shop form, any other value uses
         ' the restaurant form.
-        If IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, 11)), 0, PublicFunctions.Selectby(DtProgramSettings, 11)) = 0 Then
+        If IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.ReceivedInInvoice)), 0, PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.ReceivedInInvoice)) = 0 Then
             'visabile=0 like sale
             'visable=1 INTo Talble .. 
 
@@ -222,7 +222,7 @@ Partial Public Class Frm_TabletSales
                 frm.StoreID = Cmb_Warehouse.SelectedValue
                 frm.CustomerID = Cmb_Customers.SelectedValue
                 ' Setting 14 feeds AutoHold; DBNull counts as False.
-                frm.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, 14)), False, PublicFunctions.Selectby(DtProgramSettings, 14))
+                frm.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.AutoHold)), False, PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.AutoHold))
                 frm.HoldWithoutWindow(Me)
                 If frm.DialogResult = DialogResult.OK Then
                     PublicCls_Sales.PrintHoldInvoice(frm.PrintTablID)
@@ -284,7 +284,7 @@ Partial Public Class Frm_TabletSales
                 frm.Total = Lbl_Total.Text
                 frm.StoreID = Cmb_Warehouse.SelectedValue
                 frm.CustomerID = Cmb_Customers.SelectedValue
-                frm.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, 14)), False, PublicFunctions.Selectby(DtProgramSettings, 14))
+                frm.AutoHold = IIf(IsDBNull(PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.AutoHold)), False, PublicFunctions.Selectby(DtProgramSettings, ProgramSettings.AutoHold))
                 frm.ShowDialog()
                 If frm.DialogResult = DialogResult.OK Then
                     UpdateStatus()
