@@ -409,7 +409,7 @@ Partial Public Class Frm_SalesPOS
         Try
             ' The whole cache expires at once, 300 seconds after it was last cleared. Only a
             ' lookup checks this, so an idle cache is not cleared until the next call.
-            If (DateTime.Now - cachedBarcodeTime).TotalSeconds > 300 Then
+            If (DateTime.Now - cachedBarcodeTime).TotalSeconds > CACHE_DURATION_SECONDS Then
                 cachedProductsByBarcode.Clear()
                 cachedBarcodeTime = DateTime.Now
             End If
@@ -431,7 +431,7 @@ Partial Public Class Frm_SalesPOS
             ' Empty results are never cached, so an unknown barcode is looked up again each time.
             If data IsNot Nothing AndAlso data.Rows.Count > 0 Then
                 ' At 100 entries the whole cache is dropped rather than one entry being evicted.
-                If cachedProductsByBarcode.Count >= 100 Then
+                If cachedProductsByBarcode.Count >= MAX_CACHE_SIZE Then
                     cachedProductsByBarcode.Clear()
                 End If
 
