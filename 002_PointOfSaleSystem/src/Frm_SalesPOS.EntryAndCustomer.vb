@@ -108,7 +108,7 @@ Partial Public Class Frm_SalesPOS
     Private Shared Function FramedCombo(combo As ComboBox) As Panel
         Dim frame = New Panel() With {
             .BackColor = ModernTheme.Surface, .BorderStyle = BorderStyle.FixedSingle,
-            .Height = 40, .Padding = New Padding(2, 1, 2, 0)
+            .Height = FieldHeight, .Padding = New Padding(2, 1, 2, 0)
         }
         ' The parent is captured before detaching, because only the old Pnl_PriceLevel container
         ' is disposed.
@@ -177,11 +177,11 @@ Partial Public Class Frm_SalesPOS
         Txt_Barcode.Font = ModernTheme.GetFont(11.5F, FontStyle.Bold)
         Txt_Barcode.BorderStyle = BorderStyle.FixedSingle
         Txt_Barcode.AutoSize = False
-        Txt_Barcode.Height = 40
+        Txt_Barcode.Height = EntryHeight
         AddColumn(wrap, SingleLine(FieldCaption(UiText.T("الباركود"), "Barcode"), Txt_Barcode),
             SizeType.Absolute, 270)
         ' Height is reapplied after SingleLine changes the docking.
-        Txt_Barcode.Height = 40
+        Txt_Barcode.Height = EntryHeight
         StyleIconButton(Btn_addProducts, LineIcons.Kind.Search)
         AddColumn(wrap, Btn_addProducts, SizeType.Absolute, 48)
 
@@ -191,7 +191,7 @@ Partial Public Class Frm_SalesPOS
             .NoMatchAction = AddressOf AddCustomerFromText,
             .NoMatchHint = Says("لا يوجد عميل بهذا النصّ — Enter لإضافته", "No match — press Enter to add this customer"),
             .Placeholder = Says("اسم العميل أو هاتفه", "Customer name or phone"),
-            .Height = 40,
+            .Height = EntryHeight,
             .PopupWidth = 860, .PopupRows = 12, .PopupRowHeight = 40, .PopupFontSize = 12.0F}
         _customerBox.Input.Font = ModernTheme.GetFont(11.0F, FontStyle.Regular)
         _customerBox.Input.AutoSize = False
@@ -211,7 +211,7 @@ Partial Public Class Frm_SalesPOS
         AddHandler _customerBox.Input.Leave, AddressOf CustomerBox_Leave
         AddColumn(wrap, SingleLine(FieldCaption(UiText.T("العميل"), "Customer"), _customerBox),
             SizeType.Percent, 100)
-        _customerBox.Height = 40
+        _customerBox.Height = EntryHeight
         StyleIconButton(Btn_AddCustName, LineIcons.Kind.Add)
         AddColumn(wrap, Btn_AddCustName, SizeType.Absolute, 48)
         ' مستوى السعر يظهر فقط مع صلاحية مستويات الأسعار، وإلا تُخفى لوحته
