@@ -277,7 +277,7 @@ Partial Public Class Frm_SalesPOS
 
             Dim InsertResult As Integer
             Dim IsNewInvoice As Boolean = False
-            ' Set of barcodes whose stock was already deducted in this save (SI-1076)
+            ' Set of barcodes whose stock was already deducted in this save,
             ' to avoid double deduction on duplicate lines in the cart.
             Dim StockDeducted As New HashSet(Of String)
             ' Insert versus update is decided by whether the ID already exists in the database,
@@ -372,7 +372,7 @@ Partial Public Class Frm_SalesPOS
                             With Obj_BR_Products
                                 .ProductBarcode = barcodeInvoice
                                 .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)
-                                ' SI-1076: subtract previous SalePrint so re-saves
+                                ' Subtract the previous SalePrint so re-saves
                                 ' don't double deduct stock. On a new invoice the
                                 ' first line of each barcode uses oldQty = 0;
                                 ' duplicate lines of the same barcode read it
