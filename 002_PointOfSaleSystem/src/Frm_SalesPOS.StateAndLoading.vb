@@ -208,7 +208,7 @@ Partial Public Class Frm_SalesPOS
         End If
 
         SetupPriceLevels()  ' اكتشاف المستويات والتهيئة
-        ' The quantity offers were never loaded: nothing called their setup, so no offer reached a sale.
+        ' Load the quantity offer rules and keep them current while the screen is open.
         SetupQuantityOffers()
         ' rearrange the grid buttons to the screen size
         ArrangeSalesPanels()
