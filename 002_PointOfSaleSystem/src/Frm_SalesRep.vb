@@ -38,9 +38,9 @@ Partial Public Class Frm_SalesRep
     ''' </summary>
     Private Const MasterShare As Single = 0.53F
 
-    ' ===================== UI IMPROVEMENT v2 =====================
+    ' ===================== COMPACT FILTERS =====================
     Private _filters As CompactFilters
-    ' ===================== END UI IMPROVEMENT v2 =====================
+    ' ===================== END COMPACT FILTERS =====================
 
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
@@ -78,13 +78,13 @@ Partial Public Class Frm_SalesRep
     Private regularFont As System.Drawing.Font
     Private strikeFont As System.Drawing.Font
 
-    ' ===================== UI & FIX =====================
+    ' ===================== LOADING STATE =====================
     Private _loadingFilters As Boolean
     ''' <summary>
     ''' Boolean fields start as False, so this flag reads False until code in this class sets it.
     ''' </summary>
     Private _initialLoaded As Boolean
-    ' ===================== END UI & FIX =====================
+    ' ===================== END LOADING STATE =====================
     Public dateshift As Date
 
     ''' <summary>
