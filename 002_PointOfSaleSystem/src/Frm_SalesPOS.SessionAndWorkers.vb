@@ -614,7 +614,7 @@ Partial Public Class Frm_SalesPOS
         Next
     End Sub
 
-    Private Sub ShowOfferIndicator()
+    Private Sub OfferTimer_Tick()
         RefreshOffers()
     End Sub
 

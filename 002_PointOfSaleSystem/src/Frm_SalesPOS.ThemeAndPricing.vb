@@ -218,7 +218,7 @@ Partial Public Class Frm_SalesPOS
             ReloadOfferRules()
             ' 60000 ms is one minute.
             _offerTimer = New System.Windows.Forms.Timer With {.Interval = 60000}
-            AddHandler _offerTimer.Tick, AddressOf ShowOfferIndicator
+            AddHandler _offerTimer.Tick, AddressOf OfferTimer_Tick
             _offerTimer.Start()
 
             ' Follow warehouse changes.
