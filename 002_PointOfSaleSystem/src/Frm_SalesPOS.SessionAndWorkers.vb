@@ -618,7 +618,7 @@ Partial Public Class Frm_SalesPOS
         RefreshOffers()
     End Sub
 
-    Private Sub ShowOfferStrip()
+    Private Sub Warehouse_SelectionCommitted()
         RefreshOffers()
     End Sub
 

@@ -223,7 +223,7 @@ Partial Public Class Frm_SalesPOS
 
             ' Follow warehouse changes.
             AddHandler Cmb_Warehouse.SelectedValueChanged, AddressOf RefreshLineBalance
-            AddHandler Cmb_Warehouse.SelectionChangeCommitted, AddressOf ShowOfferStrip
+            AddHandler Cmb_Warehouse.SelectionChangeCommitted, AddressOf Warehouse_SelectionCommitted
 
             ' Reload as soon as the offers are changed, and unhook when the
             ' form closes.
