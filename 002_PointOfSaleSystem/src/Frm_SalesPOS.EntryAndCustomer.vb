@@ -245,7 +245,7 @@ Partial Public Class Frm_SalesPOS
         Cmb_Customers.Visible = False
         AddHandler Cmb_Customers.SelectedValueChanged, AddressOf ShowCurrentCustomer
         ' الخانة تتبع تمكين الكومبو المخفي
-        AddHandler Cmb_Customers.EnabledChanged, AddressOf ShowCustomerLedger
+        AddHandler Cmb_Customers.EnabledChanged, AddressOf CustomerCombo_EnabledChanged
         ' The box starts with the combo's current enabled state, since EnabledChanged only covers
         ' later changes.
         _customerBox.Enabled = Cmb_Customers.Enabled

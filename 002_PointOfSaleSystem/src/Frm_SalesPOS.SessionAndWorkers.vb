@@ -635,7 +635,7 @@ Partial Public Class Frm_SalesPOS
         ShowCurrentCustomer()
     End Sub
 
-    Private Sub ShowCustomerLedger()
+    Private Sub CustomerCombo_EnabledChanged()
         _customerBox.Enabled = Cmb_Customers.Enabled
     End Sub
 
