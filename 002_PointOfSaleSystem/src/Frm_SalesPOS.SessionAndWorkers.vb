@@ -606,7 +606,7 @@ Partial Public Class Frm_SalesPOS
         ApplyCustomerLevel()
     End Sub
 
-    Private Sub HidePriceColumn()
+    Private Sub HideLevelColumn()
         For Each col As DataGridViewColumn In gv_data.Columns
             ' Matched by data property, ignoring case, so every column bound to the level is
             ' hidden.

@@ -421,7 +421,7 @@ Partial Public Class Frm_SalesPOS
                     lineMenu.Show(MousePosition)
                 End Sub
             AddHandler gv_data.CellFormatting, AddressOf PriceLevel_CellFormatting
-            AddHandler gv_data.DataBindingComplete, AddressOf HidePriceColumn
+            AddHandler gv_data.DataBindingComplete, AddressOf HideLevelColumn
             ApplyCustomerLevel()
         Catch ex As Exception
             Log_Error(Me.Text, "SetupPriceLevels", ex)
