@@ -5,73 +5,73 @@ Partial Public Class Frm_Sales
 
     Public Sub SaveTransactionReturn()
         ' Any exception is logged and not rethrown, so the caller cannot tell whether the entry was committed.
-        Dim da3 As DA_POS.DA_AccConfigrations = Nothing
+        Dim daAccConfigrations As DA_POS.DA_AccConfigrations = Nothing
         Try
-            Dim br3 As New SELNOLOR.BR_AccConfigrations
-            br3.BranchNo = Frm_Login.BranchNo
-            da3 = New DA_POS.DA_AccConfigrations
-            Dim dt3 As DataTable
-            dt3 = da3.SelectByID(br3)
+            Dim objAccConfigrations As New SELNOLOR.BR_AccConfigrations
+            objAccConfigrations.BranchNo = Frm_Login.BranchNo
+            daAccConfigrations = New DA_POS.DA_AccConfigrations
+            Dim dtAccounting As DataTable
+            dtAccounting = daAccConfigrations.SelectByID(objAccConfigrations)
             ' If the branch has no account configuration row, nothing is posted and no message is
             ' shown.
-            If dt3.Rows.Count > 0 Then
+            If dtAccounting.Rows.Count > 0 Then
                 Dim TransDay As Integer
-                da3.BeginTransaction()
+                daAccConfigrations.BeginTransaction()
 
                 Dim ColumnName(2 - 1) As Object
                 ColumnName(0) = "ddl_TypeID"
                 ColumnName(1) = "txt_Void"
                 Dim Value(2 - 1) As Object
-                TransDay = da3.GetTransdayByTypeID(dt3.Rows(0).Item("SalesRetTypeNo"), Dtp_Date.Value)
-                Dim br4 As New SELNOLOR.BR_MasterInvoice
-                br4.InvoiceID = Lbl_InvoiceNo.Text
-                Value(0) = dt3.Rows(0).Item("SalesRetTypeNo")
+                TransDay = daAccConfigrations.GetTransdayByTypeID(dtAccounting.Rows(0).Item("SalesRetTypeNo"), Dtp_Date.Value)
+                Dim masterInvoice As New SELNOLOR.BR_MasterInvoice
+                masterInvoice.InvoiceID = Lbl_InvoiceNo.Text
+                Value(0) = dtAccounting.Rows(0).Item("SalesRetTypeNo")
                 Value(1) = TransDay
-                br4.TypeID = dt3.Rows(0).Item("SalesRetTypeNo")
-                br4.VoID = TransDay
+                masterInvoice.TypeID = dtAccounting.Rows(0).Item("SalesRetTypeNo")
+                masterInvoice.VoID = TransDay
                 ' The invoice is stamped with the return type and day number before the lines are
                 ' written, which ties it to this entry.
-                da3.UpdateMasterInvoice(br4)
+                daAccConfigrations.UpdateMasterInvoice(masterInvoice)
                 ' Existing lines under this type and day number are deleted first, so the four
                 ' lines below are the only ones left under them.
-                da3.DeleteWithTransaction(-1, "SP_Transday", "Delete", ColumnName, Value)
-                Dim TaxAccNo As String = dt3.Rows(0).Item("TaxAccNo")
-                Dim BoxAccNo As String = dt3.Rows(0).Item("BoxAccNo")
-                Dim SalesRetAccNo As String = dt3.Rows(0).Item("SalesRetAccNo")
-                Dim CustomerAccNo As String = dt3.Rows(0).Item("CustomerAccNo")
-                Dim DiscountAccNo As String = dt3.Rows(0).Item("DiscountAccNo")
-                da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 1, Dtp_Date.Value, SalesRetAccNo, CDbl(Lbl_Total.Text) - CDbl(Lbl_Tax.Text), 0, 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                daAccConfigrations.DeleteWithTransaction(-1, "SP_Transday", "Delete", ColumnName, Value)
+                Dim TaxAccNo As String = dtAccounting.Rows(0).Item("TaxAccNo")
+                Dim BoxAccNo As String = dtAccounting.Rows(0).Item("BoxAccNo")
+                Dim SalesRetAccNo As String = dtAccounting.Rows(0).Item("SalesRetAccNo")
+                Dim CustomerAccNo As String = dtAccounting.Rows(0).Item("CustomerAccNo")
+                Dim DiscountAccNo As String = dtAccounting.Rows(0).Item("DiscountAccNo")
+                daAccConfigrations.SaveWithTransactionOtherSystem("Insert", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay, 1, Dtp_Date.Value, SalesRetAccNo, CDbl(Lbl_Total.Text) - CDbl(Lbl_Tax.Text), 0, 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 If Val(Lbl_Discount.Text) > 0 Then
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 2, Dtp_Date.Value, DiscountAccNo, 0, CDec(Lbl_Discount.Text), 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    daAccConfigrations.SaveWithTransactionOtherSystem("Insert", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay, 2, Dtp_Date.Value, DiscountAccNo, 0, CDec(Lbl_Discount.Text), 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 End If
                 If Val(Lbl_Tax.Text) > 0 Then
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 3, Dtp_Date.Value, TaxAccNo, Lbl_Tax.Text, 0, 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    daAccConfigrations.SaveWithTransactionOtherSystem("Insert", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay, 3, Dtp_Date.Value, TaxAccNo, Lbl_Tax.Text, 0, 0, " فاتورة مردود مبيعات رقم : " & Lbl_InvoiceNo.Text & IIf(Cmb_Customers.SelectedValue <> 1, vbCrLf & "  : اسم العميل " & Cmb_Customers.Text, ""), 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 End If
                 If Cmb_Customers.SelectedValue = 1 Then
                     ' Customer 1 is settled against the cash box account. Any other customer is
                     ' settled against the customer account and is named in the description.
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, BoxAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    daAccConfigrations.SaveWithTransactionOtherSystem("Insert", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, BoxAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 Else
-                    da3.SaveWithTransactionOtherSystem("Insert", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, CustomerAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text & vbCrLf & " " & UiText.T(" : اسم العميل ") & Cmb_Customers.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
+                    daAccConfigrations.SaveWithTransactionOtherSystem("Insert", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay, 4, Dtp_Date.Value, CustomerAccNo, 0, CDbl(Lbl_Total.Text) - CDbl(Lbl_Discount.Text), 0, UiText.T(" فاتورة مردود مبيعات رقم : ") & Lbl_InvoiceNo.Text & vbCrLf & " " & UiText.T(" : اسم العميل ") & Cmb_Customers.Text, 0, 0, 0, Now, "", 0, False, "", 0, Cmb_Users.SelectedValue, Cmb_Users.SelectedValue)
                 End If
-                da3.UpdateTransWithGroupBy("UpdateTransWithGroupBy", dt3.Rows(0).Item("SalesRetTypeNo"), TransDay)
-                da3.CommitTransaction()
+                daAccConfigrations.UpdateTransWithGroupBy("UpdateTransWithGroupBy", dtAccounting.Rows(0).Item("SalesRetTypeNo"), TransDay)
+                daAccConfigrations.CommitTransaction()
             End If
         Catch ex As Exception
             Log_Error(Text, "SaveTransactionReturn", ex)
-            RollbackPosting(da3, Text, "SaveTransactionReturn")
+            RollbackPosting(daAccConfigrations, Text, "SaveTransactionReturn")
         End Try
     End Sub
     Public Sub DeleteTransaction()
-        Dim da3 As DA_POS.DA_AccConfigrations = Nothing
+        Dim daAccConfigrations As DA_POS.DA_AccConfigrations = Nothing
         Try
-            Dim br3 As New SELNOLOR.BR_AccConfigrations
-            br3.BranchNo = Frm_Login.BranchNo
-            da3 = New DA_POS.DA_AccConfigrations
-            Dim dt3 As DataTable
-            dt3 = da3.SelectByID(br3)
-            If dt3.Rows.Count > 0 Then
-                da3.BeginTransaction()
+            Dim objAccConfigrations As New SELNOLOR.BR_AccConfigrations
+            objAccConfigrations.BranchNo = Frm_Login.BranchNo
+            daAccConfigrations = New DA_POS.DA_AccConfigrations
+            Dim dtAccounting As DataTable
+            dtAccounting = daAccConfigrations.SelectByID(objAccConfigrations)
+            If dtAccounting.Rows.Count > 0 Then
+                daAccConfigrations.BeginTransaction()
                 Dim ColumnName(2 - 1) As Object
                 ColumnName(0) = "ddl_TypeID"
                 ColumnName(1) = "txt_Void"
@@ -80,13 +80,13 @@ Partial Public Class Frm_Sales
                 ' whatever they hold.
                 Value(0) = PosTypeID
                 Value(1) = PosVoID
-                da3.DeleteWithTransaction(-1, "SP_Transday", "Delete", ColumnName, Value)
-                da3.UpdateTransWithGroupBy("UpdateTransWithGroupBy", PosTypeID, PosVoID)
-                da3.CommitTransaction()
+                daAccConfigrations.DeleteWithTransaction(-1, "SP_Transday", "Delete", ColumnName, Value)
+                daAccConfigrations.UpdateTransWithGroupBy("UpdateTransWithGroupBy", PosTypeID, PosVoID)
+                daAccConfigrations.CommitTransaction()
             End If
         Catch ex As Exception
             Log_Error(Text, "DeleteTransaction", ex)
-            RollbackPosting(da3, Text, "DeleteTransaction")
+            RollbackPosting(daAccConfigrations, Text, "DeleteTransaction")
         End Try
     End Sub
     Sub OpenAndCloseConn(Con, Cmd)
