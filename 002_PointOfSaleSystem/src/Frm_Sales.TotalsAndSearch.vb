@@ -29,15 +29,15 @@ Partial Public Class Frm_Sales
                             ' Quantity offer, using only the first matching offer row. Full
                             ' bundles of OfferQuantity are charged OfferPrice each and the
                             ' remainder is charged the normal price. With qty 7, OfferQuantity 3,
-                            ' OfferPrice 10 and SellPrice 4: X1 = 1, X2 = 6, and the total is
+                            ' OfferPrice 10 and SellPrice 4: remainderQty = 1, bundledQty = 6, and the total is
                             ' 6/3*10 + 1*4 = 24. OfferQuantity must not be zero.
-                            Dim X1 As Double = gv_data.Rows(x).Cells("Col_Qty").Value Mod DtTemp(0)("OfferQuantity")
-                            Dim X2 As Double = gv_data.Rows(x).Cells("Col_Qty").Value - X1
+                            Dim remainderQty As Double = gv_data.Rows(x).Cells("Col_Qty").Value Mod DtTemp(0)("OfferQuantity")
+                            Dim bundledQty As Double = gv_data.Rows(x).Cells("Col_Qty").Value - remainderQty
 
-                            Dim Result1 As Double = X1 * gv_data.Rows(x).Cells("Col_SellPrice").Value
-                            Dim Result2 As Double = (X2 / DtTemp(0)("OfferQuantity")) * DtTemp(0)("OfferPrice")
+                            Dim remainderTotal As Double = remainderQty * gv_data.Rows(x).Cells("Col_SellPrice").Value
+                            Dim bundledTotal As Double = (bundledQty / DtTemp(0)("OfferQuantity")) * DtTemp(0)("OfferPrice")
 
-                            gv_data.Rows(x).Cells("Col_Total").Value = Result2 + Result1
+                            gv_data.Rows(x).Cells("Col_Total").Value = bundledTotal + remainderTotal
                         End If
                     End If
                 End If
