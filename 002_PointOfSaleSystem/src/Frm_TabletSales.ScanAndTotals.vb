@@ -367,11 +367,11 @@ HereInCaseNO:
                             ' remainder is charged at the row's sell price. With quantity 7,
                             ' OfferQuantity 3, OfferPrice 10 and sell price 4, six units cost 2 ×
                             ' 10 = 20 and one unit costs 4, so the total is 24.
-                            Dim QtyOV As Double = (gv_data.Rows(i).Cells("Col_Qty").Value Mod Rs(0)("OfferQuantity"))
-                            Dim QtyN As Double = gv_data.Rows(i).Cells("Col_Qty").Value - QtyOV
-                            Dim ToPriceOV As Double = (QtyOV * gv_data.Rows(i).Cells("Col_SellPrice").Value)
-                            Dim OvPrice As Double = (QtyN / Rs(0)("OfferQuantity")) * Rs(0)("OfferPrice")
-                            gv_data.Rows(i).Cells("Col_Total").Value = OvPrice + ToPriceOV
+                            Dim remainderQty As Double = (gv_data.Rows(i).Cells("Col_Qty").Value Mod Rs(0)("OfferQuantity"))
+                            Dim bundledQty As Double = gv_data.Rows(i).Cells("Col_Qty").Value - remainderQty
+                            Dim remainderTotal As Double = (remainderQty * gv_data.Rows(i).Cells("Col_SellPrice").Value)
+                            Dim bundledTotal As Double = (bundledQty / Rs(0)("OfferQuantity")) * Rs(0)("OfferPrice")
+                            gv_data.Rows(i).Cells("Col_Total").Value = bundledTotal + remainderTotal
 
                         End If
                     End If
