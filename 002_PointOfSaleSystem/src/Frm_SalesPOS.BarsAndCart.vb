@@ -262,10 +262,10 @@ Partial Public Class Frm_SalesPOS
         ' The contrast colour is read once from the band's current colour. A later band colour
         ' change is not followed.
         Dim onBand = ModernTheme.OnColor(lbl_1.BackColor)
-        For Each royal As Label In {lbl_UserName, lbl_adress, lbl_Phone}
-            royal.Font = ModernTheme.GetFont(10.0!, FontStyle.Bold)
-            royal.ForeColor = onBand
-            royal.TextAlign = ContentAlignment.MiddleCenter
+        For Each headerLabel As Label In {lbl_UserName, lbl_adress, lbl_Phone}
+            headerLabel.Font = ModernTheme.GetFont(10.0!, FontStyle.Bold)
+            headerLabel.ForeColor = onBand
+            headerLabel.TextAlign = ContentAlignment.MiddleCenter
         Next
         Lbl_InvoiceNo.AutoSize = False
         Lbl_InvoiceNo.Width = 92
