@@ -518,8 +518,8 @@ Partial Public Class Frm_SalesPOS
     Private Sub EnableDoubleBuffering(ByVal ctrl As Control)
         ' DoubleBuffered is protected on Control, so it is set through reflection on the
         ' non-public instance property.
-        Dim dgvType As Type = GetType(Control)
-        Dim pi As System.Reflection.PropertyInfo = dgvType.GetProperty(
+        Dim controlType As Type = GetType(Control)
+        Dim pi As System.Reflection.PropertyInfo = controlType.GetProperty(
             "DoubleBuffered",
             System.Reflection.BindingFlags.Instance Or
             System.Reflection.BindingFlags.NonPublic
