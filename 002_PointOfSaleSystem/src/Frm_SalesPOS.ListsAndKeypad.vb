@@ -135,7 +135,7 @@ Partial Public Class Frm_SalesPOS
         Lbl_Discount.Text = "0"
         Lbl_Tax.Text = "0"
         Lbl_Total.Text = "0"
-        Dim BindingSource As DataTable
+        Dim gridTable As DataTable
         ' Remove rows from the end so the indexes of rows still to be removed do not shift under
         ' the loop.
         For i As Integer = gv_data.Rows.Count - 1 To 0 Step -1
@@ -146,10 +146,10 @@ Partial Public Class Frm_SalesPOS
         RB_SalesBack.Enabled = False
         ' When the grid is bound to a DataTable, clear the table itself and reassign it so the
         ' grid shows the empty source.
-        BindingSource = TryCast(gv_data.DataSource, DataTable)
-        If Not IsNothing(BindingSource) Then
-            BindingSource.Rows.Clear()
-            gv_data.DataSource = BindingSource
+        gridTable = TryCast(gv_data.DataSource, DataTable)
+        If Not IsNothing(gridTable) Then
+            gridTable.Rows.Clear()
+            gv_data.DataSource = gridTable
         End If
 
         If Pnl_GroupItems.Controls.Count > 0 Then
