@@ -380,7 +380,7 @@ Partial Class Frm_SalesPOS
                 ' AcceptChanges commits all row states and drops Deleted rows before the display
                 ' copies the table.
                 If da IsNot Nothing Then da.AcceptChanges()
-                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(CType(da, DataTable), 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
+                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(da, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
             End If
 
             ClearBarcodeAndFocus()
@@ -555,7 +555,7 @@ Partial Class Frm_SalesPOS
             If PublicVariables.DisplayActive = True Then
                 Dim da As DataTable = CType(gv_data.DataSource, DataTable)
                 If da IsNot Nothing Then da.AcceptChanges()
-                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(CType(da, DataTable), 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
+                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(da, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
             End If
         Catch ex As Exception
             Log_Error("SalesForm", "SumTotal", ex)
