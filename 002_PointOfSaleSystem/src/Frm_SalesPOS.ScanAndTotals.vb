@@ -376,11 +376,11 @@ Partial Class Frm_SalesPOS
                 End If
             End If
             If PublicVariables.DisplayActive Then
-                Dim da As DataTable = TryCast(gv_data.DataSource, DataTable)
+                Dim gridTable As DataTable = TryCast(gv_data.DataSource, DataTable)
                 ' AcceptChanges commits all row states and drops Deleted rows before the display
                 ' copies the table.
-                If da IsNot Nothing Then da.AcceptChanges()
-                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(da, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
+                If gridTable IsNot Nothing Then gridTable.AcceptChanges()
+                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(gridTable, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
             End If
 
             ClearBarcodeAndFocus()
@@ -553,9 +553,9 @@ Partial Class Frm_SalesPOS
             Lbl_Total.Text = TotalAfterTax.ToString("f" & VarCurrencyDecimalDigit)
             Lbl_Discount.Text = Discount.ToString("f" & VarCurrencyDecimalDigit)
             If PublicVariables.DisplayActive = True Then
-                Dim da As DataTable = CType(gv_data.DataSource, DataTable)
-                If da IsNot Nothing Then da.AcceptChanges()
-                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(da, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
+                Dim gridTable As DataTable = CType(gv_data.DataSource, DataTable)
+                If gridTable IsNot Nothing Then gridTable.AcceptChanges()
+                Obj_Frm_CustomerDisplay.FillDataCustomerDisplay(gridTable, 0, Lbl_ProductsNo.Text, Lbl_Discount.Text, Lbl_Tax.Text, Lbl_Total.Text)
             End If
         Catch ex As Exception
             Log_Error("SalesForm", "SumTotal", ex)
