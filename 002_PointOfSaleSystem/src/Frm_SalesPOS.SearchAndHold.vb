@@ -208,17 +208,17 @@ Partial Public Class Frm_SalesPOS
                     gv_data.Refresh()
                     gv_data.RefreshEdit()
 
-                    Dim Dt123 As DataTable = gv_data.DataSource
+                    Dim heldLines As DataTable = gv_data.DataSource
                     ' AcceptChanges drops rows marked Deleted from Rows before the copy. Reading a
                     ' Deleted row's items would throw inside UpdateHoldDetails.
-                    Dt123.AcceptChanges()
+                    heldLines.AcceptChanges()
                     Obj_BR_HoldInvoice.ID = holdID
                     Obj_BR_HoldInvoice.HoldStatus = True
                     Obj_BR_HoldInvoice.Total = lbl_Total.Text
                     Obj_BR_HoldInvoice.StoreID = PublicFunctions.ToInt(Cmb_Warehouse.SelectedValue, 0)
                     Obj_BR_HoldInvoice.CustomerID = PublicFunctions.ToInt(Cmb_Customers.SelectedValue, 0)
                     Obj_DA_HoldInvoice.Update(Obj_BR_HoldInvoice)
-                    UpdateHoldDetails(holdID, Dt123)
+                    UpdateHoldDetails(holdID, heldLines)
                     KitchenTicket.AfterHold(holdID, False)
                     ' IsHoldUsed is raised only while IsClear runs and is reset right after.
                     IsHoldUsed = True
@@ -279,15 +279,15 @@ Partial Public Class Frm_SalesPOS
                 gv_data.Refresh()
                 gv_data.RefreshEdit()
 
-                Dim Dt123 As DataTable = gv_data.DataSource
-                Dt123.AcceptChanges()
+                Dim heldLines As DataTable = gv_data.DataSource
+                heldLines.AcceptChanges()
                 Obj_BR_HoldInvoice.ID = holdID
                 Obj_BR_HoldInvoice.HoldStatus = True
                 Obj_BR_HoldInvoice.Total = lbl_Total.Text
                 Obj_BR_HoldInvoice.StoreID = PublicFunctions.ToInt(Cmb_Warehouse.SelectedValue, 0)
                 Obj_BR_HoldInvoice.CustomerID = PublicFunctions.ToInt(Cmb_Customers.SelectedValue, 0)
                 Obj_DA_HoldInvoice.Update(Obj_BR_HoldInvoice)
-                UpdateHoldDetails(holdID, Dt123)
+                UpdateHoldDetails(holdID, heldLines)
                 KitchenTicket.AfterHold(holdID, False)
                 IsHoldUsed = True
                 IsClear()
