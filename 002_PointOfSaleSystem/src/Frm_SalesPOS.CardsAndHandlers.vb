@@ -326,9 +326,9 @@ Partial Public Class Frm_SalesPOS
     End Sub
 
     Private Sub Pnl_Items_Click(ByVal sender As Object, ByVal e As EventArgs)
-        Dim ptrb As Control = DirectCast(sender, Control)
-        ptrb.ForeColor = Color.Red
-        FillData(ptrb.Name, False)
+        Dim ctrl As Control = DirectCast(sender, Control)
+        ctrl.ForeColor = Color.Red
+        FillData(ctrl.Name, False)
     End Sub
 
     Private Sub Pnl_GroupItems_Click(ByVal sender As Object, ByVal e As EventArgs)
