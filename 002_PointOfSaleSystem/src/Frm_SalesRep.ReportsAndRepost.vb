@@ -263,11 +263,11 @@ Partial Public Class Frm_SalesRep
             Dim toD As Date = Dtp_ToDate.Value.Date.AddDays(1).AddSeconds(-1)
             _unpostedIds = TaxRepost.UnpostedIds(Dtp_FromDate.Value.Date, toD)
             For Each rw As DataGridViewRow In gv_data.Rows
-                Dim cEl As DataGridViewCell = rw.Cells("Col_InvoiceID")
-                If cEl Is Nothing OrElse cEl.Value Is Nothing OrElse IsDBNull(cEl.Value) Then Continue For
+                Dim cell As DataGridViewCell = rw.Cells("Col_InvoiceID")
+                If cell Is Nothing OrElse cell.Value Is Nothing OrElse IsDBNull(cell.Value) Then Continue For
                 ' Rows without an invoice id are skipped above, so only real invoices get the
                 ' unposted tint.
-                If _unpostedIds.Contains(Convert.ToInt32(cEl.Value)) Then rw.DefaultCellStyle.BackColor = Color.FromArgb(255, 243, 205)
+                If _unpostedIds.Contains(Convert.ToInt32(cell.Value)) Then rw.DefaultCellStyle.BackColor = Color.FromArgb(255, 243, 205)
             Next
         Catch ex As Exception
             ' A failure here is only logged. The grid stays as it is, with no message.
@@ -306,11 +306,11 @@ Partial Public Class Frm_SalesRep
     End Sub
 
     Private Function RowInvoiceId(rw As DataGridViewRow) As Integer
-        Dim cEl As DataGridViewCell = rw.Cells("Col_InvoiceID")
+        Dim cell As DataGridViewCell = rw.Cells("Col_InvoiceID")
         ' -1 stands for a row with no invoice id. Callers treat any id of 0 or less as nothing to
         ' do.
-        If cEl Is Nothing OrElse cEl.Value Is Nothing OrElse IsDBNull(cEl.Value) Then Return -1
-        Return Convert.ToInt32(cEl.Value)
+        If cell Is Nothing OrElse cell.Value Is Nothing OrElse IsDBNull(cell.Value) Then Return -1
+        Return Convert.ToInt32(cell.Value)
     End Function
 
     'Context menu : re-post the right-clicked invoice only
