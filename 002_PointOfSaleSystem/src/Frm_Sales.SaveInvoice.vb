@@ -136,8 +136,8 @@ Partial Public Class Frm_Sales
                                 ' When this lookup returns rows, the existing store row is
                                 ' updated. Otherwise a store row is created with a negative
                                 ' quantity and zero costs. Example: selling 4 gives Quantity -4.
-                                Dim dataTable14 As DataTable = Obj_DA_multiStore.CheckStorQtyLessThanOREqualQty(Obj_BR_multiStore, False)
-                                If dataTable14.Rows.Count > 0 Then
+                                Dim storeRows As DataTable = Obj_DA_multiStore.CheckStorQtyLessThanOREqualQty(Obj_BR_multiStore, False)
+                                If storeRows.Rows.Count > 0 Then
                                     Obj_DA_multiStore.UpdateSaleQty(Obj_BR_multiStore, False)
                                 Else
                                     Obj_BR_multiStore.Quantity = Me.gv_data.Rows(i).Cells("Col_Qty").Value * -1
