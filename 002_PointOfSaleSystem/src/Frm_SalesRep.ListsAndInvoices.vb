@@ -442,9 +442,9 @@ Partial Public Class Frm_SalesRep
 
 
                 DCInvoice = New DA_MasterInvoice
-                Dim IR As DataTable = DCInvoice.GetReturnValue(BRInvoice)
+                Dim returnRows As DataTable = DCInvoice.GetReturnValue(BRInvoice)
                 ' Reads the first row without checking, so the query must return at least one row.
-                lbl_TotalRetInv.Text = Format(IR.Rows(0).Item("ReturnValue"), "N3")
+                lbl_TotalRetInv.Text = Format(returnRows.Rows(0).Item("ReturnValue"), "N3")
 
 
                 DCInvoice = New DA_MasterInvoice
