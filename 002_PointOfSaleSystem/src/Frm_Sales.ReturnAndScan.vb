@@ -387,11 +387,11 @@ Label:
                 ErrorControls.Clear()
             Else
                 If gv_data.Rows.Count > 0 Then
-                    Dim Val1 As Integer = Txt_Barcode.Text.IndexOf("+")
+                    Dim plusIndex As Integer = Txt_Barcode.Text.IndexOf("+")
                     ' Only text that starts with "+" and has something after it counts as a
                     ' quantity entry, and it needs a selected row. Only the part between the first
                     ' and second "+" is used, and a non-numeric part throws and is logged.
-                    If (Txt_Barcode.Text.Trim.Contains("+") And Txt_Barcode.Text.Trim.Length > 1) And Val1 = 0 Then
+                    If (Txt_Barcode.Text.Trim.Contains("+") And Txt_Barcode.Text.Trim.Length > 1) And plusIndex = 0 Then
                         RowIndex = gv_data.SelectedRows(0).Index
                         Dim txtx() As String = Txt_Barcode.Text.Trim.Split("+")
                         PlusQty = txtx(1)
