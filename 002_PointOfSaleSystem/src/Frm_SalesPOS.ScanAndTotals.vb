@@ -588,7 +588,7 @@ Partial Class Frm_SalesPOS
                 LastKey = 57
         End Select
         If KeyAscii = 45 Then
-            If txt.Text.ToString.Contains(".") Then KeyAscii = 47
+            If txt.Text.Contains(".") Then KeyAscii = 47
         End If
         Dim KeyCode As Short = Asc(e.KeyChar)
         If KeyCode = 8 Then
