@@ -126,7 +126,7 @@ Partial Public Class Frm_Sales
         ' In Dob mode, once the text holds a '.', only digits are accepted, so a second point
         ' cannot be typed.
         If Min = Asc("-") Then
-            If txt.Text.ToString.Contains(".") Then
+            If txt.Text.Contains(".") Then
                 Min = 47
             End If
         End If
