@@ -459,7 +459,7 @@ HereInCaseNO:
                 topChar = 57
         End Select
         If lessChar = 45 Then
-            If txt.Text.ToString.Contains(".") Then
+            If txt.Text.Contains(".") Then
                 lessChar = 47
             End If
         End If
