@@ -198,7 +198,7 @@ Partial Public Class Frm_TabletSales
 
     Private Sub Pnl_Items_Click(sender As Object, e As EventArgs)
         Dim Obj As Object = New Object()
-        Obj = CType(sender, Object)
+        Obj = sender
         ' sender may be the Button or one of its Labels, and late binding reads ForeColor and Name
         ' from either. The red mark stays until the group's tiles are rebuilt.
         Obj.ForeColor = Color.Red
@@ -206,7 +206,7 @@ Partial Public Class Frm_TabletSales
     End Sub
     Private Sub Pnl_GroupItems_Click(sender As Object, e As EventArgs)
         Dim Obj As Object = New Object()
-        Obj = CType(sender, Object)
+        Obj = sender
         ' Name is a string compared to a number through late binding, so a non-numeric Name would
         ' throw here.
         If Obj.Name > 0 Then
