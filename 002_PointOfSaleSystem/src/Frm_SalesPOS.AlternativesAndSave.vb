@@ -419,8 +419,7 @@ Partial Public Class Frm_SalesPOS
                                     .ProductBarcode = barcodeInvoice
                                     .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)
                                     ' خصم الفرق * -1
-                                    Dim res As Double = (QtyReturn - Obj_DA_Products.GetOldQtyFromRSale(Obj_BR_Products)) * -1
-                                    .SaleQty = res
+                                    .SaleQty = (QtyReturn - Obj_DA_Products.GetOldQtyFromRSale(Obj_BR_Products)) * -1
                                     Obj_DA_Products.UpdateSaleQty(Obj_BR_Products, True)
                                 End With
                             Else 'لبقية الاصناف المخزنة
@@ -428,8 +427,7 @@ Partial Public Class Frm_SalesPOS
                                 objBr_Product.ProductBarcode = barcodeInvoice
                                 objBr_Product.InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)
                                 ' حساب الفرق * -1 التعديل عليه للضرب
-                                Dim res As Double = (QtyReturn - New DA_POS.DA_Products().GetOldQtyFromRSale(objBr_Product)) * -1
-                                objBr_Mastore.SaleQty = res
+                                objBr_Mastore.SaleQty = (QtyReturn - New DA_POS.DA_Products().GetOldQtyFromRSale(objBr_Product)) * -1
                                 objBr_Mastore.Barcodeno = barcodeInvoice
                                 objBr_Mastore.Storeid = ToInt(Cmb_Warehouse.SelectedValue, 0)
                                 objDA_MasterStore.UpdateSaleQty(objBr_Mastore, True)
