@@ -586,7 +586,7 @@ Partial Public Class Frm_SalesPOS
         End If
     End Sub
 
-    Private Sub Button3_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AlrmMsg.MouseHover
+    Private Sub Btn_AlrmMsg_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
         If LanguageID = 1 Then
             lbl_AlarmMsg.Text = ""
