@@ -89,7 +89,7 @@ ee:
         End If
     End Sub
 
-    Private Sub Button3_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
+    Private Sub Btn_AlrmMsg_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
         ' Any LanguageID other than 1 or 2 shows the label with its previous text.
         If LanguageID = 1 Then
