@@ -375,7 +375,7 @@ Partial Public Class Frm_TabletSales
         End If
     End Sub
 
-    Private Sub Button3_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
+    Private Sub Btn_AlrmMsg_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
         ' Language IDs other than 1 and 2 leave the previous text in place.
         If LanguageID = 1 Then
