@@ -127,9 +127,9 @@ Partial Class Frm_SalesRep
         End If
 
         ' This button sits beside Txt_Barcode and opens the item picker.
-        Dim btn_Customers As New Button With {.Text = "…", .Cursor = Cursors.Hand}
-        _actionTips.SetToolTip(btn_Customers, UiText.T("اختيار أصناف…"))
-        AddHandler btn_Customers.Click, Sub(sender, e) PickItems()
+        Dim btn_PickItems As New Button With {.Text = "…", .Cursor = Cursors.Hand}
+        _actionTips.SetToolTip(btn_PickItems, UiText.T("اختيار أصناف…"))
+        AddHandler btn_PickItems.Click, Sub(sender, e) PickItems()
 
         Dim labelledFilters As New List(Of KeyValuePair(Of Control, Control)) From {
             Pair(Label10, Dtp_FromDate),
@@ -144,7 +144,7 @@ Partial Class Frm_SalesRep
             Pair(Label12, Modern.ModernLayout.WithSideButton(Cmb_Warehouse, _fStores.Button, 28)),
             Pair(Label14, Cmb_ProductsGroup),
             Pair(Label13, Modern.ModernLayout.WithSideButton(Txt_ProductName, btn_Keyboard, 34)),
-            Pair(Label9, Modern.ModernLayout.WithSideButton(Txt_Barcode, btn_Customers, 34)),
+            Pair(Label9, Modern.ModernLayout.WithSideButton(Txt_Barcode, btn_PickItems, 34)),
             Pair(Label7, Txt_FromInvoice),
             Pair(Label6, Txt_ToInvoice),
             Pair(Label15, Cmb_GroupID),
