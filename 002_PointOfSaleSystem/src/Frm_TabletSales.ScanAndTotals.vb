@@ -355,7 +355,7 @@ HereInCaseNO:
         For i As Integer = 0 To gv_data.Rows.Count - 1
 
 
-            ' Nothing fills DtOffer on this screen; a missing table means no offers (it stopped every total).
+            ' Nothing fills DtOffer on this screen; a missing table means no offers.
             If DtOffer IsNot Nothing AndAlso DtOffer.Rows.Count > 0 Then
                 Dim Rs() As DataRow = DtOffer.Select("Barcode='" & gv_data.Rows(i).Cells("Col_Barcode").Value.ToString & "'")
                 If Rs.Length > 0 Then
