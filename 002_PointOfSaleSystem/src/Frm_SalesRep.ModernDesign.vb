@@ -385,7 +385,7 @@ Partial Class Frm_SalesRep
         _metrics.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
         _metrics.RowStyles.Add(New RowStyle(SizeType.Percent, 50))
 
-        ' Each caption is the designer label whose text names that figure (they were paired off by one).
+        ' Each caption is the designer label whose text names that figure.
         AddMetric(0, 0, Label32, lbl_Total, Modern.ModernTheme.Accent, True)
         AddMetric(1, 0, Label25, lbl_TotalInv, Modern.ModernTheme.Success, False)
         AddMetric(2, 0, Label20, lbl_TotalRetInv, Modern.ModernTheme.Danger, False)
