@@ -21,8 +21,7 @@ Partial Public Class Frm_SalesRep
     Private _fStores As MultiFilter
 
     ''' <summary>
-    ''' Created with the form (no constructor assigned it, so BuildFilters failed on Nothing and the
-    ''' report screen kept its old layout).
+    ''' Created with the form, so it exists before BuildFilters sets tooltips on it.
     ''' </summary>
     Private ReadOnly _actionTips As New System.Windows.Forms.ToolTip
 
