@@ -5,7 +5,7 @@ Imports DA_POS
 Partial Public Class Frm_SalesRep
     Inherits PointOfSale_System.Frm_Design
 
-    ' ===================== UI DESIGN-SYSTEM UPGRADE (layout + style) =====================
+    ' ===================== MODERN DESIGN (layout + style) =====================
     Private _repDesignApplied As Boolean
 
     Private _filterRow As TableLayoutPanel
