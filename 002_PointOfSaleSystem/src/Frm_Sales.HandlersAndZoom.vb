@@ -225,7 +225,7 @@ ee:
         Obj_BR_DetailsInvoice = New BR_DetailsInvoice
         Obj_DA_DetailsInvoice = New DA_DetailsInvoice
         Try
-            Dim A As Integer
+            Dim SaveInvoiceRes As Integer
 
             ' One detail object is reused for every grid row, so each field must be assigned on
             ' every pass. If a field is skipped, the previous row's value is kept.
@@ -264,9 +264,9 @@ ee:
                 ' A row that already carries an invoice ID (not "-1") is updated only when no held
                 ' invoice is loaded. Every other case inserts a new row.
                 If gv_data.Rows(I).Cells("Col_SInvoiceID").Value <> "-1" And holdID = "-1" Then
-                    A = Obj_DA_DetailsInvoice.UpdateAppointment(Obj_BR_DetailsInvoice)
+                    SaveInvoiceRes = Obj_DA_DetailsInvoice.UpdateAppointment(Obj_BR_DetailsInvoice)
                 Else
-                    A = Obj_DA_DetailsInvoice.InsertAppointment(Obj_BR_DetailsInvoice)
+                    SaveInvoiceRes = Obj_DA_DetailsInvoice.InsertAppointment(Obj_BR_DetailsInvoice)
                 End If
             Next
             ' The screen is cleared only after every row has been written.
