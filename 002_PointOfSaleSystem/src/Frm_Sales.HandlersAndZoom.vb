@@ -121,8 +121,8 @@ ee:
     End Sub
 
     Private Sub Btn_Delivery_Click(sender As Object, e As EventArgs) Handles Btn_Delivery.Click
-        Dim dd As New Frm_Dispatch
-        dd.ShowDialog()
+        Dim dispatchForm As New Frm_Dispatch
+        dispatchForm.ShowDialog()
     End Sub
 
     Private Sub Cmb_Customers_SelectedValueChanged(sender As Object, e As EventArgs) Handles Cmb_Customers.SelectedValueChanged
