@@ -458,11 +458,11 @@ Partial Public Class Frm_SalesRep
                     Dim deliveryRows() As DataRow = Invoice.Select("PayTypeID = " & 4)
                     Dim deliveryIDs As IEnumerable(Of Integer) = deliveryRows.[Select](Function(r) PublicFunctions.ToInt(r("InvoiceID"), 0))
                     If deliveryIDs.Any() Then
-                        Dim dc As Tuple(Of Decimal, Decimal) = DA_POS.DA_MasterInvoice.CostAndReturnsOf(deliveryIDs, Convert.ToString(BarcodeNo))
+                        Dim costAndReturns As Tuple(Of Decimal, Decimal) = DA_POS.DA_MasterInvoice.CostAndReturnsOf(deliveryIDs, Convert.ToString(BarcodeNo))
                         ' Parses the label's own "N3" text in the current culture. For example,
                         ' 1,234.500 plus 10 gives 1,244.500.
-                        lbl_TotalCost.Text = Format(CDec(lbl_TotalCost.Text) + dc.Item1, "N3")
-                        lbl_TotalRetInv.Text = Format(CDec(lbl_TotalRetInv.Text) + dc.Item2, "N3")
+                        lbl_TotalCost.Text = Format(CDec(lbl_TotalCost.Text) + costAndReturns.Item1, "N3")
+                        lbl_TotalRetInv.Text = Format(CDec(lbl_TotalRetInv.Text) + costAndReturns.Item2, "N3")
                     End If
                 End If
             Else
