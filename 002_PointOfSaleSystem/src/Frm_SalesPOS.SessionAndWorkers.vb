@@ -374,11 +374,11 @@ Partial Public Class Frm_SalesPOS
     End Sub
 
     Private Sub Btn_VisaSure_Click(sender As Object, e As EventArgs) Handles Btn_VisaSure.Click
-        Dim d As Boolean = True
+        Dim visaOk As Boolean = True
         ' Asks the terminal for its last transaction. The invoice is saved here only if it is not
         ' yet in the database and ExecuteVisa reported a non-empty visaInvoiceNumberError.
-        d = ExecuteVisa.ExecutePaymentVISA(config, Lbl_Total.Text, "GetLastInvoice", VisaRefNo, Lbl_InvoiceNo.Text)
-        If d = False Then
+        visaOk = ExecuteVisa.ExecutePaymentVISA(config, Lbl_Total.Text, "GetLastInvoice", VisaRefNo, Lbl_InvoiceNo.Text)
+        If visaOk = False Then
             Exit Sub
         End If
 
