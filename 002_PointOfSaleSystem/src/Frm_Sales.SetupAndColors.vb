@@ -19,11 +19,11 @@ Partial Public Class Frm_Sales
     End Sub
 
     Private Sub EnableDoubleBuffering(ctrl As Control)
-        Dim p As Type = GetType(Control)
+        Dim controlType As Type = GetType(Control)
         ' DoubleBuffered is protected on Control, so it can only be reached by reflection with
         ' NonPublic and Instance flags. If the lookup returns Nothing, the panel is simply left
         ' unbuffered.
-        Dim prop = p.GetProperty("DoubleBuffered", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+        Dim prop = controlType.GetProperty("DoubleBuffered", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
         If prop IsNot Nothing Then prop.SetValue(ctrl, True, Nothing)
     End Sub
 
