@@ -458,7 +458,7 @@ Partial Class Frm_SalesPOS
                 End If
             End If
             ' عدّ البنود ذات الباركود
-            Dim m As Double = 0
+            Dim discountAllotted As Double = 0
             ' Only rows with a barcode are counted, so the last filled row can be identified.
             Dim FilledCount As Integer = 0
             For FC As Integer = 0 To gv_data.Rows.Count - 1
@@ -483,11 +483,11 @@ Partial Class Frm_SalesPOS
                 ' 3.33 and 3.34.
                 If Discount > 0 AndAlso Rawsum > 0 Then
                     If IsLastRow Then
-                        DiscountValue = Discount - m
+                        DiscountValue = Discount - discountAllotted
                     Else
                         DiscountValue = (Total / Rawsum) * Discount
                         DiscountValue = Math.Round(DiscountValue, VarCurrencyDecimalDigit)
-                        m += DiscountValue
+                        discountAllotted += DiscountValue
                     End If
                     Row.Cells("Col_DisVal").Value = DiscountValue
                     ' Every line shows the same invoice-wide percentage.
