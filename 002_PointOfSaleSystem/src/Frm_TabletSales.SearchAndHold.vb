@@ -148,15 +148,15 @@ Partial Public Class Frm_TabletSales
     Private Sub Btn_HoldInvoice_Click(sender As Object, e As EventArgs) Handles Btn_HoldInvoice.Click
         Dim Obj_BR_HoldInvoice As New SELNOLOR.BR_HoldInvoice
         Dim Obj_DA_HoldInvoice As New DA_POS.DA_HoldInvoice
-        Dim idd As String = ""
+        Dim pointHoldId As String = ""
         Dim Obj_BR_Points As New SELNOLOR.BR_Points
         Dim Obj_DA_Points As New DA_POS.DA_Points
         Obj_BR_Points.ID = Frm_Login.PointNumber
         Dim Points = Obj_DA_Points.SelectByID(Obj_BR_Points)
         If Points.Rows.Count > 0 Then
-            idd = Points.Rows(0)("HoldID")
+            pointHoldId = Points.Rows(0)("HoldID")
         End If
-        Obj_BR_HoldInvoice.ID = idd
+        Obj_BR_HoldInvoice.ID = pointHoldId
         Dim DtHoldStatus As DataTable = Obj_DA_HoldInvoice.SelectByID(Obj_BR_HoldInvoice)
         If DtHoldStatus.Rows.Count > 0 Then
             ' A true HoldStatus on the hold tied to this point means a held sale is still open, so
