@@ -153,11 +153,11 @@ Partial Public Class Frm_Sales
             Else
                 ' The percent is taken on the sum of all row totals, not on Lbl_Total. That amount
                 ' must still not exceed Lbl_Total.
-                Dim s As Double = 0
+                Dim TotalCellsValue As Double = 0
                 For i As Integer = 0 To gv_data.Rows.Count - 1
-                    s += gv_data.Rows(i).Cells("Col_Total").Value
+                    TotalCellsValue += gv_data.Rows(i).Cells("Col_Total").Value
                 Next
-                If Val(Val(s) * Val(txt_Calc.Text) / 100) > Val(Lbl_Total.Text) Then
+                If Val(Val(TotalCellsValue) * Val(txt_Calc.Text) / 100) > Val(Lbl_Total.Text) Then
                     ErrorControls.SetError(Btn_Delete, ResManager.GetString("DiscountTotalMustBeLessThanTotal"))
                     Dim frm_msg As New Frm_Message((ResManager.GetString("DiscountTotalMustBeLessThanTotal")), ResManager.GetString("ErrorInValue"), False, "", False)
                     frm_msg.ShowDialog()
@@ -166,7 +166,7 @@ Partial Public Class Frm_Sales
                 Else
                     ' Unlike the value branch, this result is not rounded to
                     ' VarCurrencyDecimalDigit.
-                    Lbl_Discount.Text = Val(s) * Val(txt_Calc.Text) / 100
+                    Lbl_Discount.Text = Val(TotalCellsValue) * Val(txt_Calc.Text) / 100
                 End If
             End If
             ' Totals are recomputed only after Lbl_Discount holds the new discount.
