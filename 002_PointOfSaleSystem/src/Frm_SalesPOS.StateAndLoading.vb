@@ -108,11 +108,10 @@ Partial Public Class Frm_SalesPOS
 
     Public CustomerPayType As Integer = 1  ' 0 كاش , 1 كريدت , 2 فيزا
     Public IsAppointment As Boolean = False
-    '   Pre-start results. Every call that touches the server is fired at load
-    '   so the window opens while the data is still on the wire.
+    '   Set while the previous day's cash session is still open and must be
+    '   settled (held tables closed, cash closed) before a new sale.
     Private _settleStale As Boolean = False
-    '   Pre-start catalogue data: the reference lists the screen reads.
-    '   Timing while the window opens, written to the trace log.
+    '   Set while SettleStaleStep runs, so a posted repeat does not re-enter it.
     Private _settling As Boolean = False
 
     Private isDragging As Boolean = False
