@@ -236,8 +236,7 @@ Public Class TestConniction
         Dim conn As New SqlClient.SqlConnection
         ' Only the exact text "Timeout=45" is shortened to 15 seconds. Any other timeout is left
         ' unchanged.
-        Dim CTimeOut As String = Replace(ConnectionString, "Timeout=45", "Timeout=15")
-        conn.ConnectionString = CTimeOut
+        conn.ConnectionString = Replace(ConnectionString, "Timeout=45", "Timeout=15")
         Try
             conn.Open()
             Return True
