@@ -387,13 +387,11 @@ Public Class TdsSession
                 ReadParamValue(r, p)
                 ps.Add(p)
             End While
-            Dim failed = False
             Try
                 Eng.RunRpc(name, ps)
             Catch ex As Exception
                 Eng.ReportError(If(TryCast(ex, SqlError), New SqlError(8002, "Stand-in internal error: " & ex.Message)))
                 Eng.Out.Done(&HFE, TdsWriter.DoneError, 0)
-                failed = True
             End Try
         End While
     End Sub
