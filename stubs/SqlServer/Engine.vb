@@ -953,7 +953,7 @@ Public Class Engine
         Return String.Join(", ", parts)
     End Function
 
-    ''' <summary>For UPDATE/DELETE with FROM: the real table and the als it has in the FROM clause.</summary>
+    ''' <summary>For UPDATE/DELETE with FROM: the real table and the alias it has in the FROM clause.</summary>
     Private Function FindTarget(target As TableReference, from As FromClause, sc As Scope, ByRef als As String) As String
         Dim name = TargetName(target, sc)
         If TypeOf target Is VariableTableReference Then als = CType(target, VariableTableReference).Variable.Name
