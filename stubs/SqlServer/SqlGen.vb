@@ -50,7 +50,7 @@ Public Class Gen
             Case Else
                 Dim b = CType(qe, BinaryQueryExpression)
                 Dim l = Query(b.FirstQueryExpression, True), r = Query(b.SecondQueryExpression, True)
-                Dim op = Select_(b.BinaryQueryExpressionType, b.All)
+                Dim op = SetOperator(b.BinaryQueryExpressionType, b.All)
                 e = New Emitted With {.Sql = Member(l.Sql) & " " & op & " " & Member(r.Sql), .SqlNames = l.SqlNames}
                 For i = 0 To l.Columns.Count - 1
                     e.Columns.Add(New ColumnInfo(l.Columns(i).Name, If(i < r.Columns.Count, Wider(l.Columns(i).Type, r.Columns(i).Type), l.Columns(i).Type)))
@@ -65,7 +65,7 @@ Public Class Gen
         Return sql
     End Function
 
-    Private Shared Function Select_(t As BinaryQueryExpressionType, all As Boolean) As String
+    Private Shared Function SetOperator(t As BinaryQueryExpressionType, all As Boolean) As String
         Select Case t
             Case BinaryQueryExpressionType.Except : Return "EXCEPT"
             Case BinaryQueryExpressionType.Intersect : Return "INTERSECT"
