@@ -814,7 +814,7 @@ Public Class Engine
         If s.Into IsNot Nothing Then
             Dim name = s.Into.BaseIdentifier.Value
             Dim defs = rs.Columns.Select(Function(c) New ColDef With {.Name = c.Name, .Type = c.Type}).ToList()
-            CreateTableFromDefs(name, defs, Nothing, name.StartsWith("#"))
+            CreateTableFromDefs(name, defs, name.StartsWith("#"))
             InsertRows(name, rs)
             RowCount = rs.Rows.Count
             DoneFor(sc, rs.Rows.Count, &HC3)
@@ -1354,7 +1354,7 @@ Public Class Engine
         SaveDefs(name, defs, temp)
     End Sub
 
-    Private Sub CreateTableFromDefs(name As String, defs As List(Of ColDef), unused As Object, temp As Boolean)
+    Private Sub CreateTableFromDefs(name As String, defs As List(Of ColDef), temp As Boolean)
         Exec("CREATE " & If(temp, "TEMP ", "") & "TABLE " & Gen.Q(name) & " (" & String.Join(", ", defs.Select(Function(d) Gen.Q(d.Name) & " " & d.Type.ToString().Replace("(max)", "") & If(d.Type.IsString, " COLLATE NOCASE", ""))) & ")")
         SaveDefs(name, defs, temp)
     End Sub
