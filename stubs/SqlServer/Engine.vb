@@ -364,43 +364,43 @@ Public Class Engine
     Public Function Virtual(n As SchemaObjectName) As Emitted
         Dim db = n.DatabaseIdentifier?.Value, sch = n.SchemaIdentifier?.Value, name = n.BaseIdentifier.Value.ToLowerInvariant()
         Dim e As New Emitted
-        Dim C = Sub(cn As String, t As String) e.Columns.Add(New ColumnInfo(cn, SqlType.Parse(t)))
+        Dim AddColumn = Sub(cn As String, t As String) e.Columns.Add(New ColumnInfo(cn, SqlType.Parse(t)))
         Const UserTables = "SELECT name FROM sqlite_master WHERE type='table' AND name NOT LIKE '\_\_%' ESCAPE '\' AND name NOT LIKE 'sqlite\_%' ESCAPE '\'"
         If db IsNot Nothing AndAlso db.Equals("msdb", StringComparison.OrdinalIgnoreCase) AndAlso name = "backupset" Then
             AttachMsdb()
             e.Sql = "SELECT database_name, backup_start_date, backup_finish_date, backup_size, compressed_backup_size, type, physical_device_name FROM msdb.backupset"
-            C("database_name", "nvarchar(128)") : C("backup_start_date", "datetime") : C("backup_finish_date", "datetime")
-            C("backup_size", "numeric(20,0)") : C("compressed_backup_size", "numeric(20,0)") : C("type", "char(1)") : C("physical_device_name", "nvarchar(260)")
+            AddColumn("database_name", "nvarchar(128)") : AddColumn("backup_start_date", "datetime") : AddColumn("backup_finish_date", "datetime")
+            AddColumn("backup_size", "numeric(20,0)") : AddColumn("compressed_backup_size", "numeric(20,0)") : AddColumn("type", "char(1)") : AddColumn("physical_device_name", "nvarchar(260)")
             Return e
         End If
         If sch Is Nothing Then Return Nothing
         Select Case sch.ToLowerInvariant() & "." & name
             Case "sys.databases"
                 e.Sql = String.Join(" UNION ALL ", DatabaseNames().Select(Function(d, i) "SELECT " & Gen.Lit(d) & " AS name, " & (i + 1) & " AS database_id, 'ONLINE' AS state_desc, 0 AS state"))
-                C("name", "nvarchar(128)") : C("database_id", "int") : C("state_desc", "nvarchar(60)") : C("state", "tinyint")
+                AddColumn("name", "nvarchar(128)") : AddColumn("database_id", "int") : AddColumn("state_desc", "nvarchar(60)") : AddColumn("state", "tinyint")
             Case "sys.tables", "sys.objects", "sys.procedures", "sys.all_objects"
                 Dim src = "SELECT name, 'U' AS type FROM (" & UserTables & ") UNION ALL SELECT name, 'V' FROM sqlite_master WHERE type='view' UNION ALL SELECT name, kind FROM __procs"
                 Dim filter = If(name = "tables", " WHERE type = 'U'", If(name = "procedures", " WHERE type = 'P'", ""))
                 e.Sql = "SELECT name, tsql_object_id(name) AS object_id, type, CASE type WHEN 'U' THEN 'USER_TABLE' WHEN 'P' THEN 'SQL_STORED_PROCEDURE' WHEN 'V' THEN 'VIEW' ELSE 'SQL_FUNCTION' END AS type_desc, 1 AS schema_id FROM (" & src & ")" & filter
-                C("name", "nvarchar(128)") : C("object_id", "int") : C("type", "char(2)") : C("type_desc", "nvarchar(60)") : C("schema_id", "int")
+                AddColumn("name", "nvarchar(128)") : AddColumn("object_id", "int") : AddColumn("type", "char(2)") : AddColumn("type_desc", "nvarchar(60)") : AddColumn("schema_id", "int")
             Case "sys.columns", "sys.all_columns"
                 e.Sql = "SELECT tsql_object_id(tbl) AS object_id, col AS name, ord AS column_id, ident AS is_identity, 1 AS is_nullable FROM __cols"
-                C("object_id", "int") : C("name", "nvarchar(128)") : C("column_id", "int") : C("is_identity", "bit") : C("is_nullable", "bit")
+                AddColumn("object_id", "int") : AddColumn("name", "nvarchar(128)") : AddColumn("column_id", "int") : AddColumn("is_identity", "bit") : AddColumn("is_nullable", "bit")
             Case "sys.indexes"
                 e.Sql = "SELECT substr(name, instr(name, '__') + 2) AS name, tsql_object_id(tbl_name) AS object_id FROM sqlite_master WHERE type='index' AND name LIKE '%\_\_%' ESCAPE '\'"
-                C("name", "nvarchar(128)") : C("object_id", "int")
+                AddColumn("name", "nvarchar(128)") : AddColumn("object_id", "int")
             Case "sys.schemas"
                 e.Sql = "SELECT 'dbo' AS name, 1 AS schema_id"
-                C("name", "nvarchar(128)") : C("schema_id", "int")
+                AddColumn("name", "nvarchar(128)") : AddColumn("schema_id", "int")
             Case "information_schema.tables"
                 e.Sql = "SELECT " & Gen.Lit(DbName) & " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name AS TABLE_NAME, 'BASE TABLE' AS TABLE_TYPE FROM (" & UserTables & ")"
-                C("TABLE_CATALOG", "nvarchar(128)") : C("TABLE_SCHEMA", "nvarchar(128)") : C("TABLE_NAME", "nvarchar(128)") : C("TABLE_TYPE", "varchar(10)")
+                AddColumn("TABLE_CATALOG", "nvarchar(128)") : AddColumn("TABLE_SCHEMA", "nvarchar(128)") : AddColumn("TABLE_NAME", "nvarchar(128)") : AddColumn("TABLE_TYPE", "varchar(10)")
             Case "information_schema.columns"
                 e.Sql = "SELECT 'dbo' AS TABLE_SCHEMA, tbl AS TABLE_NAME, col AS COLUMN_NAME, ord AS ORDINAL_POSITION, type AS DATA_TYPE FROM __cols"
-                C("TABLE_SCHEMA", "nvarchar(128)") : C("TABLE_NAME", "nvarchar(128)") : C("COLUMN_NAME", "nvarchar(128)") : C("ORDINAL_POSITION", "int") : C("DATA_TYPE", "nvarchar(128)")
+                AddColumn("TABLE_SCHEMA", "nvarchar(128)") : AddColumn("TABLE_NAME", "nvarchar(128)") : AddColumn("COLUMN_NAME", "nvarchar(128)") : AddColumn("ORDINAL_POSITION", "int") : AddColumn("DATA_TYPE", "nvarchar(128)")
             Case "information_schema.routines"
                 e.Sql = "SELECT 'dbo' AS ROUTINE_SCHEMA, name AS ROUTINE_NAME, CASE kind WHEN 'P' THEN 'PROCEDURE' ELSE 'FUNCTION' END AS ROUTINE_TYPE FROM __procs"
-                C("ROUTINE_SCHEMA", "nvarchar(128)") : C("ROUTINE_NAME", "nvarchar(128)") : C("ROUTINE_TYPE", "nvarchar(20)")
+                AddColumn("ROUTINE_SCHEMA", "nvarchar(128)") : AddColumn("ROUTINE_NAME", "nvarchar(128)") : AddColumn("ROUTINE_TYPE", "nvarchar(20)")
             Case Else : Return Nothing
         End Select
         Return e
