@@ -296,7 +296,7 @@ Public Module TsqlFunctions
     ''' <summary>A T-SQL error raised inside a function, so that the SQLite error it becomes keeps its number.</summary>
     <ThreadStatic> Public LastError As SqlError
 
-    Private Sub F(c As SqliteConnection, name As String, fn As Func(Of Object(), Object))
+    Private Sub AddFunction(c As SqliteConnection, name As String, fn As Func(Of Object(), Object))
         c.CreateFunction(Of Object)(name, Function(args As Object()) As Object
                                               Try
                                                   Return If(fn(args), DBNull.Value)
@@ -307,15 +307,15 @@ Public Module TsqlFunctions
     End Sub
 
     Public Sub Register(c As SqliteConnection, eng As Engine)
-        F(c, "tsql_add", Function(x) AddValues(Arg(x, 0), Arg(x, 1)))
-        F(c, "tsql_cast", Function(x) Conv.Coerce(Arg(x, 0), SqlType.Parse(CStr(x(1))), CLng(Arg(x, 2)) <> 0, CInt(If(IsNull(Arg(x, 3)), 0L, Arg(x, 3)))))
-        F(c, "tsql_div", Function(x)
+        AddFunction(c, "tsql_add", Function(x) AddValues(Arg(x, 0), Arg(x, 1)))
+        AddFunction(c, "tsql_cast", Function(x) Conv.Coerce(Arg(x, 0), SqlType.Parse(CStr(x(1))), CLng(Arg(x, 2)) <> 0, CInt(If(IsNull(Arg(x, 3)), 0L, Arg(x, 3)))))
+        AddFunction(c, "tsql_div", Function(x)
                              If IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)) Then Return Nothing
                              If AsDouble(x(1)) = 0 Then Throw New SqlError(8134, "Divide by zero error encountered.")
                              If TypeOf x(0) Is Long AndAlso TypeOf x(1) Is Long Then Return If(CStr(x(2)) = "/", CLng(x(0)) \ CLng(x(1)), CLng(x(0)) Mod CLng(x(1)))
                              Return If(CStr(x(2)) = "/", AsDouble(x(0)) / AsDouble(x(1)), AsDouble(x(0)) Mod AsDouble(x(1)))
                          End Function)
-        F(c, "tsql_xml_nodes", Function(x)
+        AddFunction(c, "tsql_xml_nodes", Function(x)
                                    If IsNull(Arg(x, 0)) Then Return Nothing
                                    If Not AsText(x(0)).Contains("<"c) Then Return "[]"
                                    Dim doc As Xml.Linq.XDocument
@@ -326,7 +326,7 @@ Public Module TsqlFunctions
                                    End Try
                                    Return Text.Json.JsonSerializer.Serialize(Xml.XPath.Extensions.XPathSelectElements(doc, AsText(x(1))).Select(Function(e) e.ToString()))
                                End Function)
-        F(c, "tsql_xml_value", Function(x)
+        AddFunction(c, "tsql_xml_value", Function(x)
                                    If IsNull(Arg(x, 0)) Then Return Nothing
                                    Dim r = Xml.XPath.Extensions.XPathEvaluate(Xml.Linq.XElement.Parse(AsText(x(0))), AsText(x(1)))
                                    Dim first = If(TypeOf r Is IEnumerable AndAlso Not TypeOf r Is String, CType(r, IEnumerable).Cast(Of Object)().FirstOrDefault(), r)
@@ -334,42 +334,42 @@ Public Module TsqlFunctions
                                    Dim v = If(TypeOf first Is Xml.Linq.XElement, CType(first, Xml.Linq.XElement).Value, If(TypeOf first Is Xml.Linq.XAttribute, CType(first, Xml.Linq.XAttribute).Value, Convert.ToString(first, Inv)))
                                    Return Coerce(v, SqlType.Parse(AsText(x(2))))
                                End Function)
-        F(c, "tsql_dtadd", Function(x)
+        AddFunction(c, "tsql_dtadd", Function(x)
                                If IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)) Then Return Nothing
                                Dim zero = New DateTime(1900, 1, 1)
                                Dim b0 = If(CLng(x(3)) = 1, ParseDate(x(0)), zero.AddDays(AsDouble(x(0))))
                                Dim d = If(CLng(x(4)) = 1, ParseDate(x(1)) - zero, TimeSpan.FromDays(AsDouble(x(1))))
                                Return DateText(If(CLng(x(2)) > 0, b0 + d, b0 - d))
                            End Function)
-        F(c, "tsql_now", Function(x) DateText(DateTime.Now))
-        F(c, "tsql_utcnow", Function(x) DateText(DateTime.UtcNow))
-        F(c, "tsql_dateadd", Function(x) If(IsNull(Arg(x, 1)) OrElse IsNull(Arg(x, 2)), Nothing, DateText(DateAdd(CStr(x(0)), AsDouble(x(1)), ParseDate(x(2))))))
-        F(c, "tsql_datediff", Function(x) If(IsNull(Arg(x, 1)) OrElse IsNull(Arg(x, 2)), Nothing, CObj(DateDiff(CStr(x(0)), ParseDate(x(1)), ParseDate(x(2))))))
-        F(c, "tsql_datepart", Function(x) If(IsNull(Arg(x, 1)), Nothing, CObj(DatePart(CStr(x(0)), ParseDate(x(1))))))
-        F(c, "tsql_datename", Function(x) If(IsNull(Arg(x, 1)), Nothing, DateName(CStr(x(0)), ParseDate(x(1)))))
-        F(c, "tsql_eomonth", Function(x)
+        AddFunction(c, "tsql_now", Function(x) DateText(DateTime.Now))
+        AddFunction(c, "tsql_utcnow", Function(x) DateText(DateTime.UtcNow))
+        AddFunction(c, "tsql_dateadd", Function(x) If(IsNull(Arg(x, 1)) OrElse IsNull(Arg(x, 2)), Nothing, DateText(DateAdd(CStr(x(0)), AsDouble(x(1)), ParseDate(x(2))))))
+        AddFunction(c, "tsql_datediff", Function(x) If(IsNull(Arg(x, 1)) OrElse IsNull(Arg(x, 2)), Nothing, CObj(DateDiff(CStr(x(0)), ParseDate(x(1)), ParseDate(x(2))))))
+        AddFunction(c, "tsql_datepart", Function(x) If(IsNull(Arg(x, 1)), Nothing, CObj(DatePart(CStr(x(0)), ParseDate(x(1))))))
+        AddFunction(c, "tsql_datename", Function(x) If(IsNull(Arg(x, 1)), Nothing, DateName(CStr(x(0)), ParseDate(x(1)))))
+        AddFunction(c, "tsql_eomonth", Function(x)
                                  If IsNull(Arg(x, 0)) Then Return Nothing
                                  Dim d = ParseDate(x(0)).Date.AddMonths(CInt(If(IsNull(Arg(x, 1)), 0L, AsDouble(x(1)))))
                                  Return DateText(New DateTime(d.Year, d.Month, DateTime.DaysInMonth(d.Year, d.Month)))
                              End Function)
-        F(c, "tsql_len", Function(x) If(IsNull(Arg(x, 0)), Nothing, CObj(CLng(AsText(x(0)).TrimEnd(" "c).Length))))
-        F(c, "tsql_datalength", Function(x)
+        AddFunction(c, "tsql_len", Function(x) If(IsNull(Arg(x, 0)), Nothing, CObj(CLng(AsText(x(0)).TrimEnd(" "c).Length))))
+        AddFunction(c, "tsql_datalength", Function(x)
                                     Dim v = Arg(x, 0)
                                     If IsNull(v) Then Return Nothing
                                     If TypeOf v Is Byte() Then Return CLng(CType(v, Byte()).Length)
                                     If TypeOf v Is String Then Return CLng(CStr(v).Length * 2)
                                     Return 8L
                                 End Function)
-        F(c, "tsql_charindex", Function(x)
+        AddFunction(c, "tsql_charindex", Function(x)
                                    If IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)) Then Return Nothing
                                    Dim start = If(IsNull(Arg(x, 2)), 1, Math.Max(1, CInt(AsDouble(x(2)))))
                                    Dim s = AsText(x(1))
                                    If start > s.Length Then Return 0L
                                    Return CLng(s.IndexOf(AsText(x(0)), start - 1, StringComparison.OrdinalIgnoreCase) + 1)
                                End Function)
-        F(c, "tsql_left", Function(x) If(IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)), Nothing, Strings.Left(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1)))))))
-        F(c, "tsql_right", Function(x) If(IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)), Nothing, Strings.Right(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1)))))))
-        F(c, "tsql_substring", Function(x)
+        AddFunction(c, "tsql_left", Function(x) If(IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)), Nothing, Strings.Left(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1)))))))
+        AddFunction(c, "tsql_right", Function(x) If(IsNull(Arg(x, 0)) OrElse IsNull(Arg(x, 1)), Nothing, Strings.Right(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1)))))))
+        AddFunction(c, "tsql_substring", Function(x)
                                    If IsNull(Arg(x, 0)) Then Return Nothing
                                    Dim s = AsText(x(0)), st = CInt(AsDouble(x(1))), ln = CInt(AsDouble(x(2)))
                                    Dim e = Math.Min(s.Length, st - 1 + ln)
@@ -377,7 +377,7 @@ Public Module TsqlFunctions
                                    If e < st Then Return ""
                                    Return s.Substring(st - 1, e - st + 1)
                                End Function)
-        F(c, "tsql_round", Function(x)
+        AddFunction(c, "tsql_round", Function(x)
                                If IsNull(Arg(x, 0)) Then Return Nothing
                                Dim d = CDec(AsDouble(x(0))), n = CInt(AsDouble(Arg(x, 1)))
                                Dim p = CDec(Math.Pow(10, n))
@@ -385,35 +385,35 @@ Public Module TsqlFunctions
                                If TypeOf x(0) Is Long Then Return CLng(r)
                                Return CDbl(r)
                            End Function)
-        F(c, "tsql_floor", Function(x) If(IsNull(Arg(x, 0)), Nothing, If(TypeOf x(0) Is Long, x(0), CObj(Math.Floor(AsDouble(x(0)))))))
-        F(c, "tsql_ceiling", Function(x) If(IsNull(Arg(x, 0)), Nothing, If(TypeOf x(0) Is Long, x(0), CObj(Math.Ceiling(AsDouble(x(0)))))))
-        F(c, "tsql_power", Function(x) If(IsNull(Arg(x, 0)), Nothing, CObj(Math.Pow(AsDouble(x(0)), AsDouble(x(1))))))
-        F(c, "tsql_newid", Function(x) Guid.NewGuid().ToString("D").ToUpperInvariant())
-        F(c, "tsql_concat", Function(x) String.Concat(x.Select(Function(v) If(IsNull(v), "", AsText(v)))))
-        F(c, "tsql_replicate", Function(x) If(IsNull(Arg(x, 0)), Nothing, String.Concat(Enumerable.Repeat(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1))))))))
-        F(c, "tsql_space", Function(x) New String(" "c, Math.Max(0, CInt(AsDouble(Arg(x, 0))))))
-        F(c, "tsql_reverse", Function(x) If(IsNull(Arg(x, 0)), Nothing, New String(AsText(x(0)).Reverse().ToArray())))
-        F(c, "tsql_stuff", Function(x)
+        AddFunction(c, "tsql_floor", Function(x) If(IsNull(Arg(x, 0)), Nothing, If(TypeOf x(0) Is Long, x(0), CObj(Math.Floor(AsDouble(x(0)))))))
+        AddFunction(c, "tsql_ceiling", Function(x) If(IsNull(Arg(x, 0)), Nothing, If(TypeOf x(0) Is Long, x(0), CObj(Math.Ceiling(AsDouble(x(0)))))))
+        AddFunction(c, "tsql_power", Function(x) If(IsNull(Arg(x, 0)), Nothing, CObj(Math.Pow(AsDouble(x(0)), AsDouble(x(1))))))
+        AddFunction(c, "tsql_newid", Function(x) Guid.NewGuid().ToString("D").ToUpperInvariant())
+        AddFunction(c, "tsql_concat", Function(x) String.Concat(x.Select(Function(v) If(IsNull(v), "", AsText(v)))))
+        AddFunction(c, "tsql_replicate", Function(x) If(IsNull(Arg(x, 0)), Nothing, String.Concat(Enumerable.Repeat(AsText(x(0)), Math.Max(0, CInt(AsDouble(x(1))))))))
+        AddFunction(c, "tsql_space", Function(x) New String(" "c, Math.Max(0, CInt(AsDouble(Arg(x, 0))))))
+        AddFunction(c, "tsql_reverse", Function(x) If(IsNull(Arg(x, 0)), Nothing, New String(AsText(x(0)).Reverse().ToArray())))
+        AddFunction(c, "tsql_stuff", Function(x)
                                If IsNull(Arg(x, 0)) Then Return Nothing
                                Dim s = AsText(x(0)), st = CInt(AsDouble(x(1))) - 1, ln = CInt(AsDouble(x(2)))
                                If st < 0 OrElse st > s.Length Then Return Nothing
                                Return s.Substring(0, st) & If(AsText(Arg(x, 3)), "") & s.Substring(Math.Min(s.Length, st + ln))
                            End Function)
-        F(c, "tsql_isnumeric", Function(x)
+        AddFunction(c, "tsql_isnumeric", Function(x)
                                    Dim v = Arg(x, 0), d As Double
                                    If IsNull(v) Then Return 0L
                                    If TypeOf v Is Long OrElse TypeOf v Is Double Then Return 1L
                                    Return If(Double.TryParse(AsText(v).Trim(), NumberStyles.Float, Inv, d), 1L, 0L)
                                End Function)
-        F(c, "tsql_format", Function(x)
+        AddFunction(c, "tsql_format", Function(x)
                                 Dim v = Arg(x, 0)
                                 If IsNull(v) Then Return Nothing
                                 Dim fmt = AsText(x(1))
                                 If TypeOf v Is String Then Return ParseDate(v).ToString(fmt, Inv)
                                 Return CDec(AsDouble(v)).ToString(fmt, Inv)
                             End Function)
-        F(c, "tsql_like_bool", Function(x) x(0))
-        F(c, "tsql_like", Function(x)
+        AddFunction(c, "tsql_like_bool", Function(x) x(0))
+        AddFunction(c, "tsql_like", Function(x)
                               If IsNull(x(0)) Then Return Nothing
                               Dim pat = AsText(x(1)), rx As New StringBuilder("^")
                               Dim i = 0
@@ -437,7 +437,7 @@ Public Module TsqlFunctions
                               Return If(Text.RegularExpressions.Regex.IsMatch(AsText(x(0)), rx.Append("$").ToString(),
                                         Text.RegularExpressions.RegexOptions.IgnoreCase Or Text.RegularExpressions.RegexOptions.Singleline), 1L, 0L)
                           End Function)
-        F(c, "tsql_hashbytes", Function(x)
+        AddFunction(c, "tsql_hashbytes", Function(x)
                                    Dim v = Arg(x, 1)
                                    If IsNull(v) Then Return Nothing
                                    Dim data = If(TypeOf v Is Byte(), CType(v, Byte()), If(TypeOf v Is String, Encoding.Unicode.GetBytes(CStr(v)), BitConverter.GetBytes(CLng(AsDouble(v)))))
@@ -448,14 +448,14 @@ Public Module TsqlFunctions
                                        Case Else : Return Security.Cryptography.SHA256.HashData(data)
                                    End Select
                                End Function)
-        F(c, "tsql_db_id", Function(x)
+        AddFunction(c, "tsql_db_id", Function(x)
                                Dim i = Engine.DatabaseNames().FindIndex(Function(n) n.Equals(AsText(Arg(x, 0)), StringComparison.OrdinalIgnoreCase))
                                Return If(i < 0, Nothing, CObj(CLng(i + 1)))
                            End Function)
-        F(c, "tsql_object_id", Function(x) eng.ObjectId(AsText(Arg(x, 0)), AsText(Arg(x, 1))))
-        F(c, "tsql_col_length", Function(x) eng.ColLength(AsText(Arg(x, 0)), AsText(Arg(x, 1))))
-        F(c, "tsql_columnproperty", Function(x) eng.ColumnProperty(Arg(x, 0), AsText(Arg(x, 1)), AsText(Arg(x, 2))))
-        F(c, "tsql_serverproperty", Function(x) eng.ServerProperty(AsText(Arg(x, 0))))
+        AddFunction(c, "tsql_object_id", Function(x) eng.ObjectId(AsText(Arg(x, 0)), AsText(Arg(x, 1))))
+        AddFunction(c, "tsql_col_length", Function(x) eng.ColLength(AsText(Arg(x, 0)), AsText(Arg(x, 1))))
+        AddFunction(c, "tsql_columnproperty", Function(x) eng.ColumnProperty(Arg(x, 0), AsText(Arg(x, 1)), AsText(Arg(x, 2))))
+        AddFunction(c, "tsql_serverproperty", Function(x) eng.ServerProperty(AsText(Arg(x, 0))))
     End Sub
 
     Public Function AddValues(a As Object, b As Object) As Object
