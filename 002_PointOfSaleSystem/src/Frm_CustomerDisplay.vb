@@ -263,7 +263,7 @@ Public Class Frm_CustomerDisplay
         End Select
 
         If F = 45 Then
-            If txt.Text.ToString.Contains(".") Then
+            If txt.Text.Contains(".") Then
                 F = 47
             End If
         End If
