@@ -115,7 +115,7 @@ Public Class Frm_AddProducts
     ''' </summary>
     Private Sub Btn_AddQty_Click(sender As Object, e As EventArgs) Handles Btn_AddQty.Click
         If txt_AddQty.Visible Then
-            Me.txt_Qty.Text = CDbl(Val(Me.txt_AddQty.Text) + Val(Me.txt_Qty.Text))
+            Me.txt_Qty.Text = Val(Me.txt_AddQty.Text) + Val(Me.txt_Qty.Text)
             txt_AddQty.Visible = (False)
             Return
         End If
