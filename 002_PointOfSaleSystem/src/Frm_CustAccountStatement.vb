@@ -596,40 +596,40 @@ Public Class Frm_CustAccountStatement
             ' Copies field by field into the typed DS_Sales table. Each copied name must exist in
             ' both tables.
             For i = 0 To ds.Tables(0).Rows.Count - 1
-                Dim DTable As DataRow = Obj_DS_Sales.Tables("InvByCust").Rows.Add()
+                Dim invoiceRow As DataRow = Obj_DS_Sales.Tables("InvByCust").Rows.Add()
 
-                DTable("InvoiceID") = ds.Tables(0).Rows(i)("InvoiceID")
-                DTable("InvoiceDate") = ds.Tables(0).Rows(i)("InvoiceDate")
-                DTable("InvoiceTime") = ds.Tables(0).Rows(i)("InvoiceTime")
-                DTable("PrintNo") = ds.Tables(0).Rows(i)("PrintNo")
-                DTable("UserID") = ds.Tables(0).Rows(i)("UserID")
-                DTable("PointNo") = ds.Tables(0).Rows(i)("PointNo")
-                DTable("CompanyID") = ds.Tables(0).Rows(i)("CompanyID")
-                DTable("BranchID") = ds.Tables(0).Rows(i)("BranchID")
-                DTable("StoreID") = ds.Tables(0).Rows(i)("StoreID")
-                DTable("CustomerID") = ds.Tables(0).Rows(i)("CustomerID")
-                DTable("Year") = ds.Tables(0).Rows(i)("Year")
-                DTable("PayTypeID") = ds.Tables(0).Rows(i)("PayTypeID")
-                DTable("TotalValue") = ds.Tables(0).Rows(i)("TotalValue")
+                invoiceRow("InvoiceID") = ds.Tables(0).Rows(i)("InvoiceID")
+                invoiceRow("InvoiceDate") = ds.Tables(0).Rows(i)("InvoiceDate")
+                invoiceRow("InvoiceTime") = ds.Tables(0).Rows(i)("InvoiceTime")
+                invoiceRow("PrintNo") = ds.Tables(0).Rows(i)("PrintNo")
+                invoiceRow("UserID") = ds.Tables(0).Rows(i)("UserID")
+                invoiceRow("PointNo") = ds.Tables(0).Rows(i)("PointNo")
+                invoiceRow("CompanyID") = ds.Tables(0).Rows(i)("CompanyID")
+                invoiceRow("BranchID") = ds.Tables(0).Rows(i)("BranchID")
+                invoiceRow("StoreID") = ds.Tables(0).Rows(i)("StoreID")
+                invoiceRow("CustomerID") = ds.Tables(0).Rows(i)("CustomerID")
+                invoiceRow("Year") = ds.Tables(0).Rows(i)("Year")
+                invoiceRow("PayTypeID") = ds.Tables(0).Rows(i)("PayTypeID")
+                invoiceRow("TotalValue") = ds.Tables(0).Rows(i)("TotalValue")
 
-                DTable("PayValue") = ds.Tables(0).Rows(i)("PayValue")
-                DTable("PointValue") = ds.Tables(0).Rows(i)("PointValue")
-                DTable("TotalTax") = ds.Tables(0).Rows(i)("TotalTax")
-                DTable("TotalDiscount") = ds.Tables(0).Rows(i)("TotalDiscount")
-                DTable("Recycle") = ds.Tables(0).Rows(i)("Recycle")
-                DTable("InvoiceType") = ds.Tables(0).Rows(i)("InvoiceType")
+                invoiceRow("PayValue") = ds.Tables(0).Rows(i)("PayValue")
+                invoiceRow("PointValue") = ds.Tables(0).Rows(i)("PointValue")
+                invoiceRow("TotalTax") = ds.Tables(0).Rows(i)("TotalTax")
+                invoiceRow("TotalDiscount") = ds.Tables(0).Rows(i)("TotalDiscount")
+                invoiceRow("Recycle") = ds.Tables(0).Rows(i)("Recycle")
+                invoiceRow("InvoiceType") = ds.Tables(0).Rows(i)("InvoiceType")
 
-                DTable("Cash") = ds.Tables(0).Rows(i)("Cash")
-                DTable("Visa") = ds.Tables(0).Rows(i)("Visa")
-                DTable("Credit") = ds.Tables(0).Rows(i)("Credit")
+                invoiceRow("Cash") = ds.Tables(0).Rows(i)("Cash")
+                invoiceRow("Visa") = ds.Tables(0).Rows(i)("Visa")
+                invoiceRow("Credit") = ds.Tables(0).Rows(i)("Credit")
 
-                DTable("UserName") = ds.Tables(0).Rows(i)("UserName")
-                DTable("CustomerName") = ds.Tables(0).Rows(i)("CustomerName")
-                DTable("PayName") = ds.Tables(0).Rows(i)("PayName")
-                DTable("CoinType") = ds.Tables(0).Rows(i)("CoinType")
+                invoiceRow("UserName") = ds.Tables(0).Rows(i)("UserName")
+                invoiceRow("CustomerName") = ds.Tables(0).Rows(i)("CustomerName")
+                invoiceRow("PayName") = ds.Tables(0).Rows(i)("PayName")
+                invoiceRow("CoinType") = ds.Tables(0).Rows(i)("CoinType")
 
-                DTable("fromDate") = fromDate
-                DTable("ToDate") = ToDate
+                invoiceRow("fromDate") = fromDate
+                invoiceRow("ToDate") = ToDate
 
 
             Next
