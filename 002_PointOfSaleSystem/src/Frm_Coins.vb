@@ -42,7 +42,6 @@ Public Class Frm_Coins
 
     End Sub
     Public Sub FillGV()
-        Dim obj1 As New SELNOLOR.BR_Coins
         Dim obj2 As New DA_POS.DA_Coins
         ' Columns bind by DataPropertyName, so the table needs columns ID, ArEnCurrencyName,
         ' CurrencySymbol, NumberOfDecimalPlaces, ConversionFactor and LocalCurrency.
