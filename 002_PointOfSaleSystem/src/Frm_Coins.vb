@@ -42,10 +42,10 @@ Public Class Frm_Coins
 
     End Sub
     Public Sub FillGV()
-        Dim obj2 As New DA_POS.DA_Coins
+        Dim coinsDA As New DA_POS.DA_Coins
         ' Columns bind by DataPropertyName, so the table needs columns ID, ArEnCurrencyName,
         ' CurrencySymbol, NumberOfDecimalPlaces, ConversionFactor and LocalCurrency.
-        Dim dt As DataTable = obj2.SelectAll()
+        Dim dt As DataTable = coinsDA.SelectAll()
         gv_data.DataSource = dt
     End Sub
 
