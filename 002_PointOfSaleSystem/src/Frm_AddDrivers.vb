@@ -56,8 +56,8 @@ Public Class Frm_AddDrivers
                 ' after the form closes.
                 ID = gv_Drivers.CurrentRow.Cells("Col_ID").Value
                 DriverName = gv_Drivers.CurrentRow.Cells("Col_DriverNameD").Value
-                Dim obj2 As New DA_POS.ClsDelivery
-                obj2.InsertDriversAvailable(ID, DriverName, 1)
+                Dim delivery As New DA_POS.ClsDelivery
+                delivery.InsertDriversAvailable(ID, DriverName, 1)
                 Me.DialogResult = DialogResult.OK
                 Me.Close()
             End If
@@ -76,8 +76,8 @@ Public Class Frm_AddDrivers
         For iRow As Integer = 0 To gv_Drivers.Rows.Count - 1
             ID = gv_Drivers.Rows.Item(iRow).Cells("Col_ID").Value
             DriverName = gv_Drivers.Rows.Item(iRow).Cells("Col_DriverNameD").Value
-            Dim obj2 As New DA_POS.ClsDelivery
-            obj2.InsertDriversAvailable(ID, DriverName, 1)
+            Dim delivery As New DA_POS.ClsDelivery
+            delivery.InsertDriversAvailable(ID, DriverName, 1)
 
         Next
         Me.DialogResult = DialogResult.OK
