@@ -351,50 +351,50 @@ Public Class Frm_Appointment
     ''' instead of the MessageBox below.
     ''' </summary>
     Sub SaveAppointmentDetails(ByVal masterID As Integer)
-        Dim objfn As New BR_DetailsInvoice
-        Dim objrfn As New DA_DetailsInvoice
+        Dim detailLine As New BR_DetailsInvoice
+        Dim detailsDA As New DA_DetailsInvoice
         Dim I As Integer
-        objfn.SInvoiceID = masterID
-        objrfn.DeleteAppointment(objfn)
+        detailLine.SInvoiceID = masterID
+        detailsDA.DeleteAppointment(detailLine)
         Try
             For I = 0 To gv_data.Rows.Count - 1
 
-                ' The same objfn is reused for every row, so every field is reassigned on each
+                ' The same detailLine is reused for every row, so every field is reassigned on each
                 ' pass. ProductCost, ServicePer, OfferQty, OfferPrice and ReurnQty are always
                 ' written as zero whatever the grid holds.
-                objfn.SInvoiceID = masterID
-                objfn.SPrintNo = 0
+                detailLine.SInvoiceID = masterID
+                detailLine.SPrintNo = 0
                 ' The branch comes from the logged-in branch, not from the Col_SBranchID cell that
                 ' FillData sets to 1.
-                objfn.SBranchID = Frm_Login.BranchNumber
-                objfn.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
-                objfn.Price = gv_data.Rows(I).Cells("Col_SellPrice").Value
-                objfn.Qty = gv_data.Rows(I).Cells("Col_Qty").Value
-                objfn.ProductCost = 0
-                objfn.DiscountPer = gv_data.Rows(I).Cells("Col_DiscountPer").Value
-                objfn.TaxPer = gv_data.Rows(I).Cells("Col_Tax").Value
-                objfn.TaxValue = gv_data.Rows(I).Cells("Col_TaxValue").Value
-                objfn.serial = gv_data.Rows(I).Cells("Col_ID").Value
-                objfn.PtoductsDesc = gv_data.Rows(I).Cells("Col_ItemName").Value
-                objfn.ServicePer = 0
-                objfn.GroupID = gv_data.Rows(I).Cells("Col_GroupID").Value
-                objfn.SellPrice = gv_data.Rows(I).Cells("Col_SellPrice").Value
-                objfn.Cost = gv_data.Rows(I).Cells("Col_Cost").Value
-                objfn.IndexRow = gv_data.Rows(I).Cells("Col_IndexRow").Value
-                objfn.OfferQty = 0
-                objfn.OfferPrice = 0
-                objfn.Total = gv_data.Rows(I).Cells("Col_Total").Value
-                objfn.ReurnQty = 0
-                objfn.IsReturnCheck = False
-                objfn.DisVal = gv_data.Rows(I).Cells("Col_DisVal").Value
+                detailLine.SBranchID = Frm_Login.BranchNumber
+                detailLine.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
+                detailLine.Price = gv_data.Rows(I).Cells("Col_SellPrice").Value
+                detailLine.Qty = gv_data.Rows(I).Cells("Col_Qty").Value
+                detailLine.ProductCost = 0
+                detailLine.DiscountPer = gv_data.Rows(I).Cells("Col_DiscountPer").Value
+                detailLine.TaxPer = gv_data.Rows(I).Cells("Col_Tax").Value
+                detailLine.TaxValue = gv_data.Rows(I).Cells("Col_TaxValue").Value
+                detailLine.serial = gv_data.Rows(I).Cells("Col_ID").Value
+                detailLine.PtoductsDesc = gv_data.Rows(I).Cells("Col_ItemName").Value
+                detailLine.ServicePer = 0
+                detailLine.GroupID = gv_data.Rows(I).Cells("Col_GroupID").Value
+                detailLine.SellPrice = gv_data.Rows(I).Cells("Col_SellPrice").Value
+                detailLine.Cost = gv_data.Rows(I).Cells("Col_Cost").Value
+                detailLine.IndexRow = gv_data.Rows(I).Cells("Col_IndexRow").Value
+                detailLine.OfferQty = 0
+                detailLine.OfferPrice = 0
+                detailLine.Total = gv_data.Rows(I).Cells("Col_Total").Value
+                detailLine.ReurnQty = 0
+                detailLine.IsReturnCheck = False
+                detailLine.DisVal = gv_data.Rows(I).Cells("Col_DisVal").Value
 
                 Dim result As Integer
                 ' FillData marks rows added on this screen with SInvoiceID -1. Those rows are
                 ' inserted; rows loaded with an appointment are updated.
                 If gv_data.Rows(I).Cells("Col_SInvoiceID").Value <> "-1" Then
-                    result = objrfn.UpdateAppointment(objfn)
+                    result = detailsDA.UpdateAppointment(detailLine)
                 Else
-                    result = objrfn.InsertAppointment(objfn)
+                    result = detailsDA.InsertAppointment(detailLine)
                 End If
             Next
             Clear()
