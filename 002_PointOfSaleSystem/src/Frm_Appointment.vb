@@ -775,11 +775,11 @@ Public Class Frm_Appointment
     ''' nothing.
     ''' </summary>
     Sub FillData(ByVal BarcodeNo As Object, Optional ByVal Iscurrency As Object = False)
-        Dim objF As New BR_Products
-        Dim objRF As New DA_Products
+        Dim product As New BR_Products
+        Dim productsDA As New DA_Products
         Try
-            objF.ProductBarcode = BarcodeNo
-            Dim D_table As DataTable = objRF.GetProductsByBarcode(objF)
+            product.ProductBarcode = BarcodeNo
+            Dim D_table As DataTable = productsDA.GetProductsByBarcode(product)
             If D_table.Rows.Count > 0 Then
                 Dim dt As New DataTable
                 dt = GetTable()
