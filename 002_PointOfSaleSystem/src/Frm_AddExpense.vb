@@ -315,8 +315,8 @@ Public Class Frm_AddExpense
         Dim DA As New DA_AddExpense
         Dim dt As DataTable
 
-        Dim DASub As New DA_POS.DA_Expenses
-        Dim BRSub As New BR_Expenses
+        Dim expenseKindsDA As New DA_POS.DA_Expenses
+        Dim expenseKind As New BR_Expenses
         Try
 
             BR.ID = CInt(TV_Expense.SelectedNode.Tag)
@@ -327,10 +327,10 @@ Public Class Frm_AddExpense
                 Clear()
                 Exit Sub
             End If
-            BRSub.ID = dt.Rows(0)("ExpenseID").ToString
+            expenseKind.ID = dt.Rows(0)("ExpenseID").ToString
             ' Taking the ID from the row switches the form to edit mode.
             Me._ID = dt.Rows(0)("ID")
-            Dim dtExpense As DataTable = DASub.SelectByID(BRSub)
+            Dim dtExpense As DataTable = expenseKindsDA.SelectByID(expenseKind)
             txt_ExpenseValue.Text = dt.Rows(0)("ExpenseValue").ToString
             Txt_Note.Text = dt.Rows(0)("Note").ToString
             Dtp_DateExpense.Value = dt.Rows(0)("DateExpense")
