@@ -297,15 +297,15 @@ Public NotInheritable Class FieldCard
             host.BringToFront()
 
             Dim hostForm2 As Form = container.FindForm()
-            Dim eng As Boolean = ModernRtl.IsArabic
+            Dim arabic As Boolean = ModernRtl.IsArabic
             Dim mirror As Boolean = hostForm2 IsNot Nothing AndAlso hostForm2.RightToLeftLayout AndAlso
                                     hostForm2.RightToLeft = RightToLeft.Yes
             For Each all As Control In grid.Controls
-                all.RightToLeft = If(eng, RightToLeft.Yes, RightToLeft.No)
+                all.RightToLeft = If(arabic, RightToLeft.Yes, RightToLeft.No)
             Next
             ' The table itself is right-to-left only for Arabic on a form that is not already
             ' mirrored. Its children are right-to-left whenever Arabic is shown.
-            grid.RightToLeft = If(Not eng OrElse mirror, RightToLeft.No, RightToLeft.Yes)
+            grid.RightToLeft = If(Not arabic OrElse mirror, RightToLeft.No, RightToLeft.Yes)
 
             recalcHost()
             ' Bottom button strip, docked under the card
