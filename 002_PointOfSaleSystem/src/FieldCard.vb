@@ -296,10 +296,10 @@ Public NotInheritable Class FieldCard
             container.Controls.Add(host)
             host.BringToFront()
 
-            Dim hostForm2 As Form = container.FindForm()
+            Dim containerForm As Form = container.FindForm()
             Dim arabic As Boolean = ModernRtl.IsArabic
-            Dim mirror As Boolean = hostForm2 IsNot Nothing AndAlso hostForm2.RightToLeftLayout AndAlso
-                                    hostForm2.RightToLeft = RightToLeft.Yes
+            Dim mirror As Boolean = containerForm IsNot Nothing AndAlso containerForm.RightToLeftLayout AndAlso
+                                    containerForm.RightToLeft = RightToLeft.Yes
             For Each all As Control In grid.Controls
                 all.RightToLeft = If(arabic, RightToLeft.Yes, RightToLeft.No)
             Next
