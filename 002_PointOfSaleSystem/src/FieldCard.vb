@@ -300,8 +300,8 @@ Public NotInheritable Class FieldCard
             Dim arabic As Boolean = ModernRtl.IsArabic
             Dim mirror As Boolean = containerForm IsNot Nothing AndAlso containerForm.RightToLeftLayout AndAlso
                                     containerForm.RightToLeft = RightToLeft.Yes
-            For Each all As Control In grid.Controls
-                all.RightToLeft = If(arabic, RightToLeft.Yes, RightToLeft.No)
+            For Each child As Control In grid.Controls
+                child.RightToLeft = If(arabic, RightToLeft.Yes, RightToLeft.No)
             Next
             ' The table itself is right-to-left only for Arabic on a form that is not already
             ' mirrored. Its children are right-to-left whenever Arabic is shown.
