@@ -504,11 +504,11 @@ Public Class Frm_AccountPermissions
         If CurrentType() = "U" Then Return CurrentId() = AppSession.UserID
         ' For a group, the check is whether the signed-in user's principal row lists that group as
         ' its GroupID.
-        Dim me_ As DataRow = _principals.Rows.Cast(Of DataRow)().
+        Dim selfRow As DataRow = _principals.Rows.Cast(Of DataRow)().
             FirstOrDefault(Function(r) Convert.ToString(r("PrincipalType")) = "U" AndAlso
                            Convert.ToInt32(r("PrincipalID")) = AppSession.UserID)
-        Return me_ IsNot Nothing AndAlso Not IsDBNull(me_("GroupID")) AndAlso
-               Convert.ToInt32(me_("GroupID")) = CurrentId()
+        Return selfRow IsNot Nothing AndAlso Not IsDBNull(selfRow("GroupID")) AndAlso
+               Convert.ToInt32(selfRow("GroupID")) = CurrentId()
     End Function
 
     Private Sub CopyFrom()
