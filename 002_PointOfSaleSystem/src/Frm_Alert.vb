@@ -47,10 +47,10 @@ Public Class Frm_Alert
             ModernLayout.Place(host, 2, 0, Label5, Txt_LimitSearch)
 
             ' Hide and remove the decorative label and panels from the group.
-            Dim parasites As Control() = New Control() {Label4, Panel1, Panel2}
-            For Each parasite As Control In parasites
-                parasite.Visible = False
-                GroupBox2.Controls.Remove(parasite)
+            Dim decorations As Control() = New Control() {Label4, Panel1, Panel2}
+            For Each decoration As Control In decorations
+                decoration.Visible = False
+                GroupBox2.Controls.Remove(decoration)
             Next
 
             ' The Cb_WithLimit toggle is a filter option, so dock it at the
