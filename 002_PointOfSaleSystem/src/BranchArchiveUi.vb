@@ -93,9 +93,9 @@ Public NotInheritable Class BranchArchiveUi
                 If archive Then
                     done &= Environment.NewLine & UiText.T("أُرشف قبل الحذف (رقم الأرشيف ") & Convert.ToString(res.Rows(0)("ArchiveId")) & UiText.T(") ويمكن استعادته من «الفروع المؤرشفة».")
                 End If
-                Dim uDis As Integer = PublicFunctions.ToInt(res.Rows(0)("UsersDisabled"), 0)
-                If uDis > 0 Then
-                    done &= Environment.NewLine & UiText.T("مستخدمون عُطِّلوا ونُقلوا للرئيسي (لهم حركات في فروع أخرى): ") & uDis
+                Dim usersDisabled As Integer = PublicFunctions.ToInt(res.Rows(0)("UsersDisabled"), 0)
+                If usersDisabled > 0 Then
+                    done &= Environment.NewLine & UiText.T("مستخدمون عُطِّلوا ونُقلوا للرئيسي (لهم حركات في فروع أخرى): ") & usersDisabled
                 End If
             End If
             If bk.Ok Then done &= Environment.NewLine & UiText.T("النسخة الاحتياطية: ") & bk.File
