@@ -285,17 +285,17 @@ Public NotInheritable Class ErrorReporter
         Dim idx As New StringBuilder()
         For Each p In items
             idx.Append(p.Fp).Append(ControlChars.Tab)
-            idx.Append(E(p.Title)).Append(ControlChars.Tab)
-            idx.Append(E(p.Screen)).Append(ControlChars.Tab)
-            idx.Append(E(p.Method)).Append(ControlChars.Tab)
-            idx.Append(E(p.Message)).Append(ControlChars.Tab)
-            idx.Append(E(p.Stack)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Title)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Screen)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Method)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Message)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Stack)).Append(ControlChars.Tab)
             idx.Append(p.Count).Append(ControlChars.Tab)
             ' The round-trip "o" format is read back by ParseDate with RoundtripKind. A value that
             ' can't be parsed loads as the current time.
             idx.Append(p.First.ToString("o")).Append(ControlChars.Tab)
             idx.Append(p.Last.ToString("o")).Append(ControlChars.Tab)
-            idx.Append(E(p.Version)).Append(ControlChars.Tab)
+            idx.Append(ToBase64(p.Version)).Append(ControlChars.Tab)
             idx.Append(If(p.Dirty, "1", "0")).AppendLine()
         Next
         IO.File.WriteAllText(IndexFile, idx.ToString(), Encoding.UTF8)
@@ -329,7 +329,7 @@ Public NotInheritable Class ErrorReporter
         Return md.ToString()
     End Function
 
-    Private Shared Function E(s As String) As String
+    Private Shared Function ToBase64(s As String) As String
         Return Convert.ToBase64String(Encoding.UTF8.GetBytes(If(s, "")))
     End Function
 
