@@ -260,11 +260,11 @@ Public NotInheritable Class ErrorReporter
                 ' Base64, so tabs and newlines inside stacks can't break a row.
                 If c.Length < 11 Then Continue For
                 Dim p = New Problem() With {
-                    .Fp = c(0), .Title = B(c(1)), .Screen = B(c(2)), .Method = B(c(3)),
-                    .Message = B(c(4)), .Stack = B(c(5)),
+                    .Fp = c(0), .Title = FromBase64(c(1)), .Screen = FromBase64(c(2)), .Method = FromBase64(c(3)),
+                    .Message = FromBase64(c(4)), .Stack = FromBase64(c(5)),
                     .Count = PublicFunctions.ToInt(c(6), 1),
                     .First = ParseDate(c(7)), .Last = ParseDate(c(8)),
-                    .Version = B(c(9)), .Dirty = (c(10) = "1")}
+                    .Version = FromBase64(c(9)), .Dirty = (c(10) = "1")}
                 ' A duplicate fingerprint in the file keeps the later line.
                 _problems(p.Fp) = p
             Next
@@ -333,7 +333,7 @@ Public NotInheritable Class ErrorReporter
         Return Convert.ToBase64String(Encoding.UTF8.GetBytes(If(s, "")))
     End Function
 
-    Private Shared Function B(s As String) As String
+    Private Shared Function FromBase64(s As String) As String
         Try
             Return Encoding.UTF8.GetString(Convert.FromBase64String(s))
         Catch
