@@ -67,11 +67,11 @@ Public NotInheritable Class ModernRtl
     ''' </summary>
     Public Shared Function Near(ctl As Control) As StringAlignment
         ' In right-to-left text the leading edge is the Far side, so Near and Far swap.
-        Return DirectCast(If(IsRtl(ctl), StringAlignment.Far, StringAlignment.Near), StringAlignment)
+        Return If(IsRtl(ctl), StringAlignment.Far, StringAlignment.Near)
     End Function
 
     Public Shared Function Far(ctl As Control) As StringAlignment
-        Return DirectCast(If(IsRtl(ctl), StringAlignment.Near, StringAlignment.Far), StringAlignment)
+        Return If(IsRtl(ctl), StringAlignment.Near, StringAlignment.Far)
     End Function
 
     ''' <summary>يُرجع StringFormat جاهزاً بمحاذاةٍ منطقيةٍ واتجاه النص.</summary>
