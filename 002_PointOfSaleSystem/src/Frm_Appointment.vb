@@ -67,7 +67,7 @@ Public Class Frm_Appointment
         Dim bruser As New DA_Users
 
         Try
-            Dim Dtcmbo As DataTable = DA_Users.GetUsersWithUserType(2, False)
+            Dim Dtcmbo As DataTable = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
             Dim dr As DataRow
             dr = Dtcmbo.NewRow()
             If PublicVariables.LanguageID = 1 Then

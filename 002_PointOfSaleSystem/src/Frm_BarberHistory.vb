@@ -64,7 +64,7 @@ Public Class Frm_BarberHistory
         Dim Bll_User As New DA_POS.DA_Users
 
         Try
-            Dim dt = DA_Users.GetUsersWithUserType(2, False)
+            Dim dt = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
             Dim dr As DataRow = dt.NewRow
             If LanguageID = 1 Then
                 dr.Item("UserName") = UiText.T("اختر")
