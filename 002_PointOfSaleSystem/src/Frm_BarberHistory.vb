@@ -61,7 +61,6 @@ Public Class Frm_BarberHistory
     End Sub
 
     Sub FillUsers()
-        Dim Bll_User As New DA_POS.DA_Users
 
         Try
             Dim dt = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
