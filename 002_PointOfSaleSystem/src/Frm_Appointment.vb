@@ -64,8 +64,6 @@ Public Class Frm_Appointment
     End Sub
     Sub Fillbarber()
 
-        Dim bruser As New DA_Users
-
         Try
             Dim Dtcmbo As DataTable = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
             Dim dr As DataRow
