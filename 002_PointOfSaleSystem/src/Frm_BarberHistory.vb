@@ -3,7 +3,7 @@ Imports DA_POS
 Public Class Frm_BarberHistory
     Public Property ProductBarcode As String
     Public Property SearchAll As String
-    Dim DT As DataSet
+    Dim historyData As DataSet
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
             LanguageID = 1
@@ -132,14 +132,14 @@ Public Class Frm_BarberHistory
             Bll_BarberHistory.FDate = Dtp_FromDate.Value
             Bll_BarberHistory.TDate = Dtp_ToDate.Value
             Bll_BarberHistory.UserID = Cmb_User.SelectedValue
-            DT = DA_DetailsInvoice.SearchBarberHistory(Bll_BarberHistory)
+            historyData = DA_DetailsInvoice.SearchBarberHistory(Bll_BarberHistory)
             ' The report is bound to this whole DataSet, so these are the table names it looks up.
-            DT.Tables(0).TableName = "BarberHistory"
-            DT.Tables(1).TableName = "CompanyInfo"
-            gv_data.DataSource = DT.Tables(0)
+            historyData.Tables(0).TableName = "BarberHistory"
+            historyData.Tables(1).TableName = "CompanyInfo"
+            gv_data.DataSource = historyData.Tables(0)
             ' Every TotalInv must be a non-null Double; otherwise the error is logged and the
             ' total keeps its previous text.
-            Dim sum As Double = DT.Tables(0).AsEnumerable().Sum(Function(row) row.Field(Of Double)("TotalInv"))
+            Dim sum As Double = historyData.Tables(0).AsEnumerable().Sum(Function(row) row.Field(Of Double)("TotalInv"))
             lbl_total.Text = sum
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "Search", ex)
@@ -150,12 +150,12 @@ Public Class Frm_BarberHistory
     End Sub
 
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click
-        ' DT is assigned only by Search, so printing needs a search that has already succeeded.
-        Dim isEnabled As Boolean = DT IsNot Nothing AndAlso DT.Tables(0).Rows.Count > 0
+        ' historyData is assigned only by Search, so printing needs a search that has already succeeded.
+        Dim isEnabled As Boolean = historyData IsNot Nothing AndAlso historyData.Tables(0).Rows.Count > 0
         If isEnabled Then
             Dim DS_Sales As New DS_Sales
             Dim DrpRpt As CrystalDecisions.CrystalReports.Engine.ReportDocument = New Rpt_BarberHistory
-            DrpRpt.SetDataSource(DT)
+            DrpRpt.SetDataSource(historyData)
             Dim frm As New Frm_Reports
             frm.CRV_Print.ReportSource = DrpRpt
             frm.WindowState = FormWindowState.Maximized
