@@ -5,7 +5,7 @@ Imports System.Drawing.Printing
 Imports CrystalDecisions.CrystalReports.Engine
 
 Public Class Frm_Alert
-    Private DT As DataSet
+    Private productsData As DataSet
 
     Public Sub New()
         ' A LanguagID of 1 keeps language 1, and any other value selects 2. This is set before the
@@ -136,14 +136,14 @@ Public Class Frm_Alert
             Else
                 BR.ProductsGroup = Val(Cmb_ProductsGroup.SelectedValue)
             End If
-            DT = DA.GetProductsByProductsSearch(BR)
+            productsData = DA.GetProductsByProductsSearch(BR)
             ' The report is given the whole DataSet, so these names must match its tables. If the
             ' query returns fewer than two tables, this line throws and the error is logged, but
-            ' DT already holds the new DataSet.
-            DT.Tables(0).TableName = "Products"
-            DT.Tables(1).TableName = "CompanyInfo"
+            ' productsData already holds the new DataSet.
+            productsData.Tables(0).TableName = "Products"
+            productsData.Tables(1).TableName = "CompanyInfo"
             gv_data.AutoGenerateColumns = False
-            gv_data.DataSource = DT.Tables(0)
+            gv_data.DataSource = productsData.Tables(0)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "Search", ex)
         End Try
@@ -154,10 +154,10 @@ Public Class Frm_Alert
         Try
             BR.Search = SearchText
             BR.Like1 = SearchText
-            DT = DA.GetProductsByLimitDemand(BR)
-            DT.Tables(0).TableName = "Products"
-            DT.Tables(1).TableName = "CompanyInfo"
-            gv_data.DataSource = DT.Tables(0)
+            productsData = DA.GetProductsByLimitDemand(BR)
+            productsData.Tables(0).TableName = "Products"
+            productsData.Tables(1).TableName = "CompanyInfo"
+            gv_data.DataSource = productsData.Tables(0)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "Search", ex)
         End Try
@@ -198,13 +198,13 @@ Public Class Frm_Alert
 
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click
         Try
-            ' DT is shared with LimitDemandSearch, so the report prints whichever search ran last.
+            ' productsData is shared with LimitDemandSearch, so the report prints whichever search ran last.
             ' A search runs here only when no usable result exists yet.
-            If DT Is Nothing OrElse DT.Tables.Count < 2 Then
+            If productsData Is Nothing OrElse productsData.Tables.Count < 2 Then
                 Search(Txt_Search.Text.Trim)
             End If
 
-            If DT Is Nothing OrElse DT.Tables.Count < 2 OrElse DT.Tables(0).Rows.Count = 0 Then
+            If productsData Is Nothing OrElse productsData.Tables.Count < 2 OrElse productsData.Tables(0).Rows.Count = 0 Then
                 MessageBox.Show(UiText.T("لا توجد أصناف في القائمة للطباعة."),
                                 Me.Text, MessageBoxButtons.OK,
                                 MessageBoxIcon.Information,
@@ -212,11 +212,11 @@ Public Class Frm_Alert
                 Return
             End If
 
-            DT.Tables(0).TableName = "Products"
-            DT.Tables(1).TableName = "CompanyInfo"
+            productsData.Tables(0).TableName = "Products"
+            productsData.Tables(1).TableName = "CompanyInfo"
 
             Dim Rpt As New Rpt_ProductLimit
-            Rpt.SetDataSource(DT)
+            Rpt.SetDataSource(productsData)
 
             Dim FR As New Frm_Reports
             FR.CRV_Print.ReportSource = Rpt
