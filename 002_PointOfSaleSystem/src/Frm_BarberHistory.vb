@@ -153,7 +153,6 @@ Public Class Frm_BarberHistory
         ' historyData is assigned only by Search, so printing needs a search that has already succeeded.
         Dim isEnabled As Boolean = historyData IsNot Nothing AndAlso historyData.Tables(0).Rows.Count > 0
         If isEnabled Then
-            Dim DS_Sales As New DS_Sales
             Dim DrpRpt As CrystalDecisions.CrystalReports.Engine.ReportDocument = New Rpt_BarberHistory
             DrpRpt.SetDataSource(historyData)
             Dim frm As New Frm_Reports
