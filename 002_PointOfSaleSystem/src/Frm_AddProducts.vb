@@ -165,7 +165,6 @@ Public Class Frm_AddProducts
     ''' </summary>
     Sub CoinsDetails()
         Dim ObjDaCore As New DA_POS.DA_Coins
-        Dim ObjBrCore As New SELNOLOR.BR_Coins
         Try
             Dim dt As DataTable = ObjDaCore.GetLocalCoins()
 
