@@ -164,9 +164,9 @@ Public Class Frm_AddProducts
     ''' logged and shown, and the previous values stay, 0 by default.
     ''' </summary>
     Sub CoinsDetails()
-        Dim ObjDaCore As New DA_POS.DA_Coins
+        Dim coinsDA As New DA_POS.DA_Coins
         Try
-            Dim dt As DataTable = ObjDaCore.GetLocalCoins()
+            Dim dt As DataTable = coinsDA.GetLocalCoins()
 
             VarCurrencyValue = dt.Rows(0)("ConversionFactor")
             VarCurrencyDecimalDigit = dt.Rows(0)("NumberOfDecimalPlaces")
