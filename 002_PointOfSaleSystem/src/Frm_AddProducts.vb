@@ -1128,12 +1128,12 @@ Public Class Frm_AddProducts
         Dr = PrintDataset.Tables("PrintBarcode").Rows.Add()
         Dr("Price") = Me.Txt_SellPrice.Text
         Dr = Nothing
-        Dim Oobject As Object
+        Dim barcodeReport As Object
 
-        Oobject = New CR_PrintBarcode()
-        Oobject.SetDataSource(PrintDataset)
+        barcodeReport = New CR_PrintBarcode()
+        barcodeReport.SetDataSource(PrintDataset)
         Dim REPORT_Form As New Frm_Reports
-        REPORT_Form.CRV_Print.ReportSource = Oobject
+        REPORT_Form.CRV_Print.ReportSource = barcodeReport
         REPORT_Form.WindowState = FormWindowState.Maximized
         REPORT_Form.ShowDialog()
     End Sub
