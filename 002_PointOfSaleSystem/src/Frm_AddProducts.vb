@@ -834,11 +834,11 @@ Public Class Frm_AddProducts
 
     End Sub
     ''' <summary>
-    ''' StrTemp holds the characters typed since the last reset, not the cell's existing value. It
+    ''' typedText holds the characters typed since the last reset, not the cell's existing value. It
     ''' is the only thing the key filter checks for an existing '.' or '-'. CellEndEdit and
     ''' txt_Qty_Leave reset it.
     ''' </summary>
-    Dim StrTemp As String = ""
+    Dim typedText As String = ""
 
     ''' <summary>
     ''' Only columns 4 to 8 (AddQty, Quantity, Firstcost, Lastcost, Cost, by designer order) are
@@ -848,14 +848,14 @@ Public Class Frm_AddProducts
     Private Sub txtEdit_Keypress(ByVal sender As Object, ByVal e As KeyPressEventArgs)
         If Not (gv_MultiStore.CurrentCell.ColumnIndex = 4 Or gv_MultiStore.CurrentCell.ColumnIndex = 5 Or gv_MultiStore.CurrentCell.ColumnIndex = 6 Or gv_MultiStore.CurrentCell.ColumnIndex = 7 Or gv_MultiStore.CurrentCell.ColumnIndex = 8) Then Exit Sub
         If IsNumeric(e.KeyChar.ToString) Or e.KeyChar = Chr(8) Or e.KeyChar = "." Then
-            If StrTemp.Contains(".") And e.KeyChar = "." Then
+            If typedText.Contains(".") And e.KeyChar = "." Then
                 e.Handled = True
             Else
                 e.Handled = False
             End If
         Else
             If gv_MultiStore.CurrentCell.ColumnIndex = 5 And e.KeyChar = "-" Then
-                If StrTemp.Contains("-") And e.KeyChar = "-" Then
+                If typedText.Contains("-") And e.KeyChar = "-" Then
                     e.Handled = True
                 Else
                     e.Handled = False
@@ -864,13 +864,13 @@ Public Class Frm_AddProducts
                 e.Handled = True
             End If
         End If
-        ' Backspace trims the last tracked character so StrTemp keeps pace with the typed text.
+        ' Backspace trims the last tracked character so typedText keeps pace with the typed text.
         If e.KeyChar = Chr(8) Then
-            If StrTemp <> "" Then StrTemp = StrTemp.Substring(0, StrTemp.Length - 1)
+            If typedText <> "" Then typedText = typedText.Substring(0, typedText.Length - 1)
         Else
-            If StrTemp.Contains(".") And e.KeyChar = "." Then Exit Sub
-            If StrTemp.Contains("-") And e.KeyChar = "-" Then Exit Sub
-            StrTemp &= e.KeyChar.ToString
+            If typedText.Contains(".") And e.KeyChar = "." Then Exit Sub
+            If typedText.Contains("-") And e.KeyChar = "-" Then Exit Sub
+            typedText &= e.KeyChar.ToString
 
         End If
     End Sub
@@ -904,7 +904,7 @@ Public Class Frm_AddProducts
             gv_MultiStore.AllowUserToAddRows = True
 
         End If
-        StrTemp = ""
+        typedText = ""
         ' AddQty works as an increment. For example, Quantity 10 with AddQty 4 becomes Quantity
         ' 14, and AddQty goes back to 0.
         If e.ColumnIndex = 4 Then
@@ -1107,10 +1107,10 @@ Public Class Frm_AddProducts
     End Sub
 
     ''' <summary>
-    ''' StrTemp is shared with the grid's key filter, so leaving this box resets it.
+    ''' typedText is shared with the grid's key filter, so leaving this box resets it.
     ''' </summary>
     Private Sub txt_Qty_Leave(sender As Object, e As EventArgs) Handles txt_Qty.Leave
-        StrTemp = ""
+        typedText = ""
     End Sub
 
     Private Sub Button4_Click(sender As Object, e As EventArgs)
