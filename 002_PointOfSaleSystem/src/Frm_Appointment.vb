@@ -590,10 +590,10 @@ Public Class Frm_Appointment
                             gv_data.DataSource = Ds.Tables(1)
                             TotalAppointmentMinute = 0
                             For I As Integer = 0 To gv_data.Rows.Count - 1
-                                Dim Objs As New BR_Products
-                                Objs.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
-                                Dim objdays As New DA_Products
-                                Dim dtminutes As DataTable = objdays.SelectByBarcodeNo(Objs)
+                                Dim product As New BR_Products
+                                product.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
+                                Dim productsDA As New DA_Products
+                                Dim dtminutes As DataTable = productsDA.SelectByBarcodeNo(product)
                                 ' Each service adds its WarnPeriods to the slot length, e.g. two
                                 ' services of 30 and 15 give 45 minutes. A barcode with no product
                                 ' row makes Rows(0) throw, and the empty Catch below swallows it.
@@ -649,10 +649,10 @@ Public Class Frm_Appointment
                 gv_data.Rows.RemoveAt(e.RowIndex)
                 TotalAppointmentMinute = 0
                 For I As Integer = 0 To gv_data.Rows.Count - 1
-                    Dim Objs As New BR_Products
-                    Objs.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
-                    Dim objdays As New DA_Products
-                    Dim dtminutes As DataTable = objdays.SelectByBarcodeNo(Objs)
+                    Dim product As New BR_Products
+                    product.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
+                    Dim productsDA As New DA_Products
+                    Dim dtminutes As DataTable = productsDA.SelectByBarcodeNo(product)
                     TotalAppointmentMinute = TotalAppointmentMinute + dtminutes.Rows(0)("WarnPeriods")
                 Next
 
@@ -719,10 +719,10 @@ Public Class Frm_Appointment
             End If
             TotalAppointmentMinute = 0
             For I As Integer = 0 To gv_data.Rows.Count - 1
-                Dim Objs As New BR_Products
-                Objs.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
-                Dim objdays As New DA_Products
-                Dim dtminutes As DataTable = objdays.SelectByBarcodeNo(Objs)
+                Dim product As New BR_Products
+                product.ProductBarcode = gv_data.Rows(I).Cells("Col_Barcode").Value
+                Dim productsDA As New DA_Products
+                Dim dtminutes As DataTable = productsDA.SelectByBarcodeNo(product)
                 TotalAppointmentMinute = TotalAppointmentMinute + dtminutes.Rows(0)("WarnPeriods")
             Next
             Fill_AvalableTime()
