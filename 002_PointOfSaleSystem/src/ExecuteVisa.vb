@@ -44,8 +44,8 @@ Public Class ExecuteVisa
                         Dim webRes = visaWebMgr.Sale(Amount, posInvoice, ecrRef)
                         If webRes IsNot Nothing AndAlso webRes.IsSuccess Then
                             visaInvoiceNumber = webRes.Invoice
-                            Dim vFrmM = New Frm_Message(UiText.T("تم الدفع بنجاح عبر جهاز الفيزا (الويب)! رقم الموافقة: ") & webRes.AuthCode, UiText.T("فيزا"), False, "", False)
-                            vFrmM.ShowDialog()
+                            Dim successMessage = New Frm_Message(UiText.T("تم الدفع بنجاح عبر جهاز الفيزا (الويب)! رقم الموافقة: ") & webRes.AuthCode, UiText.T("فيزا"), False, "", False)
+                            successMessage.ShowDialog()
                             Return True
                         Else
                             Dim vFrmN1 = New Frm_Message(UiText.T("فشلت حركة الويب أو تم رفضها: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
@@ -58,8 +58,8 @@ Public Class ExecuteVisa
                         ' not the POS invoice.
                         Dim webRes = visaWebMgr.Void(visaInvoiceNumber)
                         If webRes IsNot Nothing AndAlso webRes.IsSuccess Then
-                            Dim vFrmM2 = New Frm_Message(UiText.T("تمت عملية الإلغاء بنجاح عبر الويب!"), UiText.T("فيزا"), False, "", False)
-                            vFrmM2.ShowDialog()
+                            Dim successMessage = New Frm_Message(UiText.T("تمت عملية الإلغاء بنجاح عبر الويب!"), UiText.T("فيزا"), False, "", False)
+                            successMessage.ShowDialog()
                             Return True
                         Else
                             Dim vFrmN2 = New Frm_Message(UiText.T("فشلت عملية الإلغاء عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
@@ -70,8 +70,8 @@ Public Class ExecuteVisa
                     ElseIf Type = "Refund" Then
                         Dim webRes = visaWebMgr.Refund(Amount, posInvoice, ecrRef)
                         If webRes IsNot Nothing AndAlso webRes.IsSuccess Then
-                            Dim vFrmM3 = New Frm_Message(UiText.T("تمت عملية المرتجع بنجاح عبر الويب! رقم الموافقة: ") & webRes.AuthCode, UiText.T("فيزا"), False, "", False)
-                            vFrmM3.ShowDialog()
+                            Dim successMessage = New Frm_Message(UiText.T("تمت عملية المرتجع بنجاح عبر الويب! رقم الموافقة: ") & webRes.AuthCode, UiText.T("فيزا"), False, "", False)
+                            successMessage.ShowDialog()
                             Return True
                         Else
                             Dim vFrmN3 = New Frm_Message(UiText.T("فشلت عملية المرتجع عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
@@ -250,8 +250,8 @@ Public Class ExecuteVisa
                             End If
                             If result IsNot Nothing AndAlso result.isApproved AndAlso result.code = "00" Then
                                 visaInvoiceNumber = result.invoice
-                                Dim vFrmM = New Frm_Message(UiText.T("تم الدفع بنجاح عبر جهاز الفيزا! رقم الموافقة: ") & result.authCode, UiText.T("فيزا"), False, "", False)
-                                vFrmM.ShowDialog()
+                                Dim successMessage = New Frm_Message(UiText.T("تم الدفع بنجاح عبر جهاز الفيزا! رقم الموافقة: ") & result.authCode, UiText.T("فيزا"), False, "", False)
+                                successMessage.ShowDialog()
                                 Return True
                             Else
                                 ' Unlike the other messages, this text is not passed through
@@ -264,8 +264,8 @@ Public Class ExecuteVisa
                         ElseIf Type = "Void" Then
                             Dim result As EcrRsp_Void = visaMgr.ProcessVoid(visaInvoiceNumber)
                             If result IsNot Nothing AndAlso result.isApproved AndAlso result.code = "00" Then
-                                Dim vFrmM = New Frm_Message(UiText.T("تمت عملية الالغاء بنجاح: ") & result.authCode, UiText.T("فيزا"), False, "", False)
-                                vFrmM.ShowDialog()
+                                Dim successMessage = New Frm_Message(UiText.T("تمت عملية الالغاء بنجاح: ") & result.authCode, UiText.T("فيزا"), False, "", False)
+                                successMessage.ShowDialog()
                                 Return True
                             Else
                                 Dim vFrmN = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
@@ -276,8 +276,8 @@ Public Class ExecuteVisa
                         ElseIf Type = "Refund" Then
                             Dim result As EcrRsp_Refund = visaMgr.ProcessRefund(Amount.ToString, ecrRef, posInvoice)
                             If result IsNot Nothing AndAlso result.isApproved AndAlso result.code = "00" Then
-                                Dim vFrmM = New Frm_Message(UiText.T("تمت عملية الارتجاع بنجاح: ") & result.authCode, UiText.T("فيزا"), False, "", False)
-                                vFrmM.ShowDialog()
+                                Dim successMessage = New Frm_Message(UiText.T("تمت عملية الارتجاع بنجاح: ") & result.authCode, UiText.T("فيزا"), False, "", False)
+                                successMessage.ShowDialog()
                                 Return True
                             Else
                                 Dim vFrmN = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
