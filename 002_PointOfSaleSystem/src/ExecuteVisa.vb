@@ -48,8 +48,8 @@ Public Class ExecuteVisa
                             successMessage.ShowDialog()
                             Return True
                         Else
-                            Dim vFrmN1 = New Frm_Message(UiText.T("فشلت حركة الويب أو تم رفضها: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
-                            vFrmN1.ShowDialog()
+                            Dim failureMessage = New Frm_Message(UiText.T("فشلت حركة الويب أو تم رفضها: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
+                            failureMessage.ShowDialog()
                             Return False
                         End If
 
@@ -62,8 +62,8 @@ Public Class ExecuteVisa
                             successMessage.ShowDialog()
                             Return True
                         Else
-                            Dim vFrmN2 = New Frm_Message(UiText.T("فشلت عملية الإلغاء عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
-                            vFrmN2.ShowDialog()
+                            Dim failureMessage = New Frm_Message(UiText.T("فشلت عملية الإلغاء عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
+                            failureMessage.ShowDialog()
                             Return False
                         End If
 
@@ -74,8 +74,8 @@ Public Class ExecuteVisa
                             successMessage.ShowDialog()
                             Return True
                         Else
-                            Dim vFrmN3 = New Frm_Message(UiText.T("فشلت عملية المرتجع عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
-                            vFrmN3.ShowDialog()
+                            Dim failureMessage = New Frm_Message(UiText.T("فشلت عملية المرتجع عبر الويب: ") & If(webRes Is Nothing, "", webRes.ResponseDescription), UiText.T("فيزا"), False, "", False)
+                            failureMessage.ShowDialog()
                             Return False
                         End If
 
@@ -232,12 +232,12 @@ Public Class ExecuteVisa
                                                 ' recovered sale has isApproved set with code "00".
                                                 Exit While
                                             Else
-                                                Dim vFrmN = New Frm_Message(UiText.T("لا يزال الاتصال مقطوعاً أو الماكينة لا تستجيب. يرجى التأكد من الكيبل."), UiText.T("خطأ اتصال"), False, "", False)
-                                                vFrmN.ShowDialog()
+                                                Dim failureMessage = New Frm_Message(UiText.T("لا يزال الاتصال مقطوعاً أو الماكينة لا تستجيب. يرجى التأكد من الكيبل."), UiText.T("خطأ اتصال"), False, "", False)
+                                                failureMessage.ShowDialog()
                                             End If
                                         Else
-                                            Dim vFrmNullOnRetry = New Frm_Message(UiText.T("لا يزال الاتصال مقطوعاً أو الماكينة لا تستجيب. يرجى التأكد من الكيبل."), UiText.T("خطأ اتصال"), False, "", False)
-                                            vFrmNullOnRetry.ShowDialog()
+                                            Dim failureMessage = New Frm_Message(UiText.T("لا يزال الاتصال مقطوعاً أو الماكينة لا تستجيب. يرجى التأكد من الكيبل."), UiText.T("خطأ اتصال"), False, "", False)
+                                            failureMessage.ShowDialog()
                                         End If
                                     Else
                                         ' Any result other than Retry means the manager cancel was
@@ -256,8 +256,8 @@ Public Class ExecuteVisa
                             Else
                                 ' Unlike the other messages, this text is not passed through
                                 ' UiText.T.
-                                Dim vFrmN = New Frm_Message($"فشل الدفع{vbCrLf}" & $"Code : {If(result Is Nothing, "", result.Code)}{vbCrLf}" & $"Auth : {If(result Is Nothing, "", result.authCode)}", UiText.T("فيزا"), False, "", False)
-                                vFrmN.ShowDialog()
+                                Dim failureMessage = New Frm_Message($"فشل الدفع{vbCrLf}" & $"Code : {If(result Is Nothing, "", result.Code)}{vbCrLf}" & $"Auth : {If(result Is Nothing, "", result.authCode)}", UiText.T("فيزا"), False, "", False)
+                                failureMessage.ShowDialog()
                                 Return False
                             End If
 
@@ -268,8 +268,8 @@ Public Class ExecuteVisa
                                 successMessage.ShowDialog()
                                 Return True
                             Else
-                                Dim vFrmN = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
-                                vFrmN.ShowDialog()
+                                Dim failureMessage = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
+                                failureMessage.ShowDialog()
                                 Return False
                             End If
 
@@ -280,8 +280,8 @@ Public Class ExecuteVisa
                                 successMessage.ShowDialog()
                                 Return True
                             Else
-                                Dim vFrmN = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
-                                vFrmN.ShowDialog()
+                                Dim failureMessage = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
+                                failureMessage.ShowDialog()
                                 Return False
                             End If
 
@@ -309,8 +309,8 @@ Public Class ExecuteVisa
 
                     Else
                         WriteLog($"[VISA CONNECTION FAILED] Could not initialize terminal on {config.ComPortName} for Invoice:{InvoiceNumber}, Type:{Type}")
-                        Dim vFrmConn = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
-                        vFrmConn.ShowDialog()
+                        Dim failureMessage = New Frm_Message(UiText.T("فشلت الحركة أو تم رفضها عبر جهاز الفيزا"), UiText.T("فيزا"), False, "", False)
+                        failureMessage.ShowDialog()
                         Return False
                     End If
                 End Using
