@@ -47,34 +47,34 @@ Public Class Frm_Customers
     ''' nothing.
     ''' </summary>
     Private Sub Btn_Add_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Add.Click
-        Dim U As New SELNOLOR.BR_Customers
+        Dim customer As New SELNOLOR.BR_Customers
         Dim G As New DA_POS.DA_Customers
         Try
             If Not IsValid() Then
                 Exit Sub
             End If
             If _ID = -1 Then
-                U.GroupID = Cmb_GroupID.SelectedValue
-                U.CustName = Txt_CustName.Text
+                customer.GroupID = Cmb_GroupID.SelectedValue
+                customer.CustName = Txt_CustName.Text
                 ' Empty text is stored as 0. Any other text is passed on as it is and converted by
                 ' the property assignment, so the box must hold a number.
-                U.Discount = IIf(Txt_Discount.Text = "", 0, Txt_Discount.Text)
-                U.MaxLimit = IIf(Txt_MaxLimit.Text = "", 0, Txt_MaxLimit.Text)
-                U.Phone1 = Txt_Phone1.Text
-                U.Phone2 = Txt_Phone2.Text
-                U.Fax = Txt_Fax.Text
-                U.Address1 = Txt_Address1.Text
-                U.Email = Txt_Email.Text
-                U.Notes = Txt_Notes.Text
-                U.PriceType = Cmb_PriceType.SelectedValue
-                U.PayType = Cmb_PayType.SelectedValue
-                U.IsActive = CB_IsActive.Checked
-                U.RegisterDate = Dtp_RegisterDate.Value
-                U.CardNo = Txt_CardNo.Text
-                U.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
+                customer.Discount = IIf(Txt_Discount.Text = "", 0, Txt_Discount.Text)
+                customer.MaxLimit = IIf(Txt_MaxLimit.Text = "", 0, Txt_MaxLimit.Text)
+                customer.Phone1 = Txt_Phone1.Text
+                customer.Phone2 = Txt_Phone2.Text
+                customer.Fax = Txt_Fax.Text
+                customer.Address1 = Txt_Address1.Text
+                customer.Email = Txt_Email.Text
+                customer.Notes = Txt_Notes.Text
+                customer.PriceType = Cmb_PriceType.SelectedValue
+                customer.PayType = Cmb_PayType.SelectedValue
+                customer.IsActive = CB_IsActive.Checked
+                customer.RegisterDate = Dtp_RegisterDate.Value
+                customer.CardNo = Txt_CardNo.Text
+                customer.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
                 ' The ID returned by Insert becomes both _ID and CustomerSalesID. In non-sales
                 ' mode Clear below resets _ID to -1, while CustomerSalesID keeps it.
-                _ID = G.Insert(U)
+                _ID = G.Insert(customer)
                 CustomerSalesID = _ID
 
                 lbl_Error.ForeColor = Color.Green
@@ -122,10 +122,10 @@ Public Class Frm_Customers
             End If
             ' Check that the phone number is not already used
             If _ID = -1 Then
-                Dim U As New SELNOLOR.BR_Customers
+                Dim customer As New SELNOLOR.BR_Customers
                 Dim G As New DA_POS.DA_Customers
-                U.Phone1 = Txt_Phone1.Text
-                If G.CheckPhoneIsExsist(U) <> 0 Then
+                customer.Phone1 = Txt_Phone1.Text
+                If G.CheckPhoneIsExsist(customer) <> 0 Then
                     lbl_Error.Text = MessageHandler.ResManager.GetString("CheckPhoneIsExsist")
                     lbl_Error.ForeColor = Color.Red
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("CheckPhoneIsExsist"), MessageHandler.ResManager.GetString("Save"), False, "", False)
@@ -146,33 +146,33 @@ Public Class Frm_Customers
 
     End Function
     Private Sub Btn_Edit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Edit.Click
-        Dim U As New SELNOLOR.BR_Customers
+        Dim customer As New SELNOLOR.BR_Customers
         Dim G As New DA_POS.DA_Customers
         Try
             If Not IsValid() Then
                 Exit Sub
             End If
             If _ID <> -1 Then
-                U.ID = _ID
-                U.GroupID = Cmb_GroupID.SelectedValue
-                U.CustName = Txt_CustName.Text
-                U.Discount = IIf(Txt_Discount.Text = "", 0, Txt_Discount.Text)
-                U.MaxLimit = IIf(Txt_MaxLimit.Text = "", 0, Txt_MaxLimit.Text)
-                U.Phone1 = Txt_Phone1.Text
-                U.Phone2 = Txt_Phone2.Text
-                U.Fax = Txt_Fax.Text
-                U.Address1 = Txt_Address1.Text
-                U.Email = Txt_Email.Text
-                U.Notes = Txt_Notes.Text
-                U.PriceType = Cmb_PriceType.SelectedValue
-                U.PayType = Cmb_PayType.SelectedValue
-                U.IsActive = CB_IsActive.Checked
-                U.RegisterDate = Dtp_RegisterDate.Value
-                U.CardNo = Txt_CardNo.Text
-                U.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
+                customer.ID = _ID
+                customer.GroupID = Cmb_GroupID.SelectedValue
+                customer.CustName = Txt_CustName.Text
+                customer.Discount = IIf(Txt_Discount.Text = "", 0, Txt_Discount.Text)
+                customer.MaxLimit = IIf(Txt_MaxLimit.Text = "", 0, Txt_MaxLimit.Text)
+                customer.Phone1 = Txt_Phone1.Text
+                customer.Phone2 = Txt_Phone2.Text
+                customer.Fax = Txt_Fax.Text
+                customer.Address1 = Txt_Address1.Text
+                customer.Email = Txt_Email.Text
+                customer.Notes = Txt_Notes.Text
+                customer.PriceType = Cmb_PriceType.SelectedValue
+                customer.PayType = Cmb_PayType.SelectedValue
+                customer.IsActive = CB_IsActive.Checked
+                customer.RegisterDate = Dtp_RegisterDate.Value
+                customer.CardNo = Txt_CardNo.Text
+                customer.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
                 ' Clear below sets _ID back to -1, so the value returned by Update is only kept
                 ' until then.
-                _ID = G.Update(U)
+                _ID = G.Update(customer)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("EditDone")
                 Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("EditDone"), MessageHandler.ResManager.GetString("Edit"), False, "", False)
@@ -186,21 +186,21 @@ Public Class Frm_Customers
         End Try
     End Sub
     Private Sub Btn_Delete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Delete.Click
-        Dim U As New SELNOLOR.BR_Customers
+        Dim customer As New SELNOLOR.BR_Customers
         Dim G As New DA_POS.DA_Customers
         Try
             If _ID <> -1 Then
-                U.ID = _ID
+                customer.ID = _ID
                 Dim dt As DataTable
                 ' Any returned row means the customer is used by sales, and the delete is refused.
-                dt = G.CheckIfSalesUsed(U)
+                dt = G.CheckIfSalesUsed(customer)
                 If dt.Rows.Count > 0 Then
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("Thisclientcannotbedeleted"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                     frmok.ShowDialog()
                     Exit Sub
 
                 Else
-                    G.Delete(U)
+                    G.Delete(customer)
                     lbl_Error.ForeColor = Color.Green
                     lbl_Error.Text = MessageHandler.ResManager.GetString("DeleteDone")
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("DeleteDone"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
@@ -700,10 +700,10 @@ Public Class Frm_Customers
             End If
 
             ' If not found, load from database
-            Dim U As New SELNOLOR.BR_Customers
+            Dim customer As New SELNOLOR.BR_Customers
             Dim G As New DA_POS.DA_Customers
-            U.ID = customerId
-            Dim dt As DataTable = G.SelectByID(U)
+            customer.ID = customerId
+            Dim dt As DataTable = G.SelectByID(customer)
             If dt.Rows.Count > 0 Then
                 LoadCustomerFromRow(dt.Rows(0))
             End If
