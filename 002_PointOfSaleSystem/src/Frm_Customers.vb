@@ -48,7 +48,7 @@ Public Class Frm_Customers
     ''' </summary>
     Private Sub Btn_Add_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Add.Click
         Dim customer As New SELNOLOR.BR_Customers
-        Dim G As New DA_POS.DA_Customers
+        Dim customersDA As New DA_POS.DA_Customers
         Try
             If Not IsValid() Then
                 Exit Sub
@@ -74,7 +74,7 @@ Public Class Frm_Customers
                 customer.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
                 ' The ID returned by Insert becomes both _ID and CustomerSalesID. In non-sales
                 ' mode Clear below resets _ID to -1, while CustomerSalesID keeps it.
-                _ID = G.Insert(customer)
+                _ID = customersDA.Insert(customer)
                 CustomerSalesID = _ID
 
                 lbl_Error.ForeColor = Color.Green
@@ -123,9 +123,9 @@ Public Class Frm_Customers
             ' Check that the phone number is not already used
             If _ID = -1 Then
                 Dim customer As New SELNOLOR.BR_Customers
-                Dim G As New DA_POS.DA_Customers
+                Dim customersDA As New DA_POS.DA_Customers
                 customer.Phone1 = Txt_Phone1.Text
-                If G.CheckPhoneIsExsist(customer) <> 0 Then
+                If customersDA.CheckPhoneIsExsist(customer) <> 0 Then
                     lbl_Error.Text = MessageHandler.ResManager.GetString("CheckPhoneIsExsist")
                     lbl_Error.ForeColor = Color.Red
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("CheckPhoneIsExsist"), MessageHandler.ResManager.GetString("Save"), False, "", False)
@@ -147,7 +147,7 @@ Public Class Frm_Customers
     End Function
     Private Sub Btn_Edit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Edit.Click
         Dim customer As New SELNOLOR.BR_Customers
-        Dim G As New DA_POS.DA_Customers
+        Dim customersDA As New DA_POS.DA_Customers
         Try
             If Not IsValid() Then
                 Exit Sub
@@ -172,7 +172,7 @@ Public Class Frm_Customers
                 customer.CustBalance = IIf(Txt_CustBalance.Text = "", 0, Txt_CustBalance.Text)
                 ' Clear below sets _ID back to -1, so the value returned by Update is only kept
                 ' until then.
-                _ID = G.Update(customer)
+                _ID = customersDA.Update(customer)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("EditDone")
                 Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("EditDone"), MessageHandler.ResManager.GetString("Edit"), False, "", False)
@@ -187,20 +187,20 @@ Public Class Frm_Customers
     End Sub
     Private Sub Btn_Delete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Delete.Click
         Dim customer As New SELNOLOR.BR_Customers
-        Dim G As New DA_POS.DA_Customers
+        Dim customersDA As New DA_POS.DA_Customers
         Try
             If _ID <> -1 Then
                 customer.ID = _ID
                 Dim dt As DataTable
                 ' Any returned row means the customer is used by sales, and the delete is refused.
-                dt = G.CheckIfSalesUsed(customer)
+                dt = customersDA.CheckIfSalesUsed(customer)
                 If dt.Rows.Count > 0 Then
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("Thisclientcannotbedeleted"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
                     frmok.ShowDialog()
                     Exit Sub
 
                 Else
-                    G.Delete(customer)
+                    customersDA.Delete(customer)
                     lbl_Error.ForeColor = Color.Green
                     lbl_Error.Text = MessageHandler.ResManager.GetString("DeleteDone")
                     Dim frmok As New Frm_Message(MessageHandler.ResManager.GetString("DeleteDone"), MessageHandler.ResManager.GetString("Delete"), False, "", False)
@@ -335,9 +335,9 @@ Public Class Frm_Customers
     End Sub
 
     Public Sub FillPaymentType()
-        Dim G As New DA_POS.DA_Customers
+        Dim customersDA As New DA_POS.DA_Customers
         Dim dt As DataTable
-        dt = G.GetPaymentType
+        dt = customersDA.GetPaymentType
         ' An empty result leaves the previous DataSource in place.
         If dt.Rows.Count > 0 Then
             Me.Cmb_PayType.DisplayMember = "PaymentType"
@@ -352,10 +352,10 @@ Public Class Frm_Customers
         Me.Cmb_PriceType.DataSource = Frm_SalesPOS.LevelNames.Select(Function(n, i) New KeyValuePair(Of Integer, String)(i + 1, n)).ToList()
     End Sub
     Public Sub FillCustomersGroup()
-        Dim G As New DA_POS.DA_CustomersGroups
+        Dim groupsDA As New DA_POS.DA_CustomersGroups
         Dim dt As DataTable
         Try
-            dt = G.GetCustomerGroupIsActive()
+            dt = groupsDA.GetCustomerGroupIsActive()
             If dt.Rows.Count > 0 Then
                 Me.Cmb_GroupID.ValueMember = "ID"
                 Me.Cmb_GroupID.DisplayMember = "CustomerGroupName"
@@ -385,8 +385,8 @@ Public Class Frm_Customers
             ' The SelectAll result is cached and shared by search and lazy expand until Clear sets
             ' it to Nothing. On failure it stays Nothing, and callers treat that as no data.
             If _customersData Is Nothing Then
-                Dim G As New DA_POS.DA_Customers
-                _customersData = G.SelectAll()
+                Dim customersDA As New DA_POS.DA_Customers
+                _customersData = customersDA.SelectAll()
             End If
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "EnsureCustomersDataLoaded", ex)
@@ -500,10 +500,10 @@ Public Class Frm_Customers
             If Not hasSearch Then
                 Lbl_SearchInfo.Text = ""
                 ' Load groups from database instead of extracting from dt
-                Dim G As New DA_POS.DA_CustomersGroups
+                Dim groupsDA As New DA_POS.DA_CustomersGroups
                 ' Without a search, groups come from the active-groups query, so groups with no
                 ' customers still appear. Customers load when a group is expanded.
-                Dim groupsDt As DataTable = G.GetCustomerGroupIsActive()
+                Dim groupsDt As DataTable = groupsDA.GetCustomerGroupIsActive()
 
                 If groupsDt IsNot Nothing AndAlso groupsDt.Rows.Count > 0 Then
                     For Each row As DataRow In groupsDt.Rows
@@ -701,9 +701,9 @@ Public Class Frm_Customers
 
             ' If not found, load from database
             Dim customer As New SELNOLOR.BR_Customers
-            Dim G As New DA_POS.DA_Customers
+            Dim customersDA As New DA_POS.DA_Customers
             customer.ID = customerId
-            Dim dt As DataTable = G.SelectByID(customer)
+            Dim dt As DataTable = customersDA.SelectByID(customer)
             If dt.Rows.Count > 0 Then
                 LoadCustomerFromRow(dt.Rows(0))
             End If
