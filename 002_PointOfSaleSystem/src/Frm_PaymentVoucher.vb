@@ -99,11 +99,11 @@ Public Class Frm_PaymentVoucher
         ' Typing in Txt_JD rewrites txtReceiptVouchVal, whose own TextChanged handler also builds
         ' the words. The words are then built again here.
         txtReceiptVouchVal.Text = VoucherAmount.Normalize(Txt_JD.Text)
-        Dim [MyClass] As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
+        Dim words As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
         If PublicVariables.LanguageID = 1 Then
-            Txt_TextValue.Text = [MyClass].ConvertToArabic
+            Txt_TextValue.Text = words.ConvertToArabic
         Else
-            Txt_TextValue.Text = [MyClass].ConvertToEnglish
+            Txt_TextValue.Text = words.ConvertToEnglish
         End If
     End Sub
 
@@ -123,11 +123,11 @@ Public Class Frm_PaymentVoucher
 
     Private Sub txtReceiptVouchVal_TextChanged(sender As Object, e As EventArgs) Handles txtReceiptVouchVal.TextChanged
         Try
-            Dim [MyClass] As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
+            Dim words As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
             If PublicVariables.LanguageID = 1 Then
-                Txt_TextValue.Text = [MyClass].ConvertToArabic
+                Txt_TextValue.Text = words.ConvertToArabic
             Else
-                Txt_TextValue.Text = [MyClass].ConvertToEnglish
+                Txt_TextValue.Text = words.ConvertToEnglish
             End If
 
         Catch ex As Exception
@@ -164,9 +164,9 @@ Public Class Frm_PaymentVoucher
 
         Dtp_Date.Value = DateTime.Now
 
-        Dim MyClassBoll As New DA_PaymentVouchers()
+        Dim vouchersDa As New DA_PaymentVouchers()
         ' Shows the number returned by GetMaxID while no voucher is loaded.
-        Txt_No.Text = MyClassBoll.GetMaxID()
+        Txt_No.Text = vouchersDa.GetMaxID()
         lbl_Error.Text = ""
     End Sub
 
@@ -282,8 +282,8 @@ Public Class Frm_PaymentVoucher
         Return True
     End Function
     Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_Add.Click
-        Dim MyBoll As New BR_PaymentVouchers()
-        Dim [MyClass] As New DA_PaymentVouchers()
+        Dim voucher As New BR_PaymentVouchers()
+        Dim vouchersDa As New DA_PaymentVouchers()
         Try
 
             If IsValid() = False Then
@@ -293,7 +293,7 @@ Public Class Frm_PaymentVoucher
             ' With a voucher loaded, Add validates and then does nothing. Edit must be used to
             ' change it.
             If _ID = -1 Then
-                With MyBoll
+                With voucher
                     .RDate = Dtp_Date.Value
                     ' JD, Fils and Total all come from txtReceiptVouchVal, not from Txt_JD or
                     ' Txt_Fils.
@@ -319,7 +319,7 @@ Public Class Frm_PaymentVoucher
                 End With
                 ' The new ID must be in _ID before Stamp and Post, which key on it. Clear then
                 ' sets _ID back to -1.
-                _ID = [MyClass].Insert(MyBoll)
+                _ID = vouchersDa.Insert(voucher)
                 DocScope.Stamp("PAYMENT", PublicFunctions.ToInt(_ID, 0))
 
                 ' "PAYMENT" must match the key used by Edit's Post and Delete's ReverseSource, or
@@ -344,8 +344,8 @@ Public Class Frm_PaymentVoucher
     ''' زر التعديل : يحفظ كل ما يُعدَّل وتُعدَّل قيوده
     ''' </summary>
     Private Sub Btn_Edit_Click(sender As Object, e As EventArgs) Handles Btn_Edit.Click
-        Dim MyBoll As New BR_PaymentVouchers()
-        Dim [MyClass] As New DA_PaymentVouchers()
+        Dim voucher As New BR_PaymentVouchers()
+        Dim vouchersDa As New DA_PaymentVouchers()
         Try
 
             If IsValid() = False Then
@@ -353,7 +353,7 @@ Public Class Frm_PaymentVoucher
             End If
 
             If _ID <> -1 Then
-                With MyBoll
+                With voucher
                     .ID = _ID
                     .RDate = Dtp_Date.Value
                     .JD = VoucherAmount.Whole(VoucherAmount.Value(txtReceiptVouchVal.Text))
@@ -372,10 +372,10 @@ Public Class Frm_PaymentVoucher
                     .InvoiceID = 0
                     .UserID = Frm_Login.ID
                 End With
-                ' _ID now holds whatever Update returns, so posting uses MyBoll.ID, which is the
+                ' _ID now holds whatever Update returns, so posting uses voucher.ID, which is the
                 ' voucher actually edited.
-                _ID = [MyClass].Update(MyBoll)
-                AccountingPosting.Post("PAYMENT", MyBoll.ID, 0)
+                _ID = vouchersDa.Update(voucher)
+                AccountingPosting.Post("PAYMENT", voucher.ID, 0)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("EditDone")
                 Dim frmMessage As New Frm_Message(ResManager.GetString("EditDone"), ResManager.GetString("Edit"), False, "", False)
@@ -421,13 +421,13 @@ Public Class Frm_PaymentVoucher
     Public Sub LoadVoucher(voucherId As Integer)
         Clear()
         If voucherId > 0 Then
-            Dim MyBoll As New BR_PaymentVouchers()
-            Dim [MyClass] As New DA_PaymentVouchers()
-            MyBoll.ID = voucherId
+            Dim voucher As New BR_PaymentVouchers()
+            Dim vouchersDa As New DA_PaymentVouchers()
+            voucher.ID = voucherId
             ' _ID is set after Clear because Clear resets it to -1.
             _ID = voucherId
 
-            Dim dt = [MyClass].SelectAllByID(MyBoll)
+            Dim dt = vouchersDa.SelectAllByID(voucher)
             If dt.Rows.Count = 0 Then
                 ' No row found: Clear puts _ID back to -1 so a missing voucher cannot be edited or
                 ' deleted.
@@ -465,13 +465,13 @@ Public Class Frm_PaymentVoucher
     End Sub
     Private Sub Btn_Delete_Click(sender As Object, e As EventArgs) Handles Btn_Delete.Click
         If _ID <> -1 Then
-            Dim MyBoll As New BR_PaymentVouchers()
+            Dim voucher As New BR_PaymentVouchers()
             ' The ID comes from Txt_No.Text. LoadVoucher sets it equal to _ID.
-            MyBoll.ID = Txt_No.Text
-            Dim [MyClass] As New DA_PaymentVouchers()
-            [MyClass].Delete(MyBoll)
+            voucher.ID = Txt_No.Text
+            Dim vouchersDa As New DA_PaymentVouchers()
+            vouchersDa.Delete(voucher)
             ' احذف القيد اليومية لهذا السند إن وُجد
-            AccountingPosting.ReverseSource("PAYMENT", MyBoll.ID, 0)
+            AccountingPosting.ReverseSource("PAYMENT", voucher.ID, 0)
 
 
             lbl_Error.ForeColor = Color.Green
@@ -532,26 +532,26 @@ Public Class Frm_PaymentVoucher
         MyRow.Item("TaxDate") = Frm_Main.dtMainCompanyInfo.Rows(0).Item("TaxDate")
         MyRow.Item("StartWorkDate") = Frm_Main.dtMainCompanyInfo.Rows(0).Item("StartWorkDate")
 
-        Dim MyVow As DataRow = MyRep.Tables("dt_Voucher").Rows.Add
-        MyVow.Item("ID") = Txt_No.Text
-        MyVow.Item("JD") = VoucherAmount.Whole(VoucherAmount.Value(txtReceiptVouchVal.Text)).ToString()
+        Dim voucherRow As DataRow = MyRep.Tables("dt_Voucher").Rows.Add
+        voucherRow.Item("ID") = Txt_No.Text
+        voucherRow.Item("JD") = VoucherAmount.Whole(VoucherAmount.Value(txtReceiptVouchVal.Text)).ToString()
         ' "000" pads fils to three digits, so 5 prints as "005" and 50 as "050".
-        MyVow.Item("Fils") = VoucherAmount.Fils(VoucherAmount.Value(txtReceiptVouchVal.Text)).ToString("000")
-        MyVow.Item("Total") = txtReceiptVouchVal.Text
-        MyVow.Item("VDate") = Dtp_Date.Value
-        MyVow.Item("ClientName") = Cmb_Supplier.Text
+        voucherRow.Item("Fils") = VoucherAmount.Fils(VoucherAmount.Value(txtReceiptVouchVal.Text)).ToString("000")
+        voucherRow.Item("Total") = txtReceiptVouchVal.Text
+        voucherRow.Item("VDate") = Dtp_Date.Value
+        voucherRow.Item("ClientName") = Cmb_Supplier.Text
         ' In this report the Statment column gets the amount in words and ForValue gets the
         ' statement text. This differs from the saved record, where Statment holds Txt_ForValue.
-        MyVow.Item("Statment") = Txt_TextValue.Text
+        voucherRow.Item("Statment") = Txt_TextValue.Text
 
         If RB_Cash.Checked = True Then
-            MyVow.Item("VoucherType") = 1
+            voucherRow.Item("VoucherType") = 1
         Else
-            MyVow.Item("VoucherType") = 2
+            voucherRow.Item("VoucherType") = 2
         End If
-        MyVow.Item("CheckNo") = Txt_ChequeNo.Text
-        MyVow.Item("Bank") = Txt_Bank.Text
-        MyVow.Item("ForValue") = Txt_ForValue.Text
+        voucherRow.Item("CheckNo") = Txt_ChequeNo.Text
+        voucherRow.Item("Bank") = Txt_Bank.Text
+        voucherRow.Item("ForValue") = Txt_ForValue.Text
 
         ' The report is held as Object, so SetDataSource is resolved only at run time.
         Dim myReport As Object = New CR_PaymenttVoucher()
