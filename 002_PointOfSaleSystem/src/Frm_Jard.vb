@@ -33,12 +33,12 @@ Public Class Frm_Jard
 
     Sub Search(ByVal SearchText As Object)
         Dim Obj As New BR_Products
-        Dim Obje As New DA_Products
+        Dim productsDa As New DA_Products
         Dim DS As DataSet
         Try
             Obj.Search = CStr(SearchText)
             Obj.Like1 = CStr(SearchText)
-            DS = Obje.GetProductsByProductsSearch(Obj)
+            DS = productsDa.GetProductsByProductsSearch(Obj)
             gv_data.DataSource = DS.Tables(0)
         Catch ex As Exception
             Log_Error(Me.Text, "Search", ex)
@@ -52,11 +52,11 @@ Public Class Frm_Jard
         gv_data.AutoGenerateColumns = False
         FillColor()
 
-        Dim Odj As New DA_RelatedUnits
+        Dim relatedUnitsDa As New DA_RelatedUnits
         ' dtRelated is set before the warehouse binding may call FillGV, so that first calc
         ' already skips related-unit rows.
         dtRelated = New DataTable
-        dtRelated = Odj.SelectAll
+        dtRelated = relatedUnitsDa.SelectAll
 
         FillWarehouses()
         FillItemsGroup()
@@ -70,9 +70,9 @@ Public Class Frm_Jard
 
 
     Sub FillItemsGroup()
-        Dim Obje As New DA_GroupItems
+        Dim groupsDa As New DA_GroupItems
         Try
-            Dim dt As DataTable = Obje.GetItemsGroupIsActive()
+            Dim dt As DataTable = groupsDa.GetItemsGroupIsActive()
             Dim dr As DataRow = dt.NewRow
             If LanguageID = enuLanguage.Arabic Then
                 dr("ItemsGroupName") = UiText.T("الكل")
@@ -94,10 +94,10 @@ Public Class Frm_Jard
     End Sub
 
     Sub FillWarehouses()
-        Dim Obje As New DA_Store
+        Dim storesDa As New DA_Store
         Try
             Dim dt As DataTable
-            dt = Obje.SelectAll()
+            dt = storesDa.SelectAll()
             If dt.Rows.Count > 0 Then
                 Cmb_Warehouse.ValueMember = "ID"
                 Cmb_Warehouse.DisplayMember = "StoreName"
@@ -116,13 +116,13 @@ Public Class Frm_Jard
     End Sub
 
     Public Sub FillGV()
-        Dim Odj As New BR_Products
-        Dim Obje As New DA_Products
+        Dim productFilter As New BR_Products
+        Dim productsDa As New DA_Products
         Try
-            Odj.ProductBarcode = Txt_Barcode.Text.Trim()
-            Odj.ProductsGroup = Val(Cmb_ProductsGroup.SelectedValue)
-            Odj.StoreID = Val(Cmb_Warehouse.SelectedValue)
-            DT = Obje.GetJard(Odj)
+            productFilter.ProductBarcode = Txt_Barcode.Text.Trim()
+            productFilter.ProductsGroup = Val(Cmb_ProductsGroup.SelectedValue)
+            productFilter.StoreID = Val(Cmb_Warehouse.SelectedValue)
+            DT = productsDa.GetJard(productFilter)
 
             ' إخفاء المواد غير الفعّالة
             Dim inactiveBarcodes = DA_Products.InactiveBarcodes()
