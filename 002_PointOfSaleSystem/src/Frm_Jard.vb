@@ -257,7 +257,7 @@ Public Class Frm_Jard
             ' appears twice, only its first row is posted and later ones are skipped.
             If bc.Length = 0 OrElse dtCount.Rows.Find(bc) IsNot Nothing Then Continue For
             ' الكمية المحسوبة كما حُمِّلت، والمعدودة والتكلفة من القيم الحالية.
-            Dim qty0 As Decimal = ToDec(ValueAtLoad(row, "Qty"))
+            Dim systemQty As Decimal = ToDec(ValueAtLoad(row, "Qty"))
             Dim counted As Decimal = ToDec(row("ActualQty"))
             ' A single negative count aborts the whole posting before any document is created.
             If counted < 0D Then
@@ -268,12 +268,12 @@ Public Class Frm_Jard
             Dim cost As Decimal = ToDec(row("Cost"))
             ' Rows.Add is positional, so this order (barcode, counted, system qty, cost) must
             ' match the column order of CreateLinesTable.
-            dtCount.Rows.Add(bc, counted, qty0, cost)
-            If counted > qty0 Then gained += 1
-            If counted < qty0 Then lost += 1
+            dtCount.Rows.Add(bc, counted, systemQty, cost)
+            If counted > systemQty Then gained += 1
+            If counted < systemQty Then lost += 1
             ' This is a net figure, so losses subtract. For example, counted 8, system 10, cost
             ' 2.5 gives -5.000.
-            gainCost += (counted - qty0) * cost
+            gainCost += (counted - systemQty) * cost
             If Frm_Jard.PricingChanged(row) Then pricingChanged.Add(row)
         Next
 
