@@ -15,22 +15,22 @@ Public Class Frm_RememberDispatch
     Private Sub Frm_RememberDispatch_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Lis must be assigned before the form is shown; each entry is an order number whose
         ' dispatch items are listed.
-        For jjj = 0 To Lis.Count - 1
-            Dim BclsDelivery = New ClsDelivery
-            With BclsDelivery
-                Dim dt6 As DataTable = .Get_DispatchItemsByOrderNo(Lis(jjj))
-                For count = 0 To dt6.Rows.Count - 1
-                    Dim GetItemDetails As Boolean = .Get_ItemsByBarcodeNo(dt6.Rows(count)!ProductBarcode)
+        For orderIndex = 0 To Lis.Count - 1
+            Dim delivery = New ClsDelivery
+            With delivery
+                Dim dispatchItems As DataTable = .Get_DispatchItemsByOrderNo(Lis(orderIndex))
+                For count = 0 To dispatchItems.Rows.Count - 1
+                    Dim GetItemDetails As Boolean = .Get_ItemsByBarcodeNo(dispatchItems.Rows(count)!ProductBarcode)
                     If GetItemDetails Then
                         For tmpCounter = 0 To Gv_Remember.Rows.Count - 1
-                            If dt6.Rows(count)!ProductBarcode = Gv_Remember.Rows(tmpCounter).Cells("Col_Barcode").Value Then
+                            If dispatchItems.Rows(count)!ProductBarcode = Gv_Remember.Rows(tmpCounter).Cells("Col_Barcode").Value Then
                                 Gv_Remember.Rows(tmpCounter).Cells("Col_ID1").Value = Gv_Remember.Rows(tmpCounter).Cells("Col_ID1").Value + 1
                                 ' A repeated barcode adds one to the existing row's Col_ID1 and
                                 ' skips the Add below, so it never gets a second row.
                                 GoTo 22
                             End If
                         Next
-                        Gv_Remember.Rows.Add(dt6.Rows(count)!ProductBarcode, dt6.Rows(count)!ID, dt6.Rows(count)!ItemName)
+                        Gv_Remember.Rows.Add(dispatchItems.Rows(count)!ProductBarcode, dispatchItems.Rows(count)!ID, dispatchItems.Rows(count)!ItemName)
 22:
                         Gv_Remember.Rows(0).Selected = False
                     End If
