@@ -343,10 +343,10 @@ Public Class Frm_HoldInvoiceRestaurantsNew
 
             ' Row-major placement. With 9 columns, card 10 lands in row 1, column 1, at Left 20 +
             ' 198 = 218 and Top 20 + 138 = 158.
-            Dim KolSelas As Integer = i \ Col
-            Dim SelaMaxRigth As Integer = i Mod Col
-            Card.Left = 20 + SelaMaxRigth * StepX
-            Card.Top = 20 + KolSelas * StepY
+            Dim cardRow As Integer = i \ Col
+            Dim cardColumn As Integer = i Mod Col
+            Card.Left = 20 + cardColumn * StepX
+            Card.Top = 20 + cardRow * StepY
             ' الترتيب المحفوظ من التصميم يغلب الشبكة الافتراضية
             If Saved.ContainsKey(Card.Name) Then
                 Card.Left = Saved(Card.Name).X
