@@ -21,9 +21,9 @@ Public Class Frm_HoldInvoice
     End Function
 
     Public Sub New()
-        Dim MysLang As Double = My.Settings.LanguagID
+        Dim savedLanguage As Double = My.Settings.LanguagID
 
-        If MysLang = 1 Then
+        If savedLanguage = 1 Then
             PublicVariables.LanguageID = 1
         Else
             PublicVariables.LanguageID = 2
@@ -555,9 +555,9 @@ Public Class Frm_HoldInvoice
         For Each ctl As Control In _list.Controls
             Dim highlighted As Boolean =
                 (id IsNot Nothing AndAlso Convert.ToString(ctl.Tag) = id)
-            Dim carding As Control = ctl.Controls(0)
-            carding.BackColor = If(highlighted, ModernTheme.AccentSoft, ModernTheme.Surface)
-            For Each stripe As Control In carding.Controls
+            Dim card As Control = ctl.Controls(0)
+            card.BackColor = If(highlighted, ModernTheme.AccentSoft, ModernTheme.Surface)
+            For Each stripe As Control In card.Controls
                 If stripe.Dock = DockStyle.Right Then
                     stripe.BackColor =
                         If(highlighted, ModernTheme.Accent, ModernTheme.Surface)
