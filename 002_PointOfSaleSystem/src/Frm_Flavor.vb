@@ -118,20 +118,20 @@ Public Class Frm_Flavor
         destTable.AcceptChanges()
 
         If destTable.Rows.Count > 0 Then
-            Dim existe As Boolean = False
+            Dim found As Boolean = False
 
 
             For i = 0 To gv_data.Rows.Count - 1
                 ' Only the first matching product is used. If its barcode is already in the grid,
                 ' the existing row is selected instead of adding a duplicate.
                 If destTable.Rows(0)("ProductBarcode") = gv_data.Rows(i).Cells("Col_ProductBarcode").Value Then
-                    existe = True
+                    found = True
                     RowIndex = i
                     Exit For
                 End If
             Next
 
-            If Not existe Then
+            If Not found Then
                 AllDt = New DataTable
                 ' An empty grid starts from the three-column schema. Otherwise the table the grid
                 ' is already bound to is reused, so earlier rows are kept.
