@@ -4,9 +4,9 @@ Public Class Frm_Disposables
     Private IsLoad As Boolean = False
     Public Property TableID() As String = ""
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim myIcono As System.Drawing.Image = My.Resources.complete
-        Dim imagensmall As System.Drawing.Image = New Bitmap(myIcono, New Size(150, 150))
-        Btn_Complete.Image = imagensmall
+        Dim completeImage As System.Drawing.Image = My.Resources.complete
+        Dim buttonImage As System.Drawing.Image = New Bitmap(completeImage, New Size(150, 150))
+        Btn_Complete.Image = buttonImage
         Btn_Complete.TextImageRelation = TextImageRelation.ImageAboveText
         FillColor()
         createTempTable()
