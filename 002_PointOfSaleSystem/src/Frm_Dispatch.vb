@@ -69,13 +69,13 @@ Public Class Frm_Dispatch
     ''' </summary>
     Sub FillData()
         Try
-            Dim clsd As New ClsDelivery
-            gvOrders.DataSource = clsd.Get_DispatchDriversByStatus(0)
-            gv_Out.DataSource = clsd.Get_DispatchDriversByStatus(1)
+            Dim delivery As New ClsDelivery
+            gvOrders.DataSource = delivery.Get_DispatchDriversByStatus(0)
+            gv_Out.DataSource = delivery.Get_DispatchDriversByStatus(1)
             Me.lbl_OrderCount.Text = gvOrders.Rows.Count
             Me.lbl_OutCount.Text = gv_Out.Rows.Count
-            clsd = New ClsDelivery()
-            Dim Dt As DataTable = clsd.Get_DriversByStatus(1)
+            delivery = New ClsDelivery()
+            Dim Dt As DataTable = delivery.Get_DriversByStatus(1)
             ' gv_Drivers is unbound and filled row by row, so it is cleared first; otherwise every
             ' refresh would repeat the drivers.
             gv_Drivers.Rows.Clear()
@@ -451,8 +451,8 @@ Public Class Frm_Dispatch
         Dim frm As New Frm_Drivers
         frm.ShowDialog()
         If frm.IsCorrectPass = True Then
-            Dim frm1 As New Frm_DeliveryPayment
-            frm1.ShowDialog()
+            Dim paymentForm As New Frm_DeliveryPayment
+            paymentForm.ShowDialog()
         End If
     End Sub
 End Class
