@@ -51,8 +51,8 @@ Public Class Frm_PurchaseRep
                 ' column.
                 If dt.Columns.Contains("PaymentTerms") Then addGroup(UiText.T("حسب شروط الدفع"), Function(r) Convert.ToString(r("PaymentTerms")))
                 ' إجمالي المشتريات − المرتجعات
-                Dim grossPur = notDeleted.Where(Function(r) typeOf_(r) = 1).Sum(Function(r) totalVal(r))
-                Dim grossRet = notDeleted.Where(Function(r) typeOf_(r) = 2).Sum(Function(r) totalVal(r))
+                Dim grossPur = notDeleted.Where(Function(r) typeOf_(r) = PurchaseDocType.Purchase).Sum(Function(r) totalVal(r))
+                Dim grossRet = notDeleted.Where(Function(r) typeOf_(r) = PurchaseDocType.PurchaseReturn).Sum(Function(r) totalVal(r))
                 ' The net value is type 1 totals minus type 2 totals, while the count includes
                 ' every row that is not deleted. Rows of other types are counted but add nothing
                 ' to the value. Purchases of 100 and 50 with a return of 30 give 120.000.
