@@ -173,15 +173,15 @@ Public Class Frm_Points
         End With
     End Sub
     Public Sub FillBranches()
-        Dim Dep As New DA_POS.DA_Branches
+        Dim branchesDa As New DA_POS.DA_Branches
         Try
-            Dim rsDep As DataTable = Dep.SelectAll()
+            Dim branches As DataTable = branchesDa.SelectAll()
             ' With no branches the combo stays unbound. IsValid then stops every save at the
             ' branch check.
-            If rsDep.Rows.Count > 0 Then
+            If branches.Rows.Count > 0 Then
                 Cmb_BranchID.ValueMember = "ID"
                 Cmb_BranchID.DisplayMember = "ArName"
-                Cmb_BranchID.DataSource = rsDep
+                Cmb_BranchID.DataSource = branches
             End If
         Catch ex As Exception : Log_Error(Me.Text, "FillUsersGroup", ex)
         End Try
@@ -224,25 +224,25 @@ Public Class Frm_Points
     End Sub
 
     Public Sub FillHold()
-        Dim Dep As New DA_POS.DA_HoldInvoice
+        Dim holdDa As New DA_POS.DA_HoldInvoice
         Try
-            Dim rsDep As DataTable = Dep.SelectAll()
+            Dim holds As DataTable = holdDa.SelectAll()
             ' The placeholder writes text into the ID column, so that column must accept strings.
             ' Its value "-1" sits under "NO", which is the same column as ValueMember "No" because
             ' DataTable name lookup ignores case.
-            Dim newRow As DataRow = rsDep.NewRow()
+            Dim newRow As DataRow = holds.NewRow()
             If PublicVariables.LanguageID = 1 Then
                 newRow("ID") = UiText.T("اختر")
             Else
                 newRow("ID") = "Select"
             End If
             newRow("NO") = "-1"
-            rsDep.Rows.InsertAt(newRow, 0)
+            holds.Rows.InsertAt(newRow, 0)
 
-            If rsDep.Rows.Count > 0 Then
+            If holds.Rows.Count > 0 Then
                 Cmb_HoldID.ValueMember = "No"
                 Cmb_HoldID.DisplayMember = "ID"
-                Cmb_HoldID.DataSource = rsDep
+                Cmb_HoldID.DataSource = holds
             End If
         Catch ex As Exception : Log_Error(Me.Text, "FillUsersGroup", ex)
         End Try
@@ -402,25 +402,25 @@ Public Class Frm_Points
         FillGV()
     End Sub
     Public Sub FillGV()
-        Dim Da_Course As New DA_POS.DA_Points
+        Dim pointsDa As New DA_POS.DA_Points
         Dim Br As New SELNOLOR.BR_Points
-        Dim rsDep As DataTable = Da_Course.SelectAll()
+        Dim points As DataTable = pointsDa.SelectAll()
         Try
             ' Fresh page: show only the branch chosen for this session.
             Dim branchID As Integer = If(DA_POS.DocScope.BranchFilter > 0, DA_POS.DocScope.BranchFilter, DA_POS.DocScope.SessionBranch)
-            If branchID > 0 AndAlso rsDep.Columns.Contains("BranchID") Then
+            If branchID > 0 AndAlso points.Columns.Contains("BranchID") Then
                 ' Walks backwards because RemoveAt shifts the rows after the removed index.
-                For i As Integer = rsDep.Rows.Count - 1 To 0 Step -1
-                    If PublicFunctions.ToInt(rsDep.Rows(i)("BranchID"), 0) <> branchID Then rsDep.Rows.RemoveAt(i)
+                For i As Integer = points.Rows.Count - 1 To 0 Step -1
+                    If PublicFunctions.ToInt(points.Rows(i)("BranchID"), 0) <> branchID Then points.Rows.RemoveAt(i)
                 Next
-                rsDep.AcceptChanges()
+                points.AcceptChanges()
             End If
-            Dim pointNumbers As DataTable = Da_Course.BranchNumbers()
+            Dim pointNumbers As DataTable = pointsDa.BranchNumbers()
             If pointNumbers.Rows.Count > 0 Then
-                If Not rsDep.Columns.Contains("PointNo") Then
-                    rsDep.Columns.Add("PointNo", GetType(Integer))
+                If Not points.Columns.Contains("PointNo") Then
+                    points.Columns.Add("PointNo", GetType(Integer))
                 End If
-                For Each itmRow As DataRow In rsDep.Rows
+                For Each itmRow As DataRow In points.Rows
                     ' ToInt keeps the filter a numeric literal. For example, ID 7 gives "ID = 7",
                     ' and a non-numeric ID becomes "ID = 0".
                     Dim foundRows() As DataRow = pointNumbers.[Select]("ID = " & PublicFunctions.ToInt(itmRow("ID"), 0))
@@ -428,7 +428,7 @@ Public Class Frm_Points
                         itmRow("PointNo") = foundRows(0)("PointNo")
                     End If
                 Next
-                rsDep.AcceptChanges()
+                points.AcceptChanges()
                 ' Position PointNo first.
                 If Not gv_data.Columns.Contains("Col_PointNo") Then
                     gv_data.Columns.Insert(0, New DataGridViewTextBoxColumn() With {
@@ -442,7 +442,7 @@ Public Class Frm_Points
         End Try
         ' Outside the Try, so the grid is still bound to the filtered rows even if numbering
         ' fails.
-        gv_data.DataSource = rsDep
+        gv_data.DataSource = points
     End Sub
 
     Private Sub gv_data_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellClick
