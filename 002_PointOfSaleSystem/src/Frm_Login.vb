@@ -2266,7 +2266,7 @@ Public Class Frm_Login
         Try
             If pendingUpdate Is Nothing Then
                 ' No cached update yet — check now, showing a checking state.
-                Dim idleLabel As String = CStr(btn_Upgrade.Text)
+                Dim idleLabel As String = btn_Upgrade.Text
                 btn_Upgrade.Enabled = False
                 btn_Upgrade.Text = UiText.T("جارٍ التحقّق...")
                 Try
