@@ -372,7 +372,7 @@ Partial Public Class Frm_SearchInvoice
                 Dim docNo As String = Nothing
                 ' Rows with no entry in the dictionary keep a DBNull DocNoText and show an empty
                 ' cell.
-                If numbers.TryGetValue(CType(ToInt(row("InvoiceID"), 0), Integer), docNo) Then row("DocNoText") = docNo
+                If numbers.TryGetValue(ToInt(row("InvoiceID"), 0), docNo) Then row("DocNoText") = docNo
             Next
 
             If Not gv_data.Columns.Contains("Col_DocNo") Then
