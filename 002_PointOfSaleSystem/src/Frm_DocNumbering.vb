@@ -223,7 +223,7 @@ Public Class Frm_DocNumbering
                     ' again.
                     For Each r As DataRow In DA_POS.DA_MasterInvoice.NumberingBranches(docType).Rows
                         _nextNo(docType + "/" + Convert.ToString(r("BranchID"))) =
-                            If(IsDBNull(r("NextNo")), CType(Nothing, Integer?), CInt(Convert.ToInt32(r("NextNo"))))
+                            If(IsDBNull(r("NextNo")), CType(Nothing, Integer?), Convert.ToInt32(r("NextNo")))
                     Next
                     ' A branch missing from the result stays uncached and is queried again on the
                     ' next preview.
