@@ -117,9 +117,9 @@ Public Class Frm_HR_Payroll : Inherits HrScreen
 
         ' Totals are summed over the loaded lines and shown with three decimals. For example, Net
         ' values 450.5 and 300 show as 750.500.
-        Dim net As Decimal = CType(_lines.Rows, System.Collections.IEnumerable).Cast(Of DataRow)() _
+        Dim net As Decimal = _lines.Rows.Cast(Of DataRow)() _
             .Sum(Function(r) Dec(r("Net")))
-        Dim inst As Decimal = CType(_lines.Rows, System.Collections.IEnumerable).Cast(Of DataRow)() _
+        Dim inst As Decimal = _lines.Rows.Cast(Of DataRow)() _
             .Sum(Function(r) Dec(r("AdvanceInstallment")))
         _totals.Text = UiText.T("الموظفون ") & _lines.Rows.Count & UiText.T("   ·   الصافي ") & net.ToString("N3") & _
                        UiText.T("   ·   أقساط السلف ") & inst.ToString("N3")
@@ -173,7 +173,7 @@ Public Class Frm_HR_Payroll : Inherits HrScreen
         ' This total is only shown in the confirmation text and is 0 when no lines are loaded. The
         ' amount actually posted is decided by PayPayroll.
         Dim net As Decimal = If(_lines Is Nothing, 0D, _
-            CType(_lines.Rows, System.Collections.IEnumerable).Cast(Of DataRow)().Sum(Function(r) HrScreen.Dec(r("Net"))))
+            _lines.Rows.Cast(Of DataRow)().Sum(Function(r) HrScreen.Dec(r("Net"))))
 
         ' The default button is Yes, so pressing Enter pays in cash. Cancel aborts without calling
         ' the data layer.
@@ -198,7 +198,7 @@ Public Class Frm_HR_Payroll : Inherits HrScreen
         If _lines Is Nothing OrElse _lines.Rows.Count = 0 OrElse Not Require(CanPrint(), UiText.T("طباعة")) Then Return
         Dim sel As IEnumerable(Of DataRow)
         If all Then
-            sel = CType(_lines.Rows, System.Collections.IEnumerable).Cast(Of DataRow)()
+            sel = _lines.Rows.Cast(Of DataRow)()
         Else
             ' A single slip needs a selected grid row. Without one, nothing is printed and no
             ' message is shown.
