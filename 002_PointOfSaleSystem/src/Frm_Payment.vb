@@ -313,7 +313,7 @@ Public Class Frm_Payment
         cb.BackgroundImage = Nothing
         If icon IsNot Nothing Then cb.Image = icon
         If icon Is Nothing AndAlso legacy IsNot Nothing Then
-            cb.Image = DirectCast(New Bitmap(legacy, New Size(46, 40)), Image)
+            cb.Image = New Bitmap(legacy, New Size(46, 40))
         End If
         cb.Text = caption
         cb.Appearance = Appearance.Button
