@@ -66,7 +66,7 @@ Public Class Frm_HoldInvoiceRestaurants
             Table.FlatAppearance.BorderColor = Color.Gray
             Table.FlatStyle = FlatStyle.Flat
             Dim TableImage As Bitmap = Frm_HoldTables.TableImage(images, Convert.ToString(DtHold.Rows(i)("ID")))
-            Table.Image = CType(TableImage, System.Drawing.Image)
+            Table.Image = TableImage
 
             If Not IsNothing(Table.Image) Then
                 Table.TextAlign = ContentAlignment.BottomCenter
