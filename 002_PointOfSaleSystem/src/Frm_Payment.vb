@@ -982,8 +982,7 @@ Public Class Frm_Payment
     Private Function TotalDue() As Decimal
         ' Val reads the leading number of the label text with '.' as the decimal point, and
         ' gives 0 when there is none.
-        Dim d As Decimal = CDec(Val(Lbl_Total.Text))
-        Return d
+        Return CDec(Val(Lbl_Total.Text))
     End Function
 
     Private Function PaidSum() As Decimal
