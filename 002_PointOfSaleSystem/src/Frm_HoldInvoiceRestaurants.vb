@@ -43,10 +43,10 @@ Public Class Frm_HoldInvoiceRestaurants
             Dim ActivePeiod As Boolean = False
             If IsDBNull(DtHold.Rows(i)("StartDate")) And IsDBNull(DtHold.Rows(i)("EndDate")) Then
                 ActivePeiod = False
-            ElseIf (Not IsDBNull(DtHold.Rows(i)("StartDate"))) And IsDBNull(DtHold.Rows(i)("EndDate")) And Frm_Login.UserType <> 2 Then
+            ElseIf (Not IsDBNull(DtHold.Rows(i)("StartDate"))) And IsDBNull(DtHold.Rows(i)("EndDate")) And Frm_Login.UserType <> PublicVariables.UserType.barber Then
                 ActivePeiod = True
             End If
-            If Not IsDBNull(DtHold.Rows(i)("StartDate")) And IsDBNull(DtHold.Rows(i)("EndDate")) And Frm_Login.UserType <> 2 Then
+            If Not IsDBNull(DtHold.Rows(i)("StartDate")) And IsDBNull(DtHold.Rows(i)("EndDate")) And Frm_Login.UserType <> PublicVariables.UserType.barber Then
                 ActivePeiod = False
             End If
             Dim Table As New RoundButton()
@@ -253,7 +253,7 @@ Public Class Frm_HoldInvoiceRestaurants
                 PrintTablID = Table.Text
                 ' For user type 2, the user and start time are stamped on the table, and the
                 ' standard operations screen gets the line IDs.
-                If Frm_Login.UserType = 2 Then
+                If Frm_Login.UserType = PublicVariables.UserType.barber Then
                     _BR_HoldInvoice.UserID = Frm_Login.ID
                     _BR_HoldInvoice.StartDate = Now
                     _DA_HoldInvoice.UpdateStandardOperation(_BR_HoldInvoice)
