@@ -273,7 +273,7 @@ Public Class Frm_HoldInvoiceRestaurantsNew
 
             ElseIf Not IsDBNull(DtInvoice.Rows(i).Item("StartDate")) _
             And IsDBNull(DtInvoice.Rows(i).Item("EndDate")) _
-            And Frm_Login.UserType <> 2 Then
+            And Frm_Login.UserType <> PublicVariables.UserType.barber Then
 
                 Ok = True
 
@@ -281,7 +281,7 @@ Public Class Frm_HoldInvoiceRestaurantsNew
 
             If Not IsDBNull(DtInvoice.Rows(i).Item("StartDate")) _
             And IsDBNull(DtInvoice.Rows(i).Item("EndDate")) _
-            And Frm_Login.UserType <> 2 Then
+            And Frm_Login.UserType <> PublicVariables.UserType.barber Then
 
                 Ok = False
 
@@ -818,7 +818,7 @@ Public Class Frm_HoldInvoiceRestaurantsNew
                 ' For user type 2, the user and start time are recorded and the product IDs are
                 ' passed joined with commas, e.g. "3,7,9". With no detail rows StrProducts is
                 ' never set.
-                If Frm_Login.UserType = 2 Then
+                If Frm_Login.UserType = PublicVariables.UserType.barber Then
                     BrHoldInvoice.UserID = Frm_Login.ID
                     BrHoldInvoice.StartDate = Now
                     DaHoldInvoice.UpdateStandardOperation(BrHoldInvoice)
