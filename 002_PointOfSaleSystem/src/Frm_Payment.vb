@@ -737,9 +737,9 @@ Public Class Frm_Payment
         NonCashLines.Clear()
         ' Type 3 records the whole invoice total against the card, whatever was typed in the
         ' card box.
-        If PaymentType = 3 Then  ' a single card covers the whole invoice total
+        If PaymentType = PublicVariables.PaymentType.Visa Then  ' a single card covers the whole invoice total
             NonCashLines.Add(New KeyValuePair(Of Integer, Decimal)(NonCashMethodID, CDec(Val(Lbl_Total.Text))))
-        ElseIf PaymentType = 4 Then  ' split: every card's own share
+        ElseIf PaymentType = PublicVariables.PaymentType.Multi Then  ' split: every card's own share
             ' Only positive amounts become lines, so an empty or zero box is left out.
             If Cb_Visa.Checked AndAlso Val(txt_Visa.Text) > 0 Then
                 NonCashLines.Add(New KeyValuePair(Of Integer, Decimal)(NonCashMethodID, CDec(Val(txt_Visa.Text))))
@@ -1189,13 +1189,13 @@ Public Class Frm_Payment
         ' Types set here: 1 for cash only, 3 for one card method only, 2 for credit only, 4
         ' for any mix. For types 1 to 3 the three Val amounts stay 0.
         If usedDebts = 1 AndAlso cash > 0 Then
-            PaymentType = 1
+            PaymentType = PublicVariables.PaymentType.Cash
         ElseIf usedDebts = 1 AndAlso visaLines.Count = 1 Then
-            PaymentType = 3
+            PaymentType = PublicVariables.PaymentType.Visa
         ElseIf usedDebts = 1 AndAlso credit > 0 Then
-            PaymentType = 2
+            PaymentType = PublicVariables.PaymentType.Credit
         Else
-            PaymentType = 4
+            PaymentType = PublicVariables.PaymentType.Multi
             ' In a split sale the cash share is whatever the card and credit lines leave of
             ' the total, not the cash tendered, so the change stays out of it. Example: total
             ' 100, card 40, cash 80 gives Valcash 60 and Change 20.
@@ -1270,7 +1270,7 @@ Public Class Frm_Payment
     Public Sub IsClear()
         Total = 0
         Change = 0 : Valcash = 0 : Valvisa = 0 : Valcredit = 0
-        PaymentType = 1
+        PaymentType = PublicVariables.PaymentType.Cash
         ISFocusCash = False : ISFocusVisa = False : ISFocusCredit = False
         Cash = 0 : Visa = 0 : Credit = 0
     End Sub
@@ -1357,7 +1357,7 @@ Public Class Frm_Payment
             CB_Multi.Enabled = False
             CB_Delevery.Visible = False
         End If
-        If config.IsVisaEnabled And PaymentType = 3 Then
+        If config.IsVisaEnabled And PaymentType = PublicVariables.PaymentType.Visa Then
             Btn_Done_Click(sender, e)
         End If
 
@@ -1660,16 +1660,16 @@ Public Class Frm_Payment
             ' Cash with a positive amount wins, then card, then credit. Split mode then
             ' overrides all of them with type 4.
             If CB_Cash.Checked = True And Val(txt_Cash.Text) > 0 Then
-                PaymentType = 1
+                PaymentType = PublicVariables.PaymentType.Cash
             ElseIf Cb_Visa.Checked Then
-                PaymentType = 3
+                PaymentType = PublicVariables.PaymentType.Visa
             ElseIf Cb_Delayed.Checked Then
-                PaymentType = 2
+                PaymentType = PublicVariables.PaymentType.Credit
             Else
-                PaymentType = 1
+                PaymentType = PublicVariables.PaymentType.Cash
             End If
             If CB_Multi.Checked Then
-                PaymentType = 4
+                PaymentType = PublicVariables.PaymentType.Multi
                 Valcash = Val(txt_Cash.Text)
                 Valvisa = Val(txt_Visa.Text)
                 Valcredit = Val(txt_Credit.Text)
