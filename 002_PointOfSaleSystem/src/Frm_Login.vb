@@ -1784,13 +1784,13 @@ Public Class Frm_Login
         Dim server As String = ""
         Dim mydb As String = ""
 
-        Dim strConnectionString As New SqlConnectionStringBuilder(newcon)
+        Dim connectionBuilder As New SqlConnectionStringBuilder(newcon)
 
-        server = strConnectionString.DataSource
-        mydb = strConnectionString.InitialCatalog
+        server = connectionBuilder.DataSource
+        mydb = connectionBuilder.InitialCatalog
         ' master with the saved connection's own login; a fixed Windows login fails on a SQL-login server.
-        strConnectionString.InitialCatalog = "master"
-        con = New SqlConnection(strConnectionString.ConnectionString)
+        connectionBuilder.InitialCatalog = "master"
+        con = New SqlConnection(connectionBuilder.ConnectionString)
         con.Open()
         If server = "" Or mydb = "" Then
             MsgBox("Server Name & Database Blank Field")
@@ -1816,8 +1816,8 @@ Public Class Frm_Login
         Using inFile As FileStream = fi.OpenRead()
             If (File.GetAttributes(fi.FullName) And FileAttributes.Hidden) <> FileAttributes.Hidden And fi.Extension <> ".gz" Then
                 Using outFile As FileStream = File.Create(fi.FullName + ".gz")
-                    Using Compress As New GZipStream(outFile, CompressionMode.Compress)
-                        inFile.CopyTo(Compress)
+                    Using gzip As New GZipStream(outFile, CompressionMode.Compress)
+                        inFile.CopyTo(gzip)
                         Console.WriteLine("Compressed {0} from {1} to {2} bytes.", fi.Name, fi.Length.ToString(), outFile.Length.ToString())
                     End Using
                 End Using
