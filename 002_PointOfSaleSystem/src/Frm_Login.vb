@@ -1826,10 +1826,8 @@ Public Class Frm_Login
     End Sub
 
     Public Sub query(ByVal que As String)
-        Dim str As String
         Try
-            str = que
-            cmd = New SqlCommand(str, con)
+            cmd = New SqlCommand(que, con)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
             Log_Error("Frm_Login", "query", ex)
