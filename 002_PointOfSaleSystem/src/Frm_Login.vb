@@ -1451,11 +1451,11 @@ Public Class Frm_Login
 
         Dim tblShift As DataTable = Usrda.GetShift(Usrobj, DateTime.Now())
         If tblShift.Rows.Count > 0 Then ' متوفر شفت
-            Dim dateS1 As DateTime = PublicFunctions.AtTimeOfDay(Date.Today, tblShift.Rows(0)("StartShift"))
-            Dim dateE1 As DateTime = PublicFunctions.AtTimeOfDay(Date.Today, tblShift.Rows(0)("EndShift"))
+            Dim shiftStart As DateTime = PublicFunctions.AtTimeOfDay(Date.Today, tblShift.Rows(0)("StartShift"))
+            Dim shiftEnd As DateTime = PublicFunctions.AtTimeOfDay(Date.Today, tblShift.Rows(0)("EndShift"))
             If tblShift.Rows(0)("R") <> 0 Then   'اذا كانت قيمة العودة من الشفت المحدد'1
             Else
-                Dim msg As New Frm_Message(ResManager.GetString("DontYourShift") + " " + Format(dateS1, "hh:mm:ss tt") + vbCr + " " + ResManager.GetString("DontYourEndShift") + " " + Format(dateE1, "hh:mm:ss tt"), ResManager.GetString("Alert"), True, "", True)
+                Dim msg As New Frm_Message(ResManager.GetString("DontYourShift") + " " + Format(shiftStart, "hh:mm:ss tt") + vbCr + " " + ResManager.GetString("DontYourEndShift") + " " + Format(shiftEnd, "hh:mm:ss tt"), ResManager.GetString("Alert"), True, "", True)
                 msg.ShowDialog()
                 Exit Sub
             End If
