@@ -14,12 +14,12 @@ Public Class Frm_Drivers
         ' An empty password does nothing and leaves the form open.
         If txtPassword.Text.Length > 0 Then
 
-            Dim X As New DataTable
+            Dim matchingUsers As New DataTable
             Dim Da As New DA_POS.DA_Users
 
             ' The check uses the user id from settings; Val turns a non-numeric setting into 0.
-            X = Da.ChechUserNamePassAndCardNo(Val(My.Settings.UserName), PublicFunctions.EncryptXl(txtPassword.Text))
-            If X.Rows.Count < 1 Then
+            matchingUsers = Da.ChechUserNamePassAndCardNo(Val(My.Settings.UserName), PublicFunctions.EncryptXl(txtPassword.Text))
+            If matchingUsers.Rows.Count < 1 Then
                 Console.Beep()
                 Console.Beep()
                 Console.Beep()
@@ -47,11 +47,11 @@ Public Class Frm_Drivers
     End Sub
 
     Private Sub txtPassword_Click(sender As Object, e As EventArgs) Handles txtPassword.Click
-        Dim Info As New Frm_KeyPad
-        Info.ShowDialog()
-        Dim Val As String = Info.ReturnVlue
-        Info.Dispose()
+        Dim keyPad As New Frm_KeyPad
+        keyPad.ShowDialog()
+        Dim password As String = keyPad.ReturnVlue
+        keyPad.Dispose()
         ' The keypad result replaces any text already typed.
-        txtPassword.Text = Val
+        txtPassword.Text = password
     End Sub
 End Class
