@@ -80,11 +80,11 @@ Public Class Frm_OutDispatch
 
         Dim objFrmKeyPad As New Frm_KeyPad
         objFrmKeyPad.ShowDialog()
-        Dim ID As String = objFrmKeyPad.ReturnVlue
+        Dim password As String = objFrmKeyPad.ReturnVlue
         Dim objUser As New DA_Users
         ' The keypad entry is encrypted and checked against the logged-in user; no matching row
         ' means a wrong password, and no order is changed.
-        Dim TableUser As DataTable = objUser.ChechUserNamePassAndCardNo(Frm_Login.SavedUserId, PublicFunctions.EncryptXl(ID))
+        Dim TableUser As DataTable = objUser.ChechUserNamePassAndCardNo(Frm_Login.SavedUserId, PublicFunctions.EncryptXl(password))
         If TableUser.Rows.Count < 1 Then
             Console.Beep()
             Console.Beep()
