@@ -145,7 +145,7 @@ Public Class Frm_HoldInvoice
             dig.IsPass = True
             dig.ShowDialog()
 
-            Return Convert.ToString(Me.DtPermissions.Rows(0)("Hold")) = Convert.ToString(dig.ReturnVlue)
+            Return Convert.ToString(Me.DtPermissions.Rows(0)("Hold")) = dig.ReturnVlue
         End Using
     End Function
 
