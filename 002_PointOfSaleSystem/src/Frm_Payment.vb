@@ -1276,68 +1276,68 @@ Public Class Frm_Payment
     End Sub
     Public Sub FillColor()
         Me.SuspendLayout()
-        Dim color_ As Color = Color.FromArgb(My.Settings("SystemColor"))
-        Dim color1 As Color = Color.FromArgb(My.Settings("TextColor"))
-        Me.Btn_Zero.BackColor = color_
-        Me.Btn_Dot.BackColor = color_
-        Me.Btn_One.BackColor = color_
-        Me.Btn_Two.BackColor = color_
-        Me.Btn_Three.BackColor = color_
-        Me.Btn_Four.BackColor = color_
-        Me.Btn_Five.BackColor = color_
-        Me.Btn_Six.BackColor = color_
-        Me.Btn_Seven.BackColor = color_
-        Me.Btn_nine.BackColor = color_
-        Me.Btn_eight.BackColor = color_
+        Dim systemColor As Color = Color.FromArgb(My.Settings("SystemColor"))
+        Dim textColor As Color = Color.FromArgb(My.Settings("TextColor"))
+        Me.Btn_Zero.BackColor = systemColor
+        Me.Btn_Dot.BackColor = systemColor
+        Me.Btn_One.BackColor = systemColor
+        Me.Btn_Two.BackColor = systemColor
+        Me.Btn_Three.BackColor = systemColor
+        Me.Btn_Four.BackColor = systemColor
+        Me.Btn_Five.BackColor = systemColor
+        Me.Btn_Six.BackColor = systemColor
+        Me.Btn_Seven.BackColor = systemColor
+        Me.Btn_nine.BackColor = systemColor
+        Me.Btn_eight.BackColor = systemColor
 
-        Me.bt10.BackColor = color_
-        Me.bt20.BackColor = color_
-        Me.bt30.BackColor = color_
-        Me.bt40.BackColor = color_
-        Me.bt50.BackColor = color_
-        Me.bt5.BackColor = color_
+        Me.bt10.BackColor = systemColor
+        Me.bt20.BackColor = systemColor
+        Me.bt30.BackColor = systemColor
+        Me.bt40.BackColor = systemColor
+        Me.bt50.BackColor = systemColor
+        Me.bt5.BackColor = systemColor
 
-        Me.Btn_Close.BackColor = color_
-        Me.Btn_BackSpace.BackColor = color_
-        Me.Btn_Done.BackColor = color_
-        Me.CB_Cash.BackColor = color_
+        Me.Btn_Close.BackColor = systemColor
+        Me.Btn_BackSpace.BackColor = systemColor
+        Me.Btn_Done.BackColor = systemColor
+        Me.CB_Cash.BackColor = systemColor
 
-        Me.Cb_Delayed.BackColor = color_
-        Me.CB_Multi.BackColor = color_
-        Me.Cb_Visa.BackColor = color_
-        Me.CB_Delevery.BackColor = color_
-        Me.btn_Keyboard.BackColor = color_
+        Me.Cb_Delayed.BackColor = systemColor
+        Me.CB_Multi.BackColor = systemColor
+        Me.Cb_Visa.BackColor = systemColor
+        Me.CB_Delevery.BackColor = systemColor
+        Me.btn_Keyboard.BackColor = systemColor
 
-        Me.Label19.BackColor = color_
-        Me.Label19.ForeColor = color1
-        Me.Btn_Zero.ForeColor = color1
-        Me.Btn_Dot.ForeColor = color1
-        Me.Btn_One.ForeColor = color1
-        Me.Btn_Two.ForeColor = color1
-        Me.Btn_Three.ForeColor = color1
-        Me.Btn_Four.ForeColor = color1
-        Me.Btn_Five.ForeColor = color1
-        Me.Btn_Six.ForeColor = color1
-        Me.Btn_Seven.ForeColor = color1
-        Me.Btn_eight.ForeColor = color1
-        Me.Btn_nine.ForeColor = color1
+        Me.Label19.BackColor = systemColor
+        Me.Label19.ForeColor = textColor
+        Me.Btn_Zero.ForeColor = textColor
+        Me.Btn_Dot.ForeColor = textColor
+        Me.Btn_One.ForeColor = textColor
+        Me.Btn_Two.ForeColor = textColor
+        Me.Btn_Three.ForeColor = textColor
+        Me.Btn_Four.ForeColor = textColor
+        Me.Btn_Five.ForeColor = textColor
+        Me.Btn_Six.ForeColor = textColor
+        Me.Btn_Seven.ForeColor = textColor
+        Me.Btn_eight.ForeColor = textColor
+        Me.Btn_nine.ForeColor = textColor
 
-        Me.bt10.ForeColor = color1
-        Me.bt20.ForeColor = color1
-        Me.bt30.ForeColor = color1
-        Me.bt40.ForeColor = color1
-        Me.bt50.ForeColor = color1
-        Me.bt5.ForeColor = color1
+        Me.bt10.ForeColor = textColor
+        Me.bt20.ForeColor = textColor
+        Me.bt30.ForeColor = textColor
+        Me.bt40.ForeColor = textColor
+        Me.bt50.ForeColor = textColor
+        Me.bt5.ForeColor = textColor
 
-        Me.Btn_Close.ForeColor = color1
-        Me.Btn_BackSpace.ForeColor = color1
-        Me.Btn_Done.ForeColor = color1
-        Me.CB_Cash.ForeColor = color1
-        Me.Cb_Delayed.ForeColor = color1
-        Me.CB_Multi.ForeColor = color1
-        Me.Cb_Visa.ForeColor = color1
-        Me.CB_Delevery.ForeColor = color1
-        Me.btn_Keyboard.ForeColor = color1
+        Me.Btn_Close.ForeColor = textColor
+        Me.Btn_BackSpace.ForeColor = textColor
+        Me.Btn_Done.ForeColor = textColor
+        Me.CB_Cash.ForeColor = textColor
+        Me.Cb_Delayed.ForeColor = textColor
+        Me.CB_Multi.ForeColor = textColor
+        Me.Cb_Visa.ForeColor = textColor
+        Me.CB_Delevery.ForeColor = textColor
+        Me.btn_Keyboard.ForeColor = textColor
         Me.ResumeLayout()
     End Sub
 
