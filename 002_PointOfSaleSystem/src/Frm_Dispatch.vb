@@ -3,7 +3,7 @@ Imports System.Data.OleDb
 
 ''' <summary>
 ''' Dispatch screen built around three grids: waiting orders (gvOrders), available drivers
-''' (gv_Drivers) and drivers out (gv_Out). Picks on gvOrders are kept across clicks by Table1 and
+''' (gv_Drivers) and drivers out (gv_Out). Picks on gvOrders are kept across clicks by pickedRowIndexes and
 ''' the IsLoad and IsLeav flags.
 ''' </summary>
 Public Class Frm_Dispatch
@@ -127,7 +127,7 @@ Public Class Frm_Dispatch
         End If
         ' After a dispatch the recorded clicks are dropped and IsLeav is set, so the next click on
         ' gvOrders starts a fresh pick.
-        Table1.Clear()
+        pickedRowIndexes.Clear()
         For i As Integer = 0 To gvOrders.Rows.Count - 1
             gvOrders.Rows(i).Selected = False
         Next
@@ -210,26 +210,26 @@ Public Class Frm_Dispatch
     End Sub
 
     ''' <summary>
-    ''' Records the row index of each mouse-down in Table1, except the first one after a load or
+    ''' Records the row index of each mouse-down in pickedRowIndexes, except the first one after a load or
     ''' refresh. Any press also shortens the refresh to 20 seconds.
     ''' </summary>
     Private Sub gvOrders_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvOrders.CellMouseDown
         If IsLoad = True Then
             IsLoad = False
         Else
-            Table1.Rows.Add(gvOrders.CurrentRow.Index)
+            pickedRowIndexes.Rows.Add(gvOrders.CurrentRow.Index)
         End If
         tiRferesh.Interval = 20000
     End Sub
     ''' <summary>
-    ''' Table1 holds gvOrders row indexes as strings in column "Name". MouseClick converts them back
+    ''' pickedRowIndexes holds gvOrders row indexes as strings in column "Name". MouseClick converts them back
     ''' to indexes.
     ''' </summary>
     Sub createTempTable()
-        Table1 = New DataTable("Temp")
+        pickedRowIndexes = New DataTable("Temp")
         Dim COl As New DataColumn("Name")
         COl.DataType = System.Type.GetType("System.String")
-        Table1.Columns.Add(COl)
+        pickedRowIndexes.Columns.Add(COl)
     End Sub
     ''' <summary>
     ''' Replays the recorded indexes to toggle each row's selection, so plain clicks add or remove
@@ -238,13 +238,13 @@ Public Class Frm_Dispatch
     ''' </summary>
     Private Sub gvOrders_MouseClick(sender As Object, e As MouseEventArgs) Handles gvOrders.MouseClick
         If IsLeav = True Then
-            Table1.Clear()
+            pickedRowIndexes.Clear()
         End If
-        For i As Integer = 0 To Table1.Rows.Count - 1
-            If gvOrders.Rows(Table1.Rows(i)("Name")).Selected = True Then
-                gvOrders.Rows(Table1.Rows(i)("Name")).Selected = False
+        For i As Integer = 0 To pickedRowIndexes.Rows.Count - 1
+            If gvOrders.Rows(pickedRowIndexes.Rows(i)("Name")).Selected = True Then
+                gvOrders.Rows(pickedRowIndexes.Rows(i)("Name")).Selected = False
             Else
-                gvOrders.Rows(Table1.Rows(i)("Name")).Selected = True
+                gvOrders.Rows(pickedRowIndexes.Rows(i)("Name")).Selected = True
                 IsSelectGridV = True
             End If
         Next
@@ -305,7 +305,7 @@ Public Class Frm_Dispatch
     End Sub
     Dim Lastdatetime As DateTime
     Dim IsLoad As Boolean = False
-    Dim Table1 As DataTable
+    Dim pickedRowIndexes As DataTable
     ''' <summary>
     ''' While a pick is pending (IsLeav False), clicking an out driver adds the selected orders to
     ''' that driver. When nothing was dispatched, the click opens that driver's details instead.
@@ -327,7 +327,7 @@ Public Class Frm_Dispatch
                 ' Only after a send: a rebind moves CurrentRow to the first driver before the dialog reads it.
                 If Isnew Then Me.FillData()
             End If
-            Table1.Clear()
+            pickedRowIndexes.Clear()
             For i As Integer = 0 To gvOrders.Rows.Count - 1
                 gvOrders.Rows(i).Selected = False
             Next
@@ -367,7 +367,7 @@ Public Class Frm_Dispatch
             End If
         End If
         Dim Isnew As Boolean = False
-        Table1.Clear()
+        pickedRowIndexes.Clear()
         Dim lis As New List(Of Integer)
         If gv_Drivers.Rows.Count > 0 Then
             For i As Integer = 0 To gvOrders.Rows.Count - 1
@@ -425,8 +425,8 @@ Public Class Frm_Dispatch
     Private Sub tiRferesh_Tick(sender As Object, e As EventArgs) Handles tiRferesh.Tick
 
         Me.FillData()
-        If Not IsNothing(Table1) Then
-            Table1.Clear()
+        If Not IsNothing(pickedRowIndexes) Then
+            pickedRowIndexes.Clear()
         End If
 
         IsLoad = True
