@@ -213,24 +213,24 @@ Public Class Frm_Disposables
         txt_Calc.Text = ""
         Gb_Calc.Visible = False
     End Sub
-    Dim Table1 As DataTable
+    Dim pickedRowIndexes As DataTable
     Dim IsLeav As Boolean = False
     ''' <summary>
     ''' This handles CellMouseUp despite its name, and it runs before MouseClick. Each click stores
-    ''' the current row index as text in Table1.
+    ''' the current row index as text in pickedRowIndexes.
     ''' </summary>
     Private Sub gv_data_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles gv_data.CellMouseUp
         If IsLoad Then
             IsLoad = False
         Else
-            Table1.Rows.Add(gv_data.CurrentRow.Index)
+            pickedRowIndexes.Rows.Add(gv_data.CurrentRow.Index)
         End If
     End Sub
     Public Sub createTempTable()
-        Table1 = New DataTable("Temp")
+        pickedRowIndexes = New DataTable("Temp")
         Dim ColName As New DataColumn("Name")
         ColName.DataType = System.Type.GetType("System.String")
-        Table1.Columns.Add(ColName)
+        pickedRowIndexes.Columns.Add(ColName)
     End Sub
 
     ''' <summary>
@@ -239,13 +239,13 @@ Public Class Frm_Disposables
     ''' </summary>
     Private Sub gv_data_MouseClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles gv_data.MouseClick
         If IsLeav Then
-            Table1.Clear()
+            pickedRowIndexes.Clear()
         End If
-        For iR As Integer = 0 To Table1.Rows.Count - 1
-            If gv_data.Rows(Table1.Rows(iR)("Name")).Selected = True Then
-                gv_data.Rows(Table1.Rows(iR)("Name")).Selected = False
+        For iR As Integer = 0 To pickedRowIndexes.Rows.Count - 1
+            If gv_data.Rows(pickedRowIndexes.Rows(iR)("Name")).Selected = True Then
+                gv_data.Rows(pickedRowIndexes.Rows(iR)("Name")).Selected = False
             Else
-                gv_data.Rows(Table1.Rows(iR)("Name")).Selected = True
+                gv_data.Rows(pickedRowIndexes.Rows(iR)("Name")).Selected = True
             End If
 
         Next
