@@ -8,7 +8,7 @@ Public Class Frm_OutDispatch
     Public Property DriverName As String = ""
     Public Property DriverTime As String = ""
     Dim IsLoad As Boolean = False
-    Dim Table1 As DataTable
+    Dim pickedRowIndexes As DataTable
     Dim IsLeav As Boolean = False
 
     Private Sub btn_Exit_Click(sender As Object, e As EventArgs)
@@ -129,30 +129,30 @@ Public Class Frm_OutDispatch
             ' The first mouse-down after load only clears IsLoad and records nothing.
             IsLoad = False
         Else
-            Table1.Rows.Add(gvOrders.CurrentRow.Index)
+            pickedRowIndexes.Rows.Add(gvOrders.CurrentRow.Index)
         End If
 
     End Sub
     Sub createTempTable()
-        Table1 = New DataTable("Temp")
+        pickedRowIndexes = New DataTable("Temp")
         Dim name As DataColumn = New DataColumn("Name")
         name.DataType = System.Type.GetType("System.String")
         ' Add the Column to the DataColumnCollection.
-        Table1.Columns.Add(name)
+        pickedRowIndexes.Columns.Add(name)
     End Sub
 
     Private Sub gvOrders_MouseClick(sender As Object, e As MouseEventArgs) Handles gvOrders.MouseClick
         If IsLeav = True Then
-            Table1.Clear()
+            pickedRowIndexes.Clear()
         End If
-        For i = 0 To Table1.Rows.Count - 1
+        For i = 0 To pickedRowIndexes.Rows.Count - 1
             ' Row indexes are stored as text in the Name column and converted back implicitly;
             ' each recorded index flips that row's selection, so an index recorded twice leaves
             ' the row as it was.
-            If gvOrders.Rows(Table1.Rows(i).Item("Name")).Selected = True Then
-                gvOrders.Rows(Table1.Rows(i).Item("Name")).Selected = False
+            If gvOrders.Rows(pickedRowIndexes.Rows(i).Item("Name")).Selected = True Then
+                gvOrders.Rows(pickedRowIndexes.Rows(i).Item("Name")).Selected = False
             Else
-                gvOrders.Rows(Table1.Rows(i).Item("Name")).Selected = True
+                gvOrders.Rows(pickedRowIndexes.Rows(i).Item("Name")).Selected = True
             End If
 
         Next
