@@ -38,7 +38,7 @@ Public Class Frm_DatabaseConnection
     End Sub
     Private Sub LoadSQLServers(ByVal sqlCombo As ComboBox)
 
-        Dim Server1 As New List(Of String)
+        Dim knownServers As New List(Of String)
         sqlCombo.Items.Clear()
         Try
 
@@ -48,7 +48,7 @@ Public Class Frm_DatabaseConnection
             If instances.Length > 0 Then
                 For Each element As String In instances
 
-                    If Not Server1.Contains(Environment.MachineName & "\" & element) Then
+                    If Not knownServers.Contains(Environment.MachineName & "\" & element) Then
                         Cmb_GetServer.Items.Add(Environment.MachineName & "\" & IIf(element.ToString = " ", "SQLEXPRESS", element.ToString()))
                     End If
                 Next
