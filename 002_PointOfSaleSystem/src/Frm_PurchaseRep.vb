@@ -231,15 +231,15 @@ Public Class Frm_PurchaseRep
     ''' </summary>
     Private Sub ApplyInvoicesShare()
         If _split Is Nothing OrElse _splitUserMoved OrElse _split.Width <= 0 Then Return
-        Dim mn1 As Integer = _split.Panel1MinSize,
-            mx As Integer = _split.Width - _split.Panel2MinSize - _split.SplitterWidth
+        Dim minDistance As Integer = _split.Panel1MinSize,
+            maxDistance As Integer = _split.Width - _split.Panel2MinSize - _split.SplitterWidth
         ' At widths of 528 or less there is no legal distance, so the current one is kept.
-        If mx <= mn1 Then Return
+        If maxDistance <= minDistance Then Return
         ' Raised so the SplitterMoved handler can tell this move from a drag by the user.
         _splitSetting = True
         Try
             Try
-                _split.SplitterDistance = Math.Max(mn1, Math.Min(mx,
+                _split.SplitterDistance = Math.Max(minDistance, Math.Min(maxDistance,
                     CInt(_split.Width * InvoicesShare)))
             Catch ex As InvalidOperationException
             End Try
