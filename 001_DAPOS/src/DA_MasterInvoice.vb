@@ -194,7 +194,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             ' الإجراء المقنن SP_Rpt_SalesInvoices إن وُجد، والاحتياط SP_MasterInvoice
             cmd.CommandText = If(HasProcedure("SP_Rpt_SalesInvoices"), "SP_Rpt_SalesInvoices", "SP_MasterInvoice")
             With obj_BR_MasterInvoice
@@ -241,7 +241,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             ' الإجراء المقنن SP_Rpt_CustomerInvoices إن وُجد، والاحتياط SP_MasterInvoice
             cmd.CommandText = If(HasProcedure("SP_Rpt_CustomerInvoices"), "SP_Rpt_CustomerInvoices", "SP_MasterInvoice")
             With obj_BR_MasterInvoice
@@ -269,7 +269,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "RepSalesInv")
@@ -302,7 +302,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "TotalSalesDetails")
@@ -342,7 +342,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "SalesTax")
@@ -365,7 +365,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetInvoiceBySearchCustID")
@@ -416,7 +416,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             Dim custOnlyOk As Boolean = HasProcedure("SP_Rpt_TotalSales") AndAlso
                                         Not obj_BR_MasterInvoice.IsDeleviry AndAlso
@@ -466,7 +466,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", OperTyper)
             cmd.Parameters.AddWithValue("@InvoiceID", InvoiceID)
@@ -487,7 +487,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "GetOrderNo")
             da.SelectCommand = cmd
@@ -506,7 +506,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_HoldInvoice"
             cmd.Parameters.AddWithValue("@Type", "PrintHold")
             cmd.Parameters.AddWithValue("@ID", InvoiceID)
@@ -526,7 +526,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetInvoice")
@@ -777,7 +777,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "GetCustCredit")
             da.SelectCommand = cmd
@@ -870,7 +870,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", Type)
@@ -898,7 +898,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetReturnValue")
@@ -935,7 +935,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetCostValue")
@@ -971,7 +971,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             If DocScope.Installed() Then
                 cmd.CommandText = "SP_Rpt_Expenses"
                 cmd.Parameters.AddWithValue("@FromDate", obj_BR_MasterInvoice.FromDate)
@@ -1003,7 +1003,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetInvoiceByInvoiceSearch")
@@ -1031,7 +1031,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "GetMaxID")
             Con.Open()
@@ -1051,7 +1051,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "GeInvTypeByID")
             cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_MasterInvoice.InvoiceID)
@@ -1095,7 +1095,7 @@ Public Class DA_MasterInvoice
             Con = New SqlConnection(Connection.ConStr)
             cmd = New SqlCommand
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With Obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "Insert")
@@ -1153,7 +1153,7 @@ Public Class DA_MasterInvoice
             Con = New SqlConnection(Connection.ConStr)
             cmd = New SqlCommand
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With Obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "Update")
@@ -1211,7 +1211,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "UpdateStatus")
             cmd.Parameters.AddWithValue("@InvoiceID", InvoiceID)
@@ -1228,7 +1228,7 @@ Public Class DA_MasterInvoice
             Con = New SqlConnection(Connection.ConStr)
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "Clean")
             cmd.Parameters.AddWithValue("@BranchID", BranchID)
@@ -1243,7 +1243,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With Obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "UpdateQRCode")
@@ -1263,7 +1263,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             With Obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "Delete")
@@ -1285,7 +1285,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "Select")
             da.SelectCommand = cmd
@@ -1308,7 +1308,7 @@ Public Class DA_MasterInvoice
         Try
             cmd = New SqlCommand()
             cmd.Connection = Con
-            cmd.CommandType = 4
+            cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "SelectByInvoiceID")
             cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_Offers.InvoiceID)
