@@ -248,7 +248,7 @@ Public Class DA_AccConfigrations
             Cmd.CommandText = "SP_VoucherType"
             Cmd.Parameters.AddWithValue("@Type", "GetVoucherTypeInvSys")
             ' LanguageID 1 is sent as 0 and any other value as 1.
-            Cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Cmd.Parameters.AddWithValue("@ColumnName", ColumnName)
             Da.SelectCommand = Cmd
             Da.Fill(DT)
@@ -285,7 +285,7 @@ Public Class DA_AccConfigrations
             Cmd.Parameters.AddWithValue("@EndAcc", EndAcc)
             ' LanguageID 1 is sent as 0 and any other value as 1, the same mapping used for
             ' voucher types.
-            Cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = Cmd
             Da.Fill(DT)
         Catch ex As Exception

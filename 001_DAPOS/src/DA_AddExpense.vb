@@ -29,7 +29,7 @@ Public Class DA_AddExpense
                 .Parameters.AddWithValue("@Branches", If(String.IsNullOrEmpty(branches), DBNull.Value, branches))
                 ' The procedure's language flag is the reverse of LanguageID: 1 sends 0, and any
                 ' other ID, such as 2, sends 1.
-                .Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                .Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
                 ' Fill opens the closed connection itself and closes it again, so no explicit Open
                 ' is needed.
@@ -58,7 +58,7 @@ Public Class DA_AddExpense
                 cmd.Parameters.AddWithValue("@fromDate", .FromDate)
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@Expense", .ExpenseID)
-                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Obj_Da.SelectCommand = cmd
             ' Fill opens the closed connection and closes it again when done.
@@ -185,7 +185,7 @@ Public Class DA_AddExpense
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Expense_List"
             cmd.Parameters.AddWithValue("@ViewerID", DocScope.UserID)
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             Obj_Da.SelectCommand = cmd
             Obj_Da.Fill(Obj_Dt)
         Catch ex As Exception

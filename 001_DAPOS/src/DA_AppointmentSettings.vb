@@ -23,7 +23,7 @@ Public Class DA_AppointmentSettings
 			cmd.Parameters.AddWithValue("@Type", "GetTaxIsActive")
 			' LanguageID 1 sends 0 and any other value sends 1, the same mapping that
 			' SelectAllFromDb uses.
-			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
 			da.SelectCommand = cmd
 			da.Fill(dt)
@@ -177,7 +177,7 @@ Public Class DA_AppointmentSettings
 			cmd.CommandText = "SP_AppointmentSettings"
 
 			cmd.Parameters.AddWithValue("@Type", "Select")
-			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
 			da.SelectCommand = cmd
 			da.Fill(dt)

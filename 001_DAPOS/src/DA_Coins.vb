@@ -168,7 +168,7 @@ Public Class DA_Coins
             SQLComm.Parameters.AddWithValue("@Type", "GetLocalCoins")
 
             ' A LanguageID of 1 sends 0, and every other value sends 1.
-            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = SQLComm
             da.Fill(dt)
         Catch ex As Exception

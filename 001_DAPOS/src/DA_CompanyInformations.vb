@@ -127,7 +127,7 @@ Public Class DA_CompanyInformations
             SQLComm.Parameters.AddWithValue("@Type", "Select")
             ' A LanguageID of 1 sends 0, and any other value sends 1. SelectFirstCompany uses the
             ' same mapping.
-            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = SQLComm
             da.Fill(dt)
         Catch ex As Exception
@@ -151,7 +151,7 @@ Public Class DA_CompanyInformations
             SQLComm.CommandType = CommandType.StoredProcedure
             SQLComm.CommandText = "SP_CompanyInformations"
             SQLComm.Parameters.AddWithValue("@Type", "SelectFirstCompany")
-            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            SQLComm.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = SQLComm
             da.Fill(dt)
         Catch ex As Exception

@@ -195,7 +195,7 @@ Public Class DA_Customers
             CommandObj.Parameters.AddWithValue("@Type", "Select")
             ' LanguageID 1 maps to @Language 0 and every other ID maps to 1, so LanguageID 2 sends
             ' 1. IIf returns Object, but the boxed Integer still infers as int.
-            CommandObj.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            CommandObj.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             DataAdpterObj.SelectCommand = CommandObj
             DataAdpterObj.Fill(DataTableObj)
         Catch ex As Exception
@@ -261,7 +261,7 @@ Public Class DA_Customers
             CommandObj.CommandText = "SP_PaymentType"
             CommandObj.Parameters.AddWithValue("@Type", "Select")
             ' This uses the same mapping as SelectAll: LanguageID 1 sends 0, any other sends 1.
-            CommandObj.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            CommandObj.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             DataAdpterObj.SelectCommand = CommandObj
             DataAdpterObj.Fill(DataTableObj)
         Catch ex As Exception

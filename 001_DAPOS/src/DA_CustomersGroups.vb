@@ -27,7 +27,7 @@ Public Class DA_CustomersGroups
             cmd.CommandText = "SP_CustomersGroups"
             cmd.Parameters.AddWithValue("@Type", "GetCustomerGroupIsActive")
             ' LanguageID 1 sends 0 and any other value sends 1. For example, LanguageID 2 sends 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = cmd
             ' Fill opens the connection when it is closed and closes it again afterwards.
             Da.Fill(RVal)
@@ -176,7 +176,7 @@ Public Class DA_CustomersGroups
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_CustomersGroups"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = cmd
             Da.Fill(RVal)
         Catch ex As Exception

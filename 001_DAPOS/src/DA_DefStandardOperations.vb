@@ -162,7 +162,7 @@ Public Class DA_DefStandardOperations
 			cmd.Parameters.AddWithValue("@Type", "Select")
 			' LanguageID 1 sends @Language 0 and any other LanguageID sends 1, so for example
 			' LanguageID 2 sends 1.
-			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+			cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
 			da.SelectCommand = cmd
 			' Fill opens the closed connection itself and closes it again afterwards, which is why

@@ -150,7 +150,7 @@ Public Class DA_DetailsHold
             Cmd.Parameters.AddWithValue("@Type", "Select")
             ' The procedure gets the inverse flag. LanguageID 1 sends 0, and any other LanguageID
             ' sends 1.
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             Dataadp.SelectCommand = Cmd
             Dataadp.Fill(Dt)
         Catch ex As Exception

@@ -20,7 +20,7 @@ Public Class DA_Expenses
             cmd.Parameters.AddWithValue("@Type", "GetExpenseIsActive")
             ' This uses the same reversed flag as elsewhere: LanguageID 1 sends 0, and any other
             ' ID sends 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             Obj_Da.SelectCommand = cmd
             Obj_Da.Fill(Obj_Dt)
         Catch ex As Exception
@@ -172,7 +172,7 @@ Public Class DA_Expenses
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Expenses"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             Obj_Da.SelectCommand = cmd
             Obj_Da.Fill(Obj_Dt)
         Catch ex As Exception

@@ -21,7 +21,7 @@ Public Class DA_GroupItems
             comm.CommandText = "SP_GroupItems"
             comm.Parameters.AddWithValue("@Type", "GetItemsGroupIsActive")
             ' @Language is 0 when LanguageID is 1, and 1 otherwise.
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception
@@ -41,7 +41,7 @@ Public Class DA_GroupItems
             comm.CommandType = CommandType.StoredProcedure
             comm.CommandText = "SP_GroupItems"
             comm.Parameters.AddWithValue("@Type", "GetItemsGroupIsActive")
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception
@@ -235,7 +235,7 @@ Public Class DA_GroupItems
             comm.CommandType = CommandType.StoredProcedure
             comm.CommandText = "SP_GroupItems"
             comm.Parameters.AddWithValue("@Type", "Select")
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception

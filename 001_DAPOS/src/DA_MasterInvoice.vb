@@ -214,7 +214,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@ToInvoice", .ToInvoice)
                 cmd.Parameters.AddWithValue("@GroupItem", .GroupItem)
                 cmd.Parameters.AddWithValue("@GroupID", .GroupID)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@IsDeleviry", .IsDeleviry)
                 cmd.Parameters.AddWithValue("@Delivery_Man_No", .Delivery_Man_No)
                 ' قوائم التصفية المتعددة مع الإجراء المقنن فقط
@@ -250,7 +250,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@CustomerName", .CustomerID)
                 cmd.Parameters.AddWithValue("@PayTypeID", .PayTypeID)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             End With
             da.SelectCommand = cmd
             da.Fill(dt)
@@ -282,7 +282,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@InvoiceType", .InvoiceType)
                 cmd.Parameters.AddWithValue("@IsDeleviry", .IsDeleviry)
                 cmd.Parameters.AddWithValue("@Delivery_Man_No", .Delivery_Man_No)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             End With
             da.SelectCommand = cmd
             da.Fill(ds)
@@ -321,7 +321,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@ToInvoice", .ToInvoice)
                 cmd.Parameters.AddWithValue("@GroupItem", .GroupItem)
                 cmd.Parameters.AddWithValue("@GroupID", .GroupID)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@IsDeleviry", .IsDeleviry)
                 cmd.Parameters.AddWithValue("@Delivery_Man_No", .Delivery_Man_No)
             End With
@@ -372,7 +372,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@fromDate", .FromDate)
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@CustomerName", .CustomerID)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             End With
             da.SelectCommand = cmd
             da.Fill(ds)
@@ -433,7 +433,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@UserID", IntOr(obj_BR_MasterInvoice.UserID, -1))
                 cmd.Parameters.AddWithValue("@PointNo", IntOr(obj_BR_MasterInvoice.PointNo, -1))
                 cmd.Parameters.AddWithValue("@Branch", _bq)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 da.SelectCommand = cmd
                 da.Fill(ds)
                 OpenAndCloseConn(Con, cmd)
@@ -441,7 +441,7 @@ Public Class DA_MasterInvoice
             End If
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "TotalSales")
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@FromDate", .FromDate)
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@IsDeleviry", .IsDeleviry)
@@ -470,7 +470,7 @@ Public Class DA_MasterInvoice
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", OperTyper)
             cmd.Parameters.AddWithValue("@InvoiceID", InvoiceID)
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(ds)
         Catch ex As Exception
@@ -530,7 +530,7 @@ Public Class DA_MasterInvoice
             cmd.CommandText = "SP_MasterInvoice"
             With obj_BR_MasterInvoice
                 cmd.Parameters.AddWithValue("@Type", "GetInvoice")
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             End With
             da.SelectCommand = cmd
             da.Fill(dt)
@@ -1010,7 +1010,7 @@ Public Class DA_MasterInvoice
                 cmd.Parameters.AddWithValue("@FromDate", .FromDate)
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@Like1", .Like1)
-                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@isReturn", .isReturn)
                 cmd.Parameters.AddWithValue("@CustomerID", .CustomerID)
                 cmd.Parameters.AddWithValue("@Branch", .BranchID)

@@ -55,7 +55,7 @@ Public Class DA_MasterPurchase
                 cmd.Parameters.AddWithValue("@GroupItem", .GroupItem)
                 cmd.Parameters.AddWithValue("@GroupID", .GroupID)
                 ' @Language is 0 when LanguageID is 1, and 1 for any other language.
-                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                 ' The multi-select lists are added only for the report procedure.
                 If cmd.CommandText <> "SP_MasterPurchase" Then
                     AddLists(cmd, obj_BR_MasterPurchase)
@@ -97,7 +97,7 @@ Public Class DA_MasterPurchase
                 cmd.Parameters.AddWithValue("@Type", "GetProductsBySupplierInvoiceNumberSearch")
                 cmd.Parameters.AddWithValue("@Search", .Search)
                 cmd.Parameters.AddWithValue("@Like1", .Like1)
-                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@SupplierInvoiceNumber", .SupplierInvoiceNumber)
             End With
             'Then, set sqlDataAdapter select command
@@ -185,7 +185,7 @@ Public Class DA_MasterPurchase
             'Then, add parameters
             cmd.Parameters.AddWithValue("@Type", "PrintInvoice")
             cmd.Parameters.AddWithValue("@InvoiceID", InvoiceID)
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
             'Then, set sqlDataAdapter select command
             da.SelectCommand = cmd
@@ -219,7 +219,7 @@ Public Class DA_MasterPurchase
             With obj_BR_MasterPurchase
                 ' Only @Type and @Language are sent; none of the object's fields are read.
                 cmd.Parameters.AddWithValue("@Type", "GetInvoice")
-                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             'Then, set sqlDataAdapter select command
             da.SelectCommand = cmd
@@ -282,7 +282,7 @@ Public Class DA_MasterPurchase
                 cmd.Parameters.AddWithValue("@ToDate", .ToDate)
                 cmd.Parameters.AddWithValue("@Like1", .Like1)
                 cmd.Parameters.AddWithValue("@isWithTax", .isWithTax)
-                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                 cmd.Parameters.AddWithValue("@Branch", .BranchID)
             End With
             'Then, set sqlDataAdapter select command

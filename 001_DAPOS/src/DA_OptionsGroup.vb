@@ -226,7 +226,7 @@ Public Class DA_OptionsGroup
             comm.CommandText = "SP_OptionsGroup"
             comm.Parameters.AddWithValue("@Type", "Select")
             ' @Language is 0 when LanguageID is 1, and 1 for any other LanguageID.
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
             da.SelectCommand = comm
             ' Fill opens and closes the connection on its own when it is closed.
@@ -252,7 +252,7 @@ Public Class DA_OptionsGroup
             comm.CommandText = "SP_OptionsGroup"
             comm.Parameters.AddWithValue("@Type", "SelectByID")
             comm.Parameters.AddWithValue("@ID", Obj_BR_OptionsGroup.ID)
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             ' Tables are named Table, Table1 and so on, in the order the procedure returns them.
             da.Fill(ds)
@@ -276,7 +276,7 @@ Public Class DA_OptionsGroup
             With Obj_BR_OptionsGroup
                 comm.Parameters.AddWithValue("@ID", .ID)
             End With
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception
@@ -304,7 +304,7 @@ Public Class DA_OptionsGroup
             With Obj_BR_Appointment
                 comm.Parameters.AddWithValue("@ID", .ID)
             End With
-            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(ds)
         Catch ex As Exception

@@ -159,7 +159,7 @@ Public Class DA_Points
             cmd.Parameters.AddWithValue("@Type", "Select")
             ' LanguageID 1 sends 0 and every other value sends 1; LanguageID 2, for example, sends
             ' 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             ' Fill opens and closes the connection itself, so the read methods never call cn.Open.
             da.Fill(dt)
@@ -206,7 +206,7 @@ Public Class DA_Points
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Points"
             cmd.Parameters.AddWithValue("@Type", "GetPOints")
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
             ' Filters by the table name Tbl_Points, not by a column as SelectAll does.
@@ -250,7 +250,7 @@ Public Class DA_Points
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_CustomersGroups"
             cmd.Parameters.AddWithValue("@Type", "GetCustomerGroupIsActive")
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception

@@ -309,7 +309,7 @@ Public Class DA_Products
             Cmd.Parameters.AddWithValue("@Type", Type)
             ' A LanguageID of 1 sends @Language 0, and any other value sends 1. In the SQL written
             ' in this class, 0 selects ProductNameAr.
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
             Da.SelectCommand = Cmd
             ' Fill opens and closes the connection itself, which is why the select methods never
@@ -411,7 +411,7 @@ Public Class DA_Products
                 Cmd.Parameters.AddWithValue("@ProductsGroup", .ProductsGroup)
                 Cmd.Parameters.AddWithValue("@IsActive", .IsActive)
                 Cmd.Parameters.AddWithValue("@ProductType", .ProductType)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)
@@ -435,7 +435,7 @@ Public Class DA_Products
             Using cmd As New SqlCommand(
                 "SELECT * FROM (SELECT p.*, CASE WHEN @Language = 0 THEN p.ProductNameAr ELSE p.ProductNameEn END AS ProductName, ROW_NUMBER() OVER (PARTITION BY p.ProductsGroup ORDER BY p.ID) AS GroupRow FROM dbo.Tbl_Products p) x WHERE x.GroupRow <= 100 ORDER BY x.ProductsGroup, x.GroupRow", cn)
                 Using da As New SqlDataAdapter(cmd)
-                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                     da.Fill(dt)
                 End Using
             End Using
@@ -457,7 +457,7 @@ Public Class DA_Products
             Using cmd As New SqlCommand(
                 "SELECT TOP (100) p.*, CASE WHEN @Language = 0 THEN p.ProductNameAr ELSE p.ProductNameEn END AS ProductName FROM dbo.Tbl_Products p WHERE p.ProductsGroup = @Group ORDER BY p.ID", cn)
                 Using da As New SqlDataAdapter(cmd)
-                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                     cmd.Parameters.AddWithValue("@Group", groupId)
                     da.Fill(dt)
                 End Using
@@ -481,7 +481,7 @@ Public Class DA_Products
                 Cmd.Parameters.AddWithValue("@Type", "GetProductsByProductsGroupSearch")
                 Cmd.Parameters.AddWithValue("@ProductsGroup", .ProductsGroup)
                 Cmd.Parameters.AddWithValue("@ProductType", .ProductType)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)
@@ -541,7 +541,7 @@ Public Class DA_Products
             cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Products_Search"
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
@@ -566,7 +566,7 @@ Public Class DA_Products
                 Cmd.Parameters.AddWithValue("@Type", "GetScale")
                 Cmd.Parameters.AddWithValue("@ProductsGroup", .ProductsGroup)
                 Cmd.Parameters.AddWithValue("@ScaleKey", .ScaleKey)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)
@@ -626,7 +626,7 @@ Public Class DA_Products
                 Cmd.Parameters.AddWithValue("@ProductBarcode", If(.ProductBarcode, String.Empty))
                 Cmd.Parameters.AddWithValue("@ProductsGroup", .ProductsGroup)
                 Cmd.Parameters.AddWithValue("@StoreID", .StoreID)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)
@@ -688,7 +688,7 @@ Public Class DA_Products
                     ' The CType to Object gives If a common type with DBNull.Value. A null, zero
                     ' or negative store ID is sent as NULL.
                     cmd.Parameters.AddWithValue("@StoreID", If(storeId.HasValue AndAlso storeId.Value > 0, CType(storeId.Value, Object), DBNull.Value))
-                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                    cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                     ' @ActiveOnly is sent only when true. Otherwise the procedure receives no
                     ' @ActiveOnly parameter at all.
                     If activeOnly Then cmd.Parameters.AddWithValue("@ActiveOnly", True)
@@ -714,7 +714,7 @@ Public Class DA_Products
                 Cmd.Parameters.AddWithValue("@Type", "GetProductsByProductsSearch")
                 Cmd.Parameters.AddWithValue("@Search", .Search)
                 Cmd.Parameters.AddWithValue("@Like1", .Like1)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
                 Cmd.Parameters.AddWithValue("@WithLimit", .WithLimit)
                 Cmd.Parameters.AddWithValue("@ProductsGroup", .ProductsGroup)
                 Cmd.Parameters.AddWithValue("@IsActive", .IsActive)
@@ -769,7 +769,7 @@ Public Class DA_Products
             With obj_BR_Products
                 Cmd.Parameters.AddWithValue("@Type", "GetProductsByBarcode")
                 Cmd.Parameters.AddWithValue("@ProductBarcode", .ProductBarcode)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)
@@ -795,7 +795,7 @@ Public Class DA_Products
             With obj_BR_Products
                 Cmd.Parameters.AddWithValue("@Type", "GetProductsByProductType")
                 Cmd.Parameters.AddWithValue("@ProductType", .ProductType)
-                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             End With
             Da.SelectCommand = Cmd
             Da.Fill(dt)

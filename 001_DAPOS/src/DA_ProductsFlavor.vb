@@ -76,7 +76,7 @@ Public Class DA_ProductsFlavor
 
                 ' LanguageID 1 sends 0, and any other language sends 1. IIf evaluates both
                 ' branches and returns Object.
-                .Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+                .Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
 
 
                 adp.SelectCommand = sqlcomm

@@ -225,7 +225,7 @@ Public Class DA_ReceiptVouchers
             cmd.Parameters.AddWithValue("@PayTypeID", Obj_BR_ReceiptVouchers.PayTypeID)
             ' @Language is the inverse of LanguageID: a LanguageID of 1 sends 0, and any other
             ' value, for example 2, sends 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(ds)
 

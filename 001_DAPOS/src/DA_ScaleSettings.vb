@@ -19,7 +19,7 @@ Public Class DA_ScaleSettings
             ' Sends only @Type and the language flag: LanguageID 1 sends 0, any other value sends
             ' 1.
             cmd.Parameters.AddWithValue("@Type", "GetTaxIsActive")
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
@@ -153,7 +153,7 @@ Public Class DA_ScaleSettings
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_ScaleSettings"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             ' Fill opens and closes the connection itself. Unlike the points list, no rows are
             ' dropped after filling.

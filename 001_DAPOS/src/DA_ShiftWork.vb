@@ -130,7 +130,7 @@ Public Class DA_ShiftWork
             cmd.Parameters.AddWithValue("@Type", "Select")
             ' The cache key uses LanguageID itself while the procedure gets only 0 or 1. So
             ' LanguageID 2 and 3 are cached apart but hold the same rows.
-            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception

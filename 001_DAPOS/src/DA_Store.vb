@@ -150,7 +150,7 @@ Public Class DA_Store
             Cmd.CommandText = "SP_Stores"
             Cmd.Parameters.AddWithValue("@Type", "Select")
             ' LanguageID 1 sends 0, and any other value sends 1.
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             Da.SelectCommand = Cmd
             ' Fill opens and closes the connection itself when it is closed, which is why no Open
             ' call is needed here.

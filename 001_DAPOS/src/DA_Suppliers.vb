@@ -148,7 +148,7 @@ Public Class DA_Suppliers
             cmd.CommandText = "SP_Suppliers"
             cmd.Parameters.AddWithValue("@Type", "Select")
             ' LanguageID 1 sends 0 and any other value sends 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = cmd
             Da.Fill(RVal)
         Catch ex As Exception

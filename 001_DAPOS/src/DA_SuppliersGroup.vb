@@ -25,7 +25,7 @@ Public Class DA_SuppliersGroup
             cmd.CommandText = "SP_SuppliersGroup"
             cmd.Parameters.AddWithValue("@Type", "GetSuppliersGroupIsActive")
             ' LanguageID 1 sends 0 and any other value sends 1. For example, LanguageID 2 sends 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = cmd
             ' Fill opens the connection when it is closed and closes it again afterwards.
             Da.Fill(RVal)
@@ -160,7 +160,7 @@ Public Class DA_SuppliersGroup
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_SuppliersGroup"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             Da.SelectCommand = cmd
             Da.Fill(RVal)
         Catch ex As Exception

@@ -26,7 +26,7 @@ Public Class DA_Tax
             cmd.Parameters.AddWithValue("@Type", "GetTaxIsActive")
             ' LanguageID 1 is sent as 0 and every other value as 1, so LanguageID 2 and 3 both
             ' send 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             ' Fill opens and closes the connection itself when it is closed, which is why there is
             ' no con.Open here.
@@ -156,7 +156,7 @@ Public Class DA_Tax
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Tax"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception

@@ -127,7 +127,7 @@ Public Class DA_Units
             cmd.CommandText = "SP_Units"
             cmd.Parameters.AddWithValue("@Type", "Select")
             ' LanguageID 1 maps to 0 and any other value maps to 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception

@@ -130,7 +130,7 @@ Public Class DA_UserGroups
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_UserGroups"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
@@ -153,7 +153,7 @@ Public Class DA_UserGroups
             cmd.Parameters.AddWithValue("@Type", "SelectGroupName")
             ' Uses the same language mapping as SelectAll: LanguageID 1 sends 0 and other values
             ' send 1.
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
@@ -195,7 +195,7 @@ Public Class DA_UserGroups
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_UserGroups"
             cmd.Parameters.AddWithValue("@Type", "GetGroupsType")
-            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+            cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception
@@ -221,7 +221,7 @@ Public Class DA_UserGroups
 
                     cmd.CommandType = CommandType.StoredProcedure
                     cmd.Parameters.AddWithValue("@ViewerID", DA_Users.ViewerID)
-                    cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = 1, 0, 1))
+                    cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
 
                     da.Fill(dt)
                 End Using

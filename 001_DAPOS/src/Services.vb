@@ -312,7 +312,7 @@ Public Class DA_Appointment
             Cmd.Parameters.AddWithValue("@Type", "Select")
             ' The procedure gets 0 when LanguageID is 1 and 1 for any other LanguageID, so
             ' LanguageID 2 and LanguageID 5 both send 1.
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             adp.SelectCommand = Cmd
             adp.Fill(Dt)
         Catch ex As Exception
@@ -337,7 +337,7 @@ Public Class DA_Appointment
             Cmd.CommandText = "SP_Appointment"
             Cmd.Parameters.AddWithValue("@Type", "SelectByID")
             Cmd.Parameters.AddWithValue("@ID", Obj_BR_Appointment.ID)
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             adp.SelectCommand = Cmd
             adp.Fill(Dt)
         Catch ex As Exception
@@ -370,7 +370,7 @@ Public Class DA_Appointment
                 Cmd.Parameters.AddWithValue("@ID", .ID)
                 Cmd.Parameters.AddWithValue("@IsSales", .IsSales)
             End With
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             adp.SelectCommand = Cmd
             adp.Fill(Dt)
         Catch ex As Exception
@@ -398,7 +398,7 @@ Public Class DA_Appointment
             With Obj_BR_Appointment
                 Cmd.Parameters.AddWithValue("@ID", .ID)
             End With
-            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = 1, 0, 1))
+            Cmd.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             adp.SelectCommand = Cmd
             adp.Fill(Ds)
         Catch ex As Exception
