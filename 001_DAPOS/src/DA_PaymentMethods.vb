@@ -121,7 +121,7 @@ Public NotInheritable Class DA_PaymentMethods
         Dim Resolved As New List(Of KeyValuePair(Of Integer, Decimal))
         ' A methodId of 1 (cash) is replaced as well, so non-cash amounts never land on the cash
         ' method through this argument.
-        If methodId <= 0 OrElse methodId = 1 Then methodId = DefaultCardMethodID
+        If methodId <= 0 OrElse methodId = CashMethodID Then methodId = DefaultCardMethodID
 
         Dim hasLines As Boolean = (nonCashLines IsNot Nothing AndAlso nonCashLines.Count > 0)
 
