@@ -149,15 +149,15 @@ Public NotInheritable Class DA_PaymentMethods
                 End If
         End Select
 
-        Dim DefaultCardAmount As Decimal = 0D
+        Dim CreditAmount As Decimal = 0D
         Select Case payType
-            Case 2 : DefaultCardAmount = total
-            Case 4 : DefaultCardAmount = credit
+            Case 2 : CreditAmount = total
+            Case 4 : CreditAmount = credit
         End Select
 
         ' If the Kind column is missing or no method has Kind 2, the credit amount is not
         ' recorded. When several methods have Kind 2, the lowest ID is used.
-        If DefaultCardAmount > 0D Then
+        If CreditAmount > 0D Then
             ' The dynamic EXEC lets the batch compile when the Kind column is missing. A direct
             ' reference to a missing column fails at compile time.
             Using cmd As New SqlCommand(
@@ -165,7 +165,7 @@ Public NotInheritable Class DA_PaymentMethods
                 "EXEC (N'SELECT TOP (1) ID FROM dbo.Tbl_PaymentMethods WHERE Kind = 2 ORDER BY ID')", con, tra)
                 Dim v = cmd.ExecuteScalar()
                 If v IsNot Nothing AndAlso Not IsDBNull(v) Then
-                    Resolved.Add(New KeyValuePair(Of Integer, Decimal)(Convert.ToInt32(v), DefaultCardAmount))
+                    Resolved.Add(New KeyValuePair(Of Integer, Decimal)(Convert.ToInt32(v), CreditAmount))
                 End If
             End Using
         End If
