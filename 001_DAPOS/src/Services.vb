@@ -36,7 +36,7 @@ Public Class DA_ProgramSettings
             Cmd.Parameters.AddWithValue("@Status", Status)
             ' A parameter whose Value is Nothing is not sent to SQL Server. Mapping Nothing to
             ' DBNull writes a NULL password instead.
-            Cmd.Parameters.AddWithValue("@Password", If(Password Is Nothing, DBNull.Value, DirectCast(Password, Object)))
+            Cmd.Parameters.AddWithValue("@Password", If(Password Is Nothing, DBNull.Value, Password))
             Con.Open()
             Cmd.ExecuteNonQuery()
             Upsert = 1
