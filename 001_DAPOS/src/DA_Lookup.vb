@@ -53,22 +53,22 @@ Public Class DA_Lookup
         If opts Is Nothing Then opts = New Options
         Dim dt As New DataTable
         Using SqlConn As New SqlConnection(Connection.ConStr)
-            Using sd As New SqlCommand("dbo.SP_Lookup_Search", SqlConn)
-                sd.CommandType = CommandType.StoredProcedure
-                sd.CommandTimeout = 30
-                sd.Parameters.Add("@Kind", SqlDbType.VarChar, 10).Value = KindName(kind)
-                sd.Parameters.Add("@Search", SqlDbType.NVarChar, 200).Value = If(text, "")
-                sd.Parameters.Add("@Top", SqlDbType.Int).Value = top
-                sd.Parameters.Add("@Offset", SqlDbType.Int).Value = offset
+            Using cmd As New SqlCommand("dbo.SP_Lookup_Search", SqlConn)
+                cmd.CommandType = CommandType.StoredProcedure
+                cmd.CommandTimeout = 30
+                cmd.Parameters.Add("@Kind", SqlDbType.VarChar, 10).Value = KindName(kind)
+                cmd.Parameters.Add("@Search", SqlDbType.NVarChar, 200).Value = If(text, "")
+                cmd.Parameters.Add("@Top", SqlDbType.Int).Value = top
+                cmd.Parameters.Add("@Offset", SqlDbType.Int).Value = offset
                 ' An unset nullable filter is sent as SQL NULL rather than 0. CType to Object lets
                 ' If() return either an Integer or DBNull.
-                sd.Parameters.Add("@StoreID", SqlDbType.Int).Value = If(opts.StoreID.HasValue, CType(opts.StoreID.Value, Object), DBNull.Value)
-                sd.Parameters.Add("@IncludeInactive", SqlDbType.Bit).Value = opts.IncludeInactive
+                cmd.Parameters.Add("@StoreID", SqlDbType.Int).Value = If(opts.StoreID.HasValue, CType(opts.StoreID.Value, Object), DBNull.Value)
+                cmd.Parameters.Add("@IncludeInactive", SqlDbType.Bit).Value = opts.IncludeInactive
                 ' An empty or null scope is sent as "ALL", the same value as the Options default.
-                sd.Parameters.Add("@ProductScope", SqlDbType.VarChar, 10).Value = If(String.IsNullOrEmpty(opts.ProductScope), "ALL", opts.ProductScope)
-                sd.Parameters.Add("@GroupID", SqlDbType.Int).Value = If(opts.GroupID.HasValue, CType(opts.GroupID.Value, Object), DBNull.Value)
-                sd.Parameters.Add("@PostableOnly", SqlDbType.Bit).Value = opts.PostableOnly
-                sd.Parameters.Add("@UserID", SqlDbType.Int).Value = If(opts.UserID.HasValue, CType(opts.UserID.Value, Object), DBNull.Value)
+                cmd.Parameters.Add("@ProductScope", SqlDbType.VarChar, 10).Value = If(String.IsNullOrEmpty(opts.ProductScope), "ALL", opts.ProductScope)
+                cmd.Parameters.Add("@GroupID", SqlDbType.Int).Value = If(opts.GroupID.HasValue, CType(opts.GroupID.Value, Object), DBNull.Value)
+                cmd.Parameters.Add("@PostableOnly", SqlDbType.Bit).Value = opts.PostableOnly
+                cmd.Parameters.Add("@UserID", SqlDbType.Int).Value = If(opts.UserID.HasValue, CType(opts.UserID.Value, Object), DBNull.Value)
                 SqlConn.Open()
                 ' Disposing the registration when the reader finishes stops a later cancel from
                 ' reaching a command that is already disposed.
@@ -77,13 +77,13 @@ Public Class DA_Lookup
                                                     ' The callback runs on whatever thread cancels the
                                                     ' token. An exception thrown here would surface in
                                                     ' that caller, so it is swallowed.
-                                                    sd.Cancel()
+                                                    cmd.Cancel()
                                                 Catch
                                                 End Try
                                             End Sub)
                     ' If the query is cancelled or times out (30 seconds), an exception leaves
                     ' this method and no table is returned.
-                    Using dr = sd.ExecuteReader()
+                    Using dr = cmd.ExecuteReader()
                         dt.Load(dr)
                     End Using
                 End Using
