@@ -39,12 +39,12 @@ Public Class DA_PurchaseWorkflow
                 errorMessage = ex.Message
             Else
                 errorMessage = "تعذّر تنفيذ الإجراء. راجع مسؤول النظام."
-                PublicFunctions_Log(ex.Message)
+                DebugLog(ex.Message)
             End If
             Return False
         Catch ex As Exception
             errorMessage = "تعذّر تنفيذ الإجراء. راجع مسؤول النظام."
-            PublicFunctions_Log(ex.Message)
+            DebugLog(ex.Message)
             Return False
         Finally
             If con.State = ConnectionState.Open Then con.Close()
@@ -85,7 +85,7 @@ Public Class DA_PurchaseWorkflow
             If IsDBNull(dt.Rows(0)("CanCurrentUserApprove")) Then Return True
             Return Convert.ToBoolean(dt.Rows(0)("CanCurrentUserApprove"))
         Catch ex As Exception
-            PublicFunctions_Log("CanUserApprove: " & ex.Message)
+            DebugLog("CanUserApprove: " & ex.Message)
             Return True
         End Try
     End Function
@@ -123,7 +123,7 @@ Public Class DA_PurchaseWorkflow
         Return dt
     End Function
 
-    Private Sub PublicFunctions_Log(message As String)
+    Private Sub DebugLog(message As String)
         Try
             Debug.WriteLine("DA_PurchaseWorkflow: " & message)
         Catch
