@@ -111,24 +111,24 @@ Public Class DA_BackupDataBase
 
     Public Function GetBackup() As DataTable
         Dim sqlConnection As New SqlConnection(ConStr)
-        Dim dtProducts As New DataTable
+        Dim dtBackup As New DataTable
         Dim cmd As SqlCommand
-        Dim sqlDAProducts As New SqlDataAdapter
+        Dim sqlDABackup As New SqlDataAdapter
         Try
             cmd = New SqlCommand
             cmd.Connection = sqlConnection
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "Sp_BackupDataBase"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            sqlDAProducts.SelectCommand = cmd
+            sqlDABackup.SelectCommand = cmd
             ' Fill opens the closed connection itself and closes it again when done.
-            sqlDAProducts.Fill(dtProducts)
+            sqlDABackup.Fill(dtBackup)
         Catch ex As Exception
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
         'Return a dataTable.
-        Return dtProducts
+        Return dtBackup
     End Function
 
 
