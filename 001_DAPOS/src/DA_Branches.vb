@@ -429,26 +429,26 @@ Public Class DA_Branches
 
     Private Function SelectAllFromDb() As DataTable
         Dim sqlConnection As New SqlConnection(ConStr)
-        Dim dtProducts As New DataTable
+        Dim dtBranches As New DataTable
         Dim cmd As SqlCommand
-        Dim sqlDAProducts As New SqlDataAdapter
+        Dim sqlDABranches As New SqlDataAdapter
         Try
             cmd = New SqlCommand
             cmd.Connection = sqlConnection
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_Branches"
             cmd.Parameters.AddWithValue("@Type", "Select")
-            sqlDAProducts.SelectCommand = cmd
-            sqlDAProducts.Fill(dtProducts)
+            sqlDABranches.SelectCommand = cmd
+            sqlDABranches.Fill(dtBranches)
             ' This runs before the table is returned for caching, so the cached copy is the
             ' filtered one.
-            DocScope.DropArchived(dtProducts, "ID")
+            DocScope.DropArchived(dtBranches, "ID")
         Catch ex As Exception
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
         'Return a dataTable.
-        Return dtProducts
+        Return dtBranches
     End Function
 
     ''' <summary>
@@ -456,9 +456,9 @@ Public Class DA_Branches
     ''' </summary>
     Public Function SelectByID(ByVal Obj_BR_Branches As BR_Branches) As DataTable
         Dim sqlConnection As New SqlConnection(ConStr)
-        Dim dtProducts As New DataTable
+        Dim dtBranches As New DataTable
         Dim cmd As SqlCommand
-        Dim sqlDAProducts As New SqlDataAdapter
+        Dim sqlDABranches As New SqlDataAdapter
         Try
             cmd = New SqlCommand
             cmd.Connection = sqlConnection
@@ -467,14 +467,14 @@ Public Class DA_Branches
             cmd.Parameters.AddWithValue("@Type", "SelectByID")
             cmd.Parameters.AddWithValue("@ID", Obj_BR_Branches.ID)
 
-            sqlDAProducts.SelectCommand = cmd
-            sqlDAProducts.Fill(dtProducts)
+            sqlDABranches.SelectCommand = cmd
+            sqlDABranches.Fill(dtBranches)
         Catch ex As Exception
             Throw ex
         End Try
         OpenAndCloseConn(sqlConnection, cmd)
         'Return a dataTable.
-        Return dtProducts
+        Return dtBranches
     End Function
 
 End Class
