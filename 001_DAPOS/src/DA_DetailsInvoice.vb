@@ -14,7 +14,7 @@ Public Class DA_DetailsInvoice
     ''' Adds one invoice line inside the current invoice transaction. It returns 1 on success and
     ''' rethrows on failure, keeping the original stack trace.
     ''' </summary>
-    Public Function Insert(ByVal Obj_BR_Offers As BR_DetailsInvoice) As Integer
+    Public Function Insert(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
         Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
@@ -25,7 +25,7 @@ Public Class DA_DetailsInvoice
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
-            With Obj_BR_Offers
+            With Obj_BR_DetailsInvoice
                 ' Every method calls the same procedure. This @Type string is what selects the
                 ' operation it performs, so it must match the procedure's branch name exactly.
                 cmd.Parameters.AddWithValue("@Type", "Insert")
@@ -75,7 +75,7 @@ Public Class DA_DetailsInvoice
     ''' Adds an appointment line with the same fields as Insert. It returns the procedure's scalar
     ''' result.
     ''' </summary>
-    Public Function InsertAppointment(ByVal Obj_BR_Offers As BR_DetailsInvoice) As Integer
+    Public Function InsertAppointment(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
         Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
@@ -86,7 +86,7 @@ Public Class DA_DetailsInvoice
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
-            With Obj_BR_Offers
+            With Obj_BR_DetailsInvoice
                 cmd.Parameters.AddWithValue("@Type", "InsertAppointment")
                 cmd.Parameters.AddWithValue("@SInvoiceID ", .SInvoiceID)
                 cmd.Parameters.AddWithValue("@SPrintNo", .SPrintNo)
@@ -298,7 +298,7 @@ Public Class DA_DetailsInvoice
     ''' <summary>
     ''' Removes a single line, identified by invoice ID and its IndexRow position.
     ''' </summary>
-    Public Function Delete(ByVal Obj_BR_Offers As BR_DetailsInvoice) As Integer
+    Public Function Delete(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As SqlClient.SqlCommand
         Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
@@ -307,7 +307,7 @@ Public Class DA_DetailsInvoice
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
-            With Obj_BR_Offers
+            With Obj_BR_DetailsInvoice
                 cmd.Parameters.AddWithValue("@Type", "Delete")
                 cmd.Parameters.AddWithValue("@SInvoiceID", .SInvoiceID)
                 cmd.Parameters.AddWithValue("@IndexRow", .IndexRow)
@@ -351,7 +351,7 @@ Public Class DA_DetailsInvoice
     ''' Lists the lines of one invoice. GroupID, barcode and description are sent with whatever
     ''' values the object holds.
     ''' </summary>
-    Public Function SelectBySInvoiceID(ByVal Obj_BR_Offers As BR_DetailsInvoice) As DataTable
+    Public Function SelectBySInvoiceID(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As DataTable
         Dim dt As New DataTable
         Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Dim adp As New SqlClient.SqlDataAdapter
@@ -363,12 +363,12 @@ Public Class DA_DetailsInvoice
             cmd.CommandText = "SP_DetailsInvoice"
 
             cmd.Parameters.AddWithValue("@Type", "SelectBySInvoiceID")
-            cmd.Parameters.AddWithValue("@SInvoiceID", Obj_BR_Offers.SInvoiceID)
+            cmd.Parameters.AddWithValue("@SInvoiceID", Obj_BR_DetailsInvoice.SInvoiceID)
             ' A string property left as Nothing makes AddWithValue send no value at all, so the
             ' procedure's default for that parameter applies.
-            cmd.Parameters.AddWithValue("@GroupID", Obj_BR_Offers.GroupID)
-            cmd.Parameters.AddWithValue("@ProductBarcode", Obj_BR_Offers.ProductBarcode)
-            cmd.Parameters.AddWithValue("@PtoductsDesc", Obj_BR_Offers.PtoductsDesc)
+            cmd.Parameters.AddWithValue("@GroupID", Obj_BR_DetailsInvoice.GroupID)
+            cmd.Parameters.AddWithValue("@ProductBarcode", Obj_BR_DetailsInvoice.ProductBarcode)
+            cmd.Parameters.AddWithValue("@PtoductsDesc", Obj_BR_DetailsInvoice.PtoductsDesc)
             adp.SelectCommand = cmd
             adp.Fill(dt)
         Catch ex As Exception
