@@ -16,9 +16,9 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function Insert(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
-            ' This runs on DA_MasterInvoice's shared connection, not on con1. The caller must open
+            ' This runs on DA_MasterInvoice's shared connection, not on con. The caller must open
             ' DA_MasterInvoice.Con and begin DA_MasterInvoice.tra first, so this row commits or
             ' rolls back together with the rest of the invoice.
             cmd.Connection = DA_MasterInvoice.Con
@@ -77,12 +77,12 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function InsertAppointment(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             cmd = New SqlCommand
             ' Appointments use their own connection and no transaction. The row is committed at
             ' once, independently of any invoice transaction the caller may have open.
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -112,7 +112,7 @@ Public Class DA_DetailsInvoice
                 cmd.Parameters.AddWithValue("@DisVal", .DisVal)
 
             End With
-            con1.Open()
+            con.Open()
             ' ExecuteScalar returns the first column of the first row. If the procedure returns no
             ' row, the Nothing result converts to 0.
             InsertAppointment = cmd.ExecuteScalar
@@ -120,7 +120,7 @@ Public Class DA_DetailsInvoice
             Throw ex
 
         Finally
-            GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+            GeneralApp.Connection.OpenAndCloseConn(con, cmd)
         End Try
     End Function
 
@@ -129,11 +129,11 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function UpdateAppointment(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
-            ' Its own connection (con1, opened below), like InsertAppointment: the shared invoice
+            ' Its own connection (con, opened below), like InsertAppointment: the shared invoice
             ' connection is closed here, so the loaded lines of an edited booking were lost.
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -163,14 +163,14 @@ Public Class DA_DetailsInvoice
                 cmd.Parameters.AddWithValue("@IsReturnCheck", .IsReturnCheck)
                 cmd.Parameters.AddWithValue("@DisVal", .DisVal)
             End With
-            con1.Open()
+            con.Open()
             UpdateAppointment = cmd.ExecuteScalar()
         Catch ex As Exception
             ' Errors are not rethrown here. A failure returns 0, so callers must treat 0 as "not
             ' updated".
             UpdateAppointment = 0
         Finally
-            GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+            GeneralApp.Connection.OpenAndCloseConn(con, cmd)
         End Try
     End Function
     ''' <summary>
@@ -179,7 +179,7 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function Insert_BarberHistory(ByVal Obj_BR_BarberHistory As BR_BarberHistory) As Integer
         Dim cmd As New SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             cmd.Connection = DA_MasterInvoice.Con
             cmd.CommandType = CommandType.StoredProcedure
@@ -214,12 +214,12 @@ Public Class DA_DetailsInvoice
     Public Function SearchBarberHistory(ByVal obj_BR_BarberHistory As BR_BarberHistory) As DataSet
         Dim ds As New DataSet
         Dim cmd As SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Dim adp As New SqlClient.SqlDataAdapter
         Try
             cmd = New SqlClient.SqlCommand
 
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_BarberHistory"
 
@@ -238,7 +238,7 @@ Public Class DA_DetailsInvoice
         Catch ex As Exception
             Throw ex
         End Try
-        GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+        GeneralApp.Connection.OpenAndCloseConn(con, cmd)
         Return ds
     End Function
     ''' <summary>
@@ -247,7 +247,7 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function Update(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As New SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             cmd.Connection = DA_MasterInvoice.Con
             cmd.CommandType = CommandType.StoredProcedure
@@ -300,10 +300,10 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function Delete(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             cmd = New SqlCommand
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -312,14 +312,14 @@ Public Class DA_DetailsInvoice
                 cmd.Parameters.AddWithValue("@SInvoiceID", .SInvoiceID)
                 cmd.Parameters.AddWithValue("@IndexRow", .IndexRow)
             End With
-            con1.Open()
+            con.Open()
             Delete = cmd.ExecuteScalar
 
         Catch ex As Exception
-            con1.Close()
+            con.Close()
             Throw ex
         End Try
-        GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+        GeneralApp.Connection.OpenAndCloseConn(con, cmd)
     End Function
     ''' <summary>
     ''' Returns every row the procedure's Select branch yields, with no filter.
@@ -327,12 +327,12 @@ Public Class DA_DetailsInvoice
     Public Function SelectAll() As DataTable
         Dim dt As New DataTable
         Dim cmd As SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Dim adp As New SqlClient.SqlDataAdapter
         Try
             cmd = New SqlClient.SqlCommand
 
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -343,7 +343,7 @@ Public Class DA_DetailsInvoice
         Catch ex As Exception
             Throw ex
         End Try
-        GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+        GeneralApp.Connection.OpenAndCloseConn(con, cmd)
         Return dt
     End Function
 
@@ -353,12 +353,12 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function SelectBySInvoiceID(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As DataTable
         Dim dt As New DataTable
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Dim adp As New SqlClient.SqlDataAdapter
         Dim cmd As SqlClient.SqlCommand
         Try
             cmd = New SqlClient.SqlCommand
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -374,7 +374,7 @@ Public Class DA_DetailsInvoice
         Catch ex As Exception
             Throw ex
         End Try
-        GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+        GeneralApp.Connection.OpenAndCloseConn(con, cmd)
         Return dt
 
     End Function
@@ -384,10 +384,10 @@ Public Class DA_DetailsInvoice
     ''' </summary>
     Public Function DeleteAppointment(ByVal Obj_BR_DetailsInvoice As BR_DetailsInvoice) As Integer
         Dim cmd As SqlClient.SqlCommand
-        Dim con1 As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
+        Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             cmd = New SqlCommand
-            cmd.Connection = con1
+            cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
 
@@ -395,14 +395,14 @@ Public Class DA_DetailsInvoice
                 cmd.Parameters.AddWithValue("@Type", "DeleteAppointment")
                 cmd.Parameters.AddWithValue("@SInvoiceID", .SInvoiceID)
             End With
-            con1.Open()
+            con.Open()
             DeleteAppointment = cmd.ExecuteScalar
 
         Catch ex As Exception
-            con1.Close()
+            con.Close()
             Throw ex
         End Try
-        GeneralApp.Connection.OpenAndCloseConn(con1, cmd)
+        GeneralApp.Connection.OpenAndCloseConn(con, cmd)
     End Function
 
 End Class
