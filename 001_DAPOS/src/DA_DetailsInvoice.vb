@@ -132,7 +132,7 @@ Public Class DA_DetailsInvoice
         Dim con As New SqlClient.SqlConnection(GeneralApp.Connection.ConStr)
         Try
             ' Its own connection (con, opened below), like InsertAppointment: the shared invoice
-            ' connection is closed here, so the loaded lines of an edited booking were lost.
+            ' connection is closed here, and using it would lose the loaded lines of an edited booking.
             cmd.Connection = con
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_DetailsInvoice"
