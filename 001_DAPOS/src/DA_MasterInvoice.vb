@@ -1300,7 +1300,7 @@ Public Class DA_MasterInvoice
     End Function
 
 
-    Public Function SelectByInvoiceID(Obj_BR_Offers As BR_MasterInvoice) As DataTable
+    Public Function SelectByInvoiceID(Obj_BR_MasterInvoice As BR_MasterInvoice) As DataTable
         Dim dt As New DataTable
         Dim cmd As SqlCommand
         Dim Con As New SqlConnection(Connection.ConStr)
@@ -1311,7 +1311,7 @@ Public Class DA_MasterInvoice
             cmd.CommandType = CommandType.StoredProcedure
             cmd.CommandText = "SP_MasterInvoice"
             cmd.Parameters.AddWithValue("@Type", "SelectByInvoiceID")
-            cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_Offers.InvoiceID)
+            cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_MasterInvoice.InvoiceID)
             da.SelectCommand = cmd
             da.Fill(dt)
         Catch ex As Exception

@@ -615,7 +615,7 @@ Public Class DA_MasterPurchase
         Return dt
     End Function
 
-    Public Function SelectByInvoiceID(ByVal Obj_BR_Offers As BR_MasterPurchase) As DataTable
+    Public Function SelectByInvoiceID(ByVal Obj_BR_MasterPurchase As BR_MasterPurchase) As DataTable
         'Then, create a datatable
         Dim dt As New DataTable
         Dim cmd As SqlClient.SqlCommand
@@ -635,7 +635,7 @@ Public Class DA_MasterPurchase
             'Then, add parameters
             cmd.Parameters.AddWithValue("@Type", "SelectByInvoiceID")
             ' Only InvoiceID is read from the object.
-            cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_Offers.InvoiceID)
+            cmd.Parameters.AddWithValue("@InvoiceID", Obj_BR_MasterPurchase.InvoiceID)
             'Then, set sqlDataAdapter select command
             da.SelectCommand = cmd
             'Then, fill dataTabel
