@@ -422,17 +422,17 @@ Public Class DA_MasterInvoice
                                         Not obj_BR_MasterInvoice.IsDeleviry AndAlso
                                         IntOr(obj_BR_MasterInvoice.Delivery_Man_No, -1) = -1
             If custOnlyOk Then
-                Dim _br As Integer = IntOr(obj_BR_MasterInvoice.BranchID, -1)
-                Dim _bq As Integer = If(_br > 0 AndAlso (DocScope.Mode = DocScope.ScopeMode.All OrElse DocScope.CanAccess(_br)),
-                                        _br,
-                                        If(DocScope.Mode = DocScope.ScopeMode.All, -1,
-                                           If(DocScope.BranchFilter > 0, DocScope.BranchFilter, _br)))
+                Dim requestedBranch As Integer = IntOr(obj_BR_MasterInvoice.BranchID, -1)
+                Dim branchForReport As Integer = If(requestedBranch > 0 AndAlso (DocScope.Mode = DocScope.ScopeMode.All OrElse DocScope.CanAccess(requestedBranch)),
+                                                    requestedBranch,
+                                                    If(DocScope.Mode = DocScope.ScopeMode.All, -1,
+                                                       If(DocScope.BranchFilter > 0, DocScope.BranchFilter, requestedBranch)))
                 cmd.CommandText = "dbo.SP_Rpt_TotalSales"
                 cmd.Parameters.AddWithValue("@FromDate", obj_BR_MasterInvoice.FromDate)
                 cmd.Parameters.AddWithValue("@ToDate", obj_BR_MasterInvoice.ToDate)
                 cmd.Parameters.AddWithValue("@UserID", IntOr(obj_BR_MasterInvoice.UserID, -1))
                 cmd.Parameters.AddWithValue("@PointNo", IntOr(obj_BR_MasterInvoice.PointNo, -1))
-                cmd.Parameters.AddWithValue("@Branch", _bq)
+                cmd.Parameters.AddWithValue("@Branch", branchForReport)
                 cmd.Parameters.AddWithValue("@Language", IIf(LanguageID = Languages.Arabic, 0, 1))
                 da.SelectCommand = cmd
                 da.Fill(ds)
