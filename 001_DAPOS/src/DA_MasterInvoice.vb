@@ -889,8 +889,8 @@ Public Class DA_MasterInvoice
     End Function
     ' إجماليات قيمة المرتجع — SP_Rpt_SalesTotals ('RETURN')
     Public Function GetReturnValue(obj_BR_MasterInvoice As BR_MasterInvoice) As DataTable
-        Dim stt As DataTable = SalesTotal("RETURN", obj_BR_MasterInvoice)
-        If stt IsNot Nothing Then Return stt
+        Dim totals As DataTable = SalesTotal("RETURN", obj_BR_MasterInvoice)
+        If totals IsNot Nothing Then Return totals
         Dim dt As New DataTable
         Dim cmd As SqlCommand
         Dim Con As New SqlConnection(Connection.ConStr)
@@ -926,8 +926,8 @@ Public Class DA_MasterInvoice
         Return dt
     End Function
     Public Function GetCostValue(obj_BR_MasterInvoice As BR_MasterInvoice) As DataTable
-        Dim stt As DataTable = SalesTotal("COST", obj_BR_MasterInvoice)
-        If stt IsNot Nothing Then Return stt
+        Dim totals As DataTable = SalesTotal("COST", obj_BR_MasterInvoice)
+        If totals IsNot Nothing Then Return totals
         Dim dt As New DataTable
         Dim cmd As SqlCommand
         Dim Con As New SqlConnection(Connection.ConStr)
