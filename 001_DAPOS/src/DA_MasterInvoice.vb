@@ -1090,7 +1090,7 @@ Public Class DA_MasterInvoice
     End Function
 
     Public Function Insert(ByVal Obj_BR_MasterInvoice As BR_MasterInvoice) As Integer
-        Dim MaxID
+        Dim newInvoiceId
         Try
             Con = New SqlConnection(Connection.ConStr)
             cmd = New SqlCommand
@@ -1137,9 +1137,9 @@ Public Class DA_MasterInvoice
                 End If
             End Using
             cmd.Transaction = tra
-            MaxID = cmd.ExecuteScalar()
-            If MaxID IsNot Nothing AndAlso Not IsDBNull(MaxID) Then
-                Obj_BR_MasterInvoice.InvoiceID = Convert.ToInt32(MaxID)
+            newInvoiceId = cmd.ExecuteScalar()
+            If newInvoiceId IsNot Nothing AndAlso Not IsDBNull(newInvoiceId) Then
+                Obj_BR_MasterInvoice.InvoiceID = Convert.ToInt32(newInvoiceId)
             End If
             Insert = 1
         Catch ex As Exception
