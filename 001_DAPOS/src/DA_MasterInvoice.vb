@@ -179,8 +179,8 @@ Public Class DA_MasterInvoice
         End If
         ' المجموع = قيمة المبيعات
         If dt.Columns.Contains("SaleValue") Then
-            Dim sv = dt.Compute("SUM(SaleValue)", "")
-            Return Tuple.Create(If(IsDBNull(sv), 0, Convert.ToDouble(sv)),
+            Dim saleTotal = dt.Compute("SUM(SaleValue)", "")
+            Return Tuple.Create(If(IsDBNull(saleTotal), 0, Convert.ToDouble(saleTotal)),
                                 dt.Select("SoldIn = 1").Length)
         End If
         Dim total = dt.Compute("SUM(TotalValue)", "")
