@@ -324,11 +324,11 @@ Public Class DA_Branches
         For Each r As DataRow In RunTable(
             "SELECT TableName FROM dbo.Tbl_BranchArchiveTables WHERE ArchiveId = @a ORDER BY Ord",
             New SqlParameter("@a", archiveId)).Rows
-            Dim temp As String = Convert.ToString(r(0))
+            Dim tableName As String = Convert.ToString(r(0))
             Dim t As DataTable = RunTable(
-                "SELECT * FROM dbo.[Arc_" & temp.Replace("]", "]]") & "] WHERE Arc_ArchiveId = @a",
+                "SELECT * FROM dbo.[Arc_" & tableName.Replace("]", "]]") & "] WHERE Arc_ArchiveId = @a",
                 New SqlParameter("@a", archiveId))
-            t.TableName = temp
+            t.TableName = tableName
             ' Adding a second table with the same name throws, so each TableName must appear only
             ' once per archive.
             ds.Tables.Add(t)
