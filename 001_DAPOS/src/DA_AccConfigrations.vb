@@ -335,18 +335,18 @@ Public Class DA_AccConfigrations
             ' Parm and BR_Obj are paired by index, so BR_Obj must have at least as many items as
             ' Parm. With an empty Parm only @Type is sent.
             For i As Integer = 0 To Parm.Length - 1
-                Dim H As String = "@"
-                Dim All As String = CStr(Parm(i))
+                Dim ParamName As String = "@"
+                Dim FieldName As String = CStr(Parm(i))
                 ' The parameter name is the part after the first underscore: "Obj_ID" becomes
                 ' "@ID", a name with no underscore is used whole ("ID" becomes "@ID"), and "A_B_C"
                 ' becomes "@B", so later segments are dropped.
-                Dim Words() As String = All.Split("_").Clone
+                Dim Words() As String = FieldName.Split("_").Clone
                 If Words.Length > 1 Then
-                    H = H + Words(1)
+                    ParamName = ParamName + Words(1)
                 Else
-                    H = H + Words(0)
+                    ParamName = ParamName + Words(0)
                 End If
-                Cmd.Parameters.AddWithValue(H, BR_Obj(i))
+                Cmd.Parameters.AddWithValue(ParamName, BR_Obj(i))
             Next
             Cmd.ExecuteNonQuery()
         Catch ex As Exception
