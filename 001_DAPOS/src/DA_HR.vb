@@ -449,13 +449,13 @@ Public NotInheritable Class DA_HR
 
         ' عند وجود أكثر من سلفة مفتوحة للموظف يُعاد توزيع المتبقّي من أقساطها
         ' على عدد أشهر جديد بحسب مبلغ القسط أو عدد الأقساط.
-        Dim rb = Query("SELECT COUNT(DISTINCT a.ID) AS N, ISNULL(SUM(i.Amount - i.PaidAmount), 0) AS Remaining " &
-                       "FROM dbo.HR_Advances a JOIN dbo.HR_AdvanceInstallments i ON i.AdvanceID = a.ID AND i.Status IN (0, 2) " &
-                       "WHERE a.EmployeeID = @e AND a.Status = 1", P("@e", employeeId))
+        Dim openAdvances = Query("SELECT COUNT(DISTINCT a.ID) AS N, ISNULL(SUM(i.Amount - i.PaidAmount), 0) AS Remaining " &
+                                 "FROM dbo.HR_Advances a JOIN dbo.HR_AdvanceInstallments i ON i.AdvanceID = a.ID AND i.Status IN (0, 2) " &
+                                 "WHERE a.EmployeeID = @e AND a.Status = 1", P("@e", employeeId))
         ' Consolidation runs only when two or more such advances exist. It uses its own
         ' connection, so if it fails the new advance stays saved.
-        If rb.Rows.Count > 0 AndAlso CInt(rb.Rows(0)("N")) > 1 Then
-            Dim remaining As Decimal = CDec(rb.Rows(0)("Remaining"))
+        If openAdvances.Rows.Count > 0 AndAlso CInt(openAdvances.Rows(0)("N")) > 1 Then
+            Dim remaining As Decimal = CDec(openAdvances.Rows(0)("Remaining"))
             ' Months to spread the combined remainder over. With an instalment amount it is
             ' ceiling(remaining / amount): 1,250 left at 300 a month gives 5. Otherwise it is the
             ' requested count, but never below 1.
