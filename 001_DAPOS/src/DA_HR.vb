@@ -542,16 +542,16 @@ Public NotInheritable Class DA_HR
         ' Tables without an EmployeeID column come back unchanged. Rows with a NULL EmployeeID are
         ' always dropped.
         If t Is Nothing OrElse Not t.Columns.Contains("EmployeeID") Then Return t
-        Dim ok As New HashSet(Of Integer)
+        Dim assignedIds As New HashSet(Of Integer)
         ' Loads the allowed IDs in one query rather than one per row. Viewer -1 skips the branch
         ' test; any other value, including the all-my-branches token, goes to FN_Branch_Visible.
         For Each r As DataRow In Query("SELECT ID FROM dbo.HR_Employees WHERE JobTitleID IS NOT NULL " &
                                        "AND (@v = -1 OR dbo.FN_Branch_Visible(@v, BranchID) = 1)", P("@v", viewer)).Rows
-            ok.Add(CInt(r("ID")))
+            assignedIds.Add(CInt(r("ID")))
         Next
         ' Walks backwards because RemoveAt shifts the indices of the rows after it.
         For i As Integer = t.Rows.Count - 1 To 0 Step -1
-            If IsDBNull(t.Rows(i)("EmployeeID")) OrElse Not ok.Contains(CInt(t.Rows(i)("EmployeeID"))) Then t.Rows.RemoveAt(i)
+            If IsDBNull(t.Rows(i)("EmployeeID")) OrElse Not assignedIds.Contains(CInt(t.Rows(i)("EmployeeID"))) Then t.Rows.RemoveAt(i)
         Next
         ' The rows left in the table come back marked Unchanged.
         t.AcceptChanges()
