@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports GeneralApp
 
-''' <summary>الموارد البشرية: الدليل، السجلّات (بمظهر إداري)، ثم الحضور والإجازات والسلف والرواتب (مراحل لاحقة).</summary>
+''' <summary>الموارد البشرية: الدليل، السجلّات (بمظهر إداري)، ثم الحضور والإجازات والسلف والرواتب.</summary>
 Public NotInheritable Class DA_HR
 
 #Region "Infrastructure"
@@ -91,7 +91,7 @@ Public NotInheritable Class DA_HR
         End Using
     End Function
 
-    ''' <summary>هل وحدة الموارد البشرية مُركّبة في قاعدة البيانات (إجراءات المراحل اللاحقة موجودة)؟</summary>
+    ''' <summary>هل وحدة الموارد البشرية مُركّبة في قاعدة البيانات (إجراء توليد الرواتب موجود)؟</summary>
     Public Shared Function IsInstalled() As Boolean
         Try
             ' Any failure, including a connection error, reports the module as not installed
@@ -315,7 +315,7 @@ Public NotInheritable Class DA_HR
 
 #End Region
 
-#Region "Attendance (المرحلة 2 - مبدئية)"
+#Region "Attendance (الحضور)"
 
     ''' <summary>سجل حضور يوم معين: كل الموظفين النشطين في الفرع مع حضورهم إن وُجد.</summary>
     Public Shared Function AttendanceDay(day As Date, branchId As Integer) As DataTable
