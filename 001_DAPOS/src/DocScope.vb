@@ -291,11 +291,11 @@ Public NotInheritable Class DocScope
     ''' counts as the default branch.</summary>
     Public Shared Function Visible(rowBranch As Object) As Boolean
         If BranchFilter <= -1000 Then
-            Dim a As Integer
+            Dim branchId As Integer
             ' Under a user token, a missing or non-positive branch counts as DefaultBranch,
             ' and that branch must be accessible.
-            If rowBranch Is Nothing OrElse IsDBNull(rowBranch) OrElse Not Integer.TryParse(Convert.ToString(rowBranch), a) OrElse a <= 0 Then a = DefaultBranch()
-            Return CanAccess(a)
+            If rowBranch Is Nothing OrElse IsDBNull(rowBranch) OrElse Not Integer.TryParse(Convert.ToString(rowBranch), branchId) OrElse branchId <= 0 Then branchId = DefaultBranch()
+            Return CanAccess(branchId)
         End If
         ' Filters from -999 to 0 show every row.
         If BranchFilter <= 0 Then Return True
