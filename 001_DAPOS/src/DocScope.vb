@@ -475,8 +475,8 @@ Public NotInheritable Class DocScope
         If table.Columns.Contains("BranchID") Then FilterRows(table, "BranchID") : Return
         Dim idCol As String = Nothing
         ' The first candidate present in the table wins, so the order of idColumns matters.
-        For Each c In idColumns
-            If table.Columns.Contains(c) Then idCol = c : Exit For
+        For Each column In idColumns
+            If table.Columns.Contains(column) Then idCol = column : Exit For
         Next
         If idCol Is Nothing Then Return
         ' Any Masters value other than Purchase or SaleReturn reads Tbl_MasterInvoice.
