@@ -36,7 +36,7 @@ Public Class DA_AppointmentSettings
 	End Function
 
 	Public Function CheckTaxIsExsist(ByVal obj_BR_AppointmentSettings As SELNOLOR.BR_AppointmentSettings) As Integer
-		Dim Val As Integer = 0
+		Dim count As Integer = 0
 		Dim cmd As SqlCommand
 		Dim conn As New SqlConnection(GeneralApp.Connection.ConStr)
 
@@ -51,9 +51,9 @@ Public Class DA_AppointmentSettings
 
 			conn.Open()
 
-			Val = cmd.ExecuteScalar()
+			count = cmd.ExecuteScalar()
 
-			If Val > 0 Then Return 1 Else Return 0
+			If count > 0 Then Return 1 Else Return 0
 
 		Catch ex As Exception
 			Throw ex

@@ -7,7 +7,7 @@ Public Class DA_DefStandardOperations
 	''' collapses to 1.
 	''' </summary>
 	Public Function CheckTaxIsExsist(ByVal obj_BR_DefStandardOperations As SELNOLOR.BR_DefStandardOperations) As Integer
-		Dim Val As Integer = 0
+		Dim count As Integer = 0
 		Dim cmd As SqlCommand
 		Dim conn As New SqlConnection(GeneralApp.Connection.ConStr)
 
@@ -25,9 +25,9 @@ Public Class DA_DefStandardOperations
 			conn.Open()
 
 			' A result with no rows gives Nothing, which converts to 0 and yields a return of 0.
-			Val = cmd.ExecuteScalar()
+			count = cmd.ExecuteScalar()
 
-			If Val > 0 Then Return 1 Else Return 0
+			If count > 0 Then Return 1 Else Return 0
 
 		Catch ex As Exception
 			Throw ex

@@ -248,7 +248,7 @@ Public Class DA_MultiStore
     Public Function CheckItemsIsExsist(ByVal obj_BR_MultiStore As BR_MultiStore) As Integer
         Dim cmd As SqlCommand
         Dim sqlcon As New SqlConnection(Connection.ConStr)
-        Dim int As Integer = 0
+        Dim count As Integer = 0
         Try
             cmd = New SqlCommand
             cmd.Connection = sqlcon
@@ -257,9 +257,9 @@ Public Class DA_MultiStore
             cmd.Parameters.AddWithValue("@Type", "CheckItemsIsExsist")
             cmd.Parameters.AddWithValue("@Barcodeno", obj_BR_MultiStore.Barcodeno)
             sqlcon.Open()
-            int = cmd.ExecuteScalar
+            count = cmd.ExecuteScalar
             ' Any positive count becomes 1, so callers get only 1 (found) or 0.
-            If int > 0 Then
+            If count > 0 Then
                 Return 1
             End If
             Return 0

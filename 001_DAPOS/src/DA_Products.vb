@@ -367,7 +367,7 @@ Public Class DA_Products
     End Function
 
     Public Function CheckItemsIsExsist(ByVal obj_BR_Products As BR_Products) As Integer
-        Dim N As Integer = 0
+        Dim count As Integer = 0
         Dim Cmd As SqlCommand
         Dim Con As New SqlConnection(Connection.ConStr)
         Try
@@ -381,8 +381,8 @@ Public Class DA_Products
             Con.Open()
             ' The procedure's count is reduced to 1 when a product with this barcode exists and 0
             ' otherwise. A result with no row reads as 0.
-            N = Cmd.ExecuteScalar()
-            If N > 0 Then
+            count = Cmd.ExecuteScalar()
+            If count > 0 Then
                 Return 1
             Else
                 Return 0

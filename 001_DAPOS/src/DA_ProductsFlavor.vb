@@ -183,7 +183,7 @@ Public Class DA_ProductsFlavor
 
     Public Function CheckItemsIsExsist(ByVal obj_BR_ProductsFlavor As BR_ProductsFlavor) As Integer
         Dim SqlConn As New SqlConnection(Connection.ConStr)
-        Dim i As Integer = 0
+        Dim count As Integer = 0
         Try
             Dim sqlcomm As New SqlCommand
             With sqlcomm
@@ -193,10 +193,10 @@ Public Class DA_ProductsFlavor
                 .Parameters.AddWithValue("@Type", "CheckItemsIsExsist")
                 .Parameters.AddWithValue("@ProductBarcode", obj_BR_ProductsFlavor.ProductBarcode)
                 SqlConn.Open()
-                i = CInt(.ExecuteScalar())
+                count = CInt(.ExecuteScalar())
                 ' Any positive count becomes 1, so callers get a 0/1 flag. For example, a count of
                 ' 4 returns 1.
-                If i > 0 Then
+                If count > 0 Then
                     Return 1
                 Else
                     Return 0

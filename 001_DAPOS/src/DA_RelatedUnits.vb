@@ -188,7 +188,7 @@ Public Class DA_RelatedUnits
 
     Public Function CheckItemsIsExsist(ByVal obj_BR_RelatedUnits As BR_RelatedUnits) As Integer
         Dim SqlConn As New SqlConnection(Connection.ConStr)
-        Dim i As Integer = 0
+        Dim count As Integer = 0
         Try
             Dim sqlcomm As New SqlCommand
             With sqlcomm
@@ -198,10 +198,10 @@ Public Class DA_RelatedUnits
                 .Parameters.AddWithValue("@Type", "CheckItemsIsExsist")
                 .Parameters.AddWithValue("@ProductBarcode", obj_BR_RelatedUnits.ProductBarcode)
                 SqlConn.Open()
-                i = CInt(.ExecuteScalar())
+                count = CInt(.ExecuteScalar())
                 ' Any positive count collapses to 1, so callers get a 0/1 flag rather than the
                 ' count. For example, a count of 3 returns 1.
-                If i > 0 Then
+                If count > 0 Then
                     Return 1
                 Else
                     Return 0

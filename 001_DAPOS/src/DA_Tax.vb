@@ -38,7 +38,7 @@ Public Class DA_Tax
         Return dt
     End Function
     Public Function CheckTaxIsExsist(obj_BR_Tax As BR_Tax) As Integer
-        Dim I As Integer = 0
+        Dim count As Integer = 0
         Dim cmd As SqlCommand
         Dim con As New SqlConnection(Connection.ConStr)
         Try
@@ -51,11 +51,11 @@ Public Class DA_Tax
             con.Open()
             ' The scalar arrives as Object and is converted on assignment. No row gives Nothing,
             ' which converts to 0, while a DBNull value throws.
-            I = cmd.ExecuteScalar()
+            count = cmd.ExecuteScalar()
             con.Close()
             ' Any count above zero collapses to 1, so callers only ever see 1 or 0. Only ArTax is
             ' compared, because EnTax is not sent.
-            If I > 0 Then Return 1 Else Return 0
+            If count > 0 Then Return 1 Else Return 0
         Catch ex As Exception
             con.Close()
             Throw ex

@@ -10,7 +10,7 @@ Imports GeneralApp
 ''' </summary>
 Public Class DA_Units
     Public Function CheckUnitIsExsist(obj_BR_Units As BR_Units) As Integer
-        Dim I As Integer = 0
+        Dim count As Integer = 0
         Dim cmd As SqlCommand
         Dim con As New SqlConnection(Connection.ConStr)
         Try
@@ -22,11 +22,11 @@ Public Class DA_Units
             ' Only ArName is sent, so the duplicate check ignores EnName.
             cmd.Parameters.AddWithValue("@ArName", obj_BR_Units.ArName)
             con.Open()
-            I = cmd.ExecuteScalar()
+            count = cmd.ExecuteScalar()
             con.Close()
             ' Returns 1 for any positive count and 0 otherwise, including when the procedure
             ' returns no row.
-            If I > 0 Then Return 1 Else Return 0
+            If count > 0 Then Return 1 Else Return 0
         Catch ex As Exception
             Throw ex
         Finally

@@ -12,7 +12,7 @@ Imports GeneralApp
 Public Class DA_UserGroups
 
     Public Function CheckUserGroupIsExsist(obj_BR_UserGroup As BR_UserGroup) As Integer
-        Dim I As Integer = 0
+        Dim count As Integer = 0
         Dim cmd As SqlCommand
         Dim con As New SqlConnection(Connection.ConStr)
         Try
@@ -24,10 +24,10 @@ Public Class DA_UserGroups
             ' Existence is decided by ArName alone, because TypeGroupID and EnName are not sent.
             cmd.Parameters.AddWithValue("@ArName", obj_BR_UserGroup.ArName)
             con.Open()
-            I = cmd.ExecuteScalar()
+            count = cmd.ExecuteScalar()
             con.Close()
             ' Any positive count collapses to 1, so callers see only 1 or 0.
-            If I > 0 Then Return 1 Else Return 0
+            If count > 0 Then Return 1 Else Return 0
         Catch ex As Exception
             con.Close()
             Throw ex
