@@ -328,8 +328,8 @@ Public Class DA_MasterPurchase
         Return myMaxID
     End Function
     Public Function Insert(ByVal Obj_BR_MasterPurchase As BR_MasterPurchase) As Integer
-        'Then, create count flage
-        Dim countFlage As Integer
+        'Then, create result
+        Dim result As Integer
         Try
             'Then, create SQLCommand
             cmd = New SqlCommand
@@ -370,21 +370,21 @@ Public Class DA_MasterPurchase
             'Then, assign tra
             cmd.Transaction = tra
             'Then, execute
-            countFlage = cmd.ExecuteScalar
+            result = cmd.ExecuteScalar
             ' This overwrites the scalar result, so the method only ever returns 1 (the header ran
             ' and tra is left open); any exception rolls tra back and is rethrown. The procedure's
             ' own return value is discarded.
-            countFlage = 1
+            result = 1
         Catch ex As Exception
             If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
             Con.Close()
             Throw
         End Try
-        Return countFlage
+        Return result
     End Function
     Public Function Update(ByVal Obj_BR_MasterPurchase As BR_MasterPurchase) As Integer
-        'Then, create count flage
-        Dim countFlage As Integer
+        'Then, create result
+        Dim result As Integer
         Try
             'Then, create SQLCommand
             cmd = New SqlCommand
@@ -426,16 +426,16 @@ Public Class DA_MasterPurchase
             'Then, assign tra
             cmd.Transaction = tra
             'Then, execute
-            countFlage = cmd.ExecuteScalar
+            result = cmd.ExecuteScalar
             ' As in Insert, the scalar is discarded: 1 means the update ran with tra still open,
             ' and an exception rolls tra back and is rethrown.
-            countFlage = 1
+            result = 1
         Catch ex As Exception
             If cmd.Transaction IsNot Nothing AndAlso cmd.Transaction.Connection IsNot Nothing Then cmd.Transaction.Rollback()
             Con.Close()
             Throw
         End Try
-        Return countFlage
+        Return result
     End Function
 
     ' Applies the invoice's stock effect inside the save transaction.
@@ -556,7 +556,7 @@ Public Class DA_MasterPurchase
         Dim cmd As SqlClient.SqlCommand
         'Then, create SQLconnection
         Dim myCon As New SqlClient.SqlConnection(ConStr)
-        Dim countFlage As Integer
+        Dim result As Integer
         Try
             'Then, create SQLCommand
             cmd = New SqlClient.SqlCommand
@@ -574,14 +574,14 @@ Public Class DA_MasterPurchase
             'Then, open conn
             myCon.Open()
             ' The scalar result from the Delete branch is returned unchanged.
-            countFlage = cmd.ExecuteScalar
+            result = cmd.ExecuteScalar
         Catch ex As Exception
             myCon.Close()
             Throw ex
         End Try
         'Then, open and close conn
         OpenAndCloseConn(myCon, cmd)
-        Return countFlage
+        Return result
     End Function
     Public Function SelectAll() As DataTable
         'Then, create a datatable
