@@ -114,7 +114,7 @@ Public Class DA_UserGroups
         Return Deleted
     End Function
     Public Function SelectAll() As DataTable
-        ' One table is cached per LanguageID. The key must keep the "DA_Units." style prefix
+        ' One table is cached per LanguageID. The key must keep the prefix
         ' "DA_UserGroups." that the writes pass to Invalidate.
         Return LookupCache.Get("DA_UserGroups.SelectAll|" & LanguageID, Function() SelectAllFromDb())
     End Function
