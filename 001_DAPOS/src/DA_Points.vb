@@ -4,22 +4,22 @@ Imports GeneralApp
 Public Class DA_Points
     ' Returns ID -> BranchID for every point.
     Public Shared Function PointBranches() As System.Collections.Generic.Dictionary(Of Integer, Integer)
-        Dim d As New System.Collections.Generic.Dictionary(Of Integer, Integer)
+        Dim branches As New System.Collections.Generic.Dictionary(Of Integer, Integer)
         Using cn As New SqlConnection(Connection.ConStr)
             ' ISNULL maps a point with no branch to 0, so 0 in the dictionary means no branch and
             ' column 1 never arrives as DBNull.
-            Using c As New SqlCommand("SELECT ID, ISNULL(BranchID, 0) FROM dbo.Tbl_Points", cn)
+            Using cmd As New SqlCommand("SELECT ID, ISNULL(BranchID, 0) FROM dbo.Tbl_Points", cn)
                 cn.Open()
-                Using dr = c.ExecuteReader()
+                Using dr = cmd.ExecuteReader()
                     While dr.Read()
                         ' The indexer keeps the last row for a repeated ID rather than throwing as
                         ' Add would.
-                        d(Convert.ToInt32(dr.GetValue(0))) = Convert.ToInt32(dr.GetValue(1))
+                        branches(Convert.ToInt32(dr.GetValue(0))) = Convert.ToInt32(dr.GetValue(1))
                     End While
                 End Using
             End Using
         End Using
-        Return d
+        Return branches
     End Function
 
     ''' <summary>
