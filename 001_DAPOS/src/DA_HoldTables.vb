@@ -59,7 +59,7 @@ Public NotInheritable Class DA_HoldTables
     Public Shared Function BranchIds() As HashSet(Of String)
         ' Ordinal comparison, so ids match only with identical case. Images uses OrdinalIgnoreCase
         ' instead.
-        Dim s As New HashSet(Of String)(StringComparer.Ordinal)
+        Dim ids As New HashSet(Of String)(StringComparer.Ordinal)
         Using c As New SqlConnection(ConStr)
             ' A row with no BranchID counts as belonging to FN_Branch_Default(). A @hb of 0 or
             ' less disables the filter.
@@ -70,12 +70,12 @@ Public NotInheritable Class DA_HoldTables
                 c.Open()
                 Using r = cmd.ExecuteReader()
                     While r.Read()
-                        s.Add(Convert.ToString(r(0)))
+                        ids.Add(Convert.ToString(r(0)))
                     End While
                 End Using
             End Using
         End Using
-        Return s
+        Return ids
     End Function
 
     ''' <summary>Stamps a table that has no branch yet with the viewer's branch (no-op when
