@@ -196,7 +196,7 @@ Public NotInheritable Class DA_HoldTables
     Public Shared Function Images() As Dictionary(Of String, Byte())
         ' Case-insensitive, so a lookup by table id ignores case. Rows differing only by case
         ' overwrite one another.
-        Dim m As New Dictionary(Of String, Byte())(StringComparer.OrdinalIgnoreCase)
+        Dim byHoldId As New Dictionary(Of String, Byte())(StringComparer.OrdinalIgnoreCase)
         ' A missing table yields no result set, and any error yields an empty map.
         Try
             Using c As New SqlConnection(ConStr)
@@ -206,7 +206,7 @@ Public NotInheritable Class DA_HoldTables
                     c.Open()
                     Using r = cmd.ExecuteReader()
                         While r.Read()
-                            m(r.GetString(0)) = DirectCast(r(1), Byte())
+                            byHoldId(r.GetString(0)) = DirectCast(r(1), Byte())
                         End While
                     End Using
                 End Using
@@ -214,7 +214,7 @@ Public NotInheritable Class DA_HoldTables
         Catch
             ' no backgrounds
         End Try
-        Return m
+        Return byHoldId
     End Function
 
     ''' <summary>Deletes released rows (HoldStatus = 0) that have a Tbl_HoldInfo row, then
