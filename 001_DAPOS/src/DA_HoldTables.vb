@@ -398,9 +398,9 @@ Public NotInheritable Class DA_HoldTables
                     cmd.ExecuteNonQuery()
                 End Using
                 For Each r As DataRow In items.Rows
-                    Dim q As Double = If(IsDBNull(r("Qty")), 0, Convert.ToDouble(r("Qty")))
+                    Dim qty As Double = If(IsDBNull(r("Qty")), 0, Convert.ToDouble(r("Qty")))
                     ' A DBNull or non-positive Qty leaves the item out of the snapshot entirely.
-                    If q <= 0 Then Continue For
+                    If qty <= 0 Then Continue For
                     Using cmd As New SqlCommand("INSERT INTO dbo.Tbl_KitchenSent (HoldID, ProductBarcode, ItemName, GroupID, SentQty) VALUES (@id, @b, @n, @g, @q);", c, tx)
                         cmd.Parameters.Add(P("@id", holdId))
                         cmd.Parameters.Add(P("@b", Convert.ToString(r("ProductBarcode"))))
@@ -408,7 +408,7 @@ Public NotInheritable Class DA_HoldTables
                         ' CObj types the If as Object. Without it Nothing would become Integer 0
                         ' instead of NULL.
                         cmd.Parameters.Add(P("@g", If(IsDBNull(r("GroupID")), Nothing, CObj(Convert.ToInt32(r("GroupID"))))))
-                        cmd.Parameters.Add(P("@q", q))
+                        cmd.Parameters.Add(P("@q", qty))
                         cmd.ExecuteNonQuery()
                     End Using
                 Next
