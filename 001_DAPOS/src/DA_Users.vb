@@ -614,7 +614,7 @@ Public Class DA_Users
     ''' to any live branch, and 0 gives only unbound users.
     ''' </summary>
     Public Shared Function BranchUserIds(ByVal branchId As Integer) As HashSet(Of Integer)
-        Dim s As New HashSet(Of Integer)
+        Dim ids As New HashSet(Of Integer)
         Using cn As New SqlConnection(ConStr),
               cmd As New SqlCommand("SELECT u.ID FROM dbo.Tbl_Gen_Users u " &
                 "WHERE ISNULL(u.BranchID, 0) = 0 " &
@@ -625,11 +625,11 @@ Public Class DA_Users
             cn.Open()
             Using rd = cmd.ExecuteReader()
                 While rd.Read()
-                    s.Add(Convert.ToInt32(rd.GetValue(0)))
+                    ids.Add(Convert.ToInt32(rd.GetValue(0)))
                 End While
             End Using
         End Using
-        Return s
+        Return ids
     End Function
 
     ''' <summary>
