@@ -655,7 +655,7 @@ Public Class DA_Products
     Public Shared Function InactiveBarcodes() As HashSet(Of String)
         ' The set compares case-insensitively and stores trimmed values, so a lookup matches
         ' regardless of letter case, as long as the caller trims the barcode too.
-        Dim s As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        Dim barcodes As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         Using cn As New SqlConnection(Connection.ConStr)
             ' A NULL IsActive counts as active, so that product is not listed.
             Using cmd As New SqlCommand(
@@ -665,12 +665,12 @@ Public Class DA_Products
                 Using r = cmd.ExecuteReader()
                     While r.Read()
                         ' NULL barcodes are skipped. GetString expects the column to hold text.
-                        If Not r.IsDBNull(0) Then s.Add(r.GetString(0).Trim())
+                        If Not r.IsDBNull(0) Then barcodes.Add(r.GetString(0).Trim())
                     End While
                 End Using
             End Using
         End Using
-        Return s
+        Return barcodes
     End Function
 
     ''' <summary>
