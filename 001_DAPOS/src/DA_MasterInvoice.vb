@@ -384,7 +384,7 @@ Public Class DA_MasterInvoice
     End Function
     ' سندات القبض الظاهرة في فرع
     Public Shared Function ReceiptIdsInBranch(branchId As Integer) As HashSet(Of Integer)
-        Dim r As New HashSet(Of Integer)
+        Dim ids As New HashSet(Of Integer)
         Using c As New SqlClient.SqlConnection(Connection.ConStr)
             ' LEFT JOIN: لا نُسقط سندات قديمة بلا ختم فرع
             Using cmd As New SqlClient.SqlCommand(
@@ -396,12 +396,12 @@ Public Class DA_MasterInvoice
                 c.Open()
                 Using dr = cmd.ExecuteReader()
                     While dr.Read()
-                        r.Add(Convert.ToInt32(dr(0)))
+                        ids.Add(Convert.ToInt32(dr(0)))
                     End While
                 End Using
             End Using
         End Using
-        Return r
+        Return ids
     End Function
     Private Shared Function IntOr(v As Object, fallback As Integer) As Integer
         Dim n As Integer
