@@ -546,7 +546,7 @@ Public Class DA_MasterInvoice
     ''' <summary>فصل ترقيم الفواتير لكل فرع لكل نوع (بيع/مرتجع)؟ — من إعدادات الترقيم</summary>
     Public Shared Function NumberingPerBranch(docType As String) As Boolean
         If _perBranch Is Nothing OrElse (DateTime.Now - _perBranchAt).TotalSeconds > 60 Then
-            Dim d As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
+            Dim perBranch As New Dictionary(Of String, Boolean)(StringComparer.OrdinalIgnoreCase)
             Try
                 Using c As New SqlClient.SqlConnection(Connection.ConStr),
                       cmd As New SqlClient.SqlCommand(
@@ -556,14 +556,14 @@ Public Class DA_MasterInvoice
                     c.Open()
                     Using dr = cmd.ExecuteReader()
                         While dr.Read()
-                            d(dr.GetString(0)) = dr.GetBoolean(1)
+                            perBranch(dr.GetString(0)) = dr.GetBoolean(1)
                         End While
                     End Using
                 End Using
             Catch ex As Exception
                 Trace.WriteLine("NumberingPerBranch: " & ex.Message)
             End Try
-            _perBranch = d
+            _perBranch = perBranch
             _perBranchAt = DateTime.Now
         End If
         Dim v As Boolean
