@@ -581,10 +581,10 @@ Public Class DA_MasterInvoice
     End Function
     ''' <summary>العرض الرقمي لفاتورة (رقم المعروض في شاشة المبيعات)</summary>
     Public Shared Function DocNumbers(invoiceIds As IEnumerable(Of Integer)) As Dictionary(Of Integer, String)
-        Dim d As New Dictionary(Of Integer, String)
+        Dim numbers As New Dictionary(Of Integer, String)
         ' عرض: عمود DocNo المخزّن (لو موجود) — عرض فقط (الدخول بـ InvoiceID)
         Dim ids As String = String.Join(",", invoiceIds.Where(Function(x) x > 0).Distinct())
-        If ids.Length = 0 Then Return d
+        If ids.Length = 0 Then Return numbers
         Try
             Using c As New SqlClient.SqlConnection(Connection.ConStr),
                   cmd As New SqlClient.SqlCommand(
@@ -594,14 +594,14 @@ Public Class DA_MasterInvoice
                 c.Open()
                 Using dr = cmd.ExecuteReader()
                     While dr.Read()
-                        d(Convert.ToInt32(dr.GetValue(0))) = dr.GetString(1)
+                        numbers(Convert.ToInt32(dr.GetValue(0))) = dr.GetString(1)
                     End While
                 End Using
             End Using
         Catch ex As Exception
             Trace.WriteLine("DocNumbers: " & ex.Message)
         End Try
-        Return d
+        Return numbers
     End Function
     ''' <summary>الرقم العرضي لفاتورة واحدة</summary>
     Public Shared Function DisplayNo(invoiceId As Integer, isReturn As Boolean) As Integer
