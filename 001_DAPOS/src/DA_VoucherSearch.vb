@@ -65,19 +65,19 @@ Public NotInheritable Class DA_VoucherSearch
         ' Table and column names come only from these fixed strings; every user value goes through
         ' parameters.
         Dim tbl = If(kind = Kinds.Receipt, "dbo.Tbl_ReceiptVouchers", "dbo.Tbl_PaymentVouchers")
-        Dim idc = If(kind = Kinds.Receipt, "CustomerID", "SupplierID")
-        Dim jn = If(kind = Kinds.Receipt, "LEFT JOIN dbo.Tbl_Customers P ON P.ID = V.CustomerID", "LEFT JOIN dbo.Tbl_Suppliers P ON P.ID = V.SupplierID")
-        Dim nm = If(kind = Kinds.Receipt, "P.CustName", "P.SuppName")
+        Dim partyIdColumn = If(kind = Kinds.Receipt, "CustomerID", "SupplierID")
+        Dim partyJoin = If(kind = Kinds.Receipt, "LEFT JOIN dbo.Tbl_Customers P ON P.ID = V.CustomerID", "LEFT JOIN dbo.Tbl_Suppliers P ON P.ID = V.SupplierID")
+        Dim partyNameColumn = If(kind = Kinds.Receipt, "P.CustName", "P.SuppName")
 
         Dim sql As New StringBuilder()
-        sql.AppendLine("SELECT V.ID AS VoucherNo, V.RDate AS VoucherDate, V." & idc & " AS PartyID, ISNULL(" & nm & ", N'') AS PartyName,")
+        sql.AppendLine("SELECT V.ID AS VoucherNo, V.RDate AS VoucherDate, V." & partyIdColumn & " AS PartyID, ISNULL(" & partyNameColumn & ", N'') AS PartyName,")
         sql.AppendLine("       CAST(V.Total AS decimal(18,3)) AS Amount,")
         sql.AppendLine("       ISNULL(M.ADesc, CASE V.VoucherType WHEN 1 THEN N'نقداً' WHEN 2 THEN N'شيك' ELSE N'' END) AS Method,")
         sql.AppendLine("       ISNULL(V.CheckNumber, N'') AS ChequeNo, ISNULL(V.Bank, N'') AS Bank,")
         sql.AppendLine("       ISNULL(U.UserFullName, ISNULL(U.UserName, RTRIM(V.UserID))) AS UserName, ISNULL(B.ArName, N'') AS BranchName,")
         sql.AppendLine("       ISNULL(V.Statment, N'') AS Statement")
         sql.AppendLine("FROM " & tbl & " V")
-        sql.AppendLine(jn)
+        sql.AppendLine(partyJoin)
         sql.AppendLine("LEFT JOIN dbo.Tbl_PayVoucher M ON M.ID = V.VoucherType")
         ' V.UserID is compared as trimmed text, so U.ID is cast to text to match it.
         sql.AppendLine("LEFT JOIN dbo.Tbl_Gen_Users U ON CAST(U.ID AS nvarchar(20)) = RTRIM(LTRIM(V.UserID))")
@@ -92,9 +92,9 @@ Public NotInheritable Class DA_VoucherSearch
         sql.AppendLine("WHERE ISNULL(V.Recycle, 0) = 0")
         ' Casting to date makes ToDate cover its whole day.
         sql.AppendLine("  AND CAST(V.RDate AS date) BETWEEN @From AND @To")
-        sql.AppendLine("  AND (@PartyID IS NULL OR V." & idc & " = @PartyID)")
+        sql.AppendLine("  AND (@PartyID IS NULL OR V." & partyIdColumn & " = @PartyID)")
         ' Matches a substring of the party name or the exact party ID typed as text.
-        sql.AppendLine("  AND (@PartyText = N'' OR " & nm & " LIKE N'%' + @PartyText + N'%' OR CAST(V." & idc & " AS nvarchar(20)) = @PartyText)")
+        sql.AppendLine("  AND (@PartyText = N'' OR " & partyNameColumn & " LIKE N'%' + @PartyText + N'%' OR CAST(V." & partyIdColumn & " AS nvarchar(20)) = @PartyText)")
         ' Wrapping both sides in commas makes an ID match only a whole entry. Example: ",1,12,"
         ' LIKE "%,2,%" is false, so 2 does not match 12.
         sql.AppendLine("  AND (@Methods = N'' OR N',' + @Methods + N',' LIKE N'%,' + CAST(V.VoucherType AS nvarchar(20)) + N',%')")
