@@ -111,23 +111,23 @@ Public Class DA_StockLedger
     End Sub
 
     Public Sub Approve(docID As Integer, userID As Integer, branch As Integer)
-        Doc("Approve", Sub(cmd) Ids(cmd, docID, userID, branch))
+        Doc("Approve", Sub(cmd) AddIdParameters(cmd, docID, userID, branch))
     End Sub
 
     Public Sub Cancel(docID As Integer, userID As Integer, branch As Integer)
-        Doc("Cancel", Sub(cmd) Ids(cmd, docID, userID, branch))
+        Doc("Cancel", Sub(cmd) AddIdParameters(cmd, docID, userID, branch))
     End Sub
 
     ' Returns the SP's Result text.
     Public Function Post(docID As Integer, userID As Integer, branch As Integer) As String
-        Dim ds = Doc("Post", Sub(cmd) Ids(cmd, docID, userID, branch))
+        Dim ds = Doc("Post", Sub(cmd) AddIdParameters(cmd, docID, userID, branch))
         ' A DBNull Result converts to an empty string.
         Return Convert.ToString(ds.Tables(0).Rows(0)("Result"))
     End Function
 
     ' Reverses a posted doc; returns the new DocID.
     Public Function Reverse(docID As Integer, userID As Integer, branch As Integer) As Integer
-        Dim ds = Doc("Reverse", Sub(cmd) Ids(cmd, docID, userID, branch))
+        Dim ds = Doc("Reverse", Sub(cmd) AddIdParameters(cmd, docID, userID, branch))
         Return Convert.ToInt32(ds.Tables(0).Rows(0)("DocID"))
     End Function
 
@@ -280,7 +280,7 @@ Public Class DA_StockLedger
         Return dt
     End Function
 
-    Private Shared Sub Ids(cmd As SqlCommand, docID As Integer, userID As Integer, branch As Integer)
+    Private Shared Sub AddIdParameters(cmd As SqlCommand, docID As Integer, userID As Integer, branch As Integer)
         cmd.Parameters.AddWithValue("@DocID", docID)
         cmd.Parameters.AddWithValue("@UserID", userID)
         cmd.Parameters.AddWithValue("@Branch", branch)
