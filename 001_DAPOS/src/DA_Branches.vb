@@ -388,7 +388,7 @@ Public Class DA_Branches
         ' Fallbacks are the IDs as text, or empty for IDs of 0 or less; for example, branch 5 with
         ' no matching row stays "5".
         Dim branch As String = If(branchId > 0, branchId.ToString(), "")
-        Dim pos As String = If(pointId > 0, pointId.ToString(), "")
+        Dim point As String = If(pointId > 0, pointId.ToString(), "")
         Try
             Using cn As New SqlConnection(ConStr)
                 Using cmd As New SqlCommand(
@@ -405,7 +405,7 @@ Public Class DA_Branches
                     Using dr As SqlDataReader = cmd.ExecuteReader()
                         If dr.Read() Then
                             If Not dr.IsDBNull(0) AndAlso Convert.ToString(dr(0)).Trim() <> "" Then branch = Convert.ToString(dr(0)).Trim()
-                            If Not dr.IsDBNull(1) AndAlso Convert.ToString(dr(1)).Trim() <> "" Then pos = Convert.ToString(dr(1)).Trim()
+                            If Not dr.IsDBNull(1) AndAlso Convert.ToString(dr(1)).Trim() <> "" Then point = Convert.ToString(dr(1)).Trim()
                         End If
                     End Using
                 End Using
@@ -415,7 +415,7 @@ Public Class DA_Branches
             ' exception.
             Trace.WriteLine("DA_Branches.SessionNames: " & ex.Message)
         End Try
-        Return System.Tuple.Create(branch, pos)
+        Return System.Tuple.Create(branch, point)
     End Function
 
     Public Function SelectAll() As DataTable
