@@ -794,7 +794,7 @@ Public Class DA_MasterInvoice
             invoiceIds As IEnumerable(Of Integer),
             productBarcode As String) As Tuple(Of Decimal, Decimal)
         Dim ids As List(Of Integer) = invoiceIds.Distinct().ToList()
-        Dim cost As Decimal = 0, ret As Decimal = 0
+        Dim cost As Decimal = 0, returned As Decimal = 0
         For off As Integer = 0 To ids.Count - 1 Step 900
             Dim inClause As String = String.Join(",",
                 ids.Skip(off).Take(900).Select(
@@ -812,12 +812,12 @@ Public Class DA_MasterInvoice
                 Using dr = cmd.ExecuteReader()
                     If dr.Read() Then
                         cost += Convert.ToDecimal(dr.GetValue(0))
-                        ret += Convert.ToDecimal(dr.GetValue(1))
+                        returned += Convert.ToDecimal(dr.GetValue(1))
                     End If
                 End Using
             End Using
         Next
-        Return Tuple.Create(cost, ret)
+        Return Tuple.Create(cost, returned)
     End Function
     ' إغلاقات الصندوق في فترة
     Public Shared Function GetCloseCashRows(fromDate As Date, toDate As Date,
