@@ -1129,10 +1129,10 @@ Public Class DA_MasterInvoice
             tra = Con.BeginTransaction
             ' قفل تطبيقي لتسلسل حجز رقم الفاتورة عبر نقاط البيع (انتظار حتى 15 ثانية)،
             ' يبقى حتى انتهاء هذه المعاملة
-            Using lk As New SqlCommand(
+            Using appLock As New SqlCommand(
                   "DECLARE @r int; EXEC @r = sp_getapplock @Resource = N'Tbl_MasterInvoice.NextID', " &
                   "@LockMode = N'Exclusive', @LockOwner = N'Transaction', @LockTimeout = 15000; SELECT @r;", Con, tra)
-                If Convert.ToInt32(lk.ExecuteScalar()) < 0 Then
+                If Convert.ToInt32(appLock.ExecuteScalar()) < 0 Then
                     Throw New TimeoutException("تعذّر حجز رقم الفاتورة — نقطة أخرى تحفظ الآن")
                 End If
             End Using
