@@ -1043,7 +1043,7 @@ Public Class DA_MasterInvoice
         OpenAndCloseConn(Con, cmd)
     End Function
 
-    Public Function GeInvTypeByID(Obj_BR_MasterInvoice As BR_MasterInvoice) As Integer
+    Public Function GetInvTypeByID(Obj_BR_MasterInvoice As BR_MasterInvoice) As Integer
         Dim dt As New DataTable
         Dim cmd As SqlCommand
         Dim Con As New SqlConnection(Connection.ConStr)
