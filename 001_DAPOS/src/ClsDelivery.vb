@@ -175,7 +175,7 @@ Public Class ClsDelivery
 
     Public Function InsertDriverDispatch(ByVal OrderNo As String, ByVal D_Address As String, ByVal D_PhoneNo As String _
                                          , ByVal D_Date As Date, ByVal D_Time As String, ByVal Status As Integer, ByVal DriverID As Integer _
-                                         , ByVal DriverName As String, ByVal NetTotal1 As Double, ByVal CustumerID As Integer, _
+                                         , ByVal DriverName As String, ByVal NetTotal As Double, ByVal CustumerID As Integer, _
                                          ByVal CustName As String) As Integer
         Dim Cmd As SqlCommand
         Dim Conn As New SqlConnection(ConStr)
@@ -199,7 +199,7 @@ Public Class ClsDelivery
             Cmd.Parameters.AddWithValue("@Status", Status)
             Cmd.Parameters.AddWithValue("@DriverID", DriverID)
             Cmd.Parameters.AddWithValue("@DriverName", DriverName)
-            Cmd.Parameters.AddWithValue("@NetTotal", NetTotal1)
+            Cmd.Parameters.AddWithValue("@NetTotal", NetTotal)
             Cmd.Parameters.AddWithValue("@CustID", CustumerID)
             Cmd.Parameters.AddWithValue("@CustName", CustName)
             Conn.Open()
