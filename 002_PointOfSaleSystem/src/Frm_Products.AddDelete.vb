@@ -19,8 +19,8 @@ Partial Public Class Frm_Products
         SaveLapStart()
         Try
             If IsValid() = False Then Return False
-            If ValidateSections() = False Then Return False   ' #17: gate per the active section pane
-            CollectEditors()   ' #3: pull HTML editor content into the notes textboxes
+            If ValidateSections() = False Then Return False   ' gate per the active section pane
+            CollectEditors()   ' pull HTML editor content into the notes textboxes
             SaveLap("checks")
             Obj_BR_Products.ID = ID
             Obj_BR_Products.ProductsGroup = Cmb_ProductsGroup.SelectedValue
