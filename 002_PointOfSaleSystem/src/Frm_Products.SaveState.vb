@@ -117,17 +117,17 @@ Partial Public Class Frm_Products
         ' 12, row Rate 3 → 4), so each row's Rate must be non-zero.
         For i = 0 To dtRelated2.Rows.Count - 1
 
-            Dim BRP As New SELNOLOR.BR_RelatedUnits
-            Dim DAP As New DA_POS.DA_RelatedUnits
+            Dim reverseUnit As New SELNOLOR.BR_RelatedUnits
+            Dim reverseUnitsDA As New DA_POS.DA_RelatedUnits
 
-            BRP.MasterBarcode = dtRelated2.Rows(i).Item("ProductBarcode")
-            BRP.ProductBarcode = Txt_ProductBarcode.Text
-            BRP.ItemName = txt_ItemName.Text
-            BRP.UnitID = CType(Cmb_Units.SelectedValue, Integer)
-            BRP.Rate = MaxRelated / dtRelated2.Rows(i).Item("Rate")
-            BRP.Min = MinRelated
-            BRP.Max = MaxRelated
-            DAP.Insert(BRP)
+            reverseUnit.MasterBarcode = dtRelated2.Rows(i).Item("ProductBarcode")
+            reverseUnit.ProductBarcode = Txt_ProductBarcode.Text
+            reverseUnit.ItemName = txt_ItemName.Text
+            reverseUnit.UnitID = CType(Cmb_Units.SelectedValue, Integer)
+            reverseUnit.Rate = MaxRelated / dtRelated2.Rows(i).Item("Rate")
+            reverseUnit.Min = MinRelated
+            reverseUnit.Max = MaxRelated
+            reverseUnitsDA.Insert(reverseUnit)
 
         Next
 
