@@ -123,52 +123,52 @@ Partial Public Class Frm_Products
         ' Layout is suspended so the many colour changes cause one layout pass at ResumeLayout.
         Me.SuspendLayout()
         ' Both colours are stored in settings as ARGB integers.
-        Dim dgvt As System.Drawing.Color = _
+        Dim systemColor As System.Drawing.Color = _
            System.Drawing.Color.FromArgb(CType(My.Settings("SystemColor"), Integer))
-        Dim Textc As System.Drawing.Color = _
+        Dim textColor As System.Drawing.Color = _
            System.Drawing.Color.FromArgb(CType(My.Settings("TextColor"), Integer))
-        SplitContainer1.BackColor = dgvt
-        Label21.BackColor = dgvt
-        Btn_ClearImage.BackColor = dgvt
+        SplitContainer1.BackColor = systemColor
+        Label21.BackColor = systemColor
+        Btn_ClearImage.BackColor = systemColor
 
-        Btn_Search.BackColor = dgvt
-        Btn_Barcode.BackColor = dgvt
-        Btn_AddQty.BackColor = dgvt
-        Btn_addGroup.BackColor = dgvt
-        Btn_View.BackColor = dgvt
-        Btn_PrintBarcodee.BackColor = dgvt
-        Button1.BackColor = dgvt
-        Btn_Exp.BackColor = dgvt
-        Btn_AddFlavor.BackColor = dgvt
-        Btn_Store.BackColor = dgvt
-        Btn_Scales.BackColor = dgvt
-        Btn_ExportToExcel.BackColor = dgvt
-        Btn_RelatedUnit.BackColor = dgvt
-        Btn_Alternative.BackColor = dgvt
-        Btn_Excel.BackColor = dgvt
-        Button2.BackColor = dgvt
-        Button2.ForeColor = Textc
-        Btn_RelatedUnit.ForeColor = Textc
-        Btn_ExportToExcel.ForeColor = Textc
-        Btn_Scales.ForeColor = Textc
-        Btn_Store.ForeColor = Textc
-        Label21.ForeColor = Textc
-        Btn_ClearImage.ForeColor = Textc
-        Btn_Search.ForeColor = Textc
-        Btn_Barcode.ForeColor = Textc
-        Btn_AddQty.ForeColor = Textc
-        Btn_addGroup.ForeColor = Textc
-        Btn_View.ForeColor = Textc
-        Btn_PrintBarcodee.ForeColor = Textc
-        Button1.ForeColor = Textc
-        Btn_Exp.ForeColor = Textc
-        Btn_Alternative.ForeColor = Textc
-        Btn_Excel.ForeColor = Textc
-        Btn_AddFlavor.ForeColor = Textc
+        Btn_Search.BackColor = systemColor
+        Btn_Barcode.BackColor = systemColor
+        Btn_AddQty.BackColor = systemColor
+        Btn_addGroup.BackColor = systemColor
+        Btn_View.BackColor = systemColor
+        Btn_PrintBarcodee.BackColor = systemColor
+        Button1.BackColor = systemColor
+        Btn_Exp.BackColor = systemColor
+        Btn_AddFlavor.BackColor = systemColor
+        Btn_Store.BackColor = systemColor
+        Btn_Scales.BackColor = systemColor
+        Btn_ExportToExcel.BackColor = systemColor
+        Btn_RelatedUnit.BackColor = systemColor
+        Btn_Alternative.BackColor = systemColor
+        Btn_Excel.BackColor = systemColor
+        Button2.BackColor = systemColor
+        Button2.ForeColor = textColor
+        Btn_RelatedUnit.ForeColor = textColor
+        Btn_ExportToExcel.ForeColor = textColor
+        Btn_Scales.ForeColor = textColor
+        Btn_Store.ForeColor = textColor
+        Label21.ForeColor = textColor
+        Btn_ClearImage.ForeColor = textColor
+        Btn_Search.ForeColor = textColor
+        Btn_Barcode.ForeColor = textColor
+        Btn_AddQty.ForeColor = textColor
+        Btn_addGroup.ForeColor = textColor
+        Btn_View.ForeColor = textColor
+        Btn_PrintBarcodee.ForeColor = textColor
+        Button1.ForeColor = textColor
+        Btn_Exp.ForeColor = textColor
+        Btn_Alternative.ForeColor = textColor
+        Btn_Excel.ForeColor = textColor
+        Btn_AddFlavor.ForeColor = textColor
 
 
-        gv_MultiStore.ColumnHeadersDefaultCellStyle.BackColor = dgvt
-        gv_MultiStore.ColumnHeadersDefaultCellStyle.ForeColor = Textc
+        gv_MultiStore.ColumnHeadersDefaultCellStyle.BackColor = systemColor
+        gv_MultiStore.ColumnHeadersDefaultCellStyle.ForeColor = textColor
         ' Grid row headers and cells stay black whatever the theme text colour is. Only the column
         ' headers follow the theme.
         gv_MultiStore.RowHeadersDefaultCellStyle.ForeColor = Color.Black
