@@ -146,12 +146,12 @@ Partial Public Class Frm_Products
     End Sub
 
     Public Sub CoinsDetails()
-        Dim Coiins As New DA_Coins
+        Dim coinsDA As New DA_Coins
         Dim coinsRules As New BR_Coins
         Try
             ' Prefer the preloaded currency row from ParallelData.Take,
             ' falling back to querying the currency details directly.
-            Dim dt As DataTable = ParallelData.Take(_pre, "coins", Function() Coiins.GetLocalCoins)
+            Dim dt As DataTable = ParallelData.Take(_pre, "coins", Function() coinsDA.GetLocalCoins)
             ' Only the first row is read. An empty table throws, and the Catch logs it and leaves the
             ' previous currency values in place.
             VarCurrencyValue = dt.Rows(0)("ConversionFactor")
