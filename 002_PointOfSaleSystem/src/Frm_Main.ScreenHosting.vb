@@ -361,8 +361,8 @@ Partial Public Class Frm_Main
     End Sub
     '---------------------------------------- EXTT BUTTON -----------------------------------------------------
     Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
-        Dim dab As New DA_BackupDataBase
-        dtBackup = dab.GetBackup
+        Dim backupDA As New DA_BackupDataBase
+        dtBackup = backupDA.GetBackup
         ' A backup runs on exit only when a backup settings row exists and AutomaticBackup is
         ' true. The application exits either way.
         If dtBackup.Rows.Count > 0 Then
@@ -378,13 +378,13 @@ Partial Public Class Frm_Main
         Dim st As String = TestConniction.NewConn
         Dim SerName As String = ""
         Dim DB As String = ""
-        Dim OSsl As New SqlConnectionStringBuilder(st)
-        SerName = OSsl.DataSource
-        DB = OSsl.InitialCatalog
+        Dim connBuilder As New SqlConnectionStringBuilder(st)
+        SerName = connBuilder.DataSource
+        DB = connBuilder.InitialCatalog
         ' The connection goes to master with the saved connection's own login (Windows or SQL);
         ' a fixed Windows login fails on a server that only knows SQL logins.
-        OSsl.InitialCatalog = "master"
-        con = New SqlConnection(OSsl.ConnectionString)
+        connBuilder.InitialCatalog = "master"
+        con = New SqlConnection(connBuilder.ConnectionString)
         con.Open()
 
         If SerName = "" Or DB = "" Then
@@ -393,20 +393,20 @@ Partial Public Class Frm_Main
         Else
             '---Back up database
             If str = "backup" Then
-                Dim fileop As String
+                Dim backupFile As String
                 ' The file name is the BathBackup setting, a space, and the time as
                 ' MM-dd-yyyy_hh-mm-ss. That format uses a 12-hour clock with no AM/PM marker, and
                 ' no extension is added.
-                fileop = dtBackup.Rows(0)("BathBackup") & " " & System.DateTime.Now.ToString("MM-dd-yyyy_hh-mm-ss")
+                backupFile = dtBackup.Rows(0)("BathBackup") & " " & System.DateTime.Now.ToString("MM-dd-yyyy_hh-mm-ss")
                 ' The database name is escaped by doubling "]" and the path by doubling quotes, so
                 ' neither can end its literal. BACKUP writes to the disk of the SQL Server
                 ' machine.
-                query("backup database [" & DB.Replace("]", "]]") & "] to disk='" & fileop.Replace("'", "''") & "'")
+                query("backup database [" & DB.Replace("]", "]]") & "] to disk='" & backupFile.Replace("'", "''") & "'")
 
                 Dim diMain As System.IO.DirectoryInfo
                 Dim fiMain As System.IO.FileInfo
-                diMain = New System.IO.DirectoryInfo(fileop)
-                fiMain = New System.IO.FileInfo(fileop)
+                diMain = New System.IO.DirectoryInfo(backupFile)
+                fiMain = New System.IO.FileInfo(backupFile)
                 ' The file is checked on the local file system, so compression happens only when
                 ' the backup path is also reachable from this machine. A backup that failed leaves
                 ' no file and skips this step.
@@ -418,7 +418,7 @@ Partial Public Class Frm_Main
                     ' name that already ends in .gz was skipped by Compress, so that file is kept
                     ' as the only copy.
                     If Not fiMain.Extension = ".gz" Then
-                        System.IO.File.Delete(fileop)
+                        System.IO.File.Delete(backupFile)
                     End If
                 End If
             End If
