@@ -154,8 +154,8 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Sub Btn_Scales_Click(sender As Object, e As EventArgs) Handles Btn_Scales.Click
-        Dim MYform As New Frm_Scale
-        MYform.ShowDialog()
+        Dim scaleForm As New Frm_Scale
+        scaleForm.ShowDialog()
     End Sub
 
     Private Sub CB_AlternateName_CheckedChanged(sender As Object, e As EventArgs) Handles CB_OpAlternateName.CheckedChanged
@@ -265,14 +265,14 @@ Partial Public Class Frm_Products
             Using cn As New OleDb.OleDbConnection(cnStr)
             cn.Open()
 
-            Dim cmdTeacher As New OleDb.OleDbCommand("select * from [" & fName & "$]", cn)
+            Dim sheetCommand As New OleDb.OleDbCommand("select * from [" & fName & "$]", cn)
             Dim da As New OleDb.OleDbDataAdapter
-            da.SelectCommand = cmdTeacher
+            da.SelectCommand = sheetCommand
 
-            Dim dsetTeacher As New DataSet
-            da.Fill(dsetTeacher, "EmpInfo")
+            Dim sheetData As New DataSet
+            da.Fill(sheetData, "EmpInfo")
 
-            If dsetTeacher.Tables!EmpInfo.Rows.Count > 0 Then
+            If sheetData.Tables!EmpInfo.Rows.Count > 0 Then
             End If
             cn.Close()
             End Using
