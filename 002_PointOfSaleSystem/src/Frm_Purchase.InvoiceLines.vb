@@ -315,12 +315,12 @@ Partial Public Class Frm_Purchase
         Try
             Dim objFlavor As New BR_ProductsFlavor
             objFlavor.ProductBarcode = BarcodeNo
-            Dim objfDA As New DA_POS.DA_ProductsFlavor
-            Dim dtfavor As DataTable = objfDA.SelectByBarcodeNo(objFlavor)
-            If dtfavor.Rows.Count > 0 Then
+            Dim flavorDA As New DA_POS.DA_ProductsFlavor
+            Dim dtFlavor As DataTable = flavorDA.SelectByBarcodeNo(objFlavor)
+            If dtFlavor.Rows.Count > 0 Then
                 ' A flavor barcode resolves to its master product. Scanning a flavor therefore
                 ' adds to, or increases, the master's line rather than creating a separate one.
-                Obj_BR_Products.ProductBarcode = dtfavor.Rows(0)("MasterBarcode")
+                Obj_BR_Products.ProductBarcode = dtFlavor.Rows(0)("MasterBarcode")
             Else
                 Obj_BR_Products.ProductBarcode = BarcodeNo
             End If
