@@ -344,7 +344,7 @@ Partial Public Class Frm_Purchase
 
     End Sub
 
-    Private Sub AddDataToGrid(ByVal Bracode)
+    Private Sub AddDataToGrid(ByVal Barcode)
         Dim Dt_Search As New DataTable
 
     End Sub
