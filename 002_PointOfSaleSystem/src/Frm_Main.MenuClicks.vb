@@ -143,13 +143,13 @@ Partial Public Class Frm_Main
     Private Sub عنالبرنامجToolStripMenuItem_Click(sender As System.Object, e As System.EventArgs) Handles عنالبرنامجToolStripMenuItem.Click
         ' The version comes from the assembly info, so it changes only when the build's assembly
         ' version changes.
-        Dim va = My.Application.Info.Version
+        Dim version = My.Application.Info.Version
         MessageBox.Show(Me,
             ModernRtl.Says(
                 "Cedar POS — نظام نقاط البيع والمحاسبة المتكامل",
                 "Cedar POS — Integrated POS and accounting system") & vbCrLf &
             UiText.T("النسخة: ") & Me.Text & vbCrLf &
-            ModernRtl.Says("الإصدار: ", "Version: ") & va.ToString & vbCrLf & vbCrLf &
+            ModernRtl.Says("الإصدار: ", "Version: ") & version.ToString & vbCrLf & vbCrLf &
             ModernRtl.Says(
                 "التحديثات: زرّ «تحديث» في شاشة الدخول يفحص وجود إصدار أحدث ويثبّته.",
                 "Updates: the Update button on the sign-in screen checks for and installs a newer version.") & vbCrLf &
