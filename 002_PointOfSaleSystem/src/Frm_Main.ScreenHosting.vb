@@ -412,7 +412,6 @@ Partial Public Class Frm_Main
                 ' no file and skips this step.
                 If fiMain.Exists = True Then
                     Compress(fiMain)
-                    Dim sss As String = Convert.ToString(fiMain)
 
                     ' After compression the raw backup is deleted, leaving only the .gz copy. A
                     ' name that already ends in .gz was skipped by Compress, so that file is kept
