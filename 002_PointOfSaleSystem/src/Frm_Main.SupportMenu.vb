@@ -13,9 +13,7 @@ Partial Public Class Frm_Main
     Private Sub الدعمالفنيToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles الدعمالفنيToolStripMenuItem1.Click
 
         ' Passing the main form as owner keeps the message box modal over it.
-        Dim ownerDoc = CType(Me, System.Windows.Forms.IWin32Window)
-
-        Dim ans = MessageBox.Show(ownerDoc,
+        Dim ans = MessageBox.Show(Me,
             ModernRtl.Says("للدعم الفني راسلنا على واتساب +", "For technical support message us on WhatsApp +") & SupportWhatsApp & ModernRtl.Says(" أو على ", " or at ") & "info@support.example." & vbCrLf &
             ModernRtl.Says("أرفق صورة الشاشة وملفّ السجلّ من C:\ProgramData\PointOfSale\logs إن ظهرت رسالة خطأ.", "Attach a screenshot and the log file from C:\ProgramData\PointOfSale\logs if an error appeared.") & vbCrLf & vbCrLf &
             ModernRtl.Says("فتح محادثة واتساب الآن؟", "Open a WhatsApp chat now?"),
