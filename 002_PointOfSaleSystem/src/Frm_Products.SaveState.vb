@@ -270,8 +270,8 @@ Partial Public Class Frm_Products
             Cmb_ScaleKey.Text = String.Empty
         End If
         If Txt_Discount IsNot Nothing Then Txt_Discount.Text = "0"
-        For Each c As Control In {CType(txt_Code, Control),
-                                  CType(txt_ItemName, Control)}
+        For Each c As Control In {txt_Code,
+                                  txt_ItemName}
             If c IsNot Nothing Then c.Text = String.Empty
         Next
         TV_Data.SelectedNode = Nothing
