@@ -370,24 +370,24 @@ Partial Public Class Frm_Products
                 If row.IsNewRow Then Exit Sub
                 ' Rounding to 3 places means a quantity below 0.0005 counts as zero and does not
                 ' block removal.
-                Dim badh As Double = Math.Round(CellNumber(row.Cells("Col_Quantity").Value), 3)
+                Dim storeQty As Double = Math.Round(CellNumber(row.Cells("Col_Quantity").Value), 3)
                 ' A saved store row (ID above 0) that still holds stock cannot be removed here.
-                If CInt(CellNumber(row.Cells("Col_ID").Value)) > 0 AndAlso badh <> 0 Then
-                    MessageBox.Show(UiText.T("لا يمكن حذف هذا المستودع من الصنف: رصيده فيه ") & CStr(badh) & "." & vbCrLf & UiText.T("صفّر الرصيد بالجرد أولاً، ثم احذفه."), UiText.T("حذف مستودع"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, UiText.MsgRtl)
+                If CInt(CellNumber(row.Cells("Col_ID").Value)) > 0 AndAlso storeQty <> 0 Then
+                    MessageBox.Show(UiText.T("لا يمكن حذف هذا المستودع من الصنف: رصيده فيه ") & CStr(storeQty) & "." & vbCrLf & UiText.T("صفّر الرصيد بالجرد أولاً، ثم احذفه."), UiText.T("حذف مستودع"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, UiText.MsgRtl)
                     Exit Sub
                 End If
                 Dim T = MessageBox.Show(MessageHandler.ResManager.GetString("SureOfDelete"), MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If T = DialogResult.Yes Then
                     Dim mid As Integer = CInt(CellNumber(row.Cells("Col_ID").Value))
                     If mid > 0 Then
-                        Dim strMid As Integer = CInt(CellNumber(row.Cells("Col_Storeid").Value))
+                        Dim storeId As Integer = CInt(CellNumber(row.Cells("Col_Storeid").Value))
                         Dim masterMid = DA_MultiStore.MasterStoreId()
                         ' Except for the master store, the quantity is set to 0 before the row is
                         ' deleted, and a STOCK_COUNT entry is posted when an ID comes back. With
                         ' no master store, every store is zeroed.
-                        If strMid > 0 AndAlso (Not masterMid.HasValue OrElse strMid <> masterMid.Value) Then
-                            Dim souId = DA_MultiStore.SetItemQty(Txt_ProductBarcode.Text.Trim(), strMid, 0D, Nothing, Nothing, AppSession.UserID)
-                            If souId.HasValue Then AccountingPosting.Post("STOCK_COUNT", souId.Value, 0)
+                        If storeId > 0 AndAlso (Not masterMid.HasValue OrElse storeId <> masterMid.Value) Then
+                            Dim countDocId = DA_MultiStore.SetItemQty(Txt_ProductBarcode.Text.Trim(), storeId, 0D, Nothing, Nothing, AppSession.UserID)
+                            If countDocId.HasValue Then AccountingPosting.Post("STOCK_COUNT", countDocId.Value, 0)
                         End If
                         Obj_BR_MultiStore.ID = mid
                         Obj_DA_MultiStore.Delete(Obj_BR_MultiStore)
