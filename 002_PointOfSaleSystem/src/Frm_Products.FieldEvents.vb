@@ -419,10 +419,10 @@ Partial Public Class Frm_Products
         If Me.IsDisposed Then Return
         ' مادة قائمة موجودة ← حذف/تعديل فقط. وإلا (جديدة فارغة) ← إضافة فقط.
         Dim existing As Boolean = (ID <> -1)   ' ID=-1 ⇒ مادة جديدة فارغة
-        Dim sk As String = AppPermissions.ScreenKeyOf(Me)
-        SetItemButton(Btn_Add, Not existing AndAlso AppPermissions.CanAdd(sk))
-        SetItemButton(Btn_Edit, existing AndAlso AppPermissions.CanEdit(sk))
-        SetItemButton(Btn_Delete, existing AndAlso AppPermissions.CanDelete(sk))
+        Dim screenKey As String = AppPermissions.ScreenKeyOf(Me)
+        SetItemButton(Btn_Add, Not existing AndAlso AppPermissions.CanAdd(screenKey))
+        SetItemButton(Btn_Edit, existing AndAlso AppPermissions.CanEdit(screenKey))
+        SetItemButton(Btn_Delete, existing AndAlso AppPermissions.CanDelete(screenKey))
     End Sub
     Private Shared Sub SetItemButton(ByVal item As ToolStripItem, ByVal show As Boolean)
         ' Properties are written only when they change. A hidden button keeps its Enabled state;
