@@ -512,7 +512,7 @@ Partial Public Class Frm_Purchase
         End Select
         ' Once the text holds a point, the range narrows to digits only, so a second point is
         ' refused.
-        If Min = 45 AndAlso txt.Text.ToString.Contains(".") Then
+        If Min = 45 AndAlso txt.Text.Contains(".") Then
             Min = 47
         End If
 
