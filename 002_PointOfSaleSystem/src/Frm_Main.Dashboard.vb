@@ -458,7 +458,7 @@ Public Class DashboardPanel
         If nameKey <> _namesKey Then
             Dim names = DA_POS.DA_Branches.SessionNames(PublicFunctions.ToInt(branchNo, 0),
                                                         PublicFunctions.ToInt(pointNo, 0),
-                                                        PublicVariables.LanguageID = 2)
+                                                        PublicVariables.LanguageID = Languages.English)
             _namesKey = nameKey
             ' An empty resolved name falls back to the raw branch or point number, so the hero
             ' line is never blank while a number exists.

@@ -124,7 +124,7 @@ Partial Public Class Frm_Main
                 Dim ci As DataRow = dtMainCompanyInfo.Rows(0)
                 ' LanguageID 1 reads ArName, any other value reads EnName. Blank or
                 ' whitespace-only values fall through to CompanyName.
-                Dim col As String = If(PublicVariables.LanguageID = 1, "ArName", "EnName")
+                Dim col As String = If(PublicVariables.LanguageID = Languages.Arabic, "ArName", "EnName")
                 If ci.Table.Columns.Contains(col) AndAlso Not IsDBNull(ci(col)) Then
                     _brandName = Convert.ToString(ci(col)).Trim()
                 End If

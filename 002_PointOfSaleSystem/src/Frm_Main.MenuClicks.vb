@@ -10,9 +10,9 @@ Partial Public Class Frm_Main
         ' Any stored value other than 1 falls back to language 2, so an unset or unknown setting
         ' still yields a valid LanguageID.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ' Runs before InitializeComponent, so it sees the LanguageID set just above, before any
