@@ -424,7 +424,7 @@ Partial Public Class Frm_Products
             ' The English name is used only when LanguageID is 2 and ProductNameEn is not null.
             ' Otherwise the Arabic name is shown, so a product with no English name still gets a
             ' label.
-            dt.Rows.Add(dr("ProductBarcode"), If(Not (PublicVariables.LanguageID <> 2 OrElse IsDBNull(dr("ProductNameEn"))), dr("ProductNameEn"), dr("ProductNameAr")), dr("MasterBarcode"))
+            dt.Rows.Add(dr("ProductBarcode"), If(Not (PublicVariables.LanguageID <> Languages.English OrElse IsDBNull(dr("ProductNameEn"))), dr("ProductNameEn"), dr("ProductNameAr")), dr("MasterBarcode"))
         Next
 
         Obj.AllDt = dt
@@ -573,7 +573,7 @@ Partial Public Class Frm_Products
     Private Function FilterProductsBySearch(query As String) As DataTable
         Try
             ' Prefer DB-side filtering to avoid pulling all products in UI memory.
-            Return DA_POS.DA_Products.SearchForItemCard(query, PublicVariables.LanguageID = 2)
+            Return DA_POS.DA_Products.SearchForItemCard(query, PublicVariables.LanguageID = Languages.English)
         Catch ex As Exception
             ' A failed search returns an empty table, which the display shows as "no results".
             Log_Error(Me.Text, "FilterProductsBySearch", ex)

@@ -35,9 +35,9 @@ Partial Public Class Frm_Products
 
         ' Any language setting other than 1 falls back to language 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ' This call is required by the Windows Form Designer.
         PublicFunctions.ChangeLayoutForm()
