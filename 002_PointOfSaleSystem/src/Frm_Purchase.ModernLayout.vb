@@ -198,7 +198,7 @@ Partial Public Class Frm_Purchase
             If _invoiceCaption Is Nothing Then
                 ' LanguageID 2 gives the English word. Any other value gets the translated text.
                 ' The caption fills x = 92..168, right after the number label's 92 px.
-                _invoiceCaption = New Label With {.Text = If(PublicVariables.LanguageID = 2, "Invoice", UiText.T("فاتورة رقم")),
+                _invoiceCaption = New Label With {.Text = If(PublicVariables.LanguageID = Languages.English, "Invoice", UiText.T("فاتورة رقم")),
                                                   .AutoSize = False, .Location = New Point(92, 0),
                                                   .Size = New Size(76, _topBar.Height),
                                                   .Anchor = AnchorStyles.Top Or AnchorStyles.Left,
@@ -361,14 +361,14 @@ Partial Public Class Frm_Purchase
         gv_data.EnableHeadersVisualStyles = False
         ' Right-to-left only for LanguageID 1. Every other language lays the grid out left to
         ' right.
-        gv_data.RightToLeft = If(PublicVariables.LanguageID = 1, RightToLeft.Yes, RightToLeft.No)
+        gv_data.RightToLeft = If(PublicVariables.LanguageID = Languages.Arabic, RightToLeft.Yes, RightToLeft.No)
     End Sub
 
     ' Top action buttons (save, search, hold, drawer, delete-order) as big
     ' touch-friendly icon cards, same as the POS action bar. The order totals
     ' panel is kept a bit taller so it is big and clear.
     Private Sub StyleButtons()
-        Dim ar As Boolean = (PublicVariables.LanguageID = 2)
+        Dim ar As Boolean = (PublicVariables.LanguageID = Languages.English)
         SaleCards.ActionButton(Btn_Save, LineIcons.Kind.Check, If(ar, "Save", UiText.T("حفظ")), ModernTheme.Success)
         SaleCards.ActionButton(Btn_SearchInvoice, LineIcons.Kind.SearchDetails, If(ar, "Search", UiText.T("بحث")), Nothing)
         SaleCards.ActionButton(Btn_HoldInvoice, LineIcons.Kind.Pause, If(ar, "Hold", UiText.T("انتظار")), Nothing)

@@ -141,7 +141,7 @@ Partial Public Class Frm_Purchase
         ' the rest. On the form it docked after the lines box (Fill) and covered the invoice's lines.
         GB_Items.Controls.Add(_poPanel)
         ' Right-to-left layout is applied when LanguageID is 1.
-        ModernRtl.Apply(_poPanel, PublicVariables.LanguageID = 1)
+        ModernRtl.Apply(_poPanel, PublicVariables.LanguageID = Languages.Arabic)
     End Sub
 
     Private Sub LoadOpenPurchaseOrders()
@@ -464,7 +464,7 @@ Partial Public Class Frm_Purchase
             If totalParent IsNot Nothing AndAlso Lbl_Total.Dock = DockStyle.Fill Then
                 Dim tag As New Label()
                 ' LanguageID 2 shows the English caption directly.
-                tag.Text = If(PublicVariables.LanguageID = 2, "Total", UiText.T("الإجمالي"))
+                tag.Text = If(PublicVariables.LanguageID = Languages.English, "Total", UiText.T("الإجمالي"))
                 tag.Dock = If(Me.RightToLeft = RightToLeft.Yes, DockStyle.Right, DockStyle.Left)
                 tag.Width = 96
                 tag.TextAlign = ContentAlignment.MiddleCenter

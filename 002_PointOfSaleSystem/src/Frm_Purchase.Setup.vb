@@ -9,9 +9,9 @@ Partial Public Class Frm_Purchase
         ' Any stored language value other than 1 falls back to language 2, so only these two
         ' languages are handled here.
         If CDbl(My.Settings.LanguagID) = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' Runs before InitializeComponent, so it acts on the form before any designer controls
         ' have been created.
