@@ -192,7 +192,7 @@ Partial Public Class Frm_Users
             If DT Is Nothing Then Return
             Dim dr As DataRow = DT.NewRow()
             dr("ID") = -1
-            dr("ArName") = If(PublicVariables.LanguageID = 1, UiText.T("غير محدّد (فرع الجهاز)"), "Not set (station branch)")
+            dr("ArName") = If(PublicVariables.LanguageID = Languages.Arabic, UiText.T("غير محدّد (فرع الجهاز)"), "Not set (station branch)")
             DT.Rows.InsertAt(dr, 0)
             Cmb_Branch.ValueMember = "ID"
             Cmb_Branch.DisplayMember = "ArName"

@@ -20,9 +20,9 @@ Partial Public Class Frm_Users
         ' The language is fixed before ChangeLayoutForm and InitializeComponent so both see it. A
         ' setting of 1 gives 1, and any other value gives 2.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -123,7 +123,7 @@ Partial Public Class Frm_Users
             ' A placeholder row is put at index 0 with NO = "-1", so the first entry means no held
             ' invoice.
             Dim newRow As DataRow = dt.NewRow()
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 newRow.Item("ID") = UiText.T("اختر")
             Else
                 newRow.Item("ID") = "Select"

@@ -399,10 +399,10 @@ Partial Public Class Frm_Users
         _permTab.Controls.Add(_permGrid)
         _permTab.Controls.Add(bar)
         TabControl1.TabPages.Add(_permTab)
-        ModernRtl.Apply(_permTab, PublicVariables.LanguageID = 1)
+        ModernRtl.Apply(_permTab, PublicVariables.LanguageID = Languages.Arabic)
         ' The grid's RightToLeft is set on its own, in addition to ModernRtl.Apply on the tab, for
         ' LanguageID 1.
-        _permGrid.RightToLeft = If(PublicVariables.LanguageID = 1, RightToLeft.Yes, RightToLeft.No)
+        _permGrid.RightToLeft = If(PublicVariables.LanguageID = Languages.Arabic, RightToLeft.Yes, RightToLeft.No)
     End Sub
 
     Private Function PermButton(text As String) As Button
