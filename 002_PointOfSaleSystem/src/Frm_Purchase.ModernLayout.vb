@@ -368,12 +368,12 @@ Partial Public Class Frm_Purchase
     ' touch-friendly icon cards, same as the POS action bar. The order totals
     ' panel is kept a bit taller so it is big and clear.
     Private Sub StyleButtons()
-        Dim ar As Boolean = (PublicVariables.LanguageID = Languages.English)
-        SaleCards.ActionButton(Btn_Save, LineIcons.Kind.Check, If(ar, "Save", UiText.T("حفظ")), ModernTheme.Success)
-        SaleCards.ActionButton(Btn_SearchInvoice, LineIcons.Kind.SearchDetails, If(ar, "Search", UiText.T("بحث")), Nothing)
-        SaleCards.ActionButton(Btn_HoldInvoice, LineIcons.Kind.Pause, If(ar, "Hold", UiText.T("انتظار")), Nothing)
-        SaleCards.ActionButton(Btn_Opendrawer, LineIcons.Kind.Drawer, If(ar, "Drawer", UiText.T("الدرج")), Nothing)
-        SaleCards.ActionButton(btn_DeleteInvoice, LineIcons.Kind.Trash, If(ar, "Delete", UiText.T("حذف")), Nothing)
+        Dim english As Boolean = (PublicVariables.LanguageID = Languages.English)
+        SaleCards.ActionButton(Btn_Save, LineIcons.Kind.Check, If(english, "Save", UiText.T("حفظ")), ModernTheme.Success)
+        SaleCards.ActionButton(Btn_SearchInvoice, LineIcons.Kind.SearchDetails, If(english, "Search", UiText.T("بحث")), Nothing)
+        SaleCards.ActionButton(Btn_HoldInvoice, LineIcons.Kind.Pause, If(english, "Hold", UiText.T("انتظار")), Nothing)
+        SaleCards.ActionButton(Btn_Opendrawer, LineIcons.Kind.Drawer, If(english, "Drawer", UiText.T("الدرج")), Nothing)
+        SaleCards.ActionButton(btn_DeleteInvoice, LineIcons.Kind.Trash, If(english, "Delete", UiText.T("حذف")), Nothing)
         ' Only grows the box to at least 86 px and never shrinks a taller one.
         If GroupBox1 IsNot Nothing Then GroupBox1.Height = Math.Max(GroupBox1.Height, 86)
 
