@@ -430,7 +430,7 @@ Partial Public Class Frm_Purchase
       ISChecedCredit = frm.ISChecedCredit
       ' Only payment type 4 keeps the cash, credit and card split. Any other type zeroes all
       ' three.
-      If PaymentType = 4 Then
+      If PaymentType = PublicVariables.PaymentType.Multi Then
         Valcash = frm.Valcash
         Valcredit = frm.Valcredit
         Valvisa = frm.Valvisa

@@ -203,7 +203,7 @@ Partial Public Class Frm_Purchase
 
         DisposeChildren(Pnl_Items)
 
-        PaymentType = 1
+        PaymentType = PublicVariables.PaymentType.Cash
 
         lbl_Error.Text = ""
 

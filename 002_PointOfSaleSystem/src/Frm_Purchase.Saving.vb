@@ -326,7 +326,7 @@ Partial Public Class Frm_Purchase
                 AccountingPosting.Post(If(SelectedDocType = PurchaseDocType.Purchase, "PURCHASE", "PURCHASE_RETURN"), Obj_BR_MasterPurchase.InvoiceID, Frm_Login.BranchNumber)
             End If
             ' Reads the invoice number and total from the form, so this must run before IsClear.
-            If PaymentType = 2 Or PaymentType = 4 Then
+            If PaymentType = PublicVariables.PaymentType.Credit Or PaymentType = PublicVariables.PaymentType.Multi Then
                 If ISChecedCredit Then
                     Dim Frm As New Frm_PaymentVoucher
                     Frm.InvoiceNo = Lbl_ٍSupplierInvoiceNo.Text

@@ -22,7 +22,7 @@ Partial Public Class Frm_Purchase
     Public Property Valcash As Double = 0
     Public Property Valvisa As Double = 0
     Public Property Valcredit As Double = 0
-    Public Property PaymentType As Integer = 1
+    Public Property PaymentType As Integer = PublicVariables.PaymentType.Cash
 
     ''' <summary>
     ''' Shared, so every open Frm_Purchase instance uses this one table; a second form can read or
