@@ -104,8 +104,8 @@ Namespace My
             ' Sanity check the color settings before the theme system reads them.
             Try
                 ' A failure here is logged and startup continues with whatever values are stored.
-                My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(Convert.ToString(My.Settings.SystemColor))
-                My.Settings.TextColor = ModernTheme.NormalizeTextColor(Convert.ToString(My.Settings.TextColor))
+                My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(My.Settings.SystemColor)
+                My.Settings.TextColor = ModernTheme.NormalizeTextColor(My.Settings.TextColor)
             Catch ex As Exception
                 PublicFunctions.Log_Error("Startup", "NormalizeColors", ex)
             End Try
@@ -133,8 +133,8 @@ Namespace My
                     My.Settings.Save()
                     GeneralApp.Connection.UpgradeSettingsFromPreviousVersion()
                     CrashLog.Trace("Settings: upgraded from previous version")
-                    My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(Convert.ToString(My.Settings.SystemColor))
-                    My.Settings.TextColor = ModernTheme.NormalizeTextColor(Convert.ToString(My.Settings.TextColor))
+                    My.Settings.SystemColor = ModernTheme.NormalizeSystemColor(My.Settings.SystemColor)
+                    My.Settings.TextColor = ModernTheme.NormalizeTextColor(My.Settings.TextColor)
                 End If
             Catch ex As Exception
                 CrashLog.Write("Settings upgrade", ex)
@@ -159,7 +159,7 @@ Namespace My
             Try
                 ' Trimmed, so " 2 " is kept as valid. Values such as "0", "3" or "" are reset to
                 ' "1" and saved at once.
-                Dim s As String = Convert.ToString(My.Settings.LanguagID).Trim
+                Dim s As String = My.Settings.LanguagID.Trim
                 If s <> "1" AndAlso s <> "2" Then
                     My.Settings.LanguagID = "1"
                     My.Settings.Save()
