@@ -87,16 +87,16 @@ Partial Public Class Frm_Products
         ' Links stored for this master whose barcode is no longer in the grid are deleted as
         ' pairs. Barcodes are compared as strings, and every saved row is checked against every
         ' grid row.
-        For Each dataRow As DataRow In dtRelated.Rows
+        For Each savedRow As DataRow In dtRelated.Rows
             Dim isExist As Boolean = False
-            For Each dataRow1 As DataRow In dtRelated2.Rows
-                If dataRow.Item("ProductBarcode").ToString = dataRow1.Item("ProductBarcode").ToString Then
+            For Each gridRow As DataRow In dtRelated2.Rows
+                If savedRow.Item("ProductBarcode").ToString = gridRow.Item("ProductBarcode").ToString Then
                     isExist = True
                     Exit For
                 End If
             Next
             If isExist = False Then
-                DA_POS.DA_RelatedUnits.DeleteLinkPair(Txt_ProductBarcode.Text.Trim, dataRow.Item("ProductBarcode").ToString.Trim)
+                DA_POS.DA_RelatedUnits.DeleteLinkPair(Txt_ProductBarcode.Text.Trim, savedRow.Item("ProductBarcode").ToString.Trim)
             End If
         Next
 
