@@ -635,12 +635,12 @@ Partial Public Class Frm_Products
         ' When the QR option is checked, printing goes through PrintQrLabel instead of the report.
         If _cbQr.Checked Then : PrintQrLabel(IsPreview) : Return : End If
         Dim DS_Vouchers As New DS_Vouchers
-        Dim DR1 = DS_Vouchers.Tables("PrintBarcode").Rows.Add()
+        Dim labelRow = DS_Vouchers.Tables("PrintBarcode").Rows.Add()
         ' The label data is one row in the PrintBarcode table. The report parameters below decide
         ' which fields show.
-        DR1("CompanyName") = txt_Company.Text : DR1("Barcode") = "*" & txt_Code.Text & "*"
-        DR1("Code") = txt_Code.Text : DR1("ItemName") = txt_ItemName.Text : DR1("Telephone") = txt_Tel.Text
-        DR1("Price") = Txt_SellPrice.Text : DR1 = Nothing
+        labelRow("CompanyName") = txt_Company.Text : labelRow("Barcode") = "*" & txt_Code.Text & "*"
+        labelRow("Code") = txt_Code.Text : labelRow("ItemName") = txt_ItemName.Text : labelRow("Telephone") = txt_Tel.Text
+        labelRow("Price") = Txt_SellPrice.Text : labelRow = Nothing
         Dim ReportDocument As ReportDocument
         Dim cryRpt As New CR_PrintBarcode
         cryRpt.SetDataSource(DS_Vouchers)
