@@ -376,8 +376,8 @@ Partial Public Class Frm_Products
                     MessageBox.Show(UiText.T("لا يمكن حذف هذا المستودع من الصنف: رصيده فيه ") & CStr(storeQty) & "." & vbCrLf & UiText.T("صفّر الرصيد بالجرد أولاً، ثم احذفه."), UiText.T("حذف مستودع"), MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1, UiText.MsgRtl)
                     Exit Sub
                 End If
-                Dim T = MessageBox.Show(MessageHandler.ResManager.GetString("SureOfDelete"), MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If T = DialogResult.Yes Then
+                Dim answer = MessageBox.Show(MessageHandler.ResManager.GetString("SureOfDelete"), MessageHandler.ResManager.GetString("Delete"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                If answer = DialogResult.Yes Then
                     Dim mid As Integer = CInt(CellNumber(row.Cells("Col_ID").Value))
                     If mid > 0 Then
                         Dim storeId As Integer = CInt(CellNumber(row.Cells("Col_Storeid").Value))
