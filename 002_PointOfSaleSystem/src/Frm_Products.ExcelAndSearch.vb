@@ -95,10 +95,10 @@ Partial Public Class Frm_Products
         Dim excelExe As String = fileName.Substring(fileName.LastIndexOf(".") + 1).ToLower()
         ' Only the extension after the last dot is checked, lower-cased. "Products.XLSX" gives
         ' "xlsx" and Excel 12.0; any other extension gets Excel 8.0.
-        Dim Extend As String = IIf(excelExe = "xlsx", "Excel 12.0", "Excel 8.0")
+        Dim excelVersion As String = IIf(excelExe = "xlsx", "Excel 12.0", "Excel 8.0")
         ' HDR=NO makes the provider read the first sheet row as data and name the columns F1, F2 and so on.
-        Dim HDR2 As String = "NO"
-        Dim conStr As String = String.Format("Provider={0};Data Source={1};" & "Extended Properties=""{2};HDR={3}"";", excelConnectionString, fileName, Extend, HDR2)
+        Dim hdr As String = "NO"
+        Dim conStr As String = String.Format("Provider={0};Data Source={1};" & "Extended Properties=""{2};HDR={3}"";", excelConnectionString, fileName, excelVersion, hdr)
         Using myConn As New OleDbConnection(conStr)
             Try
                 myConn.Open()
