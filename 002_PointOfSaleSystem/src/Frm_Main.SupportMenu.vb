@@ -64,10 +64,10 @@ Partial Public Class Frm_Main
         BR_EmpWork.TodayDate = DateTime.Now
     End Sub
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        Dim BR_EmpWork1 As New BR_EmployeesWork
+        Dim BR_EmpWork As New BR_EmployeesWork
         ' Formatting then converting keeps only the time of day to whole seconds; "tt" follows the
         ' current culture's AM/PM designators.
-        BR_EmpWork1.ActionTime = CType(DateTime.Now.ToString("hh:mm:ss tt"), Date)
+        BR_EmpWork.ActionTime = CType(DateTime.Now.ToString("hh:mm:ss tt"), Date)
     End Sub
 
 End Class
