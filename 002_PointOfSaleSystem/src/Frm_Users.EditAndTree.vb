@@ -103,10 +103,10 @@ Partial Public Class Frm_Users
                 ' === Multi-branch: فرع المستخدم (Null = يعتمد فرع الجهاز) ===
                 BR_Users.BranchID = SelectedBranch()
 
-                Dim Stream1 As New MemoryStream()
-                If Not IsNothing(Pic_UserImg.Image) Then ImageFiles.WriteTo(Stream1, Pic_UserImg.Image)
+                Dim imageStream As New MemoryStream()
+                If Not IsNothing(Pic_UserImg.Image) Then ImageFiles.WriteTo(imageStream, Pic_UserImg.Image)
 
-                BR_Users.UserImg = Stream1.ToArray
+                BR_Users.UserImg = imageStream.ToArray
 
                 ' حساب المدير المقفل في نسخة العرض: اسمه وكلمة مروره ثابتان
                 ' مهما حُرِّر الحقل (يبقى المدخول أداة معاينة فقط) — حماية
