@@ -181,8 +181,8 @@ Partial Public Class Frm_Products
     ''' </summary>
     Public Sub FillSetting()
         Dim Obj_DA_ProgramSettings As DA_POS.DA_ProgramSettings = New DA_POS.DA_ProgramSettings
-        Dim DT_ProgramSettings1 As DataTable = ParallelData.Take(_pre, "settings", Function() Obj_DA_ProgramSettings.SelectAll(Frm_Login.PointNumber))
-        BarcodePrinterName = Selectby(DT_ProgramSettings1, 12)
+        Dim DT_ProgramSettings As DataTable = ParallelData.Take(_pre, "settings", Function() Obj_DA_ProgramSettings.SelectAll(Frm_Login.PointNumber))
+        BarcodePrinterName = Selectby(DT_ProgramSettings, 12)
 
     End Sub
 
