@@ -90,7 +90,6 @@ Partial Public Class Frm_Products
     Function importExcel(ByVal fileName As String, ByVal HError As Boolean) As DataTable
         HError = False
         Dim xlsTbl As New DataTable()
-        Dim FileName1 As String = ""
         Dim excelConnectionString As String = "Microsoft.ACE.OLEDB.12.0"
         Dim excelExe As String = fileName.Substring(fileName.LastIndexOf(".") + 1).ToLower()
         ' Only the extension after the last dot is checked, lower-cased. "Products.XLSX" gives
