@@ -423,9 +423,9 @@ Partial Public Class Frm_Products
         If gv_MultiStore.CurrentCell.ColumnIndex = 4 Or gv_MultiStore.CurrentCell.ColumnIndex = 5 Or gv_MultiStore.CurrentCell.ColumnIndex = 6 Or gv_MultiStore.CurrentCell.ColumnIndex = 7 Or gv_MultiStore.CurrentCell.ColumnIndex = 8 Then
             If IsNumeric(e.KeyChar.ToString) Or e.KeyChar = Chr(8) Or e.KeyChar = "." Then
 
-                ' StrTemp tracks what has been typed in the cell: after "1.2", another "." is
+                ' typedText tracks what has been typed in the cell: after "1.2", another "." is
                 ' rejected.
-                If StrTemp.Contains(".") And e.KeyChar = "." Then
+                If typedText.Contains(".") And e.KeyChar = "." Then
                     e.Handled = True
                 Else
                     e.Handled = False
@@ -435,7 +435,7 @@ Partial Public Class Frm_Products
                 ' Only column 5 accepts a minus sign, and only once.
                 If gv_MultiStore.CurrentCell.ColumnIndex = 5 And e.KeyChar = "-" Then
                     'To Enter Negative Numbers
-                    If StrTemp.Contains("-") And e.KeyChar = "-" Then 'To not Repeat 
+                    If typedText.Contains("-") And e.KeyChar = "-" Then 'To not Repeat 
                         e.Handled = True
                     Else
                         e.Handled = False
@@ -449,11 +449,11 @@ Partial Public Class Frm_Products
             If e.KeyChar = Chr(8) Then
                 ' Backspace drops the last tracked character, so the single "." and "-" checks
                 ' stay in step with the cell.
-                If StrTemp <> "" Then StrTemp = StrTemp.Substring(0, StrTemp.Length - 1)
+                If typedText <> "" Then typedText = typedText.Substring(0, typedText.Length - 1)
             Else
-                If StrTemp.Contains(".") And e.KeyChar = "." Then Exit Sub 'To not Repeat 
-                If StrTemp.Contains("-") And e.KeyChar = "-" Then Exit Sub 'To not Repeat
-                StrTemp &= e.KeyChar
+                If typedText.Contains(".") And e.KeyChar = "." Then Exit Sub 'To not Repeat 
+                If typedText.Contains("-") And e.KeyChar = "-" Then Exit Sub 'To not Repeat
+                typedText &= e.KeyChar
             End If
         End If
     End Sub 'to Allow In Cell Just Number and Decimal

@@ -47,7 +47,7 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
-        StrTemp = ""
+        typedText = ""
         Try
             ' Mono commits the store combo's display text into an unbound cell: the picked store's
             ' id goes in instead.
@@ -470,7 +470,7 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Sub txt_Qty_Leave(sender As Object, e As EventArgs) Handles txt_Qty.Leave
-        StrTemp = ""
+        typedText = ""
     End Sub
 
     Private Sub CB_Company_CheckedChanged(sender As Object, e As EventArgs) Handles CB_Company.CheckedChanged

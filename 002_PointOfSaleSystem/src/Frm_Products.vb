@@ -242,7 +242,7 @@ Partial Public Class Frm_Products
     Private _storeEditor As ComboBox
     Private _storeEditorStart As Object
 
-    Private StrTemp As String = ""
+    Private typedText As String = ""
 
     Private _modeIdle As EventHandler
     Private IsRelated As Boolean
