@@ -50,10 +50,10 @@ Partial Public Class Frm_Products
             Obj_BR_Products.AlternatName = Txt_AlternatName.Text.Trim
             Obj_BR_Products.OpAlternateName = CB_OpAlternateName.Checked
             Obj_BR_Products.StartBalance = Val(Txt_StartBalance.Text)
-            ' Set only when dtRelated2 has rows. TV_Data_AfterSelect replaces it with an empty
+            ' Set only when dtRelatedEdits has rows. TV_Data_AfterSelect replaces it with an empty
             ' table, so this is False unless related units were added after the last tree
             ' selection.
-            Obj_BR_Products.IsRelatedUnit = dtRelated2 IsNot Nothing AndAlso dtRelated2.Rows.Count > 0
+            Obj_BR_Products.IsRelatedUnit = dtRelatedEdits IsNot Nothing AndAlso dtRelatedEdits.Rows.Count > 0
 
             Obj_BR_Products.Discount = Val(Txt_Discount.Text)
             Obj_BR_Products.ProductType = Cmb_ProductType.SelectedIndex
@@ -305,8 +305,8 @@ Partial Public Class Frm_Products
         ' into the next save.
         isflavor = False
         IsRelated = False
-        dtRelated2 = New DataTable
-        dtFlavor2 = New DataTable
+        dtRelatedEdits = New DataTable
+        dtFlavorEdits = New DataTable
         Obj_BR_Products = New BR_Products
         Obj_DA_Products = New DA_Products
         Try

@@ -178,13 +178,13 @@ Partial Public Class Frm_Products
         MaxRelated = 1
         isflavor = False
         IsRelated = False
-        dtRelated2 = New DataTable
+        dtRelatedEdits = New DataTable
         SafeUI.SelectFirst(Cmb_ProductType)
         Btn_AddFlavor.Enabled = False
         Btn_RelatedUnit.Enabled = False
         Btn_Store.Enabled = False
         Btn_Alternative.Enabled = False
-        dtFlavor2 = New DataTable
+        dtFlavorEdits = New DataTable
         ' -1 here makes the next Add insert a new item.
         ID = -1
         MultiStorID = -1
@@ -307,7 +307,7 @@ Partial Public Class Frm_Products
             Obj_BR_Products.TaxMode = Cmb_TaxMode.SelectedIndex
             ' The item is a related unit if related rows were collected or the IsRelated flag is
             ' set.
-            If dtRelated2.Rows.Count > 0 Then
+            If dtRelatedEdits.Rows.Count > 0 Then
                 Obj_BR_Products.IsRelatedUnit = True
             Else
                 Obj_BR_Products.IsRelatedUnit = If(IsRelated, True, False)

@@ -305,9 +305,9 @@ Partial Public Class Frm_Products
 
         ' A held table is passed back only when it is flagged and has rows. Otherwise the stored
         ' units are shown.
-        If Not IsNothing(dtRelated2) And IsRelated = True Then
-            If dtRelated2.Rows.Count > 0 Then
-                Obj.AllDt = dtRelated2
+        If Not IsNothing(dtRelatedEdits) And IsRelated = True Then
+            If dtRelatedEdits.Rows.Count > 0 Then
+                Obj.AllDt = dtRelatedEdits
             Else
                 Obj.AllDt = dt
             End If
@@ -320,7 +320,7 @@ Partial Public Class Frm_Products
     Private Sub AcceptRelatedUnits(Obj As Frm_RelatedUnits, sender As Object, e As EventArgs)
         TakeRelatedUnits(Obj)
         ' Taking the units must come first, because the edit handler runs with the same sender and
-        ' args and sees the new dtRelated2, IsRelated, MinRelated and MaxRelated.
+        ' args and sees the new dtRelatedEdits, IsRelated, MinRelated and MaxRelated.
         Btn_Edit_Click(sender, e)
     End Sub
 
@@ -328,7 +328,7 @@ Partial Public Class Frm_Products
     ''' The editor's table and its Min and Max are kept on the form after the dialog closes.
     ''' </summary>
     Private Sub TakeRelatedUnits(Obj As Frm_RelatedUnits)
-        dtRelated2 = Obj.AllDt
+        dtRelatedEdits = Obj.AllDt
         IsRelated = True
         MinRelated = Obj.Min
         MaxRelated = Obj.Max
@@ -355,9 +355,9 @@ Partial Public Class Frm_Products
         Dim objDA As New DA_POS.DA_ProductsFlavor
         Dim dt As DataTable = objDA.SelectByMasterBarcodeNo(objBR)
 
-        If Not IsNothing(dtFlavor2) And isflavor = True Then
-            If dtFlavor2.Rows.Count > 0 Then
-                Obj.AllDt = dtFlavor2
+        If Not IsNothing(dtFlavorEdits) And isflavor = True Then
+            If dtFlavorEdits.Rows.Count > 0 Then
+                Obj.AllDt = dtFlavorEdits
             Else
                 Obj.AllDt = dt
             End If
@@ -375,7 +375,7 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Sub TakeFlavor(Obj As Frm_Flavor)
-        dtFlavor2 = Obj.AllDt
+        dtFlavorEdits = Obj.AllDt
         isflavor = True
     End Sub
 
@@ -431,7 +431,7 @@ Partial Public Class Frm_Products
     End Function
 
     Private Sub AcceptAlternative(Obj As Frm_Alternative, sender As Object, e As EventArgs)
-        dtAlternative2 = Obj.AllDt
+        dtAlternativeEdits = Obj.AllDt
         IsAlternative = True
 
         Dim masterBarcode As String = Txt_ProductBarcode.Text.Trim
@@ -472,8 +472,8 @@ Partial Public Class Frm_Products
             ' picked for the previous barcode are not carried over.
             isflavor = False
             IsRelated = False
-            dtRelated2 = New DataTable
-            dtFlavor2 = New DataTable
+            dtRelatedEdits = New DataTable
+            dtFlavorEdits = New DataTable
             SearchProductsByBarcode(txt_Code.Text.Trim)
             ' This runs after the search, so it copies the Arabic name of the product just loaded.
             txt_ItemName.Text = Txt_ProductNameAr.Text

@@ -253,8 +253,8 @@ Partial Public Class Frm_Products
             ' the next one.
             isflavor = False
             IsRelated = False
-            dtRelated2 = New DataTable
-            dtFlavor2 = New DataTable
+            dtRelatedEdits = New DataTable
+            dtFlavorEdits = New DataTable
             SearchProductsByBarcode(Txt_ProductBarcode.Text.Trim())
 
 
@@ -405,7 +405,7 @@ Partial Public Class Frm_Products
                     ' item is loaded.
                     MarkClean()
                     isflavor = False : IsRelated = False
-                    dtRelated2 = New DataTable : dtFlavor2 = New DataTable
+                    dtRelatedEdits = New DataTable : dtFlavorEdits = New DataTable
                     SearchProductsByBarcode(bc)
                     ApplyItemMode()
                 End If
@@ -725,8 +725,8 @@ Partial Public Class Frm_Products
         If Not ConfirmLeave() Then Return
         isflavor = False
         IsRelated = False
-        dtRelated2 = New DataTable
-        dtFlavor2 = New DataTable
+        dtRelatedEdits = New DataTable
+        dtFlavorEdits = New DataTable
         Dim frm As New Frm_SearchProducts(False, "-1")
         frm.IsPurcahse = True
         frm.ShowDialog()

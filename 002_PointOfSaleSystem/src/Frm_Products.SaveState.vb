@@ -33,14 +33,14 @@ Partial Public Class Frm_Products
 
     Private Sub SaveFlavors(Optional ByVal force As Boolean = False)
 
-        If dtFlavor2 Is Nothing Then dtFlavor2 = New DataTable()
+        If dtFlavorEdits Is Nothing Then dtFlavorEdits = New DataTable()
 
         Dim hasBarcodes As Boolean =
-              dtFlavor2.Columns.Contains("ProductBarcode")
+              dtFlavorEdits.Columns.Contains("ProductBarcode")
 
         ' Nothing is written when there are no rows, the item is not a flavor item, and the table
         ' has no ProductBarcode column. `force` bypasses this so the old rows still get deleted.
-        If Not force AndAlso dtFlavor2.Rows.Count <= 0 AndAlso
+        If Not force AndAlso dtFlavorEdits.Rows.Count <= 0 AndAlso
            Not isflavor AndAlso Not hasBarcodes Then Return
 
         ' The stage is set only after the skip check, so a failure is reported against flavors
@@ -57,11 +57,11 @@ Partial Public Class Frm_Products
         ' flavors.
         da.Delete(br)
 
-        For i = 0 To dtFlavor2.Rows.Count - 1
+        For i = 0 To dtFlavorEdits.Rows.Count - 1
 
             br.MasterBarcode = Txt_ProductBarcode.Text
-            br.ProductBarcode = dtFlavor2.Rows(i).Item("ProductBarcode")
-            br.ItemName = dtFlavor2.Rows(i).Item("ItemName")
+            br.ProductBarcode = dtFlavorEdits.Rows(i).Item("ProductBarcode")
+            br.ItemName = dtFlavorEdits.Rows(i).Item("ItemName")
 
             da.Insert(br)
 
@@ -71,8 +71,8 @@ Partial Public Class Frm_Products
     Private Sub SaveRelatedUnits()
         ' With no table, or no ProductBarcode column, the saved links are left exactly as they
         ' are.
-        If dtRelated2 Is Nothing Then Return
-        If Not dtRelated2.Columns.Contains("ProductBarcode") Then Return
+        If dtRelatedEdits Is Nothing Then Return
+        If Not dtRelatedEdits.Columns.Contains("ProductBarcode") Then Return
 
         ' The stage is set before the first write, so ShowSaveFailure names and expands this
         ' section if anything below throws.
@@ -89,7 +89,7 @@ Partial Public Class Frm_Products
         ' grid row.
         For Each savedRow As DataRow In dtRelated.Rows
             Dim isExist As Boolean = False
-            For Each gridRow As DataRow In dtRelated2.Rows
+            For Each gridRow As DataRow In dtRelatedEdits.Rows
                 If savedRow.Item("ProductBarcode").ToString = gridRow.Item("ProductBarcode").ToString Then
                     isExist = True
                     Exit For
@@ -100,13 +100,13 @@ Partial Public Class Frm_Products
             End If
         Next
 
-        For i = 0 To Me.dtRelated2.Rows.Count - 1
+        For i = 0 To Me.dtRelatedEdits.Rows.Count - 1
 
             BR_RelatedUnits.MasterBarcode = Txt_ProductBarcode.Text
-            BR_RelatedUnits.ProductBarcode = dtRelated2.Rows(i).Item("ProductBarcode")
-            BR_RelatedUnits.ItemName = dtRelated2.Rows(i).Item("ItemName")
-            BR_RelatedUnits.UnitID = Me.dtRelated2.Rows(i).Item("UnitID")
-            BR_RelatedUnits.Rate = Me.dtRelated2.Rows(i).Item("Rate")
+            BR_RelatedUnits.ProductBarcode = dtRelatedEdits.Rows(i).Item("ProductBarcode")
+            BR_RelatedUnits.ItemName = dtRelatedEdits.Rows(i).Item("ItemName")
+            BR_RelatedUnits.UnitID = Me.dtRelatedEdits.Rows(i).Item("UnitID")
+            BR_RelatedUnits.Rate = Me.dtRelatedEdits.Rows(i).Item("Rate")
             BR_RelatedUnits.Min = MinRelated
             BR_RelatedUnits.Max = MaxRelated
             DA_RelatedUnits.Insert(BR_RelatedUnits)
@@ -115,16 +115,16 @@ Partial Public Class Frm_Products
         ' Reverse links: each linked product gets this product as its related unit, so the pair
         ' resolves from either side. Its Rate is MaxRelated divided by the row's Rate (MaxRelated
         ' 12, row Rate 3 → 4), so each row's Rate must be non-zero.
-        For i = 0 To dtRelated2.Rows.Count - 1
+        For i = 0 To dtRelatedEdits.Rows.Count - 1
 
             Dim reverseUnit As New SELNOLOR.BR_RelatedUnits
             Dim reverseUnitsDA As New DA_POS.DA_RelatedUnits
 
-            reverseUnit.MasterBarcode = dtRelated2.Rows(i).Item("ProductBarcode")
+            reverseUnit.MasterBarcode = dtRelatedEdits.Rows(i).Item("ProductBarcode")
             reverseUnit.ProductBarcode = Txt_ProductBarcode.Text
             reverseUnit.ItemName = txt_ItemName.Text
             reverseUnit.UnitID = CType(Cmb_Units.SelectedValue, Integer)
-            reverseUnit.Rate = MaxRelated / dtRelated2.Rows(i).Item("Rate")
+            reverseUnit.Rate = MaxRelated / dtRelatedEdits.Rows(i).Item("Rate")
             reverseUnit.Min = MinRelated
             reverseUnit.Max = MaxRelated
             reverseUnitsDA.Insert(reverseUnit)
@@ -213,8 +213,8 @@ Partial Public Class Frm_Products
         IsAlternative = False
         ' Flags and tables are reset before the search so nothing from the previous item can be
         ' saved under this one.
-        dtRelated2 = New DataTable()
-        dtFlavor2 = New DataTable()
+        dtRelatedEdits = New DataTable()
+        dtFlavorEdits = New DataTable()
 
         SearchProductsByBarcode(barcode)
 
@@ -264,7 +264,7 @@ Partial Public Class Frm_Products
             If _editorDirty.ContainsKey(s) Then _editorDirty(s) = False
         Next
         IsAlternative = False
-        dtAlternative2 = Nothing
+        dtAlternativeEdits = Nothing
         If Cmb_ScaleKey IsNot Nothing Then
             Cmb_ScaleKey.SelectedIndex = -1
             Cmb_ScaleKey.Text = String.Empty

@@ -250,12 +250,12 @@ Partial Public Class Frm_Products
     ''' Each name takes the type written after it: one DataTable and two Doubles. MinRelated and
     ''' MaxRelated start at 0.
     ''' </summary>
-    Private dtRelated2 As DataTable, MinRelated As Double, MaxRelated As Double
-    Private dtFlavor2 As DataTable
+    Private dtRelatedEdits As DataTable, MinRelated As Double, MaxRelated As Double
+    Private dtFlavorEdits As DataTable
     Private isflavor As Boolean
     Private IsAlternative As Boolean
 
-    Private dtAlternative2 As DataTable
+    Private dtAlternativeEdits As DataTable
     ''' <summary>
     ''' Keyed by Integer, so each ID holds at most one row. Storing a second row for the same ID
     ''' through the indexer replaces the first.
