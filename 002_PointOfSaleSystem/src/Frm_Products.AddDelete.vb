@@ -100,7 +100,7 @@ Partial Public Class Frm_Products
                 IsClear()
                 If IsNothing(Cmb_ProductsGroup.SelectedValue) = False Then RefreshGroupNode(Cmb_ProductsGroup.SelectedValue, 0)
                 CB_IsScale.Checked = False
-                Button1_Click(Btn_Add, EventArgs.Empty)
+                Btn_Barcode_Click(Btn_Add, EventArgs.Empty)
                 Return False
             End If
         Catch ex As Exception
@@ -404,7 +404,7 @@ Partial Public Class Frm_Products
             PublicFunctions.Log_Error(Me.Text, "gv_MultiStore_CellClick", ex)
         End Try
     End Sub
-    Private Sub DataGridView1_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gv_MultiStore.EditingControlShowing
+    Private Sub gv_MultiStore_EditingControlShowing(sender As Object, e As DataGridViewEditingControlShowingEventArgs) Handles gv_MultiStore.EditingControlShowing
         Try
             ' CType throws for editors that are not text boxes, such as the store combo. The empty
             ' Catch skips those.
@@ -458,7 +458,7 @@ Partial Public Class Frm_Products
         End If
     End Sub 'to Allow In Cell Just Number and Decimal
 
-    Private Sub DataGridView1_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles gv_MultiStore.CellFormatting
+    Private Sub gv_MultiStore_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles gv_MultiStore.CellFormatting
         ' Columns 6 to 8 show VarCurrencyDecimalDigit decimals: with 2, 3.456 shows as "3.46".
         ' Values that are not numbers are left as they are but still marked as formatted.
         If e.ColumnIndex = 6 Or e.ColumnIndex = 7 Or e.ColumnIndex = 8 Then

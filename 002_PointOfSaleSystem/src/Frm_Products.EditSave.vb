@@ -112,30 +112,30 @@ Partial Public Class Frm_Products
     ''' <summary>
     ''' Cost, price and limit boxes share the same numeric key filter.
     ''' </summary>
-    Private Sub TextBox4_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_FirstCost.KeyPress
+    Private Sub Txt_FirstCost_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_FirstCost.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox6_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_FinalCost.KeyPress
+    Private Sub Txt_FinalCost_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_FinalCost.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox10_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Cost.KeyPress
-        PublicFunctions.Text_Double_Validation(sender, e)
-    End Sub
-
-    Private Sub Txt_UserFullName_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_SellPrice.KeyPress
+    Private Sub Txt_Cost_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Cost.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
 
-    Private Sub TextBox2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Price2.KeyPress
+    Private Sub Txt_SellPrice_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_SellPrice.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox3_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Price3.KeyPress
+
+    Private Sub Txt_Price2_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Price2.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox7_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_LimitsDemand.KeyPress
+    Private Sub Txt_Price3_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_Price3.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox8_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_WarnPeriods.KeyPress
+    Private Sub Txt_LimitsDemand_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_LimitsDemand.KeyPress
+        PublicFunctions.Text_Double_Validation(sender, e)
+    End Sub
+    Private Sub Txt_WarnPeriods_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt_WarnPeriods.KeyPress
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
 
@@ -236,7 +236,7 @@ Partial Public Class Frm_Products
 
         ' Errors here are logged and swallowed so the rest of the clear still runs.
         Try
-            Button1_Click(New Object, EventArgs.Empty)
+            Btn_Barcode_Click(New Object, EventArgs.Empty)
         Catch ex As Exception
             PublicFunctions.Log_Error(Me.Text, "IsClear/NextBarcode", ex)
         End Try

@@ -65,7 +65,7 @@ Partial Public Class Frm_Products
         Drag = False    'When mouse is up drag value equals false
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Btn_Store.Click
+    Private Sub Btn_Store_Click(sender As Object, e As EventArgs) Handles Btn_Store.Click
         GroupBox3.Visible = True
         GroupBox3.Dock = DockStyle.Fill
         ScreenChrome.StyleAsPanelExit(Button4)
@@ -157,7 +157,7 @@ Partial Public Class Frm_Products
         scaleForm.ShowDialog()
     End Sub
 
-    Private Sub CB_AlternateName_CheckedChanged(sender As Object, e As EventArgs) Handles CB_OpAlternateName.CheckedChanged
+    Private Sub CB_OpAlternateName_CheckedChanged(sender As Object, e As EventArgs) Handles CB_OpAlternateName.CheckedChanged
         If CB_OpAlternateName.Checked = True Then
             Txt_AlternatName.Enabled = True
         Else

@@ -46,7 +46,7 @@ Partial Public Class Frm_Products
         BeginInvoke(New System.Windows.Forms.MethodInvoker(Sub() UpdateMasterStoreQuantityBySelection(rowIdx)))
     End Sub
 
-    Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
+    Private Sub gv_MultiStore_CellEndEdit(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
         typedText = ""
         Try
             ' Mono commits the store combo's display text into an unbound cell: the picked store's
@@ -374,7 +374,7 @@ Partial Public Class Frm_Products
     Private Sub Cmb_ProductsGroup_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_ProductsGroup.SelectedIndexChanged
         lbl_Error.Text = ""
         If Not IsNothing(Cmb_ProductsGroup) Then
-            Button1_Click(sender, e)
+            Btn_Barcode_Click(sender, e)
         End If
 
 
@@ -614,7 +614,7 @@ Partial Public Class Frm_Products
         BaecodeStyle()
     End Sub
 
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Btn_PrintBarcodee.Click
+    Private Sub Btn_PrintBarcodee_Click(sender As Object, e As EventArgs) Handles Btn_PrintBarcodee.Click
         Try
             ProgressBar1.Value = 0
             Timer1.Enabled = True
@@ -627,7 +627,7 @@ Partial Public Class Frm_Products
             End If
         Catch ex As Exception
             Timer1.Enabled = False
-            PublicFunctions.Log_Error(Me.Text, "Button4_Click", ex)
+            PublicFunctions.Log_Error(Me.Text, "Btn_PrintBarcodee_Click", ex)
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -691,7 +691,7 @@ Partial Public Class Frm_Products
         End If
         ' تفادي SelectedItem.value (تجمد/استثناء) لو القائمة فارغة.
         SafeUI.SelectFirst(Cmb_ScaleKey)
-        Button1_Click(sender, e)
+        Btn_Barcode_Click(sender, e)
     End Sub
 
     Private Sub Btn_addGroup_Click(sender As Object, e As EventArgs) Handles Btn_addGroup.Click
@@ -705,11 +705,11 @@ Partial Public Class Frm_Products
     End Sub
 
     Private Sub Cmb_ScaleKey_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_ScaleKey.SelectedIndexChanged
-        ' Scale key changes re-run Button1_Click only for a new item.
-        If ID = -1 Then Button1_Click(sender, e)
+        ' Scale key changes re-run Btn_Barcode_Click only for a new item.
+        If ID = -1 Then Btn_Barcode_Click(sender, e)
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Btn_Exp.Click
+    Private Sub Btn_Exp_Click(sender As Object, e As EventArgs) Handles Btn_Exp.Click
         ' The button text holds the state: "+" means the tree is collapsed.
         If Btn_Exp.Text = "+" Then
             TV_Data.ExpandAll()

@@ -47,7 +47,7 @@ Partial Public Class Frm_Products
         FillColor()
         ApplyModernDesign()
     End Sub
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Btn_Barcode.Click
+    Private Sub Btn_Barcode_Click(sender As Object, e As EventArgs) Handles Btn_Barcode.Click
         Dim Obj_DataTable As DataTable
         Withoutgroup = True
 
