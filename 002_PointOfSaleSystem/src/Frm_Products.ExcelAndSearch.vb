@@ -37,7 +37,7 @@ Partial Public Class Frm_Products
         Txt_ProductNameEn.SelectAll()
     End Sub
 
-    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Me.Close()
     End Sub
 
@@ -71,7 +71,7 @@ Partial Public Class Frm_Products
         ScreenChrome.StyleAsPanelExit(Button4)
     End Sub
 
-    Private Sub Button4_Click_1(sender As Object, e As EventArgs) Handles Button4.Click
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         GroupBox3.Visible = False
     End Sub
 
