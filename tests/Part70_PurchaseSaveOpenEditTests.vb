@@ -83,7 +83,7 @@ Public Class Part70_PurchaseSaveOpenEditTests
                     Pump()
                     ScanBarcode(frm, "7001")
                     Dim gv = DirectCast(Ctl(frm, "gv_data"), DataGridView)
-                    Invoke(frm, "gv_data_CellClick_1", gv, New DataGridViewCellEventArgs(gv.Columns("Col_DiscountPer").Index, 0))
+                    Invoke(frm, "gv_data_CellClick", gv, New DataGridViewCellEventArgs(gv.Columns("Col_DiscountPer").Index, 0))
                     Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
                     shown = $"{gv.Rows(0).Cells("Col_DiscountPer").Value} {Ctl(frm, "Lbl_Total").Text}"
                 End Using

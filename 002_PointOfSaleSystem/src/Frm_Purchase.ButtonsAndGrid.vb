@@ -509,7 +509,7 @@ Partial Public Class Frm_Purchase
   ''' Header cells keep default painting. Data cells get normal content plus only top and bottom
   ''' black lines, and Handled suppresses the default borders.
   ''' </summary>
-  Private Sub DataGridView1_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles gv_data.CellPainting
+  Private Sub gv_data_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles gv_data.CellPainting
     If e.ColumnIndex < 0 OrElse e.RowIndex < 0 Then Return
 
     ' ارسم الخلفية كاملة (العمودية والأفقية)
@@ -527,7 +527,7 @@ Partial Public Class Frm_Purchase
     e.Handled = True
   End Sub
 
-  Private Sub gv_data_CellClick_1(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellClick
+  Private Sub gv_data_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_data.CellClick
     If Not GridGuard.IsDataRow(sender, e) Then Exit Sub
     Try
       If e.RowIndex <> -1 Then

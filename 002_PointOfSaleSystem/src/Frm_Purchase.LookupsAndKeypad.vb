@@ -350,7 +350,7 @@ Partial Public Class Frm_Purchase
     End Sub
 
 
-    Private Sub Btn_AddCustName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AddSuppName.Click
+    Private Sub Btn_AddSuppName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AddSuppName.Click
         Dim Frm As New Frm_Suppliers
         ScreenChrome.ShowSubScreen(Frm, Me)
         FillSuppliers()

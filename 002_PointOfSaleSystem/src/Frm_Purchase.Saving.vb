@@ -11,7 +11,7 @@ Partial Public Class Frm_Purchase
     ''' KeyData includes modifier keys, so Shift+F1 and similar combinations do not trigger these
     ''' actions.
     ''' </summary>
-    Private Sub Frm_Sales_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm_Purchase_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyData = Keys.F1 Then
             Btn_addProducts_Click(sender, e)
         ElseIf e.KeyData = Keys.F2 Then
