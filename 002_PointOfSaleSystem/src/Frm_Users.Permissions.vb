@@ -96,7 +96,7 @@ Partial Public Class Frm_Users
     ''' This covers only the nine rights check boxes. The password options and the numeric limits
     ''' are left as they are.
     ''' </summary>
-    Private Sub CheckBox40_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_SelectAll.CheckedChanged
+    Private Sub Cb_SelectAll_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_SelectAll.CheckedChanged
         If Cb_SelectAll.Checked = True Then
             Cb_OpenDrawer.Checked = True
             Cb_ChangeSalePrice.Checked = True
