@@ -243,9 +243,6 @@ Partial Public Class Frm_Products
         BtnImports1()
     End Sub
     Private Sub BtnImports1()
-        Dim sql As String = ""
-        Dim csvString As String = ""
-        Dim Line As String = ""
         Dim cnStr As String = ""
         Dim fName As String = "Products"
 
