@@ -240,9 +240,9 @@ Partial Public Class Frm_Products
         End Try
     End Sub
     Public Sub excel11()
-        BtnImports1()
+        ImportExcelSheet()
     End Sub
-    Private Sub BtnImports1()
+    Private Sub ImportExcelSheet()
         Dim cnStr As String = ""
         Dim fName As String = "Products"
 
@@ -273,7 +273,7 @@ Partial Public Class Frm_Products
             cn.Close()
             End Using
         Catch ex As Exception
-            Log_Error(Me.Text, "BtnImports1", ex)
+            Log_Error(Me.Text, "ImportExcelSheet", ex)
             MessageBox.Show(Me, ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Finally
         End Try
