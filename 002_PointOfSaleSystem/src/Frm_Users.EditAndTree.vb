@@ -219,10 +219,10 @@ Partial Public Class Frm_Users
 
     Private Function SelectedBranch() As Integer?
         If Cmb_Branch.SelectedValue Is Nothing Then Return Nothing
-        Dim B As Integer
-        If Not Integer.TryParse(Convert.ToString(Cmb_Branch.SelectedValue), B) Then Return Nothing
-        If B <= 0 Then Return Nothing
-        Return B
+        Dim branchId As Integer
+        If Not Integer.TryParse(Convert.ToString(Cmb_Branch.SelectedValue), branchId) Then Return Nothing
+        If branchId <= 0 Then Return Nothing
+        Return branchId
     End Function
 
     Private Sub Btn_Refresh_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Btn_Refresh.Click
