@@ -204,17 +204,17 @@ Partial Public Class Frm_Purchase
             If DT_Products.Rows.Count > 0 Then
                 DT_Products.Rows(0)("Cost") = DT_Products.Rows(0)("Cost") * VarCurrencyValue
 
-                Dim Itemrow As Boolean = False
+                Dim lineExists As Boolean = False
 
                 For i As Integer = 0 To gv_data.Rows.Count - 1
                     If DT_Products.Rows(0)("ProductBarcode") = gv_data.Rows(i).Cells("Col_ProductBarcode").Value Then
-                        Itemrow = True
+                        lineExists = True
                         RowIndex = i
                         Exit For
                     End If
                 Next
 
-                If Itemrow = False Then
+                If lineExists = False Then
 
                     Dim DT As DataTable = GetTable()
                     If gv_data.Rows.Count > 0 Then
@@ -333,19 +333,19 @@ Partial Public Class Frm_Purchase
                 ' reads it. ItemCost, Cost, TaxValue and Total are then all in invoice currency.
                 ' For example, cost 10 with VarCurrencyValue 0.5 becomes 5.
                 DT_Products.Rows(0)("Cost") = DT_Products.Rows(0)("Cost") * VarCurrencyValue
-                Dim Itemrow As Boolean = False
+                Dim lineExists As Boolean = False
 
                 ' A barcode already in the grid is merged into that line and is never added twice.
                 ' RowIndex keeps the matched row for the update below.
                 For i As Integer = 0 To gv_data.Rows.Count - 1
                     If DT_Products.Rows(0)("ProductBarcode") = gv_data.Rows(i).Cells("Col_ProductBarcode").Value Then
-                        Itemrow = True
+                        lineExists = True
                         RowIndex = i
                         Exit For
                     End If
                 Next
 
-                If Itemrow = False Then
+                If lineExists = False Then
 
                     ' A new line is built by copying the current grid table into a fresh GetTable
                     ' schema and inserting at position 0. The newest item therefore appears on
