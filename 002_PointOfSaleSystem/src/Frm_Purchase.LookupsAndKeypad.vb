@@ -323,18 +323,18 @@ Partial Public Class Frm_Purchase
                 AppSession.ApplyStoreScope(Cmb_Warehouse)
                 ' Keep only the stores of the operator's current branch.
                 Dim defBranch As Integer = Frm_Login.BranchNumber
-                Dim viewW As DataTable = TryCast(Cmb_Warehouse.DataSource, DataTable)
+                Dim storesTable As DataTable = TryCast(Cmb_Warehouse.DataSource, DataTable)
                 ' The branch filter is applied only when at least one store matches the login
                 ' branch, so the list is never emptied. It works on whatever table the combo holds
                 ' after the store scope is applied.
-                If defBranch > 0 AndAlso viewW IsNot Nothing AndAlso _
-                   viewW.Columns.Contains("BranchID") AndAlso _
-                   viewW.Select("BranchID = " & defBranch).Length > 0 Then
+                If defBranch > 0 AndAlso storesTable IsNot Nothing AndAlso _
+                   storesTable.Columns.Contains("BranchID") AndAlso _
+                   storesTable.Select("BranchID = " & defBranch).Length > 0 Then
                     ' The loop walks backwards so that RemoveAt does not shift rows that have not
                     ' been visited yet.
-                    For wi As Integer = viewW.Rows.Count - 1 To 0 Step -1
-                        If PublicFunctions.ToInt(viewW.Rows(wi)("BranchID"), 0) <> defBranch _
-                            Then viewW.Rows.RemoveAt(wi)
+                    For wi As Integer = storesTable.Rows.Count - 1 To 0 Step -1
+                        If PublicFunctions.ToInt(storesTable.Rows(wi)("BranchID"), 0) <> defBranch _
+                            Then storesTable.Rows.RemoveAt(wi)
                     Next
                 End If
             End If
