@@ -233,9 +233,9 @@ Partial Public Class Frm_Purchase
         If Not progress.Columns.Contains("Remaining") Then
             progress.Columns.Add("Remaining", GetType(Double))
             For Each r As DataRow In progress.Rows
-                Dim o As Double = SafeDouble(r("OrderedQty"))
-                Dim d As Double = SafeDouble(r("InvoicedQty"))
-                r("Remaining") = o - d
+                Dim orderedQty As Double = SafeDouble(r("OrderedQty"))
+                Dim invoicedQty As Double = SafeDouble(r("InvoicedQty"))
+                r("Remaining") = orderedQty - invoicedQty
             Next
         End If
         _poGrid.DataSource = progress
