@@ -45,16 +45,16 @@ Partial Public Class Frm_Main
 
     'تسخين القوائم المرجعية عند بدء التشغيل بالتوازي، مع تجاهل خطأ أي تحميل منفرد.
     Private Shared Sub WarmLookups()
-        Dim crc = 0
-        ' crc stays 0 when PointNo is not an integer.
-        Integer.TryParse(Convert.ToString(Frm_Login.PointNo), crc)
+        Dim pointNo = 0
+        ' pointNo stays 0 when Frm_Login.PointNo is not an integer.
+        Integer.TryParse(Convert.ToString(Frm_Login.PointNo), pointNo)
         Dim loaders As Action() = {
             Sub() DA_POS.DA_General.GetCurrencies(),
             Sub() DA_POS.DA_General.GetBranches(),
             Sub() DA_POS.DA_General.GetTaxes(),
             Sub() DA_POS.DA_General.GetCostCenters(),
             Sub() DA_POS.DA_General.GetPriceTypes(),
-            Sub() DA_POS.DA_General.GeTCashRegisters(crc),
+            Sub() DA_POS.DA_General.GeTCashRegisters(pointNo),
             Sub() DA_POS.DA_General.GetMoneyTypes(),
             Sub() DA_POS.DA_General.GetCardTypes(),
             Sub() DA_POS.DA_General.GetCheckTypes(),
