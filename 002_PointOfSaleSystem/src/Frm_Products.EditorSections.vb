@@ -24,16 +24,16 @@ Partial Public Class Frm_Products
         Dim tools As FlowLayoutPanel = NewFlow()
         tools.Dock = DockStyle.Top
         tools.Height = 40
-        Dim bnew = TryCast(find("Btn_Delete"), Button)
-        If bnew IsNot Nothing Then
-            AddEditorIcon(tools, bnew, LineIcons.Kind.ClearAll, UiText.T("حذف جميع الأصناف"))
+        Dim deleteAllBtn = TryCast(find("Btn_Delete"), Button)
+        If deleteAllBtn IsNot Nothing Then
+            AddEditorIcon(tools, deleteAllBtn, LineIcons.Kind.ClearAll, UiText.T("حذف جميع الأصناف"))
             tools.Controls.Add(NewDivider())
             ' Disable "clear all" when nothing is listed.
             Dim syncDelete = New System.Action(Sub()
                                                    ' Needs at least two rows; a grid showing a single
                                                    ' row keeps "clear all" disabled.
-                                                   bnew.Enabled = grid.Rows.Count > 1
-                                                   _tips.SetToolTip(bnew, UiText.T("حذف جميع الأصناف"))
+                                                   deleteAllBtn.Enabled = grid.Rows.Count > 1
+                                                   _tips.SetToolTip(deleteAllBtn, UiText.T("حذف جميع الأصناف"))
                                                End Sub)
             ' Rows added, rows removed and rebinding all re-check the state; the direct call below
             ' sets it before any of these events fire.
