@@ -12,17 +12,17 @@ Partial Public Class Frm_Products
     ' منتقي المخزن في كل سطر من multi store
     Private Sub StoreEditor_Changed(ByVal sender As Object, ByVal e As EventArgs)
         ' Runs for the store combo inside a grid row.
-        Dim R = TryCast(sender, ComboBox)
+        Dim storeCombo = TryCast(sender, ComboBox)
         ' فقط نهتم إن كانت القيمة المختارة قيمة فعلية وليست صفاً من مصدر البيانات
-        If R IsNot Nothing AndAlso R.SelectedValue IsNot Nothing AndAlso Not TypeOf R.SelectedValue Is DataRowView Then
+        If storeCombo IsNot Nothing AndAlso storeCombo.SelectedValue IsNot Nothing AndAlso Not TypeOf storeCombo.SelectedValue Is DataRowView Then
             ' تأكّد أن القيمة فعلاً اتغيّرت مقابل ما كان محفوظًا عند الفتح
             If _storeEditorStart IsNot Nothing AndAlso Not IsDBNull(_storeEditorStart) AndAlso
-               (Convert.ToString(_storeEditorStart) = Convert.ToString(R.SelectedValue)) Then
+               (Convert.ToString(_storeEditorStart) = Convert.ToString(storeCombo.SelectedValue)) Then
                 Return
             End If
 
             ' هذا الانتقاء ليس “بداية” بعد الآن
-            _storeEditorStart = R.SelectedValue
+            _storeEditorStart = storeCombo.SelectedValue
 
             If gv_MultiStore.CurrentCell IsNot Nothing Then
                 Dim rowIdx As Integer = gv_MultiStore.CurrentCell.RowIndex
