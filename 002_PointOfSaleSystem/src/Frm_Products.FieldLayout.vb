@@ -522,7 +522,7 @@ Partial Public Class Frm_Products
             _tab2Root.RowStyles.Clear()
             If narrow Then
                 _tab2Root.RowCount = 2
-                _tab2Root.RowStyles.Add(New RowStyle(SizeType.Absolute, 188.0F))
+                _tab2Root.RowStyles.Add(New RowStyle(SizeType.Absolute, BarcodeContentHeight))
                 _tab2Root.RowStyles.Add(New RowStyle(SizeType.Absolute, 186.0F))
                 ' A width of 0 collapses the preview column once the preview has moved to row 1.
                 _tab2Root.ColumnStyles(1).Width = 0.0F
