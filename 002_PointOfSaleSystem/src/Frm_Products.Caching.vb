@@ -86,7 +86,7 @@ Partial Public Class Frm_Products
             ' Groups are reused for 300 seconds (5 minutes) after the last load. Clearing the
             ' cache also forces a reload.
             If cachedGroupsData IsNot Nothing AndAlso
-           (DateTime.Now - lastTreeRefreshTime).TotalSeconds < 300 Then
+           (DateTime.Now - lastTreeRefreshTime).TotalSeconds < CACHE_REFRESH_SECONDS Then
                 Return cachedGroupsData
             End If
 

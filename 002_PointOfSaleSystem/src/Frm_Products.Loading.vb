@@ -406,7 +406,7 @@ Partial Public Class Frm_Products
         Try
             ' ✅ إذا كان الـ TreeView فارغ أو التحديثة قدمت، نعيد الملء
             If TV_Data.Nodes.Count > 0 AndAlso
-           (DateTime.Now - lastTreeRefreshTime).TotalSeconds < 300 Then
+           (DateTime.Now - lastTreeRefreshTime).TotalSeconds < CACHE_REFRESH_SECONDS Then
                 ' البيانات لسه fresh (أقل من 5 دقايق)
                 Return
             End If
