@@ -191,10 +191,10 @@ Public NotInheritable Class LayoutAudit
         Dim pad = c.Padding
         ' Buttons lose another 6 px of width; a 100x30 button with no padding leaves 94x30 for
         ' text.
-        Dim klient As Size = New Size(c.ClientSize.Width - pad.Horizontal - If(btn IsNot Nothing, 6, 0),
+        Dim available As Size = New Size(c.ClientSize.Width - pad.Horizontal - If(btn IsNot Nothing, 6, 0),
                                       c.ClientSize.Height - pad.Vertical)
         ' Areas of 4 px or less are too small to measure meaningfully and are skipped.
-        If klient.Width <= 4 OrElse klient.Height <= 4 Then Return
+        If available.Width <= 4 OrElse available.Height <= 4 Then Return
 
         Dim imgW As Integer = 0
         ' Only an image placed beside the text reduces the width; above, below or overlaid it
@@ -211,8 +211,8 @@ Public NotInheritable Class LayoutAudit
         Dim fl As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.WordBreak
         ' Math.Max keeps the proposed width positive when the image is wider than the client
         ' area.
-        Dim porzadana As Size = TextRenderer.MeasureText(text, c.Font, New Size(Math.Max(1, klient.Width - imgW), Integer.MaxValue), fl)
-        Dim szeroko As Size = TextRenderer.MeasureText(text, c.Font, Size.Empty, TextFormatFlags.NoPrefix)
+        Dim wrappedSize As Size = TextRenderer.MeasureText(text, c.Font, New Size(Math.Max(1, available.Width - imgW), Integer.MaxValue), fl)
+        Dim singleLineSize As Size = TextRenderer.MeasureText(text, c.Font, Size.Empty, TextFormatFlags.NoPrefix)
 
         ' With TextImageRelation.ImageAboveText or TextAboveImage the image takes height
         ' above or below the text, not width next to it.
@@ -220,18 +220,18 @@ Public NotInheritable Class LayoutAudit
                                 AndAlso (btn.TextImageRelation = TextImageRelation.ImageAboveText OrElse btn.TextImageRelation = TextImageRelation.TextAboveImage), btn.Image.Height + 2, 0)
         ' Words are split on spaces and line feeds only; DefaultIfEmpty keeps Max from
         ' throwing on an empty sequence.
-        Dim najszerszeSlowo As Integer = (From w In text.Split(New Char() {" "c, ControlChars.Lf},
+        Dim widestWord As Integer = (From w In text.Split(New Char() {" "c, ControlChars.Lf},
                                           StringSplitOptions.RemoveEmptyEntries)
                                           Select TextRenderer.MeasureText(w, c.Font, Size.Empty, TextFormatFlags.NoPrefix).Width).DefaultIfEmpty(0).Max()
 
         ' 2 px of slack: with 94 px free and no image, a 97 px word is reported (97 > 96) and
         ' a 96 px one is not.
-        If najszerszeSlowo > klient.Width - imgW + 2 Then
+        If widestWord > available.Width - imgW + 2 Then
             issues.Add("TEXT " & PathOf(c) & " '" & Clip(text) & "' word " _
-                       & najszerszeSlowo & " > " & (klient.Width - imgW))
-        ElseIf porzadana.Height + imgH > klient.Height + 3 AndAlso szeroko.Width > klient.Width - imgW Then
+                       & widestWord & " > " & (available.Width - imgW))
+        ElseIf wrappedSize.Height + imgH > available.Height + 3 AndAlso singleLineSize.Width > available.Width - imgW Then
             issues.Add("TEXT " & PathOf(c) & " '" & Clip(text) & "' needs " _
-                       & (porzadana.Height + imgH) & "px > " & klient.Height)
+                       & (wrappedSize.Height + imgH) & "px > " & available.Height)
         End If
     End Sub
 
