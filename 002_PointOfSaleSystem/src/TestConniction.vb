@@ -11,11 +11,7 @@ Public Class TestConniction
     Public Shared NewConnAcc As String
     '''''''''''''''''''''''''''''''''''اختبار الاتصال بقاعده البيانات''''''''''''''''''''''''''''''''''''''''
     Public Shared Function TestSqlConn() As Boolean
-        Dim TestSQLConnEvrefen, newline As Boolean
-
-        TestSQLConnEvrefen = aeh()
-        newline = TestSQLConnEvrefen
-        Return newline
+        Return aeh()
     End Function
     ''' <summary>
     ''' Returns True only if the main database opens. It also checks a non-empty accounting
@@ -57,11 +53,7 @@ Public Class TestConniction
         Return TestSQLConnEvrefen
     End Function
     Public Shared Function TestSqlConnAcc() As Boolean
-        Dim TestSQLConnEvrefenAcc, newlineAcc As Boolean
-        TestSQLConnEvrefenAcc = TestConnictionAcc()
-        newlineAcc = TestSQLConnEvrefenAcc
-
-        Return newlineAcc
+        Return TestConnictionAcc()
     End Function
 
     ''' <summary>
