@@ -11,26 +11,26 @@ Public Class TestConniction
     Public Shared NewConnAcc As String
     '''''''''''''''''''''''''''''''''''اختبار الاتصال بقاعده البيانات''''''''''''''''''''''''''''''''''''''''
     Public Shared Function TestSqlConn() As Boolean
-        Return aeh()
+        Return CheckMainConnection()
     End Function
     ''' <summary>
     ''' Returns True only if the main database opens. It also checks a non-empty accounting
     ''' connection and clears it when that check fails.
     ''' </summary>
-    Public Shared Function aeh() As Boolean
-        Dim TestSQLConnEvrefen As Boolean
-        Dim m_SQLConn As New SqlClient.SqlConnection
+    Public Shared Function CheckMainConnection() As Boolean
+        Dim connected As Boolean
+        Dim sqlConn As New SqlClient.SqlConnection
 
         ' The timeout is shortened to 15 s only if the string contains exactly "Timeout=45".
         ' Replace is case-sensitive here, so any other text is left as it is.
         NewConn = Replace(Connection.ConnectionString, "Timeout=45", "Timeout=15")
-        m_SQLConn.ConnectionString = NewConn
+        sqlConn.ConnectionString = NewConn
         Try
-            m_SQLConn.Open()
-            TestSQLConnEvrefen = True
+            sqlConn.Open()
+            connected = True
 
         Catch ex As Exception
-            TestSQLConnEvrefen = False
+            connected = False
         Finally
 
             ' This sits in Finally, so the accounting check runs whether or not the main
@@ -45,12 +45,12 @@ Public Class TestConniction
             End If
 
             Try
-                m_SQLConn.Close()
+                sqlConn.Close()
             Catch ex As Exception
             End Try
 
         End Try
-        Return TestSQLConnEvrefen
+        Return connected
     End Function
     Public Shared Function TestSqlConnAcc() As Boolean
         Return TestConnictionAcc()
