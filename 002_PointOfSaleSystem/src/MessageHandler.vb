@@ -15,11 +15,11 @@ Module MessageHandler
     End Property
 
 
-    Sub msg2(ByVal aa As Image, ByVal bb As String, ByVal cc As Color)
+    Sub msg2(ByVal icon As Image, ByVal message As String, ByVal backColor As Color)
         Dim F As New Alert
-        F.PictureBox1.Image = aa
-        F.Label1.Text = bb
-        F.BackColor = cc
+        F.PictureBox1.Image = icon
+        F.Label1.Text = message
+        F.BackColor = backColor
         ' Modal, so the caller waits until the alert closes.
         F.ShowDialog()
         F.Dispose()
