@@ -22,9 +22,7 @@ Public Class Invoice2
             Con.Open()
             ' ExecuteScalar returns Object. This line relies on VB's implicit conversion to
             ' Integer, so a DBNull value throws here rather than becoming 0.
-            Dim aa As Integer = Com.ExecuteScalar
-
-            Return aa
+            Return Com.ExecuteScalar
 
         Catch ex As Exception
             Debug.Print(ex.Message)
