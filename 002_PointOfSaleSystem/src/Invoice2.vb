@@ -266,7 +266,7 @@ Public Class Invoice2
         Dim Con As New SqlClient.SqlConnection(ConStr)
         Dim Com As New SqlClient.SqlCommand
         Dim strSql As String = ""
-        Dim Retuen As Boolean = False
+        Dim updated As Boolean = False
         Try
             Com.Connection = Con
             Con.Open()
@@ -279,14 +279,14 @@ Public Class Invoice2
 
             Com.ExecuteNonQuery()
             ' Set once the statement runs, even when it affected zero rows.
-            Retuen = True
+            updated = True
         Catch ex As Exception
             MsgBox(" Get Last Invoice No " & ex.Message)
         Finally
             Con.Close()
             Com.Dispose()
         End Try
-        Return Retuen
+        Return updated
     End Function
 
     Friend Shared Function Get_InformationProduct(barcode As String, compId As Integer, branchId As Integer) As DataTable
