@@ -1519,8 +1519,7 @@ Public Class TransferInvoiceToTax
     Private Function EncodingXMLData(XMLFilePath As String) As String
         Try
             Dim bytes As Byte() = File.ReadAllBytes(XMLFilePath)
-            Dim base64String As String = Convert.ToBase64String(bytes)
-            Return base64String
+            Return Convert.ToBase64String(bytes)
         Catch ex As Exception
             Debug.Print("Encoding XML Data :  " & ex.Message)
             Throw
