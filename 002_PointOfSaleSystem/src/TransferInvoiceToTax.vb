@@ -59,7 +59,7 @@ Public Class TransferInvoiceToTax
     ''' build a credit note.
     ''' </summary>
     Public Property CreditNoteId As Integer = 0
-    ' Fattura originale della nota di credito (per il riferimento BillingReference)
+    ' The credit note's original invoice, for its BillingReference
     Public Property OriginalInvoiceNo As Integer = 0
     Public Property OriginalUuid As String = ""
     Public Property OriginalTotal As Decimal = 0D
@@ -961,7 +961,7 @@ Public Class TransferInvoiceToTax
     End Function
 #End Region
     Private Function basicReturnInvoiceInformation(xmlDoc As Xml.XmlDocument, rootElement As Xml.XmlElement, ReturnInvoiceNo As Integer, paymentTypeID As Int16) As Boolean
-        ' Nota di credito elettronica: riferimento obbligatorio alla fattura originale.
+        ' An electronic credit note must reference its original invoice.
         If Not (CreditNoteId > 0 AndAlso OriginalInvoiceNo > 0) OrElse String.IsNullOrWhiteSpace(OriginalUuid) Then
             Messages = UiText.T("الإشعار الدائن بلا فاتورة أصلية مقبولة — لا يُرسَل")
             Return False
