@@ -15,7 +15,7 @@ Public Class JordanTaxService
         Dim Obj_TransferInvoiceToTax As New TransferInvoiceToTax
         Dim boolTransfer As Boolean = False
         Dim filename = ""
-        Dim xmlString = False
+        Dim xmlPrepared = False
         Dim dt_MainCompanyInfo As DataTable = da.SelectFirstCompany()
 
         Messages = ""
@@ -58,15 +58,15 @@ Public Class JordanTaxService
         Obj_TransferInvoiceToTax.Uuid = Uuid
 
         If ModeRequest = enInvoiceTypeTransfer.InvoiceNew Then
-            xmlString = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceNew()
-            If xmlString Then
+            xmlPrepared = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceNew()
+            If xmlPrepared Then
                 filename = TaxSubmissionStore.TaxFileFolder & "\Invoice" & Obj_TransferInvoiceToTax.invoiceNo & ".xml"
 
                 boolTransfer = Obj_TransferInvoiceToTax.SendRequest(ModeRequest.ToString, filename)
             End If
         ElseIf ModeRequest = enInvoiceTypeTransfer.InvoiceRetrun Then
-            xmlString = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceReturn()
-            If xmlString Then
+            xmlPrepared = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceReturn()
+            If xmlPrepared Then
                 filename = TaxSubmissionStore.TaxFileFolder & "\ReturnInvoice" & Obj_TransferInvoiceToTax.invoiceNo & ".xml"
 
                 boolTransfer = Obj_TransferInvoiceToTax.SendRequest(ModeRequest.ToString, filename)
@@ -80,8 +80,8 @@ Public Class JordanTaxService
             ' return submits the same uuid.
             Obj_TransferInvoiceToTax.Uuid = Uuid
             Obj_TransferInvoiceToTax.ReturnInvoiceWithoutReferenceInvoice = True
-            xmlString = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceReturn()
-            If xmlString Then
+            xmlPrepared = Obj_TransferInvoiceToTax.PreparingElectronicInvoiceReturn()
+            If xmlPrepared Then
                 filename = TaxSubmissionStore.TaxFileFolder & "\ReturnInvoice" & Obj_TransferInvoiceToTax.invoiceNo & ".xml"
 
                 boolTransfer = Obj_TransferInvoiceToTax.SendRequest(ModeRequest.ToString, filename)
