@@ -126,11 +126,11 @@ Public Class JordanTaxService
             End If
 
             ' نوع الدفع يُمرَّر من القيمة المخزّنة لهذا المستند (PayTypeID)
-            Dim cnm = New SELNOLOR.BR_MasterInvoice With {.InvoiceID = returnId, .InvoiceDate = rd.ReturnDate, .PayTypeID = payTypeId}
+            Dim creditNoteMaster = New SELNOLOR.BR_MasterInvoice With {.InvoiceID = returnId, .InvoiceDate = rd.ReturnDate, .PayTypeID = payTypeId}
             Dim dt_MainCompanyInfo As DataTable = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
             ' Credit notes always fill CompID and BranchID as 1, whatever the caller uses for
             ' invoices.
-            Dim obj = CType(FillObjectTransferTax(cnm, rd.Lines, dt_MainCompanyInfo, Dt_Customers, DtPoints, 1, 1), TransferInvoiceToTax)
+            Dim obj = CType(FillObjectTransferTax(creditNoteMaster, rd.Lines, dt_MainCompanyInfo, Dt_Customers, DtPoints, 1, 1), TransferInvoiceToTax)
             ' A credit note that could not be filled is not sent; Messages holds the fill's error.
             If Messages <> "" Then Return False
             obj.Uuid = rd.UUID
@@ -143,7 +143,7 @@ Public Class JordanTaxService
                 Messages = If(String.IsNullOrEmpty(TransferInvoiceToTax.Messages), UiText.T("تعذّر بناء الإشعار الدائن"), TransferInvoiceToTax.Messages)
                 Return False
             End If
-            ' cnm.InvoiceID is returnId, so this is the same file name the return path builds for
+            ' creditNoteMaster.InvoiceID is returnId, so this is the same file name the return path builds for
             ' that number. For example, returnId 57 gives ReturnInvoice57.xml in both paths.
             Dim fn = TaxSubmissionStore.TaxFileFolder & "\ReturnInvoice" & returnId & ".xml"
             Dim okSend = obj.SendRequest(enInvoiceTypeTransfer.InvoiceRetrun.ToString, fn)
