@@ -22,9 +22,9 @@ Public Class JordanTaxService
         Obj_TransferInvoiceToTax = FillObjectTransferTax(Obj_BR_MasterInvoice, dtDetails, dt_MainCompanyInfo, Dt_Customers, DtPoints, CompID, BranchID)
         Dim fillError As String = Messages
 
-        ' Si un intento previo de la misma factura ya fue aceptado, NO volvemos a llamar a la API
-        ' (un reintento accidental = factura duplicada o rechazo). Reutilizamos el QR aceptado
-        ' guardado y lo volvemos a escribir.
+        ' If an earlier attempt for the same invoice was accepted, the API is NOT called again
+        ' (an accidental retry means a duplicate invoice or a rejection). The stored accepted QR
+        ' is reused and written again.
         Dim Uuid As String
         Try
             ' An earlier accepted result for this InvoiceID ends the call before any request is
