@@ -107,7 +107,7 @@ Public Class JordanTaxService
                 Return False
             End If
             ' مستند مقبول مسبقاً لا يُعاد ترحيله.
-            If rd.TaxStatus = 1 Then Return True
+            If rd.TaxStatus = TaxSubmissionStore.SubmissionStatus.Accepted Then Return True
 
             ' restoreCr holds only for a no-reference return whose original is not an explicit
             ' return, or which is a full refund. It decides the message below when no accepted
