@@ -266,7 +266,7 @@ Public NotInheritable Class ReturnDocumentStore
                 "AcceptedUtc = CASE WHEN @status = 1 THEN SYSUTCDATETIME() ELSE AcceptedUtc END " &
                 "WHERE ReturnID = @id;", con)
                 cmd.Parameters.AddWithValue("@id", returnId)
-                cmd.Parameters.AddWithValue("@status", CByte(If(accepted, 1, 2)))
+                cmd.Parameters.AddWithValue("@status", CByte(If(accepted, TaxSubmissionStore.SubmissionStatus.Accepted, TaxSubmissionStore.SubmissionStatus.Failed)))
                 cmd.Parameters.AddWithValue("@http", If(httpStatus.HasValue, CType(httpStatus.Value, Object), DBNull.Value))
                 cmd.Parameters.AddWithValue("@err", If(String.IsNullOrEmpty(errorText), CObj(DBNull.Value),
                     CObj(If(errorText.Length <= 2000, errorText, errorText.Substring(0, 2000)))))
