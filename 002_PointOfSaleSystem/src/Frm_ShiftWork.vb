@@ -178,7 +178,7 @@ Public Class Frm_ShiftWork
         ' var 12/24 formatı sistemin formatından (Control Panel > Regional) gelir.
         Dim tf As String = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
         ' If the culture gives no short time pattern, the pickers use a 24-hour clock.
-        If String.IsNullOrEmpty(tf) Then tf = "HH:mm"   ' yoksa 24h default
+        If String.IsNullOrEmpty(tf) Then tf = "HH:mm"
         For Each dtp In {Dtp_StartShift, Dtp_EndShift}
             ' Custom replaces the designer's Time format, so the pickers follow the regional
             ' pattern.
@@ -186,7 +186,7 @@ Public Class Frm_ShiftWork
             dtp.CustomFormat = tf
             dtp.ShowUpDown = True
         Next
-        ' Grid hücrelerinde de aynı formatla göster
+        ' The grid's time cells are shown in the same pattern.
         RemoveHandler gv_data.CellFormatting, AddressOf TimeCell_Formatting
         AddHandler gv_data.CellFormatting, AddressOf TimeCell_Formatting
     End Sub
@@ -201,7 +201,6 @@ Public Class Frm_ShiftWork
 
         Dim tf As String = System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern
 
-        ' DB'den TimeSpan gelirse bugünün tarihine ekleyip saate çevir
         If TypeOf e.Value Is TimeSpan Then
             ' A TimeSpan has no clock pattern of its own, so it is placed on today's date first.
             ' For example, 08:30 becomes "8:30 AM" under an "h:mm tt" pattern.
