@@ -63,9 +63,9 @@ Public NotInheritable Class TouchSplit
         Dim existing As String = Nothing
         ' The table holds controls weakly, so a disposed form's containers drop out; a repeat call
         ' keeps the key from the first call.
-        Dim first As Boolean = Not _attached.TryGetValue(CType(sc, Control), existing)
+        Dim first As Boolean = Not _attached.TryGetValue(sc, existing)
 
-        If first Then _attached.Add(CType(sc, Control), key)
+        If first Then _attached.Add(sc, key)
 
         Try
 
@@ -132,7 +132,7 @@ Public NotInheritable Class TouchSplit
 
         Dim key As String = Nothing
 
-        If sc Is Nothing OrElse Not _attached.TryGetValue(CType(sc, Control), key) Then Return False
+        If sc Is Nothing OrElse Not _attached.TryGetValue(sc, key) Then Return False
 
         Return Load(key).HasValue
 
@@ -292,9 +292,9 @@ Public NotInheritable Class TouchSplit
         Dim existing As String = Nothing
 
         ' A Splitter is set up only once; later calls only reset its minimums.
-        If _attached.TryGetValue(CType(sp, Control), existing) Then Return
+        If _attached.TryGetValue(sp, existing) Then Return
 
-        _attached.Add(CType(sp, Control), sp.Name)
+        _attached.Add(sp, sp.Name)
 
         If sp.Dock = DockStyle.Left OrElse sp.Dock = DockStyle.Right Then
             sp.Width = Math.Max(sp.Width, Width)
