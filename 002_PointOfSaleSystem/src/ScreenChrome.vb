@@ -695,7 +695,7 @@ Public NotInheritable Class ScreenChrome
 
         ' The ToolTip is disposed together with the screen through the Disposed handler below.
         Dim hint As New ToolTip()
-        hint.SetToolTip(CType(closeButton, Control), UiText.T("خروج (Esc)"))
+        hint.SetToolTip(closeButton, UiText.T("خروج (Esc)"))
 
         ' Mark the screen as having a button built in code.
         Dim codeScreen As Object = Nothing
@@ -763,7 +763,7 @@ Public NotInheritable Class ScreenChrome
                                                ' An empty or missing message means there is nothing
                                                ' to lose, and the form closes without asking.
                                                If String.IsNullOrEmpty(message) Then Return
-                                               If MessageBox.Show(CType(screen, IWin32Window), message, screen.Text,
+                                               If MessageBox.Show(screen, message, screen.Text,
                                                                   MessageBoxButtons.YesNo, MessageBoxIcon.Question,
                                                                   MessageBoxDefaultButton.Button2) <> DialogResult.Yes Then
                                                    e.Cancel = True
