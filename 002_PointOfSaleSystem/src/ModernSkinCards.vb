@@ -191,7 +191,7 @@ Public NotInheritable Class ModernSkinCards
         Dim f As TextFormatFlags = TextFormatFlags.EndEllipsis Or TextFormatFlags.HorizontalCenter _
             Or TextFormatFlags.SingleLine Or TextFormatFlags.VerticalCenter
         If tabs.RightToLeft = RightToLeft.Yes Then f = f Or TextFormatFlags.RightToLeft
-        Using tf As Font = ModernTheme.GetFont(9.75F, CType(If(selected, FontStyle.Bold, FontStyle.Regular), FontStyle))
+        Using tf As Font = ModernTheme.GetFont(9.75F, If(selected, FontStyle.Bold, FontStyle.Regular))
             TextRenderer.DrawText(g, tabs.TabPages(e.Index).Text, tf,
                 New Rectangle(drawRect.X, drawRect.Y, drawRect.Width, drawRect.Height - 2),
                 If(selected, ModernTheme.Accent, ModernTheme.TextSecondary), f)
