@@ -234,7 +234,7 @@ Public NotInheritable Class ScreenFit
             Dim flow As New FlowLayoutPanel() With {
                 .Dock = DockStyle.Fill, .WrapContents = True,
                 .BackColor = Color.Transparent, .FlowDirection = FlowDirection.LeftToRight,
-                .RightToLeft = CType(If(descending, RightToLeft.Yes, RightToLeft.No), RightToLeft),
+                .RightToLeft = If(descending, RightToLeft.Yes, RightToLeft.No),
                 .Padding = New Padding(4, 2, 4, 2), .Margin = Padding.Empty
             }
             ' Layout is suspended so the host does not lay out after every move.
@@ -243,7 +243,7 @@ Public NotInheritable Class ScreenFit
                 host.Controls.Remove(c)
                 ' Docking inside a FlowLayoutPanel would defeat wrapping, so it is cleared.
                 c.Dock = DockStyle.None
-                c.Anchor = CType(AnchorStyles.Top Or If(descending, AnchorStyles.Right, AnchorStyles.Left), AnchorStyles)
+                c.Anchor = AnchorStyles.Top Or If(descending, AnchorStyles.Right, AnchorStyles.Left)
                 c.Margin = New Padding(6, 4, 6, 2)
                 flow.Controls.Add(c)
             Next
