@@ -37,7 +37,7 @@ Public NotInheritable Class UiFx
                 ' Progress comes from elapsed time, not tick count, so late or skipped ticks never
                 ' stretch the run. Max(1, ms) keeps a zero or negative ms from dividing by zero.
                 ' For example, ms = 360 and 180 ms elapsed gives t = 0.5.
-                Dim t As Single = CSng(System.Math.Min(1.0F, sw.ElapsedMilliseconds / CSng(System.Math.Max(1, ms))))
+                Dim t As Single = System.Math.Min(1.0F, sw.ElapsedMilliseconds / CSng(System.Math.Max(1, ms)))
                 ' The timer is stopped before the last apply, so an exception in apply or done
                 ' cannot keep it ticking.
                 If t >= 1 Then
