@@ -133,10 +133,10 @@ Public Class Part40_ReadableGridsTests
                     DialogRunner.Pump()
                     Dim source = DirectCast(DialogRunner.Ctl(frm, "GV_From"), DataGridView)
                     source.CurrentCell = source.Rows(1).Cells(0)
-                    DialogRunner.Invoke(frm, "gvOrders_CellMouseDown", source, New DataGridViewCellMouseEventArgs(0, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
-                    DialogRunner.Invoke(frm, "gvOrders_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    DialogRunner.Invoke(frm, "GV_From_CellMouseDown", source, New DataGridViewCellMouseEventArgs(0, 1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)))
+                    DialogRunner.Invoke(frm, "GV_From_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                     DialogRunner.Invoke(frm, "Btn_FromAll_Click", Nothing, EventArgs.Empty)
-                    DialogRunner.Invoke(frm, "gvOrders_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+                    DialogRunner.Invoke(frm, "GV_From_MouseClick", source, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                     moved = DirectCast(DialogRunner.Ctl(frm, "GV_To"), DataGridView).Rows.Count
                 End Using
             End Sub)

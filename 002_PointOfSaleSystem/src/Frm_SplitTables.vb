@@ -99,7 +99,7 @@ Public Class Frm_SplitTables
         Next
     End Sub
 
-    Private Sub gvOrders_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GV_From.CellMouseDown
+    Private Sub GV_From_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GV_From.CellMouseDown
         ' In merge mode items move only as a whole table, so partial selection is ignored.
         If CB_Concat.Checked Then Exit Sub
         If e.RowIndex <> -1 Then
@@ -229,7 +229,7 @@ Public Class Frm_SplitTables
         Name2.DataType = System.Type.GetType("System.String")
         Table2.Columns.Add(Name2)
     End Sub
-    Private Sub gvOrders_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_From.MouseClick
+    Private Sub GV_From_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_From.MouseClick
         ' Each recorded index flips the selection of its row on every click. IsLeav set to True
         ' empties the list first.
         If IsLeav = True Then Table1.Clear()
