@@ -45,7 +45,7 @@ Public Class Frm_SplitTables
     Dim ColIndex = 0
     Dim IsLeav As Boolean = False
     Dim IsLeav2 As Boolean = False
-    Private Sub Frm_Payment_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_SplitTables_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The merge checkbox state at load decides which hold list fills the table combo
         ' (SelectByStatus True or False). It also disables the per-row move buttons, so only
         ' moving everything stays available in merge mode.
