@@ -108,7 +108,7 @@ Public Class Frm_SplitTables
             Else
                 ' Records the pressed row's index so the next MouseClick on the grid can toggle
                 ' its selection. IsLoad lets exactly one press skip this.
-                Table1.Rows.Add(GV_From.CurrentRow.Index)
+                pressedFromRows.Rows.Add(GV_From.CurrentRow.Index)
             End If
         End If
         ColIndex = e.ColumnIndex
@@ -207,51 +207,51 @@ Public Class Frm_SplitTables
             If IsLoad2 = True Then
                 IsLoad2 = False
             Else
-                Table2.Rows.Add(GV_To.CurrentRow.Index)
+                pressedToRows.Rows.Add(GV_To.CurrentRow.Index)
             End If
         End If
     End Sub
 
-    Dim Table1 As DataTable
-    Dim Table2 As DataTable
+    Dim pressedFromRows As DataTable
+    Dim pressedToRows As DataTable
     ''' <summary>
     ''' Holds row indexes for selection toggling. It is created at load, and the grid mouse handlers
     ''' depend on it.
     ''' </summary>
     Sub createTempTable()
-        Table1 = New DataTable("Temp")
+        pressedFromRows = New DataTable("Temp")
         Dim Name = New DataColumn("Name")
         Name.DataType = System.Type.GetType("System.String")
-        Table1.Columns.Add(Name)
+        pressedFromRows.Columns.Add(Name)
 
-        Table2 = New DataTable("Temp")
+        pressedToRows = New DataTable("Temp")
         Dim Name2 = New DataColumn("Name")
         Name2.DataType = System.Type.GetType("System.String")
-        Table2.Columns.Add(Name2)
+        pressedToRows.Columns.Add(Name2)
     End Sub
     Private Sub GV_From_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_From.MouseClick
         ' Each recorded index flips the selection of its row on every click. IsLeav set to True
         ' empties the list first.
-        If IsLeav = True Then Table1.Clear()
-        For i As Integer = 0 To Table1.Rows.Count - 1
-            If CInt(Table1.Rows(i)("Name")) >= GV_From.Rows.Count Then Continue For
-            If GV_From.Rows(Table1.Rows(i)("Name")).Selected = True Then
-                GV_From.Rows(Table1.Rows(i)("Name")).Selected = False
+        If IsLeav = True Then pressedFromRows.Clear()
+        For i As Integer = 0 To pressedFromRows.Rows.Count - 1
+            If CInt(pressedFromRows.Rows(i)("Name")) >= GV_From.Rows.Count Then Continue For
+            If GV_From.Rows(pressedFromRows.Rows(i)("Name")).Selected = True Then
+                GV_From.Rows(pressedFromRows.Rows(i)("Name")).Selected = False
             Else
-                GV_From.Rows(Table1.Rows(i)("Name")).Selected = True
+                GV_From.Rows(pressedFromRows.Rows(i)("Name")).Selected = True
             End If
         Next
         IsLeav = False
     End Sub
 
     Private Sub GV_To_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_To.MouseClick
-        If IsLeav2 = True Then Table2.Clear()
-        For i As Integer = 0 To Table2.Rows.Count - 1
-            If CInt(Table2.Rows(i)("Name")) >= GV_To.Rows.Count Then Continue For
-            If GV_To.Rows(Table2.Rows(i)("Name")).Selected = True Then
-                GV_To.Rows(Table2.Rows(i)("Name")).Selected = False
+        If IsLeav2 = True Then pressedToRows.Clear()
+        For i As Integer = 0 To pressedToRows.Rows.Count - 1
+            If CInt(pressedToRows.Rows(i)("Name")) >= GV_To.Rows.Count Then Continue For
+            If GV_To.Rows(pressedToRows.Rows(i)("Name")).Selected = True Then
+                GV_To.Rows(pressedToRows.Rows(i)("Name")).Selected = False
             Else
-                GV_To.Rows(Table2.Rows(i)("Name")).Selected = True
+                GV_To.Rows(pressedToRows.Rows(i)("Name")).Selected = True
             End If
         Next
         IsLeav = False
