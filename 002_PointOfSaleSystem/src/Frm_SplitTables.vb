@@ -40,11 +40,11 @@ Public Class Frm_SplitTables
 
     End Sub
 
-    Dim IsLoad As Boolean = False
-    Dim IsLoad2 As Boolean = False
+    Dim skipNextFromPress As Boolean = False
+    Dim skipNextToPress As Boolean = False
     Dim ColIndex = 0
-    Dim IsLeav As Boolean = False
-    Dim IsLeav2 As Boolean = False
+    Dim clearFromPresses As Boolean = False
+    Dim clearToPresses As Boolean = False
     Private Sub Frm_SplitTables_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The merge checkbox state at load decides which hold list fills the table combo
         ' (SelectByStatus True or False). It also disables the per-row move buttons, so only
@@ -103,11 +103,11 @@ Public Class Frm_SplitTables
         ' In merge mode items move only as a whole table, so partial selection is ignored.
         If CB_Concat.Checked Then Exit Sub
         If e.RowIndex <> -1 Then
-            If IsLoad = True Then
-                IsLoad = False
+            If skipNextFromPress = True Then
+                skipNextFromPress = False
             Else
                 ' Records the pressed row's index so the next MouseClick on the grid can toggle
-                ' its selection. IsLoad lets exactly one press skip this.
+                ' its selection. skipNextFromPress lets exactly one press skip this.
                 pressedFromRows.Rows.Add(GV_From.CurrentRow.Index)
             End If
         End If
@@ -204,8 +204,8 @@ Public Class Frm_SplitTables
 
     Private Sub GV_To_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles GV_To.CellMouseDown
         If e.RowIndex <> -1 Then
-            If IsLoad2 = True Then
-                IsLoad2 = False
+            If skipNextToPress = True Then
+                skipNextToPress = False
             Else
                 pressedToRows.Rows.Add(GV_To.CurrentRow.Index)
             End If
@@ -230,9 +230,9 @@ Public Class Frm_SplitTables
         pressedToRows.Columns.Add(Name2)
     End Sub
     Private Sub GV_From_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_From.MouseClick
-        ' Each recorded index flips the selection of its row on every click. IsLeav set to True
+        ' Each recorded index flips the selection of its row on every click. clearFromPresses set to True
         ' empties the list first.
-        If IsLeav = True Then pressedFromRows.Clear()
+        If clearFromPresses = True Then pressedFromRows.Clear()
         For i As Integer = 0 To pressedFromRows.Rows.Count - 1
             If CInt(pressedFromRows.Rows(i)("Name")) >= GV_From.Rows.Count Then Continue For
             If GV_From.Rows(pressedFromRows.Rows(i)("Name")).Selected = True Then
@@ -241,11 +241,11 @@ Public Class Frm_SplitTables
                 GV_From.Rows(pressedFromRows.Rows(i)("Name")).Selected = True
             End If
         Next
-        IsLeav = False
+        clearFromPresses = False
     End Sub
 
     Private Sub GV_To_MouseClick(sender As Object, e As MouseEventArgs) Handles GV_To.MouseClick
-        If IsLeav2 = True Then pressedToRows.Clear()
+        If clearToPresses = True Then pressedToRows.Clear()
         For i As Integer = 0 To pressedToRows.Rows.Count - 1
             If CInt(pressedToRows.Rows(i)("Name")) >= GV_To.Rows.Count Then Continue For
             If GV_To.Rows(pressedToRows.Rows(i)("Name")).Selected = True Then
@@ -254,7 +254,7 @@ Public Class Frm_SplitTables
                 GV_To.Rows(pressedToRows.Rows(i)("Name")).Selected = True
             End If
         Next
-        IsLeav = False
+        clearFromPresses = False
     End Sub
 
     Private Sub btn_Exit_Click(sender As Object, e As EventArgs) Handles btn_Exit.Click
