@@ -353,7 +353,6 @@ Public Class Frm_SplitTables
             ' New target lines are numbered after the existing ones. Example: if the target
             ' already holds 3 lines, two moved rows get IndexRow 4 and 5.
             Dim FirstIndex = tblDetails.Rows.Count
-            Dim MyIsert As Integer
             For i As Integer = 0 To GV_To.Rows.Count - 1
 
                 BR_DetailsHold.SInvoiceID = Cmb_Table.Text
@@ -384,7 +383,7 @@ Public Class Frm_SplitTables
                 BR_DetailsHold.OfferPrice = 0
                 BR_DetailsHold.Total = GV_To.Rows(i).Cells("Col_Total1").Value
                 BR_DetailsHold.ReurnQty = 0
-                MyIsert = DA_DetailsHold.Insert(BR_DetailsHold)
+                DA_DetailsHold.Insert(BR_DetailsHold)
 
             Next
 
@@ -447,7 +446,7 @@ Public Class Frm_SplitTables
                 BR_DetailsHold.OfferPrice = 0
                 BR_DetailsHold.Total = GV_From.Rows(i).Cells("Col_Total").Value
                 BR_DetailsHold.ReurnQty = 0
-                Dim g = DA_DetailsHold.Insert(BR_DetailsHold)
+                DA_DetailsHold.Insert(BR_DetailsHold)
             Next
 
             If GV_From.Rows.Count > 0 Then
