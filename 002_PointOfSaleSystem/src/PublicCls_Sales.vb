@@ -26,10 +26,9 @@ Public Class PublicCls_Sales
     ''' </summary>
     Private Shared Function GenerateQRCodeImage(ByVal base64 As String) As Byte()
         Try
-            Dim cleanBase64 As String = base64
             ' إنشاء QR بالمكتب (بدون النص الزيادة)
             Dim qrGen As New QRCodeGenerator()
-            Dim qrData As QRCodeData = qrGen.CreateQrCode(cleanBase64, QRCodeGenerator.ECCLevel.Q)
+            Dim qrData As QRCodeData = qrGen.CreateQrCode(base64, QRCodeGenerator.ECCLevel.Q)
             ' ✅ إنشاء الصورة مع PixelSize ثابت
             Using qrCode As New QRCode(qrData)
                 Using bitmap As Bitmap = qrCode.GetGraphic(20) ' PixelSize = 20
