@@ -379,7 +379,7 @@ Public Class PublicCls_Sales
             Cominfo("WebSite") = ""
         End If
         Dim totalVal As Decimal = CDec(dt.Tables(0).Rows(0).Item("TotalValue"))
-        Dim ToTalBill As New ToWord(Convert.ToDecimal(totalVal))
+        Dim ToTalBill As New ToWord(totalVal)
         If PublicVariables.LanguageID = 1 Then
             Cominfo("Email") = ToTalBill.ConvertToArabic()
         Else
