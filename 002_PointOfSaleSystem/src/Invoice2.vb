@@ -126,7 +126,7 @@ Public Class Invoice2
     Public Shared Function GetInvoiceMasterInformationByInvNO2(InvNo As Integer, ByVal CompID As Integer, ByVal BranchID As Integer) As DataTable
         Dim Con As New SqlClient.SqlConnection(ConStr)
         Dim Com As New SqlClient.SqlCommand
-        Dim DT As New SqlClient.SqlDataAdapter
+        Dim adapter As New SqlClient.SqlDataAdapter
         Dim results As New DataTable
         Dim strsql As String = ""
         Try
@@ -139,8 +139,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@invoiceNo", InvNo)
             ' Fill leaves an already open connection open, so the Finally block is what closes it.
             Con.Open()
-            DT.SelectCommand = Com
-            DT.Fill(results)
+            adapter.SelectCommand = Com
+            adapter.Fill(results)
         Catch ex As Exception
             Debug.Print("Get Information Invoice " & ex.Message)
         Finally
@@ -157,7 +157,7 @@ Public Class Invoice2
     Public Shared Function GetInvoiceSlaveInformationByInvNO2(InvNo As Integer, ByVal CompID As Integer, ByVal BranchID As Integer) As DataTable
         Dim Con As New SqlClient.SqlConnection(ConStr)
         Dim Com As New SqlClient.SqlCommand
-        Dim DT As New SqlClient.SqlDataAdapter
+        Dim adapter As New SqlClient.SqlDataAdapter
         Dim results As New DataTable
         Dim strsql As String = ""
 
@@ -170,8 +170,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@BranchID", BranchID)
             Com.Parameters.AddWithValue("@invoiceNo", InvNo)
             Con.Open()
-            DT.SelectCommand = Com
-            DT.Fill(results)
+            adapter.SelectCommand = Com
+            adapter.Fill(results)
         Catch ex As Exception
             Debug.Print("Get Information Invoice " & ex.Message)
         Finally
@@ -196,7 +196,7 @@ Public Class Invoice2
     Public Shared Function GetInvoiceMasterReturnInformationByInvNO2(invoiceNo As Integer, ByVal compID As Integer, BranchID As Integer) As DataTable
         Dim Con As New SqlClient.SqlConnection(ConStr)
         Dim Com As New SqlClient.SqlCommand
-        Dim DT As New SqlClient.SqlDataAdapter
+        Dim adapter As New SqlClient.SqlDataAdapter
         Dim strsql As String = ""
         Dim ds As New DataTable
         Try
@@ -207,8 +207,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@BranchID", BranchID)
             Com.Parameters.AddWithValue("@InvoiceId", invoiceNo)
             Con.Open()
-            DT.SelectCommand = Com
-            DT.Fill(ds)
+            adapter.SelectCommand = Com
+            adapter.Fill(ds)
             Return ds
         Catch ex As Exception
             Debug.Print(ex.Message)
@@ -223,7 +223,7 @@ Public Class Invoice2
     Public Shared Function GetInvoiceSlaveReturnInformationByInvNO2(invoiceNo As Integer, ByVal compID As Integer, BranchID As Integer) As DataTable
         Dim Con As New SqlClient.SqlConnection(ConStr)
         Dim Com As New SqlClient.SqlCommand
-        Dim DT As New SqlClient.SqlDataAdapter
+        Dim adapter As New SqlClient.SqlDataAdapter
         Dim strsql As String = ""
         Dim ds As New DataTable
         Try
@@ -234,8 +234,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@CompID", compID)
             Com.Parameters.AddWithValue("@BranchID", BranchID)
             Con.Open()
-            DT.SelectCommand = Com
-            DT.Fill(ds)
+            adapter.SelectCommand = Com
+            adapter.Fill(ds)
             Return ds
         Catch ex As Exception
             Debug.Print(ex.Message)
