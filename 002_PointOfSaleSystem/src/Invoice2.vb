@@ -198,7 +198,7 @@ Public Class Invoice2
         Dim Com As New SqlClient.SqlCommand
         Dim adapter As New SqlClient.SqlDataAdapter
         Dim strsql As String = ""
-        Dim ds As New DataTable
+        Dim results As New DataTable
         Try
             Com.Connection = Con
             strsql = "SELECT * FROM  MasterReturnsProduct WHERE Master_No = @InvoiceId and Company_No =@CompID and Branch_No = @BranchID "
@@ -208,8 +208,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@InvoiceId", invoiceNo)
             Con.Open()
             adapter.SelectCommand = Com
-            adapter.Fill(ds)
-            Return ds
+            adapter.Fill(results)
+            Return results
         Catch ex As Exception
             Debug.Print(ex.Message)
         Finally
@@ -225,7 +225,7 @@ Public Class Invoice2
         Dim Com As New SqlClient.SqlCommand
         Dim adapter As New SqlClient.SqlDataAdapter
         Dim strsql As String = ""
-        Dim ds As New DataTable
+        Dim results As New DataTable
         Try
             Com.Connection = Con
             strsql = "SELECT * FROM  SlaveReturnsProduct WHERE Slave_No = @InvoiceId and CompID = @CompID and  BranchNo= @BranchID  "
@@ -235,8 +235,8 @@ Public Class Invoice2
             Com.Parameters.AddWithValue("@BranchID", BranchID)
             Con.Open()
             adapter.SelectCommand = Com
-            adapter.Fill(ds)
-            Return ds
+            adapter.Fill(results)
+            Return results
         Catch ex As Exception
             Debug.Print(ex.Message)
         Finally
