@@ -112,7 +112,7 @@ Public Class Frm_SystemSettings
             Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 12, "Printer Barcode Name", cmd_PrinterBarcodeName.Text, DBNull.Value)
             Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 15, "Printer Invoice A4", CB_A4Invoice.Checked, DBNull.Value)
             Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 16, "Printer Invoice Copy", ND_Copy.Value, DBNull.Value)
-            Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 17, "Is Tax Inclusive", Chk_IsTaxInclusive.Checked, DBNull.Value)
+            Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, BusinessProfile.SettingTaxInclusive, "Is Tax Inclusive", Chk_IsTaxInclusive.Checked, DBNull.Value)
 
             MessageBox.Show(UiText.T("تمت عملية الحفظ"))
         Catch ex As Exception
@@ -160,17 +160,17 @@ Public Class Frm_SystemSettings
                 ' ND_Qty.Value throws if the stored value lies outside the control's Minimum and
                 ' Maximum from the resources. The Catch then skips every line after it, including
                 ' the hold name.
-                ND_Qty.Value = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 7)), "", PublicFunctions.Selectby(Tbl, 7))
+                ND_Qty.Value = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, BusinessProfile.SettingQtyInSalesScreen)), "", PublicFunctions.Selectby(Tbl, BusinessProfile.SettingQtyInSalesScreen))
                 Cb_DisplayActive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 8)), "", PublicFunctions.Selectby(Tbl, 8))
                 Txt_DisplayX.Text = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 9)), "", PublicFunctions.Selectby(Tbl, 9))
                 Txt_DisplayY.Text = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 10)), "", PublicFunctions.Selectby(Tbl, 10))
-                Cb_RestaurantsActive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 11)), 0, PublicFunctions.Selectby(Tbl, 11))
+                Cb_RestaurantsActive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, BusinessProfile.SettingRestaurantsActive)), 0, PublicFunctions.Selectby(Tbl, BusinessProfile.SettingRestaurantsActive))
 
                 Cb_SalesEnterActive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 13)), False, PublicFunctions.Selectby(Tbl, 13))
-                CB_AutoHold.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 14)), False, PublicFunctions.Selectby(Tbl, 14))
+                CB_AutoHold.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, BusinessProfile.SettingAutomaticHold)), False, PublicFunctions.Selectby(Tbl, BusinessProfile.SettingAutomaticHold))
                 CB_A4Invoice.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 15)), False, PublicFunctions.Selectby(Tbl, 15))
                 ND_Copy.Value = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 16)), "", PublicFunctions.Selectby(Tbl, 16))
-                Chk_IsTaxInclusive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, 17)), False, PublicFunctions.Selectby(Tbl, 17))
+                Chk_IsTaxInclusive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, BusinessProfile.SettingTaxInclusive)), False, PublicFunctions.Selectby(Tbl, BusinessProfile.SettingTaxInclusive))
 
                 Dim Tbl_Hold As DataTable = Obj_DA_ProgramSettings.SelectHold
                 Dim ColledRow() As String
@@ -190,13 +190,13 @@ Public Class Frm_SystemSettings
 
         ' There is no Try here, so a failed write leaves the earlier ones in place and the
         ' exception leaves this handler.
-        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 7, "Qty In Sales Screen", ND_Qty.Value, DBNull.Value)
+        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, BusinessProfile.SettingQtyInSalesScreen, "Qty In Sales Screen", ND_Qty.Value, DBNull.Value)
         Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 8, "Display Screen Active", Cb_DisplayActive.Checked, DBNull.Value)
         Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 9, "Display Location X", Txt_DisplayX.Text, DBNull.Value)
         Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 10, "Display Location Y", Txt_DisplayY.Text, DBNull.Value)
 
         Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 13, "Sales Enter Active", Cb_SalesEnterActive.Checked, DBNull.Value)
-        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 14, "Automatic Hold", CB_AutoHold.Checked, DBNull.Value)
+        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, BusinessProfile.SettingAutomaticHold, "Automatic Hold", CB_AutoHold.Checked, DBNull.Value)
         Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 15, "Printer Invoice A4", CB_A4Invoice.Checked, DBNull.Value)
 
         MessageBox.Show(UiText.T("تمت عملية الحفظ"))
@@ -209,7 +209,7 @@ Public Class Frm_SystemSettings
     Private Sub Btn_SaveRestu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_SaveRestu.Click
         Obj_DA_ProgramSettings = New DA_ProgramSettings
 
-        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, 11, "Restaurants Active", Cb_RestaurantsActive.Checked, DBNull.Value)
+        Obj_DA_ProgramSettings.Update(Cmb_PointNo.SelectedValue, BusinessProfile.SettingRestaurantsActive, "Restaurants Active", Cb_RestaurantsActive.Checked, DBNull.Value)
         ' UpdateHold takes no point number, so the hold name is not tied to the selected point.
         ' FillSettings reads it back through SelectHold the same way.
         Obj_DA_ProgramSettings.UpdateHold(Txt_HoldName.Text)
