@@ -173,11 +173,11 @@ Public Class Frm_SystemSettings
                 Chk_IsTaxInclusive.Checked = IIf(IsDBNull(PublicFunctions.Selectby(Tbl, BusinessProfile.SettingTaxInclusive)), False, PublicFunctions.Selectby(Tbl, BusinessProfile.SettingTaxInclusive))
 
                 Dim Tbl_Hold As DataTable = Obj_DA_ProgramSettings.SelectHold
-                Dim ColledRow() As String
+                Dim holdIdParts() As String
                 ' Rows(0) throws on an empty hold table, and the Catch absorbs that. Only the text
                 ' before the first space is shown, so "Table 5" shows as Table.
-                ColledRow = Tbl_Hold.Rows(0).Item("ID").ToString().Split(" ")
-                Txt_HoldName.Text = ColledRow(0)
+                holdIdParts = Tbl_Hold.Rows(0).Item("ID").ToString().Split(" ")
+                Txt_HoldName.Text = holdIdParts(0)
             End If
 
         Catch ex As Exception
