@@ -56,15 +56,15 @@ Public Class Frm_SystemSettings
         Dim PrinterName As String
         Try
             For Each PrinterName In System.Drawing.Printing.PrinterSettings.InstalledPrinters
-                Dim Name_Printer As Array
-                Name_Printer = Split(PrinterName, "\")
-                If (Name_Printer.Length - 1) = 0 Then
+                Dim nameParts As Array
+                nameParts = Split(PrinterName, "\")
+                If (nameParts.Length - 1) = 0 Then
                     cmd_PrinterCashName.Items.Add(PrinterName)
                     Cmb_PrinterKitchen.Items.Add(PrinterName)
                     cmd_PrinterBarcodeName.Items.Add(PrinterName)
                 Else
                     Dim Name As String
-                    Name = Name_Printer(Name_Printer.Length - 1)
+                    Name = nameParts(nameParts.Length - 1)
 
                     cmd_PrinterCashName.Items.Add(Name)
                     Cmb_PrinterKitchen.Items.Add(Name)
