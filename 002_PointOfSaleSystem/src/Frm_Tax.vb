@@ -57,11 +57,11 @@ Public Class Frm_Tax
             End If
             ' The duplicate Arabic-name check runs only when adding. An edit is saved without it.
             If _ID = -1 Then
-                Dim ObjtTax As New BR_Tax
+                Dim ObjTax As New BR_Tax
                 Dim ObjTaxDB As New DA_Tax
-                ObjtTax.ArTax = Txt_ArTax.Text
+                ObjTax.ArTax = Txt_ArTax.Text
                 ' Any non-zero result from CheckTaxIsExsist counts as an existing name.
-                If ObjTaxDB.CheckTaxIsExsist(ObjtTax) = 0 Then
+                If ObjTaxDB.CheckTaxIsExsist(ObjTax) = 0 Then
                 Else
                     lbl_Error.Text = ResManager.GetString("CheckNameIsExsist")
                     lbl_Error.ForeColor = Color.Red
@@ -245,11 +245,11 @@ Public Class Frm_Tax
         Dim objTaxBL As New BR_Tax
 
 
-        Dim ds As DataTable = objTaxDA.SelectAll
+        Dim dt As DataTable = objTaxDA.SelectAll
 
         ' The grid columns bind by DataPropertyName: ID, ArTax, EnTax, TaxValue, IsActive and Tax.
         ' The table from SelectAll must use those column names.
-        gv_data.DataSource = ds
+        gv_data.DataSource = dt
 
     End Sub
     ''' <summary>
