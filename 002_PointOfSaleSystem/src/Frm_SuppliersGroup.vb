@@ -80,12 +80,12 @@ Public Class Frm_SuppliersGroup
             ' The duplicate-name check runs only for a new group. An edit keeps or changes its
             ' Arabic name without it.
             If _ID = -1 Then
-                Dim Br_Grouop As New BR_SuppliersGroup
+                Dim Br_Group As New BR_SuppliersGroup
                 Dim Da_Group As New DA_SuppliersGroup
 
-                Br_Grouop.ArName = Txt_ArName.Text
+                Br_Group.ArName = Txt_ArName.Text
                 ' Any non-zero count counts as an existing name.
-                If Da_Group.CheckSuppliersGroupIsExsist(Br_Grouop) <> 0 Then
+                If Da_Group.CheckSuppliersGroupIsExsist(Br_Group) <> 0 Then
                     lbl_Error.Text = MessageHandler.ResManager.GetString("CheckNameIsExsist")
                     lbl_Error.ForeColor = Color.Red
                     Dim frm_m As Frm_Message
