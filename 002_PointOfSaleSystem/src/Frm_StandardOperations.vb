@@ -4,7 +4,7 @@ Public Class Frm_StandardOperations
     Dim TotalCount As Integer = 0
     Dim StepCount As Integer = 0
     Dim elapsedTime As Integer = 0
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_StandardOperations_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CreatDynamicGroup()
         Timer1.Interval = 1000 ' 1 second
         Timer1.Enabled = False
