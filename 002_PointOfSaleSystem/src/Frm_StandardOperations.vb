@@ -228,9 +228,9 @@ Public Class Frm_StandardOperations
         Dim selectedIndex As Integer = Pnl_Operations.Controls.IndexOf(BtnChoose)
         If selectedIndex > 0 Then ' Check there is a control before this one
             ' Hides the heading that belongs to the clicked step.
-            Dim buttonBeforeBtnChoose As Label = TryCast(Pnl_Operations.Controls(selectedIndex - 1), Label)
-            If buttonBeforeBtnChoose IsNot Nothing Then
-                buttonBeforeBtnChoose.Visible = False
+            Dim stepHeading As Label = TryCast(Pnl_Operations.Controls(selectedIndex - 1), Label)
+            If stepHeading IsNot Nothing Then
+                stepHeading.Visible = False
             End If
         End If
         BtnChoose.visible = False
