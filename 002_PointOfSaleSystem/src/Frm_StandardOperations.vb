@@ -165,7 +165,7 @@ Public Class Frm_StandardOperations
                     End If
                 End If
             End If
-            AddHandler btn.Click, AddressOf Pnl_GroupItems_Click
+            AddHandler btn.Click, AddressOf StepButton_Click
             ' Each heading is added right before its button, so the click handler finds it at
             ' index - 1. BringToFront moves the timer controls to index 0, keeping them first in
             ' the flow and leaving each heading next to its button.
@@ -197,7 +197,7 @@ Public Class Frm_StandardOperations
 
         lblTime.Text = String.Format("{0:00}:{1:00}:{2:00}", hours, minutes, seconds)
     End Sub
-    Private Sub Pnl_GroupItems_Click(sender As Object, e As EventArgs)
+    Private Sub StepButton_Click(sender As Object, e As EventArgs)
         ' StepCount counts clicked steps. Once it reaches TotalCount - 1, every real step is done
         ' and only the final button remains, so Start is hidden.
         StepCount += 1
