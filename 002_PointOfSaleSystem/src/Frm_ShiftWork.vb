@@ -230,7 +230,7 @@ Public Class Frm_ShiftWork
         ToolStripButton1.Text = If(ar, UiText.T("تحديث"), "Refresh")
 
     End Sub
-    Private Sub Frm_Units_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_ShiftWork_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             UnifyActionLabels()
             ' SetupTimeFields runs before Clear, so the formatting handler is already attached
@@ -243,7 +243,7 @@ Public Class Frm_ShiftWork
             ChangeLang("AR")
             Txt_ArName.Select()
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Units_Load", ex)
+            Log_Error(Me.Text, "Frm_ShiftWork_Load", ex)
         End Try
 
         ' This sits outside the Try, so it runs even if a load step throws. The lambda reads _ID
