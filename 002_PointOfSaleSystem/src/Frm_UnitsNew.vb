@@ -161,7 +161,7 @@ Public Class Frm_UnitsNew
         ToolStripButton1.Text = If(isArabic, UiText.T("تحديث"), "Refresh")
     End Sub
 
-    Private Sub Frm_Units_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_UnitsNew_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             UnifyActionLabels()
             FillColor()
@@ -171,7 +171,7 @@ Public Class Frm_UnitsNew
             ChangeLang("AR")
             Txt_ArName.Select()
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Units_Load", ex)
+            Log_Error(Me.Text, "Frm_UnitsNew_Load", ex)
         End Try
 
         ' Universal CRUD enable/disable
