@@ -238,10 +238,10 @@ Public NotInheritable Class SyncAgent
         Dim token = GetSetting("PullToken")
         Dim recv = 0
         ' On the first pull the token is empty, so the request carries "since=" with no value.
-        Dim reply2 = Http("GET", url & "/sync/pull?since=" & Uri.EscapeDataString(If(token, "")), key, Nothing)
+        Dim pullReply = Http("GET", url & "/sync/pull?since=" & Uri.EscapeDataString(If(token, "")), key, Nothing)
         _online = True
         Dim doc As New Xml.XmlDocument()
-        doc.LoadXml(reply2)
+        doc.LoadXml(pullReply)
         ' Each message is stored on its own connection with no shared transaction. If one fails,
         ' the loop throws before the token is saved, so the next pull starts from the same point.
         For Each m As Xml.XmlElement In doc.SelectNodes("/batch/msg")
