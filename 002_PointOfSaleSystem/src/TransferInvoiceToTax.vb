@@ -1257,27 +1257,27 @@ Public Class TransferInvoiceToTax
         Dim ItemLineTaxableAmt As Decimal = 0
         Dim ItemAllowanceChargeAmt As Decimal = 0
         Dim itemTaxDAmt As Decimal = 0
-        Dim NetFlatchInvoice As Decimal = 0
+        Dim lineNetTotal As Decimal = 0
         Dim SumDiscountInvoice As Decimal = 0
         Dim SumTaxAmount As Decimal = 0
         Dim NetTax As Decimal = 0
 
         ' A VB array bound is an upper index, so this array has Count + 1 slots. The extra slot
         ' stays 0 and leaves the sum unchanged. With no rows the result is 0.
-        Dim NetTaxflatInvoiceetailsRows(_dtInvoiceDetails.Rows.Count) As Decimal
+        Dim lineNetTotals(_dtInvoiceDetails.Rows.Count) As Decimal
         For i As Integer = 0 To _dtInvoiceDetails.Rows.Count - 1
             ItemLineExtensionAmount = _dtInvoiceDetails.Rows(i)("Qty") * _dtInvoiceDetails.Rows(i)("Price")
             ItemAllowanceChargeAmt = _dtInvoiceDetails.Rows(i)("DiscountVal")
             ItemLineTaxableAmt = ItemLineExtensionAmount - ItemAllowanceChargeAmt
             itemTaxDAmt = ItemLineTaxableAmt * _dtInvoiceDetails.Rows(i)("TaxPerc")
-            NetFlatchInvoice = ItemLineTaxableAmt + itemTaxDAmt
-            NetTaxflatInvoiceetailsRows(i) = NetFlatchInvoice
+            lineNetTotal = ItemLineTaxableAmt + itemTaxDAmt
+            lineNetTotals(i) = lineNetTotal
             SumDiscountInvoice = SumDiscountInvoice + ItemAllowanceChargeAmt
             SumTaxAmount = SumTaxAmount + itemTaxDAmt
         Next i
 
-        For i As Integer = 0 To NetTaxflatInvoiceetailsRows.Length - 1
-            NetTax = NetTax + NetTaxflatInvoiceetailsRows(i)
+        For i As Integer = 0 To lineNetTotals.Length - 1
+            NetTax = NetTax + lineNetTotals(i)
         Next
         Return NetTax
     End Function
