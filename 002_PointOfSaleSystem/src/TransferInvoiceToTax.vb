@@ -935,21 +935,21 @@ Public Class TransferInvoiceToTax
     Private Shared Function ReadFileOriginalnvoice(ByVal InvoiceNo) As Xml.XmlDocument
         Try
             Dim filePath As String = TaxSubmissionStore.TaxFileFolder & "\Invoice" & InvoiceNo & ".xml"
-            Dim filePathnew As String = TaxSubmissionStore.LegacyTaxFileFolder & "\output" & InvoiceNo & ".xml"
+            Dim legacyOutputPath As String = TaxSubmissionStore.LegacyTaxFileFolder & "\output" & InvoiceNo & ".xml"
             If File.Exists(filePath) Then
                 Dim xmlM As New Xml.XmlDocument()
                 xmlM.Load(filePath)
                 Return xmlM
             Else
-                Dim filePathnew2 As String = TaxSubmissionStore.LegacyTaxFileFolder & "\Invoice" & InvoiceNo & ".xml"
-                If File.Exists(filePathnew2) Then
+                Dim legacyInvoicePath As String = TaxSubmissionStore.LegacyTaxFileFolder & "\Invoice" & InvoiceNo & ".xml"
+                If File.Exists(legacyInvoicePath) Then
                     Dim xmlM As New Xml.XmlDocument()
-                    xmlM.Load(filePathnew2)
+                    xmlM.Load(legacyInvoicePath)
                     Return xmlM
                 Else
-                    If File.Exists(filePathnew) Then
+                    If File.Exists(legacyOutputPath) Then
                         Dim xmlM As New Xml.XmlDocument()
-                        xmlM.Load(filePathnew)
+                        xmlM.Load(legacyOutputPath)
                         Return xmlM
                     End If
                 End If
