@@ -11,7 +11,7 @@ Imports Newtonsoft.Json
 ''' </summary>
 Public Class TransferInvoiceToTax
 
-#Region "Const FilePath And FileName"
+#Region "Client Credentials"
     Private _clientId As String
     Private _secretkey As String
 #End Region
