@@ -62,10 +62,10 @@ Public NotInheritable Class VoucherLayout
 
             ' ---------- uniform widths so every input starts on the same line ----------
             For Each w In New String() {"Txt_No", "Dtp_Date", "Txt_TextValue", "Txt_ForValue", "Txt_ChequeNo", "Txt_Bank"}
-                Dim ww = Find(f, w)
+                Dim field = Find(f, w)
                 ' The number and date fields are 200 wide; every other field, and the party field
                 ' below, is 420.
-                If ww IsNot Nothing Then ww.Width = If(w = "Txt_No" OrElse w = "Dtp_Date", 200, 420)
+                If field IsNot Nothing Then field.Width = If(w = "Txt_No" OrElse w = "Dtp_Date", 200, 420)
             Next
             If party IsNot Nothing Then party.Width = 420
 
