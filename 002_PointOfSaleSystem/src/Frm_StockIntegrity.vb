@@ -100,14 +100,14 @@ Partial Public Class Frm_StockIntegrity
             _details.DataSource = New DataView(_data.Tables(1))
             FilterDetails()
             ' رؤوس عربية لأعمدة التفاصيل
-            Dim dm = New Dictionary(Of String, String) From {
+            Dim headerTexts = New Dictionary(Of String, String) From {
                 {"CheckName", UiText.T("الفحص")}, {"Barcode", UiText.T("الباركود")},
                 {"ItemName", UiText.T("المادة")}, {"StoreID", UiText.T("رقم المستودع")},
                 {"StoreName", UiText.T("المستودع")}, {"BookQty", UiText.T("الدفتري")},
                 {"LedgerQty", UiText.T("مجموع الحركات")}, {"Diff", UiText.T("الفرق")},
                 {"Info", UiText.T("التفسير")}}
             For Each cm As DataGridViewColumn In _details.Columns
-                If dm.ContainsKey(cm.DataPropertyName) Then cm.HeaderText = dm(cm.DataPropertyName)
+                If headerTexts.ContainsKey(cm.DataPropertyName) Then cm.HeaderText = headerTexts(cm.DataPropertyName)
             Next
             ' The label is hidden only on success. After an error it stays on top, showing the
             ' message.
