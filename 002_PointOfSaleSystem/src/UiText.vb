@@ -245,9 +245,9 @@ Public NotInheritable Class UiText
             Dim a As AnchorStyles = child.Anchor
             Dim l As Boolean = (a And AnchorStyles.Left) <> AnchorStyles.None
             Dim r As Boolean = (a And AnchorStyles.Right) <> AnchorStyles.None
-            ' 12 is Left (4) or Right (8). A single horizontal anchor is swapped, while both or
-            ' neither stay as they are. Top and Bottom bits are kept.
-            If l Xor r Then child.Anchor = CType((CInt(a) And Not 12) Or If(l, 8, 4), AnchorStyles)
+            ' A single horizontal anchor is swapped, while both or neither stay as they are. Top
+            ' and Bottom bits are kept.
+            If l Xor r Then child.Anchor = (a And Not (AnchorStyles.Left Or AnchorStyles.Right)) Or If(l, AnchorStyles.Right, AnchorStyles.Left)
             Dim lb = TryCast(child, Label)
             ' Only fixed-size labels are realigned, since an AutoSize label fits its text.
             If lb IsNot Nothing AndAlso Not lb.AutoSize Then lb.TextAlign = MirrorAlign(lb.TextAlign)
