@@ -198,10 +198,10 @@ Public NotInheritable Class OfferEngine
             Case 1
                 disc = If(offerTier.Value < l.UnitPrice, l.Qty * (l.UnitPrice - offerTier.Value), 0D)
             Case 2
-                ' Example with PercentScope 2: FromQty 3, Qty 5, price 20, 10%. That gives pq = 5
+                ' Example with PercentScope 2: FromQty 3, Qty 5, price 20, 10%. That gives discountedQty = 5
                 ' - 2 = 3 and a discount of 3 × 20 × 0.10 = 6.
-                Dim pq = If(offer.PercentScope = 2, Math.Max(0D, l.Qty - (offerTier.FromQty - 1D)), l.Qty)
-                disc = pq * l.UnitPrice * offerTier.Value / 100D
+                Dim discountedQty = If(offer.PercentScope = 2, Math.Max(0D, l.Qty - (offerTier.FromQty - 1D)), l.Qty)
+                disc = discountedQty * l.UnitPrice * offerTier.Value / 100D
             Case 3
                 ' Example: FromQty 3, Value 1, Qty 7 gives floor(7/3) × 1 = 2 free units. The cap
                 ' keeps free units from exceeding Qty.
