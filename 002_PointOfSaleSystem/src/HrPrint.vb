@@ -20,7 +20,7 @@ Public NotInheritable Class HrPrint
     End Sub
 
     '=============================== مساعدات عرض ===============================
-    Private Shared Function D(value As Date) As String
+    Private Shared Function DateText(value As Date) As String
         ' A fixed custom format with the invariant culture keeps Gregorian yyyy-MM-dd with
         ' ASCII digits even when the current culture uses another calendar, such as the Hijri
         ' default of ar-SA.
@@ -28,7 +28,7 @@ Public NotInheritable Class HrPrint
     End Function
 
     Private Shared Function Period(fromDate As Date, toDate As Date) As String
-        Return UiText.T("الفترة من ") & D(fromDate) & UiText.T(" إلى ") & D(toDate)
+        Return UiText.T("الفترة من ") & DateText(fromDate) & UiText.T(" إلى ") & DateText(toDate)
     End Function
 
     Public Shared Function MonthTitle(year As Integer, month As Integer) As String
