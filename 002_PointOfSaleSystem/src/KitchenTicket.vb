@@ -189,7 +189,7 @@ Public NotInheritable Class KitchenTicket
     ' TEXT HELPERS
     ' ============================================================
 
-    Private Shared Function Q(v As Double) As String
+    Private Shared Function QtyText(v As Double) As String
         ' Up to three decimals, no trailing zeros, current culture: 3 gives "3", 1.23456 gives
         ' "1.235".
         Return v.ToString("0.###")
@@ -200,13 +200,13 @@ Public NotInheritable Class KitchenTicket
     ''' </summary>
     Public Shared Function LineText(ln As Line, moveKind As String) As String
         If moveKind IsNot Nothing Then
-            Return Q(ln.NewQty) & " × " & ln.Name
+            Return QtyText(ln.NewQty) & " × " & ln.Name
         ElseIf ln.OldQty <= 0 Then
-            Return "+ " & Q(ln.NewQty) & " × " & ln.Name & ModernRtl.Says("   (جديد)", "   (new)")
+            Return "+ " & QtyText(ln.NewQty) & " × " & ln.Name & ModernRtl.Says("   (جديد)", "   (new)")
         ElseIf ln.NewQty <= 0 Then
-            Return "✖ " & Q(ln.OldQty) & " × " & ln.Name & ModernRtl.Says("   (ملغى)", "   (cancelled)")
+            Return "✖ " & QtyText(ln.OldQty) & " × " & ln.Name & ModernRtl.Says("   (ملغى)", "   (cancelled)")
         Else
-            Return ln.Name & ":  " & Q(ln.OldQty) & " ← " & Q(ln.NewQty) &
+            Return ln.Name & ":  " & QtyText(ln.OldQty) & " ← " & QtyText(ln.NewQty) &
                If(ln.NewQty > ln.OldQty, ModernRtl.Says("   (زيادة)", "   (increased)"),
                                              ModernRtl.Says("   (إنقاص)", "   (decreased)"))
         End If
@@ -218,7 +218,7 @@ Public NotInheritable Class KitchenTicket
     Private Shared Function Describe(lines As List(Of Line)) As String
         Dim parts As New List(Of String)()
         For Each l In lines
-            parts.Add(l.Barcode & ":" & Q(l.OldQty) & "->" & Q(l.NewQty))
+            parts.Add(l.Barcode & ":" & QtyText(l.OldQty) & "->" & QtyText(l.NewQty))
         Next
         Return String.Join("; ", parts)
     End Function
