@@ -95,9 +95,9 @@ Public Module TaxRepost
                 message = UiText.T("لا أسطر للفاتورة رقم ") & invoiceId : Return False
             End If
 
-            Dim pDs As New SELNOLOR.BR_Points
-            pDs.ID = masterInvoice.PointNo
-            Dim dtPoint As DataTable = New DA_POS.DA_Points().SelectByID(pDs)
+            Dim pointKey As New SELNOLOR.BR_Points
+            pointKey.ID = masterInvoice.PointNo
+            Dim dtPoint As DataTable = New DA_POS.DA_Points().SelectByID(pointKey)
             If dtPoint Is Nothing OrElse dtPoint.Rows.Count = 0 Then
                 message = UiText.T("لم تُضبط بيانات نقطة البيع للفاتورة رقم ") & invoiceId : Return False
             End If
