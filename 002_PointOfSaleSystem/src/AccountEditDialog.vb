@@ -73,7 +73,7 @@ Public Class AccountEditDialog
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
         ' Any LanguageID other than 2 lays the form out right to left.
-        Dim rlf = PublicVariables.LanguageID <> 2
+        Dim rlf = PublicVariables.LanguageID <> Languages.English
         RightToLeft = If(rlf, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         RightToLeftLayout = rlf
 

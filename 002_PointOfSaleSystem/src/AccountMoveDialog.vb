@@ -27,7 +27,7 @@ Public Class AccountMoveDialog
         ClientSize = New Size(520, 250)
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
-        Dim rlf = PublicVariables.LanguageID <> 2
+        Dim rlf = PublicVariables.LanguageID <> Languages.English
         RightToLeft = If(rlf, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         RightToLeftLayout = rlf
 

@@ -28,7 +28,7 @@ Public NotInheritable Class AppScreens
                 ' LanguageID is read on every access, so a language switch changes DisplayName
                 ' without rebuilding the list. Only NameEn is used for 2; any other value,
                 ' including 0, yields NameAr.
-                Return If(PublicVariables.LanguageID = 2, NameEn, NameAr)
+                Return If(PublicVariables.LanguageID = Languages.English, NameEn, NameAr)
             End Get
         End Property
     End Class

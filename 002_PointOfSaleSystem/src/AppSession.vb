@@ -163,7 +163,7 @@ Public NotInheritable Class AppSession
         End If
         Try
             Dim branchesTable As DataTable = New DA_POS.DA_Branches().SelectAll()
-            Dim nameColumn As String = If(PublicVariables.LanguageID = 2 AndAlso branchesTable.Columns.Contains("EnName"), "EnName", "ArName")
+            Dim nameColumn As String = If(PublicVariables.LanguageID = Languages.English AndAlso branchesTable.Columns.Contains("EnName"), "EnName", "ArName")
             If Not branchesTable.Columns.Contains(nameColumn) Then nameColumn = Nothing
             For Each br As DataRow In branchesTable.Rows
                 If Convert.IsDBNull(br("ID")) Then Continue For
@@ -436,7 +436,7 @@ Public NotInheritable Class AppSession
 
             ' Language 1 reads ArName, any other reads EnName. CompanyID keeps its default of 1
             ' when no company row exists.
-            Dim nameColumn As String = If(PublicVariables.LanguageID = 1, "ArName", "EnName")
+            Dim nameColumn As String = If(PublicVariables.LanguageID = Languages.Arabic, "ArName", "EnName")
             If row.Table.Columns.Contains(nameColumn) AndAlso Not Convert.IsDBNull(row(nameColumn)) Then
                 CompanyName = Convert.ToString(row(nameColumn)).Trim()
             End If

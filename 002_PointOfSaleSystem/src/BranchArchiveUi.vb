@@ -133,7 +133,7 @@ Public NotInheritable Class BranchArchiveUi
                              ByRef allowCross As Boolean) As Boolean
         allowCross = False
         ' Only language 2 is laid out left to right; every other language gets right-to-left.
-        Dim isRtl As Boolean = PublicVariables.LanguageID <> 2
+        Dim isRtl As Boolean = PublicVariables.LanguageID <> Languages.English
 
         Dim dlg As New Form With {
             .Text = UiText.T("حذف الفرع"),

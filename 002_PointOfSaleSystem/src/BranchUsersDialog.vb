@@ -30,7 +30,7 @@ Public Class BranchUsersDialog
         MaximizeBox = False : MinimizeBox = False
         ' Only LanguageID 2 lays the form out left-to-right; any other value gives right-to-left
         ' with mirrored layout.
-        RightToLeft = If(PublicVariables.LanguageID = 2, RightToLeft.No, RightToLeft.Yes)
+        RightToLeft = If(PublicVariables.LanguageID = Languages.English, RightToLeft.No, RightToLeft.Yes)
         RightToLeftLayout = (RightToLeft = RightToLeft.Yes)
         ClientSize = New Size(560, 270)
 

@@ -266,7 +266,7 @@ Public NotInheritable Class CompactFilters
 
     Private Shared Function Says(ar As String, en As String) As String
         ' Only LanguageID 2 picks the second text; every other value gets the first.
-        Return If(PublicVariables.LanguageID <> 2, ar, en)
+        Return If(PublicVariables.LanguageID <> Languages.English, ar, en)
     End Function
 End Class
 

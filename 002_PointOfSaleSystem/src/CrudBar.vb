@@ -117,7 +117,7 @@ Public NotInheritable Class CrudBar
 
     Private Shared ReadOnly Property Ar() As Boolean
         Get
-            Return PublicVariables.LanguageID <> 2
+            Return PublicVariables.LanguageID <> Languages.English
         End Get
     End Property
 

@@ -354,7 +354,7 @@ Public Class DataTablePanel
     Private Sub OpenColumnMenu(anchorControl As Control)
         Dim menu As New ContextMenuStrip()
         AddHandler menu.Closed, Sub() BeginInvoke(New MethodInvoker(AddressOf menu.Dispose))
-        menu.RightToLeft = If(PublicVariables.LanguageID = 1, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
+        menu.RightToLeft = If(PublicVariables.LanguageID = Languages.Arabic, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         For Each col As DataGridViewColumn In _grid.Columns
             Dim item As New ToolStripMenuItem(col.HeaderText)
             item.Checked = col.Visible

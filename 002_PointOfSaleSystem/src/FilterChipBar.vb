@@ -100,7 +100,7 @@ Public Class FilterChipBar
                 If _items.Count >= 3 Then
                     ' Must read the same as the caption drawn in OnPaint, or the measured slot
                     ' won't fit the drawn text.
-                    Dim clearText As String = If(PublicVariables.LanguageID = 2, "Clear all", UiText.T("مسح الكل"))
+                    Dim clearText As String = If(PublicVariables.LanguageID = Languages.English, "Clear all", UiText.T("مسح الكل"))
                     Dim cw As Integer = CInt(Math.Ceiling(g.MeasureString(clearText, f).Width)) + 20
                     If x + cw > maxX AndAlso x > PadX Then
                         x = PadX
@@ -183,7 +183,7 @@ Public Class FilterChipBar
             DrawChip(g, Placed(_bounds(i)), _items(i).Text, i = _hoverIndex)
         Next
         If Not _clearAllBounds.IsEmpty Then
-            Dim clearText As String = If(PublicVariables.LanguageID = 2, "Clear all", UiText.T("مسح الكل"))
+            Dim clearText As String = If(PublicVariables.LanguageID = Languages.English, "Clear all", UiText.T("مسح الكل"))
             DrawClearAll(g, Placed(_clearAllBounds), clearText)
         End If
     End Sub

@@ -85,7 +85,7 @@ Public NotInheritable Class FilterFold
             ' UpdateText.
             st.Toggle = New Button With {
                 .Name = "btn_FilterFold",
-                .Dock = If(PublicVariables.LanguageID <> 2, System.Windows.Forms.DockStyle.Right, System.Windows.Forms.DockStyle.Left),
+                .Dock = If(PublicVariables.LanguageID <> Languages.English, System.Windows.Forms.DockStyle.Right, System.Windows.Forms.DockStyle.Left),
                 .Width = 160, .Cursor = Cursors.Hand,
                 .Font = ModernTheme.GetFont(9.5F, FontStyle.Bold)}
             ModernLayout.Secondary(st.Toggle)  ' one-source control chrome (normal border + hover)
@@ -216,7 +216,7 @@ Public NotInheritable Class FilterFold
     End Sub
 
     Private Shared Sub UpdateText(st As State)
-        Dim ar As Boolean = (PublicVariables.LanguageID <> 2)
+        Dim ar As Boolean = (PublicVariables.LanguageID <> Languages.English)
         If st.Bar Is Nothing Then
             ' No collapse bar: show the toggle state as text.
             st.Toggle.Text = If(st.Collapsed,

@@ -12,9 +12,9 @@ Public Class Frm_AccConfigrations
     Public Sub New()
         ' A LanguagID setting of 1 gives LanguageID 1. Any other value gives 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -266,7 +266,7 @@ Public Class Frm_AccConfigrations
             ' A placeholder row with ID 0 goes at index 0, so it is the first item bound. Binding
             ' then raises SelectedValueChanged, and the form loads for branch 0.
             Dim newRow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 newRow("ArName") = UiText.T("اختر")
             Else
                 newRow("ArName") = "Select"
@@ -310,7 +310,7 @@ Public Class Frm_AccConfigrations
             Dim newRow3 = dt3.NewRow()
             Dim newRow4 = dt4.NewRow()
             Dim newRow5 = dt5.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 newRow("VoucherType") = UiText.T("اختر")
                 newRow1("VoucherType") = UiText.T("اختر")
                 newRow2("VoucherType") = UiText.T("اختر")

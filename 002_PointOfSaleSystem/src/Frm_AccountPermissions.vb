@@ -44,7 +44,7 @@ Public Class Frm_AccountPermissions
         Font = ModernTheme.BodyFont
         KeyPreview = True
         ' LanguageID 2 lays the form out left to right, and every other value right to left.
-        Dim ar As Boolean = PublicVariables.LanguageID <> 2
+        Dim ar As Boolean = PublicVariables.LanguageID <> Languages.English
         RightToLeft = If(ar, RightToLeft.Yes, RightToLeft.No)
         RightToLeftLayout = ar
 

@@ -111,7 +111,7 @@ Public Class Frm_Accounting
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
         ' Every language except ID 2 is laid out right to left.
-        Dim rtl = (PublicVariables.LanguageID <> 2)
+        Dim rtl = (PublicVariables.LanguageID <> Languages.English)
         RightToLeft = If(rtl, RightToLeft.Yes, RightToLeft.No)
         RightToLeftLayout = rtl
 

@@ -20,9 +20,9 @@ Public Class Frm_AddExpense
     ''' </summary>
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ChangeLayoutForm()
@@ -337,7 +337,7 @@ Public Class Frm_AddExpense
 
             ' The type is selected by its display text, using the Arabic name when LanguageID is 1
             ' and the English name otherwise.
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 Cmb_ExpenseID.Text = dtExpense.Rows(0)("ArExpense").ToString
             Else
                 Cmb_ExpenseID.Text = dtExpense.Rows(0)("EnExpense").ToString

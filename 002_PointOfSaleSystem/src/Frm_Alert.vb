@@ -11,9 +11,9 @@ Public Class Frm_Alert
         ' A LanguagID of 1 keeps language 1, and any other value selects 2. This is set before the
         ' layout call and before controls are created.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -95,7 +95,7 @@ Public Class Frm_Alert
             ' A Nothing table throws here. The error is logged and the combo stays unbound.
             Dim Dr As DataRow = DT.NewRow()
             Dr("ID") = 0
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 Dr("ItemsGroupName") = UiText.T("الكل")
             Else
                 Dr("ItemsGroupName") = "All"

@@ -28,9 +28,9 @@ Public Class Frm_Alternative
 
         ' Set language ID based on the application settings
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ChangeLayoutForm()
@@ -181,7 +181,7 @@ Public Class Frm_Alternative
                 Dim row As DataRow = AllDt.NewRow
                 row.Item("ProductBarcode") = destTable.Rows(0).Item("ProductBarcode")
                 ' LanguageID 1 takes the Arabic name, and any other value takes the English name.
-                row.Item("ItemName") = IIf(LanguageID = 1, destTable.Rows(0).Item("ProductNameAr"), destTable.Rows(0).Item("ProductNameEn"))
+                row.Item("ItemName") = IIf(LanguageID = Languages.Arabic, destTable.Rows(0).Item("ProductNameAr"), destTable.Rows(0).Item("ProductNameEn"))
                 row.Item("MasterBarcode") = MasterBarcode
                 ' The newest substitute goes on top, which is why the view scrolls back to row 0.
                 AllDt.Rows.InsertAt(row, 0)

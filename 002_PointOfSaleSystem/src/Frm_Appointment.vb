@@ -28,9 +28,9 @@ Public Class Frm_Appointment
     ''' </summary>
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -46,7 +46,7 @@ Public Class Frm_Appointment
             Dt_Customers = obj.GetCustomerIsActiveAndCustNotCash()
             Dim dr As DataRow
             dr = Dt_Customers.NewRow()
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 dr("CustName") = UiText.T("اختر")
             Else
                 dr("CustName") = "Select"
@@ -68,7 +68,7 @@ Public Class Frm_Appointment
             Dim Dtcmbo As DataTable = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
             Dim dr As DataRow
             dr = Dtcmbo.NewRow()
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 dr("UserName") = UiText.T("اختر")
             Else
                 dr("UserName") = "Select"
@@ -99,7 +99,7 @@ Public Class Frm_Appointment
             Dim Dtcmbo As DataTable = da_Appo.SelectAvalableTime(br_Appo)
             Dim dr As DataRow
             dr = Dtcmbo.NewRow()
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 dr("AvailableTime") = UiText.T("اختر")
             Else
                 dr("AvailableTime") = "Select"

@@ -8,9 +8,9 @@ Public Class Frm_AppointmentSettings
         ' Only a saved value of 1 selects language 1; any other value falls back to 2. This runs
         ' before InitializeComponent so the language choice is set before the controls are built.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         ' This call is required by the designer.

@@ -7,9 +7,9 @@ Partial Public Class Frm_ApprovalRules
     Public Sub New()
         ' The language is set before BuildUi, which reads it to choose the right-to-left layout.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         BuildUi()
@@ -26,7 +26,7 @@ Partial Public Class Frm_ApprovalRules
         MinimumSize = New Size(980, 560)
         BackColor = ModernTheme.Canvas
 
-        Dim rtl As Boolean = PublicVariables.LanguageID = 1
+        Dim rtl As Boolean = PublicVariables.LanguageID = Languages.Arabic
         Me.RightToLeft = If(rtl, RightToLeft.Yes, RightToLeft.No)
         RightToLeftLayout = rtl
 

@@ -20,7 +20,7 @@ Public Class Frm_Archived
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
         ' Any language other than ID 2 lays the form out right-to-left.
-        Dim rtl As Boolean = (LanguageID <> 2)
+        Dim rtl As Boolean = (LanguageID <> Languages.English)
         RightToLeft = If(rtl, RightToLeft.Yes, RightToLeft.No)
         RightToLeftLayout = rtl
 

@@ -6,9 +6,9 @@ Public Class Frm_BarberHistory
     Dim historyData As DataSet
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -65,7 +65,7 @@ Public Class Frm_BarberHistory
         Try
             Dim dt = DA_Users.GetUsersWithUserType(PublicVariables.UserType.barber, False)
             Dim dr As DataRow = dt.NewRow
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dr.Item("UserName") = UiText.T("اختر")
             Else
                 dr.Item("UserName") = "Select"
@@ -92,7 +92,7 @@ Public Class Frm_BarberHistory
         Try
             Dim dt = Bll_Holdinvoice.SelectAll()
             Dim dr As DataRow = dt.NewRow
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 ' In this table ID is the displayed column and No is the value, so the placeholder
                 ' label goes into ID.
                 dr.Item("ID") = UiText.T("اختر")

@@ -8,9 +8,9 @@ Public Class Frm_BeginCash
     Public Sub New()
 
         If (My.Settings.LanguagID = 1) Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
 
         End If
 

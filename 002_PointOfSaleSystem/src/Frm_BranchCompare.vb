@@ -38,8 +38,8 @@ Public Class Frm_BranchCompare
         MinimumSize = New Size(1000, 640)
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
-        RightToLeft = If(LanguageID = 2, RightToLeft.No, RightToLeft.Yes)
-        RightToLeftLayout = LanguageID <> 2
+        RightToLeft = If(LanguageID = Languages.English, RightToLeft.No, RightToLeft.Yes)
+        RightToLeftLayout = LanguageID <> Languages.English
         BuildUi()
         ModernRtl.ApplyArabicLogic(Me)
         AddHandler Load, Sub() LoadBranches()

@@ -14,9 +14,9 @@ Public Class Frm_Branches
         ' This runs before InitializeComponent, so ChangeLayoutForm sees this form's own controls
         ' still as Nothing.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         ' This call is required by the designer.

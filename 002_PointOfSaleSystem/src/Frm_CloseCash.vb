@@ -4,9 +4,9 @@ Public Class Frm_CloseCash
     Sub New()
 
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         ' This call is required by the designer.

@@ -9,9 +9,9 @@ Public Class Frm_Coins
         ' Only a stored value of 1 maps to 1. Any other value, including 0, falls to 2. LanguageID
         ' is set before ChangeLayoutForm and InitializeComponent run.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         ' This call is required by the designer.

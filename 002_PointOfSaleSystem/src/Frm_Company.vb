@@ -17,9 +17,9 @@ Public Class Frm_Company
     Public Sub New()
         ' Any setting other than 1 becomes language 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
 
         ' This runs before InitializeComponent, so the controls declared in this form's designer
@@ -410,7 +410,7 @@ Public Class Frm_Company
         ArabicTextTextChanged(Txt_ArName)
         ' Text equal to the placeholder caption for the current language counts as empty for the
         ' error marker.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

@@ -22,9 +22,9 @@ Public Class Frm_CustAccountStatement
 
         ' Language Setting 
         If CDbl(My.Settings.LanguagID) = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' Change Form Direction 
         ChangeLayoutForm()
@@ -100,7 +100,7 @@ Public Class Frm_CustAccountStatement
         Dim Obj_DA_Customers As New DA_Customers
         Dim dt As DataTable = Obj_DA_Customers.GetPaymentType()
         Dim All As DataRow = dt.NewRow
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             All("PaymentType") = UiText.T("الكل")
         Else
             All("PaymentType") = "All"
@@ -166,7 +166,7 @@ Public Class Frm_CustAccountStatement
             For Each r As DataRow In byMethod.Rows
                 ' The English name is used only in language 2 and when NameEn is not null.
                 ' Otherwise the Arabic name is shown.
-                Dim nm = If(LanguageID = 2 AndAlso Not IsDBNull(r("NameEn")),
+                Dim nm = If(LanguageID = Languages.English AndAlso Not IsDBNull(r("NameEn")),
                             Convert.ToString(r("NameEn")), Convert.ToString(r("NameAr")))
                 ' One entry reads like "name 125.500 (3)": amount with three decimals, then the
                 ' invoice count.

@@ -29,9 +29,9 @@ Public Class Frm_Customers
         ' A setting of 1 gives language 1, and every other value, including 0, gives 2. LanguageID
         ' is read later by the placeholder, the load-more text and the search count.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
 
@@ -297,7 +297,7 @@ Public Class Frm_Customers
             InitializeSearchTimer()
 
             ' Set placeholder text for search field
-            Txt_FastSearch.Text = If(LanguageID = 1, UiText.T("بحث سريع..."), "Quick search...")
+            Txt_FastSearch.Text = If(LanguageID = Languages.Arabic, UiText.T("بحث سريع..."), "Quick search...")
             ' The gray ForeColor is the only placeholder marker, and TextChanged, Enter, Leave and
             ' Clear all test for it. Clear below resets lastSearchQuery, so text set here is never
             ' used as a query.
@@ -469,7 +469,7 @@ Public Class Frm_Customers
 
             ' Add "Load more" node if there are more customers
             If endIndex < totalCount Then
-                Dim loadMoreText As String = If(LanguageID = 1,
+                Dim loadMoreText As String = If(LanguageID = Languages.Arabic,
                     String.Format("عرض المزيد... (تم عرض {0} من {1})", endIndex, totalCount),
                     String.Format("Load more... (Showing {0} of {1})", endIndex, totalCount))
                 Dim loadMoreNode As New TreeNode(loadMoreText, 1, 1)
@@ -581,7 +581,7 @@ Public Class Frm_Customers
 
                         ' Add "Load more" node if there are more customers
                         If previewCount < totalCount Then
-                            Dim loadMoreText As String = If(LanguageID = 1,
+                            Dim loadMoreText As String = If(LanguageID = Languages.Arabic,
                                 String.Format("عرض المزيد... (تم عرض {0} من {1})", previewCount, totalCount),
                                 String.Format("Load more... (Showing {0} of {1})", previewCount, totalCount))
                             Dim loadMoreNode As New TreeNode(loadMoreText, 1, 1)
@@ -598,7 +598,7 @@ Public Class Frm_Customers
                 TV_Data.ExpandAll()
                 ' Counts only the nodes shown, at most 250 per group. For example, one group with
                 ' 600 matches shows "250 customer(s)".
-                Lbl_SearchInfo.Text = If(LanguageID = 1, totalCustomers.ToString() & UiText.T(" عميل"), totalCustomers.ToString() & " customer(s)")
+                Lbl_SearchInfo.Text = If(LanguageID = Languages.Arabic, totalCustomers.ToString() & UiText.T(" عميل"), totalCustomers.ToString() & " customer(s)")
             End If
 
             TV_Data.EndUpdate()
@@ -787,7 +787,7 @@ Public Class Frm_Customers
 
     Private Sub Txt_FastSearch_Leave(sender As Object, e As EventArgs) Handles Txt_FastSearch.Leave
         If Txt_FastSearch.Text.Trim() = "" Then
-            Txt_FastSearch.Text = If(LanguageID = 1, UiText.T("بحث سريع..."), "Quick search...")
+            Txt_FastSearch.Text = If(LanguageID = Languages.Arabic, UiText.T("بحث سريع..."), "Quick search...")
             Txt_FastSearch.ForeColor = Color.Gray
             ' Reset after the placeholder is set. Setting the text runs TextChanged while the
             ' color is still dark, which stores the placeholder as the query.

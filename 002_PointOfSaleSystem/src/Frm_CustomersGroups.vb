@@ -16,9 +16,9 @@ Public Class Frm_CustomersGroups
         ' LanguageID is set from the saved setting before ChangeLayoutForm and InitializeComponent
         ' run.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         ' This call is required by the designer.
@@ -260,7 +260,7 @@ Public Class Frm_CustomersGroups
         ' This comparison runs after ArabicTextTextChanged, and its result sets the final
         ' visibility of Lbl_ErrArName. Text equal to the caption for the current language shows
         ' the label.
-        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

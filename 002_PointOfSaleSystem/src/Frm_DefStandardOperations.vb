@@ -21,9 +21,9 @@ Public Class Frm_DefStandardOperations
     ''' </summary>
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -40,7 +40,7 @@ Public Class Frm_DefStandardOperations
             Dim ordered As Integer
 
             ' A field that still shows its placeholder text counts as empty.
-            If txt_ArDescription.Text.Trim = "" OrElse txt_ArDescription.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+            If txt_ArDescription.Text.Trim = "" OrElse txt_ArDescription.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
                 lbl_Error.Text = ResManager.GetString("PleaseEnterArDescription") ''  "من فضلك ادخل  الاسم بالعربى"
                 lbl_Error.ForeColor = Color.Red
                 Dim frm As New Frm_Message(ResManager.GetString("PleaseEnterArDescription"), ResManager.GetString("Save"), False, "", False)
@@ -334,7 +334,7 @@ Public Class Frm_DefStandardOperations
         lbl_Error.Text = ""
         ArabicTextTextChanged(txt_ArDescription)
         ' If the text equals the placeholder, the error marker is shown again.
-        If txt_ArDescription.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If txt_ArDescription.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

@@ -31,7 +31,7 @@ Public Class Frm_DispatchDetails
         Next
 
         ' Three decimals to match the N3 price column, so 12.5 shows "12.500".
-        lbl_sum.Text = IIf(LanguageID = 1, UiText.T("المجموع "), "Total ") + "    " + Format$(Total, "0.000")
+        lbl_sum.Text = IIf(LanguageID = Languages.Arabic, UiText.T("المجموع "), "Total ") + "    " + Format$(Total, "0.000")
         If gv_Items.Rows.Count > 0 Then gv_Items.Rows(0).Selected = False
     End Sub
     Private Sub Cancel_Click(sender As Object, e As EventArgs) Handles Cancel.Click

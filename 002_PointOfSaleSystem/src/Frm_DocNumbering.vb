@@ -40,8 +40,8 @@ Public Class Frm_DocNumbering
         BackColor = ModernTheme.Canvas
         Font = ModernTheme.BodyFont
         ' LanguageID 2 lays the form out left to right; any other value lays it out right to left.
-        RightToLeft = If(LanguageID = 2, RightToLeft.No, RightToLeft.Yes)
-        RightToLeftLayout = Not LanguageID = 2
+        RightToLeft = If(LanguageID = Languages.English, RightToLeft.No, RightToLeft.Yes)
+        RightToLeftLayout = Not LanguageID = Languages.English
 
         _unified.Text = UiText.T("ترقيم موحّد للشركة")
         _perBranch.Text = UiText.T("ترقيم مستقل لكل فرع")

@@ -24,7 +24,7 @@ Public Class Frm_Drivers
                 Console.Beep()
                 Console.Beep()
 
-                If LanguageID = 1 Then
+                If LanguageID = Languages.Arabic Then
                     MessageBox.Show(UiText.T("كلمة سر خاطئة  ") + Environment.NewLine + UiText.T("حاول مرة اخرى"))
                 Else
                     MessageBox.Show("Password is incorrect" + Environment.NewLine + "Please try again")

@@ -14,8 +14,8 @@ Public Class Frm_Expense
     ''' </summary>
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
-        Else : LanguageID = 2
+            LanguageID = Languages.Arabic
+        Else : LanguageID = Languages.English
         End If
 
         'Make Form RightToLeft
@@ -225,7 +225,7 @@ Public Class Frm_Expense
         ArabicTextTextChanged(Txt_ArExpense)
         ' This check runs after ArabicTextTextChanged and overrides the visibility set above. Text
         ' equal to the label for the current LanguageID counts as empty.
-        If Txt_ArExpense.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArExpense.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else : lbl_Error.Text = ""
             Lbl_ErrArName.Visible = False

@@ -243,7 +243,7 @@ Public Partial Class Frm_ExpenseReports
         Try
             Dim ExpenseTable = ObjExpenses.GetExpenseIsActive()
             Dim NewRow As DataRow = ExpenseTable.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 NewRow("Expense") = UiText.T("الكل")
             Else
                 NewRow("Expense") = "All"

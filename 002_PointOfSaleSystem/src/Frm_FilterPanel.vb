@@ -25,7 +25,7 @@ Public Class Frm_FilterPanel
         StartPosition = FormStartPosition.CenterParent
         BackColor = ModernTheme.Surface
         Text = UiText.T("تصفية النتائج")
-        RightToLeft = If(PointOfSale_System.PublicVariables.LanguageID = 1, System.Windows.Forms.RightToLeft.Yes, System.Windows.Forms.RightToLeft.No)
+        RightToLeft = If(PointOfSale_System.PublicVariables.LanguageID = Languages.Arabic, System.Windows.Forms.RightToLeft.Yes, System.Windows.Forms.RightToLeft.No)
         RightToLeftLayout = (RightToLeft = System.Windows.Forms.RightToLeft.Yes)
 
         Dim host As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True,

@@ -68,7 +68,7 @@ Public Class Frm_FirstRunSetup
         ' Zero or a negative number falls back to point 1.
         _pointNumber = If(pointNumber <= 0, 1, pointNumber)
         ' المعالج يُفتح قبل أن تُضبط اللغة، فتُعتمد العربية لغةً افتراضية.
-        PublicVariables.LanguageID = 1
+        PublicVariables.LanguageID = Languages.Arabic
         ' BuildShell must come first because NewPage adds pages to _body. ShowPage needs every
         ' page in _pages to count the steps.
         BuildShell()

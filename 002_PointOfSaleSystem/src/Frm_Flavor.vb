@@ -15,9 +15,9 @@ Public Class Frm_Flavor
     Public Sub New(ByVal Barcode As String)
         ' A saved setting of 1 keeps language 1. Any other value falls back to 2.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         Call PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -143,7 +143,7 @@ Public Class Frm_Flavor
                 Dim Dr As DataRow = AllDt.NewRow
                 Dr("ProductBarcode") = destTable.Rows(0)("ProductBarcode")
                 ' LanguageID 1 takes the Arabic name. Any other value takes the English name.
-                Dr("ItemName") = IIf(PublicVariables.LanguageID = 1, destTable.Rows(0)("ProductNameAr"), destTable.Rows(0)("ProductNameEn"))
+                Dr("ItemName") = IIf(PublicVariables.LanguageID = Languages.Arabic, destTable.Rows(0)("ProductNameAr"), destTable.Rows(0)("ProductNameEn"))
                 Dr("MasterBarcode") = MasterBarcode
 
                 ' New rows go to the top, so RowIndex 0 selects and scrolls to the latest scan.

@@ -24,9 +24,9 @@ Public Class Frm_HoldInvoice
         Dim savedLanguage As Double = My.Settings.LanguagID
 
         If savedLanguage = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         PublicFunctions.ChangeLayoutForm()

@@ -6,10 +6,10 @@ Public Class Frm_HoldInvoiceRestaurants
     Sub New()
         If My.Settings.LanguagID = 1 Then
 
-            LanguageID = 1
+            LanguageID = Languages.Arabic
 
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()

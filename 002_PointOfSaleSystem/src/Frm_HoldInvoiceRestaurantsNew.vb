@@ -41,9 +41,9 @@ Public Class Frm_HoldInvoiceRestaurantsNew
         ' Any language setting other than 1 is treated as 2. It is set before InitializeComponent,
         ' so the layout call runs before the controls exist.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         ' This call is required by the Windows Form Designer.

@@ -4,9 +4,9 @@ Public Class Frm_ItemDescriptions
         ' Any stored language other than 1 falls back to 2, so LanguageID is always 1 or 2 before
         ' the layout change and InitializeComponent run.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()

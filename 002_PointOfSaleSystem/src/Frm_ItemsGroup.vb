@@ -211,9 +211,9 @@ Public Class Frm_ItemsGroup
         ' A LanguagID setting of 1 selects language 1. Any other value selects 2. It is set before
         ' InitializeComponent and before the layout change.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         ' This call is required by the designer.
@@ -428,7 +428,7 @@ Public Class Frm_ItemsGroup
         Txt_EnName.Text = ""
         Pic_GroupImage.Image = Nothing
         Cb_IsActive.Checked = True
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             cmbPrinterName.Text = UiText.T("اختر")
         Else
             cmbPrinterName.Text = "Select"
@@ -484,7 +484,7 @@ Public Class Frm_ItemsGroup
     End Sub
     Sub FillPrinterName()
         Try
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 cmbPrinterName.Items.Add("اختر")
             Else
                 cmbPrinterName.Items.Add("Select")
@@ -541,7 +541,7 @@ Public Class Frm_ItemsGroup
                 SetOrder(If(IsDBNull(gv_data.Rows(e.RowIndex).Cells("Col_Ordered").Value), 0,
                             CInt(gv_data.Rows(e.RowIndex).Cells("Col_Ordered").Value)))
                 If cmbPrinterName.Text = "0" Then
-                    If LanguageID = 1 Then
+                    If LanguageID = Languages.Arabic Then
                         cmbPrinterName.Text = UiText.T("اختر")
                     Else
                         cmbPrinterName.Text = "Select"
@@ -569,7 +569,7 @@ Public Class Frm_ItemsGroup
         ArabicTextTextChanged(Txt_ArName)
         ' Text equal to the placeholder caption counts as no name, so the error marker stays
         ' visible.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

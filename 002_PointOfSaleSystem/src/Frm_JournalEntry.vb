@@ -62,7 +62,7 @@ Partial Public Class Frm_JournalEntry
         Me.BackColor = ModernTheme.Canvas
         Me.Font = ModernTheme.BodyFont
         ' Any LanguageID other than 2 lays the form out right to left.
-        Dim isAr As Boolean = PublicVariables.LanguageID <> 2
+        Dim isAr As Boolean = PublicVariables.LanguageID <> Languages.English
         Me.RightToLeft = If(isAr, RightToLeft.Yes, RightToLeft.No)
         Me.RightToLeftLayout = isAr
 

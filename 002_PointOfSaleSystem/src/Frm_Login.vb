@@ -13,14 +13,14 @@ Public Class Frm_Login
     Inherits Frm_Design
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
-            DA_POS.PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
+            DA_POS.PublicVariables.LanguageID = Languages.Arabic
         ElseIf My.Settings.LanguagID = 2 Then
-            PublicVariables.LanguageID = 2
-            DA_POS.PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
+            DA_POS.PublicVariables.LanguageID = Languages.English
         Else
-            PublicVariables.LanguageID = 1
-            DA_POS.PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
+            DA_POS.PublicVariables.LanguageID = Languages.Arabic
         End If
         ChangeLayoutForm()
         ' This call is required by the designer.
@@ -315,7 +315,7 @@ Public Class Frm_Login
 
         ' The update button is always shown; by default as an outlined
         ' secondary button.
-        btn_Upgrade.Text = If(PublicVariables.LanguageID = 2, "Update",
+        btn_Upgrade.Text = If(PublicVariables.LanguageID = Languages.English, "Update",
                                   UiText.T("تحديث"))
         btn_Upgrade.Visible = True
         btn_Upgrade.FlatStyle = FlatStyle.Flat
@@ -385,7 +385,7 @@ Public Class Frm_Login
     '  available=True   -> accent button ("Update now" / "تحديث متاح") with
     '                      a tooltip listing what's new.
     Friend Sub UpdateButtonLook(available As Boolean)
-        Dim en = (PublicVariables.LanguageID = 2)
+        Dim en = (PublicVariables.LanguageID = Languages.English)
         btn_Upgrade.Visible = True
         btn_Upgrade.FlatAppearance.BorderSize = 1
         btn_Upgrade.FlatAppearance.BorderColor = BrandAccent
@@ -413,7 +413,7 @@ Public Class Frm_Login
                 _updateTips.SetToolTip(btn_Upgrade, Nothing)
                 Exit Sub
             End If
-            Dim en = (PublicVariables.LanguageID = 2)
+            Dim en = (PublicVariables.LanguageID = Languages.English)
             Dim h = If(en, "New version ", UiText.T("يتوفر الإصدار ")) &
                      pendingUpdate.VersionText &
                      If(pendingUpdate.Released = "", "", " (" & pendingUpdate.Released & ")")
@@ -522,7 +522,7 @@ Public Class Frm_Login
         PictureBox6.Visible = False
 
         Me.Text = Licensing.DeploymentProfile.EditionDisplayName
-        If PublicVariables.LanguageID <> 2 Then Label1.Text = UiText.T("تسجيل الدخول")
+        If PublicVariables.LanguageID <> Languages.English Then Label1.Text = UiText.T("تسجيل الدخول")
     End Sub
 
     ''' <summary>

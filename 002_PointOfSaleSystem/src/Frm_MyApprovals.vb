@@ -12,9 +12,9 @@ Public Class Frm_MyApprovals
 
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -23,7 +23,7 @@ Public Class Frm_MyApprovals
     End Sub
 
     Private Sub BuildUi()
-        ModernRtl.Apply(Me, LanguageID = 1)
+        ModernRtl.Apply(Me, LanguageID = Languages.Arabic)
         Me.BackColor = ModernTheme.Canvas
         pnlHeader.BackColor = ModernTheme.Surface
         pnlFooter.BackColor = ModernTheme.Surface

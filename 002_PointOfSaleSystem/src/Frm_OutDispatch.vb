@@ -89,7 +89,7 @@ Public Class Frm_OutDispatch
             Console.Beep()
             Console.Beep()
             Console.Beep()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
 
                 MessageBox.Show(UiText.T("كلمة سر خاطئة  ") + Environment.NewLine + UiText.T("حاول مرة اخرى"))
             Else

@@ -455,7 +455,7 @@ Public Class Frm_Payment
         Dim en As String = If(IsDBNull(r("NameEn")), String.Empty, Convert.ToString(r("NameEn")))
         ' The English name is used only when the language is not 1 and an English name exists;
         ' otherwise the Arabic name is used.
-        Return If(PublicVariables.LanguageID <> 1 AndAlso en <> String.Empty, en, ar)
+        Return If(PublicVariables.LanguageID <> Languages.Arabic AndAlso en <> String.Empty, en, ar)
     End Function
 
     Private Function MethodNameById(id As Integer) As String
@@ -1218,9 +1218,9 @@ Public Class Frm_Payment
 
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()

@@ -19,9 +19,9 @@ Public Class Frm_PaymentVoucher
         ' sees this choice. 1 selects the Arabic amount-in-words and any other value selects
         ' English.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -100,7 +100,7 @@ Public Class Frm_PaymentVoucher
         ' the words. The words are then built again here.
         txtReceiptVouchVal.Text = VoucherAmount.Normalize(Txt_JD.Text)
         Dim words As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
-        If PublicVariables.LanguageID = 1 Then
+        If PublicVariables.LanguageID = Languages.Arabic Then
             Txt_TextValue.Text = words.ConvertToArabic
         Else
             Txt_TextValue.Text = words.ConvertToEnglish
@@ -124,7 +124,7 @@ Public Class Frm_PaymentVoucher
     Private Sub txtReceiptVouchVal_TextChanged(sender As Object, e As EventArgs) Handles txtReceiptVouchVal.TextChanged
         Try
             Dim words As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 Txt_TextValue.Text = words.ConvertToArabic
             Else
                 Txt_TextValue.Text = words.ConvertToEnglish

@@ -34,9 +34,9 @@ Public Class Frm_Points
     Public Sub New()
         ' Any setting other than 1 falls back to language 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -167,7 +167,7 @@ Public Class Frm_Points
         If Not gv_data.Columns.Contains(name) Then Return
         With gv_data.Columns(name)
             .Visible = True
-            .HeaderText = If(LanguageID = 1, ar, en)
+            .HeaderText = If(LanguageID = Languages.Arabic, ar, en)
             .FillWeight = weight
             .SortMode = DataGridViewColumnSortMode.Automatic
         End With
@@ -231,7 +231,7 @@ Public Class Frm_Points
             ' Its value "-1" sits under "NO", which is the same column as ValueMember "No" because
             ' DataTable name lookup ignores case.
             Dim newRow As DataRow = holds.NewRow()
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 newRow("ID") = UiText.T("اختر")
             Else
                 newRow("ID") = "Select"
@@ -482,7 +482,7 @@ Public Class Frm_Points
         lbl_Error.Text = ""
         ArabicTextTextChanged(Txt_ArName)
         ' Text equal to the Arabic-name caption counts as empty, so the marker stays visible.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
             Exit Sub
         Else
@@ -566,7 +566,7 @@ Public Class Frm_Points
             Dim frm As Control = Me.GroupBox3
 
             _taxBox = New GroupBox() With {
-                .Text = If(LanguageID = 1, UiText.T("الربط مع الفوترة الضريبية"), "Tax e-Invoicing"),
+                .Text = If(LanguageID = Languages.Arabic, UiText.T("الربط مع الفوترة الضريبية"), "Tax e-Invoicing"),
                 .Size = New Size(330, frm.Height),
                 .RightToLeft = Me.RightToLeft
             }
@@ -579,7 +579,7 @@ Public Class Frm_Points
             ' 114, 166 and 218, the Show link at 270, the URL at 296 and the note at 354.
             Dim y As Integer = 28
             _chkTaxEnabled = New CheckBox() With {
-                .Text = If(LanguageID = 1, UiText.T("هذه النقطة مربوطة بالفوترة الضريبية"), "This point is linked to e-invoicing"),
+                .Text = If(LanguageID = Languages.Arabic, UiText.T("هذه النقطة مربوطة بالفوترة الضريبية"), "This point is linked to e-invoicing"),
                 .Location = New Point(14, y),
                 .Size = New Size(302, 24),
                 .RightToLeft = Me.RightToLeft
@@ -595,7 +595,7 @@ Public Class Frm_Points
             _txtClientSecret.UseSystemPasswordChar = True
 
             _lnkShowSecret = New LinkLabel() With {
-                .Text = If(LanguageID = 1, UiText.T("إظهار"), "Show"),
+                .Text = If(LanguageID = Languages.Arabic, UiText.T("إظهار"), "Show"),
                 .Location = New Point(14, y),
                 .Size = New Size(80, 18),
                 .RightToLeft = Me.RightToLeft
@@ -610,7 +610,7 @@ Public Class Frm_Points
 
             ' Trailing note explaining the values come from the tax authority.
             Dim lblNote As New Label() With {
-                .Text = If(LanguageID = 1,
+                .Text = If(LanguageID = Languages.Arabic,
                     UiText.T("هذه البيانات تصدر عن دائرة ضريبة الدخل والمبيعات عند تسجيل النشاط.") & vbCrLf &
                     UiText.T("اتركها فارغة إن لم تكن المنشأة مسجّلة للفوترة الإلكترونية."),
                     "These values are issued by the tax authority when the business registers." & vbCrLf &
@@ -638,7 +638,7 @@ Public Class Frm_Points
     ''' URLs and IDs read correctly on an RTL form.
     ''' </summary>
     Private Function AddField(parent As GroupBox, ByRef y As Integer, arabic As String, english As String) As TextBox
-        Dim caption As String = If(LanguageID = 1, arabic, english)
+        Dim caption As String = If(LanguageID = Languages.Arabic, arabic, english)
         Dim lbl As New Label() With {
             .Text = caption,
             .Location = New Point(14, y),

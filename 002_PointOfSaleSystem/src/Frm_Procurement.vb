@@ -6,7 +6,7 @@ Public Class Frm_Procurement
     Public Sub New()
         ' Only a setting of 1 selects language 1; any other value falls back to 2. This is set
         ' before the builders run.
-        If My.Settings.LanguagID = 1 Then : LanguageID = 1 : Else : LanguageID = 2 : End If
+        If My.Settings.LanguagID = 1 Then : LanguageID = Languages.Arabic : Else : LanguageID = Languages.English : End If
         BuildShell()
         BuildDashboard()
         ' This runs after both builders, so it reaches every control already in the form. Lists
@@ -32,7 +32,7 @@ Public Class Frm_Procurement
         Me.MinimumSize = New System.Drawing.Size(1100, 700)
         Me.BackColor = ModernTheme.Canvas
 
-        Dim arabic As Boolean = PublicVariables.LanguageID = 1
+        Dim arabic As Boolean = PublicVariables.LanguageID = Languages.Arabic
         Me.RightToLeft = If(arabic, System.Windows.Forms.RightToLeft.Yes, System.Windows.Forms.RightToLeft.No)
         Me.RightToLeftLayout = arabic
 

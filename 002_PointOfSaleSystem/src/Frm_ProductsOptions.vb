@@ -17,9 +17,9 @@ Public Class Frm_ProductsOptions
     ''' </summary>
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()

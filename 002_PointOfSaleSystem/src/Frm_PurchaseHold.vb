@@ -53,9 +53,9 @@ Public Class Frm_PurchaseHold
     Public Sub New()
         ' Any setting value other than 1 selects language 2; a non-numeric value makes CDbl throw.
         If CDbl(My.Settings.LanguagID) = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' Runs before InitializeComponent, so whatever it sets is in place before the designer
         ' builds the controls.

@@ -315,7 +315,7 @@ Public Class Frm_PurchaseRep
     ''' last.
     ''' </summary>
     Public Sub New()
-        If My.Settings.LanguagID = 1 Then PublicVariables.LanguageID = 1 Else PublicVariables.LanguageID = 2
+        If My.Settings.LanguagID = 1 Then PublicVariables.LanguageID = Languages.Arabic Else PublicVariables.LanguageID = Languages.English
         ChangeLayoutForm()
         InitializeComponent()
         ApplyModernDesign()
@@ -352,7 +352,7 @@ Public Class Frm_PurchaseRep
             ' A "Select" row with ID -1 is put first, so the initial selection means no user
             ' filter.
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("UserName") = UiText.T("اختر")
             Else
                 dtrow("UserName") = "Select"
@@ -376,7 +376,7 @@ Public Class Frm_PurchaseRep
         Try
             Dim dt = LookupCache.GetTable("Branches", Function() Obj_DA_Branches.SelectAll(), 300)
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("ArName") = UiText.T("اختر")
             Else
                 dtrow("ArName") = "Select"
@@ -399,7 +399,7 @@ Public Class Frm_PurchaseRep
         Try
             Dim dt = LookupCache.GetTable("Stores", Function() Obj_DA_Warehouse.SelectAll(), 300)
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("StoreName") = UiText.T("اختر")
             Else
                 dtrow("StoreName") = "Select"
@@ -422,7 +422,7 @@ Public Class Frm_PurchaseRep
         Try
             Dim dt = LookupCache.GetTable("Points", Function() Obj_DA_Points.GetPOints(), 300)
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("PointName") = UiText.T("اختر")
             Else
                 dtrow("PointName") = "Select"
@@ -453,7 +453,7 @@ Public Class Frm_PurchaseRep
         Try
             Dim dt = Obj_DA_GroubItems.GetItemsGroupIsActive()
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("ItemsGroupName") = UiText.T("اختر")
             Else
                 dtrow("ItemsGroupName") = "Select"
@@ -475,7 +475,7 @@ Public Class Frm_PurchaseRep
         Try
             Dim dt = Obj_DA_SuppliersGroup.GetSuppliersGroupIsActive()
             Dim dtrow As DataRow : dtrow = dt.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dtrow("SuppliersGroupName") = UiText.T("اختر")
             Else
                 dtrow("SuppliersGroupName") = "Select"

@@ -58,9 +58,9 @@ Public Class Frm_PurchaseRequest
         ' LanguageID is set before BuildUi because BuildUi reads it to choose the right-to-left
         ' layout.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         Me.DocType = docType
@@ -93,7 +93,7 @@ Public Class Frm_PurchaseRequest
         Me.MinimumSize = New Size(1180, 720)
         Me.BackColor = ModernTheme.Canvas
 
-        Dim rtl As Boolean = PublicVariables.LanguageID = 1
+        Dim rtl As Boolean = PublicVariables.LanguageID = Languages.Arabic
         Me.RightToLeft = If(rtl, RightToLeft.Yes, RightToLeft.No)
         Me.RightToLeftLayout = rtl
 

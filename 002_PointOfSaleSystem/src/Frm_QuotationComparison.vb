@@ -37,9 +37,9 @@ Public Class Frm_QuotationComparison
         ' A language setting of 1 selects Arabic and right-to-left layout. Any other value selects
         ' language 2.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         _rfqId = rfqId
         BuildUi()
@@ -56,7 +56,7 @@ Public Class Frm_QuotationComparison
         WindowState = FormWindowState.Maximized
         MinimumSize = New Size(1100, 680)
         BackColor = ModernTheme.Canvas
-        Dim isArabic As Boolean = (PublicVariables.LanguageID = 1)
+        Dim isArabic As Boolean = (PublicVariables.LanguageID = Languages.Arabic)
         Me.RightToLeft = If(isArabic, RightToLeft.Yes, RightToLeft.No)
         Me.RightToLeftLayout = isArabic
 

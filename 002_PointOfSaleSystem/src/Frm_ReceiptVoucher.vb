@@ -8,9 +8,9 @@ Public Class Frm_ReceiptVoucher
     Public Sub New()
         ' Set language before InitializeComponent()
         If CDbl(My.Settings.LanguagID) = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ' Set Layout
@@ -133,7 +133,7 @@ Public Class Frm_ReceiptVoucher
         ' what save, edit and print read.
         txtReceiptVouchVal.Text = VoucherAmount.Normalize(Txt_JD.Text)
         Dim cls As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             Txt_TextValue.Text = cls.ConvertToArabic()
         Else
             Txt_TextValue.Text = cls.ConvertToEnglish()
@@ -162,7 +162,7 @@ Public Class Frm_ReceiptVoucher
     Private Sub txtReceiptVouchVal_TextChanged(sender As Object, e As EventArgs) Handles txtReceiptVouchVal.TextChanged
         Try
             Dim cls As New ToWord(Convert.ToDecimal(txtReceiptVouchVal.Text))
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 Txt_TextValue.Text = cls.ConvertToArabic()
             Else
                 Txt_TextValue.Text = cls.ConvertToEnglish()

@@ -48,9 +48,9 @@ Public Class Frm_RelatedUnits
     ''' </summary>
     Sub New(ByVal Barcode As String)
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -217,7 +217,7 @@ Public Class Frm_RelatedUnits
 
                 Dim Rows As DataRow = AllDt.NewRow
                 Rows("ProductBarcode") = destTable.Rows(0)("ProductBarcode")
-                Rows("ItemName") = IIf(LanguageID = 1, destTable.Rows(0)("ProductNameAr"), destTable.Rows(0)("ProductNameEn"))
+                Rows("ItemName") = IIf(LanguageID = Languages.Arabic, destTable.Rows(0)("ProductNameAr"), destTable.Rows(0)("ProductNameEn"))
                 Rows("MasterBarcode") = MasterBarcode
                 Rows("UnitID") = destTable.Rows(0)("UnitID")
                 ' Rate starts at 1 until Btn_Calc recalculates it.

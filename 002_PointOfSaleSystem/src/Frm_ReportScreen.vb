@@ -3,9 +3,9 @@ Public Class Frm_ReportScreen
         ' Any stored language other than 1 maps to 2, so the header title falls back to English
         ' for every other value.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ''''''''''''''''''''''''''''''
@@ -96,7 +96,7 @@ Public Class Frm_ReportScreen
         _title.BackColor = Color.Transparent
         _title.ForeColor = ModernTheme.TextPrimary
         _title.Font = ModernTheme.GetFont(14.0F, FontStyle.Bold)
-        _title.Text = If(PublicVariables.LanguageID = 1, "التقارير", "Reports")
+        _title.Text = If(PublicVariables.LanguageID = Languages.Arabic, "التقارير", "Reports")
         _header.Controls.Add(_title)
 
         ' Dock is cleared so the Location set in LayoutHeader takes effect inside the header.

@@ -92,11 +92,11 @@ ee:
     Private Sub Btn_AlrmMsg_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
         ' Any LanguageID other than 1 or 2 shows the label with its previous text.
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب")
             Exit Sub
-        ElseIf LanguageID = 2 Then
+        ElseIf LanguageID = Languages.English Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = "Warn:You Have reach The Minimum Quantity For This Item"
             Exit Sub

@@ -36,7 +36,7 @@ Partial Public Class Frm_SalesPOS
             If dtAlts.Rows.Count = 0 Then Exit Sub
             _offeringAlternatives = True
 
-            Dim isEnglish As Boolean = (LanguageID = 2)
+            Dim isEnglish As Boolean = (LanguageID = Languages.English)
 
             Dim menu As New ContextMenuStrip With {
                 .RightToLeft = If(isEnglish, RightToLeft.No, RightToLeft.Yes),

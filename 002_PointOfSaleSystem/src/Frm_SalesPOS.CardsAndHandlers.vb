@@ -588,10 +588,10 @@ Partial Public Class Frm_SalesPOS
 
     Private Sub Btn_AlrmMsg_MouseHover(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب")
-        ElseIf LanguageID = 2 Then
+        ElseIf LanguageID = Languages.English Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = "Warn:You Have reach The Minimum Quantity For This Item"
         End If

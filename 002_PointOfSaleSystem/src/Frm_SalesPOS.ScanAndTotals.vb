@@ -337,7 +337,7 @@ Partial Class Frm_SalesPOS
                     Console.Beep()
                     Console.Beep()
                     lbl_AlarmMsg.Visible = True
-                    lbl_AlarmMsg.Text = If(PublicVariables.LanguageID = 1,
+                    lbl_AlarmMsg.Text = If(PublicVariables.LanguageID = Languages.Arabic,
                                            UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب"),
                                            "Warn:You Have reach The Minimum Quantity For This Item")
                 Else

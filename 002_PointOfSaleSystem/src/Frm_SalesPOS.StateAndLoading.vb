@@ -124,9 +124,9 @@ Partial Public Class Frm_SalesPOS
     Public Sub New()
         ' Any language setting other than 1 selects language 2.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' The layout direction is set before InitializeComponent so the controls are created with
         ' it.

@@ -11,7 +11,7 @@ Partial Public Class Frm_SalesRep
             Dim dt As DataTable = dc.GetUsersWithUserType(1, False)
             ' NEW ROW TO ADD "SELECT"
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
                 nr.Item("UserName") = UiText.T("اختر")
             Else
                 nr.Item("UserName") = "Select"
@@ -53,14 +53,14 @@ Partial Public Class Frm_SalesRep
             dt.Columns.Add("Pymnt_Type_ID", GetType(Integer))
             dt.Columns.Add("PaymentType", GetType(String))
 
-            Dim selectText As String = If(PublicVariables.LanguageID = 1, UiText.T("اختر"), "Select")
+            Dim selectText As String = If(PublicVariables.LanguageID = Languages.Arabic, UiText.T("اختر"), "Select")
             ' The "Select" row is always first, with value -1 meaning no payment filter.
             dt.Rows.Add(-1, selectText)
 
             For Each m As DataRow In methods.Rows
                 ' The English name is used only when the language is not 1 and NameEn is not null.
                 ' Otherwise the Arabic name is shown.
-                Dim name As String = If(PublicVariables.LanguageID <> 1 AndAlso Not IsDBNull(m("NameEn")),
+                Dim name As String = If(PublicVariables.LanguageID <> Languages.Arabic AndAlso Not IsDBNull(m("NameEn")),
                                         Convert.ToString(m("NameEn")), Convert.ToString(m("NameAr")))
                 Dim v As Integer
                 Select Case Convert.ToInt32(m("Kind"))
@@ -105,7 +105,7 @@ Partial Public Class Frm_SalesRep
         Dim dt As DataTable = dc.GetPaymentType
         Dim nr As DataRow = dt.NewRow
 
-        If PublicVariables.LanguageID = 1 Then
+        If PublicVariables.LanguageID = Languages.Arabic Then
 
             nr.Item("PaymentType") = UiText.T("اختر")
         Else
@@ -138,7 +138,7 @@ Partial Public Class Frm_SalesRep
 
             ' NEW ROW TO ADD "SELECT"
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
 
                 nr.Item("ArName") = UiText.T("اختر")
             Else
@@ -170,7 +170,7 @@ Partial Public Class Frm_SalesRep
             Dim dt As DataTable = LookupCache.GetTable("Stores", Function() dcStores.SelectAll(), 300)
             ' NEW ROW TO ADD "SELECT"
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
 
                 nr.Item("StoreName") = UiText.T("اختر")
             Else
@@ -199,7 +199,7 @@ Partial Public Class Frm_SalesRep
         Try
             Dim dt As DataTable = LookupCache.GetTable("Points", Function() dcPoints.GetPoints(), 300)
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
 
                 nr.Item("PointName") = UiText.T("اختر")
             Else
@@ -226,7 +226,7 @@ Partial Public Class Frm_SalesRep
         Try
             Dim dt As DataTable = dc.GetCustomerIsActive
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
 
                 nr.Item("CustName") = UiText.T("اختر")
             Else
@@ -253,7 +253,7 @@ Partial Public Class Frm_SalesRep
         Try
             Dim dt As DataTable = dc.GetItemsGroupIsActive
             Dim nr As DataRow = dt.NewRow
-            If PublicVariables.LanguageID = 1 Then
+            If PublicVariables.LanguageID = Languages.Arabic Then
 
                 nr.Item("ItemsGroupName") = UiText.T("اختر")
             Else

@@ -16,9 +16,9 @@ Partial Public Class Frm_SalesRep
         ' Any setting other than 1 falls back to language 2. LanguageID is set before
         ' ChangeLayoutForm and InitializeComponent run.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -287,7 +287,7 @@ Partial Public Class Frm_SalesRep
         Try
             DT_PrpType = PrpZoneLines.GetCustomerGroupIsActive()
             Dim NewRow As DataRow = DT_PrpType.NewRow
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 NewRow("CustomerGroupName") = UiText.T("اختر")
             Else
                 NewRow("CustomerGroupName") = "Select"
@@ -381,7 +381,7 @@ Partial Public Class Frm_SalesRep
         Try
             DT_PrpType = DA_POS.DA_Users.GetUsersWithUserType(0, True)
             Dim NewRow As DataRow = DT_PrpType.NewRow
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 NewRow("UserName") = UiText.T("اختر")
             Else
                 NewRow("UserName") = "Select"

@@ -446,7 +446,7 @@ Partial Class Frm_SalesRep
         If caption Is Nothing OrElse caption.IsDisposed Then Return
         ' LanguageID 2 puts the caption on the left and any other language puts it on the right. A
         ' mirrored caption swaps that side.
-        Dim captionOnRight As Boolean = (PublicVariables.LanguageID <> 2)
+        Dim captionOnRight As Boolean = (PublicVariables.LanguageID <> Languages.English)
         Dim want As DockStyle = If(captionOnRight Xor
                                        Modern.ModernLayout.IsMirrored(caption),
                                    DockStyle.Right, DockStyle.Left)

@@ -26,7 +26,7 @@ Partial Public Class Frm_SalesRep
             .AutoScroll = False,
             .BackColor = Color.Transparent,
             .RightToLeft = RightToLeft.No,
-            .FlowDirection = If(PublicVariables.LanguageID = 2,
+            .FlowDirection = If(PublicVariables.LanguageID = Languages.English,
                                 FlowDirection.LeftToRight,        ' read left to right
                                 FlowDirection.RightToLeft),       ' read from the right edge
             .Padding = New Padding(2, 3, 2, 0),
@@ -65,7 +65,7 @@ Partial Public Class Frm_SalesRep
 
     Private Shared Function Says(arabic As String, english As String) As String
         ' LanguageID 2 picks the English text; any other value picks the Arabic.
-        Return If(PublicVariables.LanguageID = 2, english, arabic)
+        Return If(PublicVariables.LanguageID = Languages.English, english, arabic)
     End Function
 
 #End Region
@@ -102,7 +102,7 @@ Partial Public Class Frm_SalesRep
 
                 Dim col As String = "PM_" & mid
                 ' The English name is used only for LanguageID 2 and only when NameEn is not null.
-                _methodColumns(col) = If(PublicVariables.LanguageID = 2 AndAlso Not IsDBNull(r("NameEn")),
+                _methodColumns(col) = If(PublicVariables.LanguageID = Languages.English AndAlso Not IsDBNull(r("NameEn")),
                                          Convert.ToString(r("NameEn")), Convert.ToString(r("NameAr")))
 
                 ' DefaultValue only reaches rows added later. Rows already in the table get
@@ -220,7 +220,7 @@ Partial Public Class Frm_SalesRep
 
             Dim grand As Decimal = 0D
             For Each r As DataRow In totals.Rows
-                Dim name As String = If(PublicVariables.LanguageID = 2 AndAlso Not IsDBNull(r("NameEn")),
+                Dim name As String = If(PublicVariables.LanguageID = Languages.English AndAlso Not IsDBNull(r("NameEn")),
                                         Convert.ToString(r("NameEn")), Convert.ToString(r("NameAr")))
                 strip.Controls.Add(
                     MethodChip(name & " (" & Convert.ToInt32(r("Invoices")) & ")  " &

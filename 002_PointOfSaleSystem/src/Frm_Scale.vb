@@ -10,9 +10,9 @@ Public Class Frm_Scale
         ' The language is fixed before InitializeComponent so it applies before the controls are
         ' built.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         ' This call is required by the designer.
@@ -52,7 +52,7 @@ Public Class Frm_Scale
         Try
             Dim DT As DataTable = Obj_DA.SelectAll()
             Dim drow As DataRow = DT.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 drow("ScaleName") = UiText.T("الكل")
             Else
                 drow("ScaleName") = "All"
@@ -87,7 +87,7 @@ Public Class Frm_Scale
         Try
             Dim DT As DataTable = Obj_DA.GetItemsGroupIsActive()
             Dim drow As DataRow = DT.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 drow("ItemsGroupName") = UiText.T("الكل")
             Else
                 drow("ItemsGroupName") = "All"
@@ -179,7 +179,7 @@ Public Class Frm_Scale
                 obj_Br.ID = gv_data.Rows(i).Cells("Col_ID").Value
 
                 obj_Br.ProductBarcode = gv_data.Rows(i).Cells("Col_ProductBarcode").Value
-                If LanguageID = 1 Then
+                If LanguageID = Languages.Arabic Then
                     obj_Br.ProductNameAr = gv_data.Rows(i).Cells("Col_Name").Value
                 Else
                     obj_Br.ProductNameEn = gv_data.Rows(i).Cells("Col_Name").Value

@@ -8,9 +8,9 @@ Public Class Frm_ScaleSettings
         ' Any setting value other than 1 selects language 2. CDbl throws if the setting is not
         ' numeric.
         If CDbl(My.Settings.LanguagID) = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' This runs before InitializeComponent, so the language is set before any control exists.
         PublicFunctions.ChangeLayoutForm()

@@ -596,9 +596,9 @@ Partial Public Class Frm_SearchInvoice
 
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -934,7 +934,7 @@ Partial Public Class Frm_SearchInvoice
             Dim Obj_DA_Customers As New DA_POS.DA_Customers
             Dt_Customers = Obj_DA_Customers.GetCustomerIsActive
             Dim r As DataRow = Dt_Customers.NewRow()
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 r("CustName") = UiText.T("اختر")
             Else
                 r("CustName") = "Select"

@@ -12,9 +12,9 @@ Public Class Frm_SearchInvoicePurchase
         MyBase.New()
 
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
 
         ' LanguageID is set first, then ChangeLayoutForm runs, and only then InitializeComponent.

@@ -10,9 +10,9 @@ Partial Public Class Frm_SearchProducts
         _isSelect = IsSelect
         ' الدالة دي بتستدعي Funch اللغة وبتغيرها
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         Call ChangeLayoutForm()
         ' Required by the Windows Form Designer
@@ -267,7 +267,7 @@ Partial Public Class Frm_SearchProducts
             ' ID 0 stands for all groups. Inserting it at position 0 makes it the default item
             ' once the table is bound.
             dr("ID") = 0
-            If LanguageID = 1 Then
+            If LanguageID = Languages.Arabic Then
                 dr("ItemsGroupName") = UiText.T("الكل")
             Else
                 dr("ItemsGroupName") = "All"

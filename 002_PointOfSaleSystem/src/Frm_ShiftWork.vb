@@ -4,9 +4,9 @@ Public Class Frm_ShiftWork
         ' Any saved language other than 1 falls back to 2. LanguageID is set before
         ' ChangeLayoutForm and InitializeComponent run, so both calls see the chosen value.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -56,7 +56,7 @@ Public Class Frm_ShiftWork
 
 
             ' Text equal to the placeholder label counts as empty, just like a blank box.
-            If Txt_ArName.Text = "" Or Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+            If Txt_ArName.Text = "" Or Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
                 Lbl_ErrArName.Visible = True
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = ResManager.GetString("PleaseEnterArName")
@@ -224,7 +224,7 @@ Public Class Frm_ShiftWork
 
     Private Sub UnifyActionLabels()
         ' Any LanguageID other than 2 shows Arabic labels.
-        Dim ar As Boolean = LanguageID <> 2
+        Dim ar As Boolean = LanguageID <> Languages.English
 
         Btn_Add.Text = If(ar, UiText.T("إضافة"), "Add")
         ToolStripButton1.Text = If(ar, UiText.T("تحديث"), "Refresh")
@@ -266,7 +266,7 @@ Public Class Frm_ShiftWork
         ArabicTextTextChanged(Txt_ArName)
         ' This second check sets the final state of the marker. Only the placeholder text leaves
         ' it visible.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

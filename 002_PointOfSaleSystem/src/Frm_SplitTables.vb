@@ -6,9 +6,9 @@ Public Class Frm_SplitTables
         ' Any setting other than 1 falls back to language 2. LanguageID is set before
         ' ChangeLayoutForm, which runs ahead of InitializeComponent.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
 
         Call ChangeLayoutForm()

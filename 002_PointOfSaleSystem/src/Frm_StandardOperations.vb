@@ -51,7 +51,7 @@ Public Class Frm_StandardOperations
         Pnl_Operations.ForeColor = Color.FromArgb(My.Settings("TextColor").ToString())
         For i As Integer = 0 To StandardOperationsDataTable.Rows.Count - 1
             Dim Label As New Label
-            Label.Text = StandardOperationsDataTable.Rows(i)(IIf(PublicVariables.LanguageID = 1, "ProductNameAr", "ProductNameEn"))
+            Label.Text = StandardOperationsDataTable.Rows(i)(IIf(PublicVariables.LanguageID = Languages.Arabic, "ProductNameAr", "ProductNameEn"))
             Label.TextAlign = ContentAlignment.MiddleCenter
             Label.Dock = DockStyle.Top
             Label.Height = 60
@@ -76,7 +76,7 @@ Public Class Frm_StandardOperations
 
             ' The click handler compares Name with -1 to recognise the final step.
             btn.Name = StandardOperationsDataTable.Rows(i)("ID")
-            btn.Text = StandardOperationsDataTable.Rows(i)(IIf(PublicVariables.LanguageID = 1, "ArDescription", "EnDescription"))
+            btn.Text = StandardOperationsDataTable.Rows(i)(IIf(PublicVariables.LanguageID = Languages.Arabic, "ArDescription", "EnDescription"))
             btn.Cursor = Cursors.Hand
             btn.Font = New Font("Times New Roman", 24, FontStyle.Bold)
             btn.FlatStyle = FlatStyle.Popup

@@ -15,7 +15,7 @@ Partial Public Class Frm_StockIntegrity
         MinimumSize = New Size(900, 520)
         BackColor = ModernTheme.Canvas
         ' Every language ID other than 2 lays the form out right-to-left.
-        Dim arabic As Boolean = PublicVariables.LanguageID <> 2
+        Dim arabic As Boolean = PublicVariables.LanguageID <> Languages.English
         RightToLeft = If(arabic, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         RightToLeftLayout = arabic
 

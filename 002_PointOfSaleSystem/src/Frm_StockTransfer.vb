@@ -32,9 +32,9 @@ Public Class Frm_StockTransfer
 
     Public Sub New()
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         BuildUi()
         ModernRtl.ApplyArabicLogic(Me)
@@ -51,7 +51,7 @@ Public Class Frm_StockTransfer
         KeyPreview = True
 
         ' ─── اتجاه الواجهة (RTL للعربية) ───
-        Dim isAr = PublicVariables.LanguageID = 1
+        Dim isAr = PublicVariables.LanguageID = Languages.Arabic
         Me.RightToLeft = If(isAr, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         Me.RightToLeftLayout = isAr
 

@@ -14,9 +14,9 @@ Public Class Frm_Store
         If My.Settings.LanguagID = 1 Then
             ' LanguageID is set before ChangeLayoutForm and InitializeComponent are called, so
             ' both run with the chosen language already set.
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ChangeLayoutForm()
         InitializeComponent()
@@ -223,7 +223,7 @@ Public Class Frm_Store
         ' The name column follows the language: LanguageID 2 shows Col_EnName, any other value
         ' shows Col_ArName.
         ScreenFit.ShowColumns(gv_data, New Dictionary(Of String, String) From {
-            {If(PublicVariables.LanguageID = 2, "Col_EnName", "Col_ArName"), "اسم المستودع"},
+            {If(PublicVariables.LanguageID = Languages.English, "Col_EnName", "Col_ArName"), "اسم المستودع"},
             {"Col_ID", "الكود"},
             {"Col_BranchName", "الفرع"},
             {"Col_IsMasterStore", "المستودع الرئيسي"},
@@ -333,7 +333,7 @@ Public Class Frm_Store
         ArabicTextTextChanged(Txt_ArName)
         ' This second check decides the final visibility: the marker stays shown only while the
         ' box holds the placeholder text, which depends on LanguageID.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

@@ -41,7 +41,7 @@ Public Class Frm_SupplierPicker
         ClientSize = New Size(420, 460)
         BackColor = ModernTheme.Surface
         Text = UiText.T("اختيار مورّد")
-        RightToLeft = If(PublicVariables.LanguageID = 1, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
+        RightToLeft = If(PublicVariables.LanguageID = Languages.Arabic, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
         ' Mirroring the layout takes both properties, and it is turned on only when the text
         ' direction is right-to-left.
         RightToLeftLayout = (Me.RightToLeft = Windows.Forms.RightToLeft.Yes)

@@ -11,9 +11,9 @@ Public Class Frm_Suppliers
         ' Any setting other than 1 selects language 2. A value that is not numeric throws here,
         ' before the form is built.
         If CDbl(My.Settings.LanguagID) = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ' ApplyModernDesign must run after InitializeComponent because it moves the designer's
         ' controls, which are Nothing until then.

@@ -10,9 +10,9 @@ Public Class Frm_SuppliersGroup
     Public Sub New()
         ' This call is required by the Windows Form Designer.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -262,7 +262,7 @@ Public Class Frm_SuppliersGroup
         PublicFunctions.ArabicTextTextChanged(Txt_ArName)
 
         ' Text equal to the caption for the current language is treated like an empty Arabic name.
-        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

@@ -364,7 +364,7 @@ Public Class Frm_SystemSettings
 
         ' LanguageID 1 switches only this tab to right-to-left.
         _purchaseTab.RightToLeft =
-            If(PublicVariables.LanguageID = 1, RightToLeft.Yes, RightToLeft.No)
+            If(PublicVariables.LanguageID = Languages.Arabic, RightToLeft.Yes, RightToLeft.No)
     End Sub
 
     Private Shared Function Caption(text As String, top As Integer) As Label
@@ -678,7 +678,7 @@ Public Class Frm_SystemSettings
 
         TabControl1.TabPages.Add(_optionsTab)
         _optionsTab.RightToLeft =
-            If(PublicVariables.LanguageID = 1, RightToLeft.Yes, RightToLeft.No)
+            If(PublicVariables.LanguageID = Languages.Arabic, RightToLeft.Yes, RightToLeft.No)
     End Sub
 
     ''' <summary>One printer row of the options tab: an installed-printer

@@ -378,10 +378,10 @@ Partial Public Class Frm_TabletSales
     Private Sub Btn_AlrmMsg_MouseHover(sender As Object, e As EventArgs) Handles Btn_AlrmMsg.MouseHover
         lbl_AlarmMsg.Visible = True
         ' Language IDs other than 1 and 2 leave the previous text in place.
-        If LanguageID = 1 Then
+        If LanguageID = Languages.Arabic Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب")
-        ElseIf LanguageID = 2 Then
+        ElseIf LanguageID = Languages.English Then
             lbl_AlarmMsg.Text = ""
             lbl_AlarmMsg.Text = "Warn:You Have reach The Minimum Quantity For This Item"
         End If

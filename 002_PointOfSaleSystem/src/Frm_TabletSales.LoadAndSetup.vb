@@ -15,9 +15,9 @@ Partial Public Class Frm_TabletSales
         ' LanguageID must be set before ChangeLayoutForm and InitializeComponent use it. Any
         ' setting other than 1 selects language 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()

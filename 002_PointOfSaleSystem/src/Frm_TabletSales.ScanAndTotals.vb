@@ -194,10 +194,10 @@ Partial Public Class Frm_TabletSales
                             Console.Beep()
                             Btn_AlrmMsg.Visible = True
                             lbl_AlarmMsg.Visible = True
-                            If LanguageID = 1 Then
+                            If LanguageID = Languages.Arabic Then
                                 lbl_AlarmMsg.Text = ""
                                 lbl_AlarmMsg.Text = UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب")
-                            ElseIf LanguageID = 2 Then
+                            ElseIf LanguageID = Languages.English Then
                                 lbl_AlarmMsg.Text = ""
                                 lbl_AlarmMsg.Text = "Warn:You Have reach The Minimum Quantity For This Item"
                             End If
@@ -253,10 +253,10 @@ HereInCaseNO:
                                 Console.Beep()
                                 Btn_AlrmMsg.Visible = True
                                 lbl_AlarmMsg.Visible = True
-                                If LanguageID = 1 Then
+                                If LanguageID = Languages.Arabic Then
                                     lbl_AlarmMsg.Text = ""
                                     lbl_AlarmMsg.Text = UiText.T("تنبيه : لقد وصلت هذه المادة الى الحد الادني للطلب")
-                                ElseIf LanguageID = 2 Then
+                                ElseIf LanguageID = Languages.English Then
                                     lbl_AlarmMsg.Text = ""
                                     lbl_AlarmMsg.Text = "Warn:You Have reach The Minimum Quantity For This Item"
                                 End If

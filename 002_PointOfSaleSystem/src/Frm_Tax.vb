@@ -16,9 +16,9 @@ Public Class Frm_Tax
     Sub New()
         ' Any setting other than 1 falls back to language 2.
         If My.Settings.LanguagID = 1 Then
-            LanguageID = 1
+            LanguageID = Languages.Arabic
         Else
-            LanguageID = 2
+            LanguageID = Languages.English
         End If
         ' Runs before InitializeComponent, so the designer controls do not exist yet at this
         ' point.
@@ -293,7 +293,7 @@ Public Class Frm_Tax
         ArabicTextTextChanged(Txt_ArTax)
         ' This line sets Lbl_ErrArName last. The label stays visible only when the text equals the
         ' placeholder for the current language.
-        If Txt_ArTax.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then Lbl_ErrArName.Visible = True Else lbl_Error.Text = "" : Lbl_ErrArName.Visible = False
+        If Txt_ArTax.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then Lbl_ErrArName.Visible = True Else lbl_Error.Text = "" : Lbl_ErrArName.Visible = False
 
 
     End Sub

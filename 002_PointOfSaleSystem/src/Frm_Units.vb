@@ -10,9 +10,9 @@ Public Class Frm_Units
     Public Sub New()
         ' Only a setting of 1 maps to language 1. Every other value falls back to 2.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
 
         ' The language ID is set before ChangeLayoutForm runs, and both happen before

@@ -9,9 +9,9 @@ Public Class Frm_UnitsNew
         ' A setting of 1 selects Arabic. Any other value becomes 2, so LanguageID is always 1 or 2
         ' from here on.
         If My.Settings.LanguagID = 1 Then
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         PublicFunctions.ChangeLayoutForm()
         InitializeComponent()
@@ -48,7 +48,7 @@ Public Class Frm_UnitsNew
 
             ' A box whose text is exactly the language's "Arabic Name" label counts as empty, just
             ' like a blank box.
-            If Txt_ArName.Text = "" Or Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+            If Txt_ArName.Text = "" Or Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
                 Lbl_ErrArName.Visible = True
                 lbl_Error.ForeColor = Color.Red
                 lbl_Error.Text = ResManager.GetString("PleaseEnterArName")
@@ -156,7 +156,7 @@ Public Class Frm_UnitsNew
 
     Private Sub UnifyActionLabels()
         ' Any LanguageID other than 2 is treated as Arabic.
-        Dim isArabic As Boolean = LanguageID <> 2
+        Dim isArabic As Boolean = LanguageID <> Languages.English
         Btn_Add.Text = If(isArabic, UiText.T("إضافة"), "Add")
         ToolStripButton1.Text = If(isArabic, UiText.T("تحديث"), "Refresh")
     End Sub
@@ -188,7 +188,7 @@ Public Class Frm_UnitsNew
         lbl_Error.Text = ""
         ArabicTextTextChanged(Txt_ArName)
         ' This check runs last, so it alone decides whether Lbl_ErrArName ends up visible.
-        If Txt_ArName.Text = IIf(LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
         Else
             lbl_Error.Text = ""

@@ -10,9 +10,9 @@ Public Class Frm_UserGroup
 
         ' Any setting other than 1 falls back to English (2).
         If My.Settings.LanguagID = 1 Then 'العربية
-            PublicVariables.LanguageID = 1
+            PublicVariables.LanguageID = Languages.Arabic
         Else
-            PublicVariables.LanguageID = 2
+            PublicVariables.LanguageID = Languages.English
         End If
         ' This runs before InitializeComponent, so every designer control is still Nothing here.
         ' It must not touch them.
@@ -254,7 +254,7 @@ Public Class Frm_UserGroup
 
         ' Text equal to the Arabic-name prompt for the current language counts as empty for the
         ' error label.
-        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = 1, UiText.T("الاسم العربي"), "Arabic Name") Then
+        If Txt_ArName.Text = IIf(PublicVariables.LanguageID = Languages.Arabic, UiText.T("الاسم العربي"), "Arabic Name") Then
             Lbl_ErrArName.Visible = True
 
         Else

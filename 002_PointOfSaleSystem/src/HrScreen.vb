@@ -28,7 +28,7 @@ Public Class HrScreen
         Me.BackColor = ModernTheme.Canvas
         Me.Font = ModernTheme.BodyFont
         ' Any LanguageID other than 2 lays the form out right-to-left.
-        Dim rtl As Boolean = PublicVariables.LanguageID <> 2
+        Dim rtl As Boolean = PublicVariables.LanguageID <> Languages.English
         Me.RightToLeft = If(rtl, RightToLeft.Yes, RightToLeft.No)
         Me.RightToLeftLayout = rtl
         ' Lets the form see key presses before the focused control does.

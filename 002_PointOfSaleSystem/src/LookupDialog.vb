@@ -35,7 +35,7 @@ Partial Public Class LookupDialog
         KeyPreview = True
         ShowInTaskbar = False
         MinimizeBox = False
-        Dim ar = PublicVariables.LanguageID <> 2
+        Dim ar = PublicVariables.LanguageID <> Languages.English
         RightToLeft = If(ar, RightToLeft.Yes, RightToLeft.No)
         RightToLeftLayout = ar
 

@@ -6,7 +6,7 @@ Module MessageHandler
             ' Rebuilt on every read, so a LanguageID change applies immediately; 1 selects
             ' ArMessages, any other value EnMessages.
             p_ResManager = New System.Resources.ResourceManager("PointOfSale_System." & _
-                            IIf(PublicVariables.LanguageID = 1, _
+                            IIf(PublicVariables.LanguageID = Languages.Arabic, _
                                 "ArMessages", _
                                 "EnMessages"), _
                                 System.Reflection.Assembly.GetExecutingAssembly())

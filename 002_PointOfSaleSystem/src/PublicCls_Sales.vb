@@ -105,7 +105,7 @@ Public Class PublicCls_Sales
                     Dim ToTalBill As New ToWord(totalVal)
                     ' Email carries the invoice total written out in words: Arabic when LanguageID
                     ' is 1, English otherwise.
-                    Cominfo("Email") = If(PublicVariables.LanguageID = 1, ToTalBill.ConvertToArabic(), ToTalBill.ConvertToEnglish())
+                    Cominfo("Email") = If(PublicVariables.LanguageID = Languages.Arabic, ToTalBill.ConvertToArabic(), ToTalBill.ConvertToEnglish())
                     dsRpt.Tables("CompanyInfo").Rows.Add(Cominfo)
                 End If
                 ' Assumes the invoice query returned at least one master row. Without one, this
@@ -380,7 +380,7 @@ Public Class PublicCls_Sales
         End If
         Dim totalVal As Decimal = CDec(dt.Tables(0).Rows(0).Item("TotalValue"))
         Dim ToTalBill As New ToWord(totalVal)
-        If PublicVariables.LanguageID = 1 Then
+        If PublicVariables.LanguageID = Languages.Arabic Then
             Cominfo("Email") = ToTalBill.ConvertToArabic()
         Else
             Cominfo("Email") = ToTalBill.ConvertToEnglish()

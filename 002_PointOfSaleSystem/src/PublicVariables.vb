@@ -7,7 +7,7 @@ Public Class PublicVariables
     ''' <summary>
     ''' 1 matches Languages.Arabic.
     ''' </summary>
-    Public Shared Property LanguageID As Integer = 1 'Ar
+    Public Shared Property LanguageID As Integer = Languages.Arabic
 
 
     '------

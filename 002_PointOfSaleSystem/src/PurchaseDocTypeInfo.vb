@@ -14,7 +14,7 @@ Public NotInheritable Class PurchaseDocTypeInfo
     ''' </summary>
     Public Shared Function Label(ByVal type As PurchaseDocType) As String
         ' Only LanguageID 2 selects English; any other value falls back to Arabic.
-        If PublicVariables.LanguageID = 2 Then
+        If PublicVariables.LanguageID = Languages.English Then
             Return LabelEn(type)
         End If
         Return LabelAr(type)

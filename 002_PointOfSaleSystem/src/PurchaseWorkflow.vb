@@ -17,7 +17,7 @@ Public NotInheritable Class PurchaseWorkflow
     ''' <summary>الاسم العربي المعروض على الزر لكل إجراء سلوكي.</summary>
     Public Shared Function ActionLabel(ByVal action As PurchaseAction) As String
         ' LanguageID 2 uses fixed English strings. Every other language goes through UiText.T.
-        If PublicVariables.LanguageID = 2 Then
+        If PublicVariables.LanguageID = Languages.English Then
             ' إنجليزي
             Select Case action
                 Case PurchaseAction.Submit : Return "Submit for Approval"

@@ -92,7 +92,7 @@ Public NotInheritable Class SupplierCombo
             ' The "select" row carries value -1. Language 1 passes its text through UiText.T,
             ' and any other language gets a fixed "Select".
             allRow(ValueColumn) = -1
-            allRow(DisplayColumn) = If(PublicVariables.LanguageID = 1,
+            allRow(DisplayColumn) = If(PublicVariables.LanguageID = Languages.Arabic,
                                        UiText.T("اختر"),
                                        "Select")
             table.Rows.InsertAt(allRow, 0)

@@ -209,7 +209,7 @@ Public Class Toast
                 toast.RightToLeft = owner.RightToLeft
             Else
                 area = Screen.PrimaryScreen.WorkingArea
-                toast.RightToLeft = If(PublicVariables.LanguageID = 1, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
+                toast.RightToLeft = If(PublicVariables.LanguageID = Languages.Arabic, Windows.Forms.RightToLeft.Yes, Windows.Forms.RightToLeft.No)
             End If
             Dim margin As Integer = 24
             ' Sizing must come before positioning, because the location uses the final width and
