@@ -1763,7 +1763,7 @@ Public Class Frm_Login
                 dtBackup = da1.GetBackup
                 If dtBackup.Rows.Count > 0 Then
                     If dtBackup.Rows(0)("AutomaticBackup") Then
-                        blank("backup")
+                        BackupDatabase("backup")
                     End If
 
                 End If
@@ -1779,7 +1779,7 @@ Public Class Frm_Login
         Application.Exit()
     End Sub
 
-    Public Sub blank(ByVal str As String)
+    Public Sub BackupDatabase(ByVal str As String)
         Dim newcon As String = TestConniction.NewConn
         Dim server As String = ""
         Dim mydb As String = ""
@@ -2208,7 +2208,7 @@ Public Class Frm_Login
                 dtBackup = da1.GetBackup
                 If dtBackup.Rows.Count > 0 Then
                     If dtBackup.Rows(0)("AutomaticBackup") Then
-                        blank("backup")
+                        BackupDatabase("backup")
                     End If
                 End If
             End If

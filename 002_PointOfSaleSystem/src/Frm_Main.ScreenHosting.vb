@@ -367,14 +367,14 @@ Partial Public Class Frm_Main
         ' true. The application exits either way.
         If dtBackup.Rows.Count > 0 Then
             If CBool(dtBackup.Rows(0)("AutomaticBackup")) Then
-                blank("backup")
+                BackupDatabase("backup")
             End If
         End If
         Application.Exit()
     End Sub
 
 
-    Public Sub blank(ByVal str As String)
+    Public Sub BackupDatabase(ByVal str As String)
         Dim st As String = TestConniction.NewConn
         Dim SerName As String = ""
         Dim DB As String = ""
