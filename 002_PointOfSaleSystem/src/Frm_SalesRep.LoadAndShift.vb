@@ -282,11 +282,11 @@ Partial Public Class Frm_SalesRep
     End Function
 
     Sub FillCustomersGroup()
-        Dim PrpZoneLines As New DA_POS.DA_CustomersGroups
-        Dim DT_PrpType As DataTable
+        Dim groupsDA As New DA_POS.DA_CustomersGroups
+        Dim groupsTable As DataTable
         Try
-            DT_PrpType = PrpZoneLines.GetCustomerGroupIsActive()
-            Dim NewRow As DataRow = DT_PrpType.NewRow
+            groupsTable = groupsDA.GetCustomerGroupIsActive()
+            Dim NewRow As DataRow = groupsTable.NewRow
             If LanguageID = Languages.Arabic Then
                 NewRow("CustomerGroupName") = UiText.T("اختر")
             Else
@@ -295,11 +295,11 @@ Partial Public Class Frm_SalesRep
             ' The placeholder always sits at index 0 with ID -1, which the search treats as no
             ' group.
             NewRow("ID") = "-1"
-            DT_PrpType.Rows.InsertAt(NewRow, 0)
-            If DT_PrpType.Rows.Count > 0 Then
+            groupsTable.Rows.InsertAt(NewRow, 0)
+            If groupsTable.Rows.Count > 0 Then
                 Cmb_GroupID.ValueMember = "ID"
                 Cmb_GroupID.DisplayMember = "CustomerGroupName"
-                Cmb_GroupID.DataSource = DT_PrpType
+                Cmb_GroupID.DataSource = groupsTable
             End If
         Catch ex As Exception
             Log_Error(Me.Text, "FillUsersGroup", ex)
@@ -376,25 +376,25 @@ Partial Public Class Frm_SalesRep
     End Sub
 
     Sub FillUsers()
-        Dim PrpZoneLines As New DA_POS.DA_Users
-        Dim DT_PrpType As DataTable
+        Dim usersDA As New DA_POS.DA_Users
+        Dim usersTable As DataTable
         Try
-            DT_PrpType = DA_POS.DA_Users.GetUsersWithUserType(0, True)
-            Dim NewRow As DataRow = DT_PrpType.NewRow
+            usersTable = DA_POS.DA_Users.GetUsersWithUserType(0, True)
+            Dim NewRow As DataRow = usersTable.NewRow
             If LanguageID = Languages.Arabic Then
                 NewRow("UserName") = UiText.T("اختر")
             Else
                 NewRow("UserName") = "Select"
             End If
             NewRow("ID") = "-1"
-            DT_PrpType.Rows.InsertAt(NewRow, 0)
-            If DT_PrpType.Rows.Count > 0 Then
+            usersTable.Rows.InsertAt(NewRow, 0)
+            If usersTable.Rows.Count > 0 Then
                 Cmb_Users.ValueMember = "ID"
                 Cmb_Users.DisplayMember = "UserName"
-                Cmb_Users.DataSource = DT_PrpType
+                Cmb_Users.DataSource = usersTable
                 ' _usersAll keeps the full table. FilterUsersByBranch then rebinds the combo to a
                 ' filtered copy of it.
-                _usersAll = DT_PrpType
+                _usersAll = usersTable
                 FilterUsersByBranch()
             End If
         Catch ex As Exception
