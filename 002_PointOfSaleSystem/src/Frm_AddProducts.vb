@@ -200,7 +200,7 @@ Public Class Frm_AddProducts
             Dim ObjDaGroup As New DA_POS.DA_GroupItems
             Dim ObjBrProducts As New SELNOLOR.BR_Products
             Dim ObjDaProducts As New DA_POS.DA_Products
-            Dim DtGroups As DataTable = ObjDaGroup.GetCustomerGroupIsActive
+            Dim DtGroups As DataTable = ObjDaGroup.GetItemsGroupIsActive
             Dim DtProducts As DataTable
 
             For emp = 0 To DtGroups.Rows.Count - 1
