@@ -9,7 +9,7 @@ Public Class DA_ShiftWork
     ''' <summary>
     ''' Matches on ArName only. A positive scalar gives 1; zero or no row gives 0.
     ''' </summary>
-    Public Function CheckUnitIsExsist(ByVal obj_BR_ShiftWork As BR_ShiftWork) As Integer
+    Public Function CheckShiftIsExsist(ByVal obj_BR_ShiftWork As BR_ShiftWork) As Integer
         Dim cmd As SqlClient.SqlCommand
         Dim cn As New SqlClient.SqlConnection(Connection.ConStr)
         Dim Result As Integer = 0

@@ -72,7 +72,7 @@ Public Class Frm_ShiftWork
                 Dim Obj_DA As New DA_POS.DA_ShiftWork
                 ' Only the Arabic name is set, so duplicates are matched on the Arabic name alone.
                 Obj.ArName = Txt_ArName.Text
-                If Obj_DA.CheckUnitIsExsist(Obj) Then
+                If Obj_DA.CheckShiftIsExsist(Obj) Then
 
                     lbl_Error.ForeColor = Color.Red
                     lbl_Error.Text = ResManager.GetString("CheckNameIsExsist")
