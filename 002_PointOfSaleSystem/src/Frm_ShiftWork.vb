@@ -39,7 +39,7 @@ Public Class Frm_ShiftWork
                 _ID = Obj_DA.Insert(Obj)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("SaveDone")
-                msg2(My.Resources.ook, ResManager.GetString("SaveDone"), Color.Indigo)
+                ShowAlert(My.Resources.ook, ResManager.GetString("SaveDone"), Color.Indigo)
                 Clear()
             Else
                 'update

@@ -32,7 +32,7 @@ Public Class Frm_UnitsNew
                 _ID = DA_Unit.Insert(BR_Unit)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("SaveDone")
-                msg2(My.Resources.ook, ResManager.GetString("SaveDone"), Color.Indigo)
+                ShowAlert(My.Resources.ook, ResManager.GetString("SaveDone"), Color.Indigo)
                 ' Clear sets _ID back to -1, so the next Add inserts a new unit.
                 Clear()
 

@@ -15,7 +15,7 @@ Module MessageHandler
     End Property
 
 
-    Sub msg2(ByVal icon As Image, ByVal message As String, ByVal backColor As Color)
+    Sub ShowAlert(ByVal icon As Image, ByVal message As String, ByVal backColor As Color)
         Dim F As New Alert
         F.PictureBox1.Image = icon
         F.Label1.Text = message
