@@ -1,6 +1,6 @@
 Public Class Alert
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Alert_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Places the notice 45 px in from the bottom-right corner of the primary screen's full
         ' bounds.
         Me.Top = Screen.PrimaryScreen.Bounds.Height - Me.Height - 45
@@ -29,11 +29,11 @@ Public Class Alert
             End If
         End If
     End Sub
-    Private Sub Form1_MouseEnter(sender As Object, e As EventArgs) Handles MyBase.MouseEnter
+    Private Sub Alert_MouseEnter(sender As Object, e As EventArgs) Handles MyBase.MouseEnter
         MouseOn = True
     End Sub
 
-    Private Sub Form1_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave
+    Private Sub Alert_MouseLeave(sender As Object, e As EventArgs) Handles MyBase.MouseLeave
         MouseOn = False
     End Sub
 End Class
