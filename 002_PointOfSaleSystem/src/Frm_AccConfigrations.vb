@@ -188,14 +188,14 @@ Public Class Frm_AccConfigrations
         Label4.BackColor = Color.FromArgb(CInt(My.Settings("SystemColor").ToString))
         Label4.ForeColor = Color.FromArgb(CInt(My.Settings("TextColor").ToString))
     End Sub
-    Private Sub Frm_Units_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_AccConfigrations_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             FillBranches()
             FillColor()
             Clear()
 
         Catch ex As Exception
-            Log_Error(Text, "Frm_Units_Load", ex)
+            Log_Error(Text, "Frm_AccConfigrations_Load", ex)
         End Try
     End Sub
     Private Sub Txt_ArName_TextChanged(sender As Object, e As EventArgs)
