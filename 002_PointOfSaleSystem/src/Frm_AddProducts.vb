@@ -141,7 +141,7 @@ Public Class Frm_AddProducts
     ''' The lookup combos are filled before IsClear because IsClear selects the first item in each
     ''' of them. Store names are bound to the grid column before any store rows are loaded.
     ''' </summary>
-    Private Sub Frm_Products_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_AddProducts_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         FillColor()
         ' Setting both limits to the current size keeps the form at its designer size.
         MaximumSize = Size
@@ -361,35 +361,35 @@ Public Class Frm_AddProducts
         txt_AddQty.Text = 0
         txt_AddQty.Select()
     End Sub
-    Private Sub TextBox4_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_FirstCost.KeyPress
+    Private Sub Txt_FirstCost_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_FirstCost.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox6_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_FinalCost.KeyPress
+    Private Sub Txt_FinalCost_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_FinalCost.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox10_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Cost.KeyPress
+    Private Sub Txt_Cost_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Cost.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub Txt_UserFullName_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_SellPrice.KeyPress
+    Private Sub Txt_SellPrice_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_SellPrice.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Price2.KeyPress
+    Private Sub Txt_Price2_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Price2.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox3_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Price3.KeyPress
+    Private Sub Txt_Price3_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_Price3.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox7_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_LimitsDemand.KeyPress
+    Private Sub Txt_LimitsDemand_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_LimitsDemand.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
-    Private Sub TextBox8_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_WarnPeriods.KeyPress
+    Private Sub Txt_WarnPeriods_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Txt_WarnPeriods.KeyPress
 
         Text_Double_Validation(sender, e)
     End Sub
@@ -818,7 +818,7 @@ Public Class Frm_AddProducts
     ''' be filtered several times. For the store column the editing control is a ComboBox, so the
     ''' cast fails, the Catch swallows it, and store edits get no key filter.
     ''' </summary>
-    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles gv_MultiStore.EditingControlShowing
+    Private Sub gv_MultiStore_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles gv_MultiStore.EditingControlShowing
         Try
             Dim txtEdit As TextBox
 
@@ -880,7 +880,7 @@ Public Class Frm_AddProducts
     ''' places gives format "f2", and 3.456 shows as 3.46. A DBNull or non-numeric value makes CDec
     ''' throw; the Catch skips it and the raw value is shown, since FormattingApplied is still set.
     ''' </summary>
-    Private Sub DataGridView1_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles gv_MultiStore.CellFormatting
+    Private Sub gv_MultiStore_CellFormatting(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles gv_MultiStore.CellFormatting
         If (e.ColumnIndex = 6 Or e.ColumnIndex = 7 Or e.ColumnIndex = 8) Then
             Try
                 e.Value = CDec(e.Value).ToString("f" & VarCurrencyDecimalDigit)
@@ -894,7 +894,7 @@ Public Class Frm_AddProducts
     ''' Otherwise the edited cell is reset to 0, selection moves to the store cell, and new rows are
     ''' blocked until a store is set.
     ''' </summary>
-    Private Sub DataGridView1_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
+    Private Sub gv_MultiStore_CellEndEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles gv_MultiStore.CellEndEdit
         If Val(gv_MultiStore.CurrentRow.Cells(3).Value) <= 0 Then
             gv_MultiStore.Rows(e.RowIndex).Cells(e.ColumnIndex).Selected = False
             gv_MultiStore.Rows(e.RowIndex).Cells(3).Selected = True
