@@ -192,7 +192,7 @@ Public Class Frm_Alert
         PublicFunctions.Text_Double_Validation(sender, e)
     End Sub
 
-    Private Sub Cb_ViewPriceItem_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_WithLimit.CheckedChanged
+    Private Sub Cb_WithLimit_CheckedChanged(sender As Object, e As EventArgs) Handles Cb_WithLimit.CheckedChanged
         Search(Txt_Search.Text.Trim)
     End Sub
 
