@@ -76,7 +76,7 @@ Public Class Frm_Alternative
 
     End Sub
 
-    Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Alternative_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' This runs before the grid is bound to AllDt, so rows the caller put into AllDt are what
         ' the grid then shows.
         SearchProductsByBarcode("*")
