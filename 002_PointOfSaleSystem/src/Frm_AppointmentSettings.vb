@@ -142,14 +142,14 @@ Public Class Frm_AppointmentSettings
         gv_data.DefaultCellStyle.ForeColor = Color.Black
     End Sub
 
-    Private Sub Frm_Tax_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub Frm_AppointmentSettings_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             FillColor()
             ' Clear also performs the first grid load, so FillColor runs before any rows are
             ' shown.
             Clear()
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Tax_Load", ex)
+            Log_Error(Me.Text, "Frm_AppointmentSettings_Load", ex)
         End Try
     End Sub
 
