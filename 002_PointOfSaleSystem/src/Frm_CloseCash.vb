@@ -161,7 +161,7 @@ Public Class Frm_CloseCash
         Btn_CloseSol.ForeColor = Color.FromArgb(My.Settings("TextColor").ToString)
     End Sub
 
-    Private Sub Frm_BeginCash_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub Frm_CloseCash_Load(sender As Object, e As EventArgs) Handles Me.Load
         FillColor()
         Dtp_CloseDate.Value = Date.Now
         Dtp_CloseDate.Enabled = False
@@ -221,7 +221,7 @@ Public Class Frm_CloseCash
 
     End Sub
 
-    Private Sub Frm_BeginCash_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub Frm_CloseCash_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         If IsClosed1 = False Then
             IsClosed = True
         End If
