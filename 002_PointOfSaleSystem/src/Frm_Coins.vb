@@ -30,7 +30,7 @@ Public Class Frm_Coins
         Me.gv_data.RowHeadersDefaultCellStyle.ForeColor = Color.Black
         Me.gv_data.DefaultCellStyle.ForeColor = Color.Black
     End Sub
-    Private Sub Frm_Currency_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Coins_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             FillColor()
 
@@ -197,10 +197,10 @@ Public Class Frm_Coins
         Clear()
 
     End Sub
-    Private Sub Txt_ArCurrencyName_TextChanged(sender As Object, e As EventArgs) Handles Txt_ArEnCurrencyName.TextChanged
+    Private Sub Txt_ArEnCurrencyName_TextChanged(sender As Object, e As EventArgs) Handles Txt_ArEnCurrencyName.TextChanged
         lbl_Error.Text = ""
     End Sub
-    Private Sub Txt_ArCurrencyName_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_ArEnCurrencyName.KeyDown
+    Private Sub Txt_ArEnCurrencyName_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_ArEnCurrencyName.KeyDown
         ' KeyData equals Enter only with no modifier held. Shift+Enter does not move focus. The
         ' chain ends back at the name box.
         If e.KeyData = Keys.Enter Then
