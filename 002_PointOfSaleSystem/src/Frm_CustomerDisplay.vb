@@ -69,7 +69,7 @@ Public Class Frm_CustomerDisplay
 
     End Sub
 
-    Private Sub Frm_Sales_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_CustomerDisplay_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         FillColor()
 
         ' The form is placed at the coordinates held in PublicVariables, after the colours are
@@ -450,7 +450,7 @@ Public Class Frm_CustomerDisplay
     ''' The form has no border or caption bar, so double-clicking the total is the way it closes
     ''' here.
     ''' </summary>
-    Private Sub DoubleClick_Click(sender As Object, e As EventArgs) Handles Lbl_Total.DoubleClick
+    Private Sub Lbl_Total_DoubleClick(sender As Object, e As EventArgs) Handles Lbl_Total.DoubleClick
         Close()
     End Sub
 End Class
