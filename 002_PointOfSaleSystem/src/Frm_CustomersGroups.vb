@@ -248,7 +248,7 @@ Public Class Frm_CustomersGroups
         End If
     End Sub
 
-    Private Sub Txt_ArName_TextChanged_1(sender As Object, e As EventArgs) Handles Txt_ArName.TextChanged
+    Private Sub Txt_ArName_TextChanged(sender As Object, e As EventArgs) Handles Txt_ArName.TextChanged
         If Txt_ArName.Text.Length > 0 Then
             Lbl_ErrArName.Visible = False
         Else
@@ -280,7 +280,7 @@ Public Class Frm_CustomersGroups
         PublicFunctions.ArabicTextKeyDown(Txt_ArName, e)
     End Sub
 
-    Private Sub Txt_EnName_KeyDown_1(sender As Object, e As KeyEventArgs) Handles Txt_EnName.KeyDown
+    Private Sub Txt_EnName_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_EnName.KeyDown
         If e.KeyData = Keys.Enter Then
             Txt_ArName.Focus()
             PublicFunctions.ChangeLang("AR")
