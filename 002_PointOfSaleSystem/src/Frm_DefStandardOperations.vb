@@ -241,7 +241,7 @@ Public Class Frm_DefStandardOperations
         gv_data.DefaultCellStyle.ForeColor = Color.Black
     End Sub
 
-    Private Sub Frm_Tax_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub Frm_DefStandardOperations_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             FillServiceName()
             FillColor()
@@ -251,7 +251,7 @@ Public Class Frm_DefStandardOperations
             ChangeLang("AR")
             txt_ArDescription.Select()
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Tax_Load", ex)
+            Log_Error(Me.Text, "Frm_DefStandardOperations_Load", ex)
         End Try
 
     End Sub
@@ -324,7 +324,7 @@ Public Class Frm_DefStandardOperations
         End Try
     End Sub
 
-    Private Sub Txt_ArTax_TextChanged(sender As Object, e As EventArgs) Handles txt_ArDescription.TextChanged
+    Private Sub Txt_ArDescription_TextChanged(sender As Object, e As EventArgs) Handles txt_ArDescription.TextChanged
         If txt_ArDescription.Text.Length > 0 Then
             Lbl_ErrArName.Visible = False
         Else
@@ -342,12 +342,12 @@ Public Class Frm_DefStandardOperations
         End If
     End Sub
 
-    Private Sub Txt_TaxValue_TextChanged(sender As Object, e As EventArgs) Handles Txt_Ordered.TextChanged
+    Private Sub Txt_Ordered_TextChanged(sender As Object, e As EventArgs) Handles Txt_Ordered.TextChanged
         lbl_Error.Text = ""
 
     End Sub
 
-    Private Sub Txt_ArTax_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_ArDescription.KeyDown
+    Private Sub Txt_ArDescription_KeyDown(sender As Object, e As KeyEventArgs) Handles txt_ArDescription.KeyDown
         ' Enter or Tab moves to the English field and switches the input language to match.
         If e.KeyData = Keys.Enter Or e.KeyData = Keys.Tab Then
             Txt_EnDescription.Focus()
@@ -356,7 +356,7 @@ Public Class Frm_DefStandardOperations
         ArabicTextKeyDown(txt_ArDescription, e)
     End Sub
 
-    Private Sub Txt_EnTax_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_EnDescription.KeyDown
+    Private Sub Txt_EnDescription_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_EnDescription.KeyDown
         ' Enter moves on to the order field and switches the input language back to Arabic.
         If e.KeyData = Keys.Enter Then
             Txt_Ordered.Focus()
@@ -366,51 +366,51 @@ Public Class Frm_DefStandardOperations
     End Sub
 
 
-    Private Sub Txt_TaxValue_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_Ordered.KeyDown
+    Private Sub Txt_Ordered_KeyDown(sender As Object, e As KeyEventArgs) Handles Txt_Ordered.KeyDown
         If e.KeyData = Keys.Enter Then
             txt_ArDescription.Focus()
         End If
 
     End Sub
 
-    Private Sub Txt_ArTax_MouseDown(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseDown
+    Private Sub Txt_ArDescription_MouseDown(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseDown
         Drag = True
         ArabicTextMouseDown(txt_ArDescription)
     End Sub
 
-    Private Sub Txt_ArTax_MouseMove(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseMove
+    Private Sub Txt_ArDescription_MouseMove(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseMove
         Drag = True
         ArabicTextMouseMove(txt_ArDescription)
     End Sub
 
-    Private Sub Txt_ArTax_MouseUp(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseUp
+    Private Sub Txt_ArDescription_MouseUp(sender As Object, e As MouseEventArgs) Handles txt_ArDescription.MouseUp
         Drag = False
     End Sub
 
-    Private Sub Txt_EnTax_TextChanged(sender As Object, e As EventArgs) Handles Txt_EnDescription.TextChanged
+    Private Sub Txt_EnDescription_TextChanged(sender As Object, e As EventArgs) Handles Txt_EnDescription.TextChanged
         EnglishTextTextChanged(Txt_EnDescription)
     End Sub
 
-    Private Sub Txt_EnTax_MouseDown(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseDown
+    Private Sub Txt_EnDescription_MouseDown(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseDown
         Drag = True
         EnglishTextMouseDown(Txt_EnDescription)
     End Sub
 
-    Private Sub Txt_EnTax_MouseMove(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseMove
+    Private Sub Txt_EnDescription_MouseMove(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseMove
         Drag = True
         EnglishTextMouseMove(Txt_EnDescription)
     End Sub
 
-    Private Sub Txt_EnTax_MouseUp(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseUp
+    Private Sub Txt_EnDescription_MouseUp(sender As Object, e As MouseEventArgs) Handles Txt_EnDescription.MouseUp
         Drag = False
     End Sub
 
-    Private Sub Txt_ArTax_Click(sender As Object, e As EventArgs) Handles txt_ArDescription.Click
+    Private Sub Txt_ArDescription_Click(sender As Object, e As EventArgs) Handles txt_ArDescription.Click
         ChangeLang("AR")
         txt_ArDescription.SelectAll()
     End Sub
 
-    Private Sub Txt_EnTax_Click(sender As Object, e As EventArgs) Handles Txt_EnDescription.Click
+    Private Sub Txt_EnDescription_Click(sender As Object, e As EventArgs) Handles Txt_EnDescription.Click
         Txt_EnDescription.SelectAll()
         ChangeLang("EN")
     End Sub
@@ -464,7 +464,7 @@ Public Class Frm_DefStandardOperations
     End Sub
 
     ''' <summary>
-    ''' This handles Load along with Frm_Tax_Load. KeepServicesOnly needs Cmb_ServiceName to already
+    ''' This handles Load along with Frm_DefStandardOperations_Load. KeepServicesOnly needs Cmb_ServiceName to already
     ''' be bound by FillServiceName. If the DataSource is not yet a DataTable, it returns without
     ''' filtering.
     ''' </summary>
