@@ -64,7 +64,7 @@ Public Class Frm_DeliveryPayment
     ''' The form is borderless, so it has no title-bar close box; this button is the only shown way
     ''' to close it.
     ''' </summary>
-    Private Sub btn_exit_Click_1(sender As System.Object, e As System.EventArgs) Handles btn_exit.Click
+    Private Sub btn_exit_Click(sender As System.Object, e As System.EventArgs) Handles btn_exit.Click
         Me.Close()
     End Sub
 
