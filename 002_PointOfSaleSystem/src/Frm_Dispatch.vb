@@ -49,7 +49,7 @@ Public Class Frm_Dispatch
     ''' <summary>
     ''' The grids are reloaded only when the add form returns OK.
     ''' </summary>
-    Private Sub Btn_Add_Click(sender As Object, e As EventArgs) Handles Btn_AddD.Click
+    Private Sub Btn_AddD_Click(sender As Object, e As EventArgs) Handles Btn_AddD.Click
         Dim frm As New Frm_AddDrivers
         frm.DtDrivers = CreatedtDrive()
         frm.DtOut = CreatedtOut()
@@ -106,7 +106,7 @@ Public Class Frm_Dispatch
     ''' Assigns every selected order to the one driver in gv_Drivers.CurrentRow and sets that driver
     ''' to status 2. The driver update runs once per selected order. A driver row must be current.
     ''' </summary>
-    Private Sub Btn_Ok_Click(sender As Object, e As EventArgs) Handles Btn_OkD.Click
+    Private Sub Btn_OkD_Click(sender As Object, e As EventArgs) Handles Btn_OkD.Click
         Dim lis As New List(Of Integer)
         If gv_Drivers.Rows.Count > 0 Then
             For i As Integer = 0 To gvOrders.Rows.Count - 1
@@ -349,7 +349,7 @@ Public Class Frm_Dispatch
     Dim IsSelectGridV As Boolean = False
     ''' <summary>
     ''' With no waiting orders, a click offers to close the clicked driver: status 2 with True, then
-    ''' the lists are read again. Otherwise selected orders are dispatched as in Btn_Ok_Click.
+    ''' the lists are read again. Otherwise selected orders are dispatched as in Btn_OkD_Click.
     ''' </summary>
     Private Sub gv_Drivers_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles gv_Drivers.CellClick
         ' check if click on header 
