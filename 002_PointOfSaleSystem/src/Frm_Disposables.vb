@@ -3,7 +3,7 @@ Public Class Frm_Disposables
     Public oklength As Integer = 8
     Private IsLoad As Boolean = False
     Public Property TableID() As String = ""
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Disposables_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim completeImage As System.Drawing.Image = My.Resources.complete
         Dim buttonImage As System.Drawing.Image = New Bitmap(completeImage, New Size(150, 150))
         Btn_Complete.Image = buttonImage
@@ -219,7 +219,7 @@ Public Class Frm_Disposables
     ''' This handles CellMouseUp despite its name, and it runs before MouseClick. Each click stores
     ''' the current row index as text in pickedRowIndexes.
     ''' </summary>
-    Private Sub gv_data_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles gv_data.CellMouseUp
+    Private Sub gv_data_CellMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles gv_data.CellMouseUp
         If IsLoad Then
             IsLoad = False
         Else
