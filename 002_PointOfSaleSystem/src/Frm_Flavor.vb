@@ -59,7 +59,7 @@ Public Class Frm_Flavor
         End Try
 
     End Sub
-    Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Flavor_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         FillColor()
         SearchProductsByBarcode("*")
 
