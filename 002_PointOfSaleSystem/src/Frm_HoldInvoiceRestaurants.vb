@@ -111,7 +111,7 @@ Public Class Frm_HoldInvoiceRestaurants
     ''' <summary>
     ''' Tables are built before permissions load; they are only read when a table is clicked.
     ''' </summary>
-    Private Sub Frm_HoldInvoice_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_HoldInvoiceRestaurants_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         FillColor()
         CreatDynamicHold()
 
