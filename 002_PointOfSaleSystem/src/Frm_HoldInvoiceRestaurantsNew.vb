@@ -630,7 +630,7 @@ Public Class Frm_HoldInvoiceRestaurantsNew
     Private UserHoldID As String = ""
     Property PrintTablID As String = "-1"
     Property TableWasFree As Boolean = True
-    Private Sub Frm_HoldInvoice_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub Frm_HoldInvoiceRestaurantsNew_Load(sender As Object, e As EventArgs) Handles Me.Load
 
 
         ' Storage and Designer must exist before CreatDynamicHold, which reads the saved layout
