@@ -45,7 +45,7 @@ Public Class Frm_Jard
         End Try
     End Sub
 
-    Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub Frm_Jard_Load(sender As Object, e As EventArgs) Handles Me.Load
         DataWatch.Watch(Me, "DA_GroupItems.", New Action(AddressOf FillItemsGroup))
 
         Call ScreenFit.ReflowRow(GroupBox1, 36, Nothing)
