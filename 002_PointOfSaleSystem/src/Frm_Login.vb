@@ -1188,7 +1188,7 @@ Public Class Frm_Login
     Private pendingUpdate As AppUpdater.UpdateInfo
     Private downloadedUpdate As String = String.Empty
     Private latestVersion As String = String.Empty
-    Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
+    Private Sub Frm_Login_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) _
         Handles MyBase.Paint
         ' -- Improve graphics --
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
@@ -1381,7 +1381,7 @@ Public Class Frm_Login
 #End Region
 
 #Region "login check, active or expire .. etc"
-    Private Sub OK_Click(sender As System.Object, e As System.EventArgs) Handles Btn_Login.Click
+    Private Sub Btn_Login_Click(sender As System.Object, e As System.EventArgs) Handles Btn_Login.Click
         SecureLogin()
     End Sub
 
@@ -2228,7 +2228,7 @@ Public Class Frm_Login
         frm.IsPass = True
         frm.ShowDialog()
         Txt_Password.Text = frm.ReturnVlue
-        OK_Click(sender, e)
+        Btn_Login_Click(sender, e)
     End Sub
     Private Sub PictureBox6_Click(sender As System.Object, e As System.EventArgs) Handles PictureBox6.Click
         PublicFunctions.NavigateWebURL("https://pos.example/", "default")
