@@ -1622,7 +1622,7 @@ Public Class Frm_Payment
 
     End Sub
 
-    Private Sub txt_Visa_MouseClick(sender As Object, e As MouseEventArgs) Handles txt_Visa.Click
+    Private Sub txt_Visa_Click(sender As Object, e As MouseEventArgs) Handles txt_Visa.Click
 
         ISFocusCash = False : ISFocusVisa = True : ISFocusCredit = False
         txt_Visa.Focus()
@@ -1630,7 +1630,7 @@ Public Class Frm_Payment
 
     End Sub
 
-    Private Sub txt_Credit_MouseClick(sender As Object, e As MouseEventArgs) Handles txt_Credit.Click
+    Private Sub txt_Credit_Click(sender As Object, e As MouseEventArgs) Handles txt_Credit.Click
 
         ISFocusCash = False : ISFocusVisa = False : ISFocusCredit = True
         txt_Credit.Focus()
