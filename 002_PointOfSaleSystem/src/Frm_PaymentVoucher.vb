@@ -60,7 +60,7 @@ Public Class Frm_PaymentVoucher
             lbl_BankDot.Enabled = True
         End If
     End Sub
-    Private Sub Frm_ReceiptVoucher_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_PaymentVoucher_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' The card number and register date controls are never shown on this screen.
         For Each ctrl As Control In New Control() {Label11, Label12, Txt_CardNo, Dtp_RegisterDate}
             If ctrl IsNot Nothing Then ctrl.Visible = False
