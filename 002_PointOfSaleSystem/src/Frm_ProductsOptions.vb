@@ -78,7 +78,7 @@ Public Class Frm_ProductsOptions
         Me.Close()
     End Sub
 
-    Private Sub Frm_Appointment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_ProductsOptions_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The settings hold an ARGB value as text, converted implicitly to Integer. A non-numeric
         ' value throws here, before the tree is filled.
         gv_data.ColumnHeadersDefaultCellStyle.BackColor = Color.FromArgb(My.Settings("SystemColor").ToString)
