@@ -38,7 +38,7 @@ Public Class Frm_ReportScreen
         F.Show()
     End Sub
 
-    Private Sub Btn_Exit_Click_1(sender As Object, e As EventArgs) Handles Btn_Exit.Click
+    Private Sub Btn_Exit_Click(sender As Object, e As EventArgs) Handles Btn_Exit.Click
         Me.Close()
     End Sub
 
