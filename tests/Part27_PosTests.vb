@@ -125,7 +125,7 @@ Public Class Part27_PosTests
             Sub()
                 Using frm As New Frm_SalesPOS()
                     Dim h = frm.Handle
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F1))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F1))
                 End Using
             End Sub)
         Assert.Contains(shown, Function(s) s.StartsWith(New Frm_SearchProducts(True, "").Text))

@@ -67,7 +67,7 @@ Public Class Part51_FirstRunGuideSaleTests
                         Dim sugar = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("Col_Barcode").Value) = "5103").Index
                         Invoke(frm, "gv_data_CellClick", grid, New DataGridViewCellEventArgs(0, sugar))
                         lines = grid.Rows.Count
-                        Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                        Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                         Pump()
                         Invoke(frm, "Button2_Click", Nothing, EventArgs.Empty)
                         Pump()

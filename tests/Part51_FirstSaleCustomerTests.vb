@@ -46,7 +46,7 @@ Public Class Part51_FirstSaleCustomerTests
                     Loop
                     Ctl(frm, "Txt_Barcode").Text = "5101"
                     Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
             End Sub)

@@ -36,7 +36,7 @@ Public Class Part55_ReloadedSaleTaxTests
                         Ctl(frm, "Txt_Barcode").Text = code
                         Invoke(frm, "Txt_Barcode_KeyDown", Nothing, New KeyEventArgs(Keys.Enter))
                     Next
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
                 SqlStandIn.Scalar(_cs, "UPDATE dbo.Tbl_ProgramSettings SET Status = N'0' WHERE ID = 17")

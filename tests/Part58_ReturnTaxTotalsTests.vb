@@ -117,7 +117,7 @@ Public Class Part58_ReturnTaxTotalsTests
                         Ctl(frm, "txt_Calc").Text = discount.ToString()
                         Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
                     End If
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
             End Sub)
@@ -147,7 +147,7 @@ Public Class Part58_ReturnTaxTotalsTests
                     Invoke(frm, "Btn_SearchInvoice_Click", Nothing, EventArgs.Empty)
                     Pump()
                     steps(frm)
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
             End Sub, answerWith:=

@@ -38,7 +38,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
                     Invoke(frm, "Btn_Payments_Click", Nothing, EventArgs.Empty)
                     Pump()
                     Scan(frm, "6101")
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
             End Sub, answerWith:=
@@ -98,7 +98,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
                     frm.Show()
                     Pump()
                     Scan(frm, "6101")
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                     Scan(frm, "6101")
                     DirectCast(Ctl(frm, "Cb_Discount"), CheckBox).Checked = True
@@ -110,7 +110,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
                     Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
                     Pump()
                     places.Add(Ctl(frm, "btn_SendTax").Bounds)
-                    Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                    Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                     Pump()
                 End Using
             End Sub)
@@ -141,7 +141,7 @@ Public Class Part61_SplitPaymentOfferReturnTests
                         Ctl(frm, "txt_Calc").Text = "10"
                         Invoke(frm, "Btn_Done_Click", Nothing, EventArgs.Empty)
                         Pump()
-                        Invoke(frm, "Frm_Sales_KeyDown", frm, New KeyEventArgs(Keys.F12))
+                        Invoke(frm, "Frm_SalesPOS_KeyDown", frm, New KeyEventArgs(Keys.F12))
                         Pump()
                     End Using
                 End Sub)

@@ -557,13 +557,13 @@ Partial Public Class Frm_SalesPOS
         Txt_Barcode.Focus()
     End Sub
 
-    Private Sub Cmb_Currancy_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
+    Private Sub Cmb_CurrancyID_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
         Try
             CoinsDetails() ' Call This First Then Sum Total IF You Call SumTotal()First Error This Call Befor Save
             SumTotal()
 
         Catch ex As Exception
-            PublicFunctions.Log_Error("Frm_SalesPOS", "Cmb_Currancy_SelectedIndexChanged", ex)
+            PublicFunctions.Log_Error("Frm_SalesPOS", "Cmb_CurrancyID_SelectedIndexChanged", ex)
         End Try
     End Sub
 

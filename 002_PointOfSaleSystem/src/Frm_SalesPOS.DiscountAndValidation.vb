@@ -282,7 +282,7 @@ Partial Public Class Frm_SalesPOS
         Txt_Barcode.Focus()
     End Sub
 
-    Private Sub Frm_Sales_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm_SalesPOS_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyData = Keys.F1 Then
             Btn_addProducts_Click(sender, e, "")
         ElseIf e.KeyData = Keys.F2 Then

@@ -137,7 +137,7 @@ Partial Public Class Frm_SalesPOS
     Private Sub OpenStage(name As String)
         If _openClock IsNot Nothing Then CrashLog.Trace("Sale open " & name & ": " & _openClock.ElapsedMilliseconds & " ms, " & (GeneralApp.Connection.DataCalls - _openCalls) & " db calls")
     End Sub
-    Private Sub Frm_Sales_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_SalesPOS_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         UiFx.SmoothOpen(Me)
         ' The clock and the baseline call count are taken before any read starts. Each OpenStage
         ' trace then reports elapsed time and database calls since load, e.g. 600 ms and 14 calls.
@@ -246,7 +246,7 @@ Partial Public Class Frm_SalesPOS
     End Sub
     ' Slow DB fills run only after the window is painted, so the first frame
     ' never waits on a server round trip.
-    Private Sub Frm_Sales_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+    Private Sub Frm_SalesPOS_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         OpenStage("window")
         If Not _dataLoaded Then
             ' Painting the window before the blocking load keeps the cashier from staring at an
@@ -426,7 +426,7 @@ Partial Public Class Frm_SalesPOS
             PublicFunctions.Log_Error(Me.Text, "LoadSaleData", ex)
         End Try
     End Sub
-    Private Sub Frm_Sales_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub Frm_SalesPOS_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         CleanupBackgroundWorkers()
     End Sub
 
