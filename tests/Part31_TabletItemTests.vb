@@ -33,7 +33,7 @@ Public Class Part31_TabletItemTests
                     Application.DoEvents()
                     frm.FillData("3101")
                     frm.FillData("3102")
-                    GetType(Frm_TabletSales).GetMethod("Frm_Sales_KeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).
+                    GetType(Frm_TabletSales).GetMethod("Frm_TabletSales_KeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).
                         Invoke(frm, {frm, New KeyEventArgs(Keys.F3)})
                 End Using
             End Sub)

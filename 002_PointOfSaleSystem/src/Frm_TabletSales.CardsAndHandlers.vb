@@ -347,7 +347,7 @@ Partial Public Class Frm_TabletSales
         Txt_Barcode.Focus()
     End Sub
 
-    Private Sub Cmb_Currancy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
+    Private Sub Cmb_CurrancyID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
         ' Errors from either step are swallowed, which leaves the previous totals on screen.
         Try
             CoinsDetails()

@@ -530,7 +530,7 @@ Partial Public Class Frm_TabletSales
         Txt_Barcode.Focus()
     End Sub
 
-    Private Sub Frm_Sales_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frm_TabletSales_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         If e.KeyData = Keys.F1 Then
             Btn_addProducts_Click(sender, e)
             Exit Sub

@@ -184,7 +184,7 @@ Partial Public Class Frm_TabletSales
 
         FillTreeView()
     End Sub
-    Private Sub Frm_Sales_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Frm_TabletSales_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         lbl_UserName.Text = GenUserName
         ' The slot tree is refreshed every 5000 ms, that is every 5 seconds.
