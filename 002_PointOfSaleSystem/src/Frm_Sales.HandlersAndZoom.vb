@@ -61,7 +61,7 @@ ee:
         Txt_Barcode.Focus()
     End Sub
 
-    Private Sub Cmb_Currancy_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
+    Private Sub Cmb_CurrancyID_SelectedIndexChanged(sender As Object, e As EventArgs) Handles Cmb_CurrancyID.SelectedIndexChanged
         Try
             CoinsDetails()
             SumTotal()
