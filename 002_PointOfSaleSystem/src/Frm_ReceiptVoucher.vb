@@ -219,7 +219,7 @@ Public Class Frm_ReceiptVoucher
     ''' <summary>
     ''' Despite the name, this handles Cmb_Customers.
     ''' </summary>
-    Private Sub Cmb_Supplier_KeyDown(sender As Object, e As KeyEventArgs) Handles Cmb_Customers.KeyDown
+    Private Sub Cmb_Customers_KeyDown(sender As Object, e As KeyEventArgs) Handles Cmb_Customers.KeyDown
         If e.KeyData = Keys.Enter Then Txt_TextValue.Focus()
     End Sub
 
