@@ -59,7 +59,7 @@ Public Class Frm_RelatedUnits
 
     End Sub
 
-    Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_RelatedUnits_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
         ' Units are loaded first so Col_Unit has its list before the grid binds UnitID values.
