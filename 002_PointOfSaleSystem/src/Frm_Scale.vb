@@ -74,7 +74,7 @@ Public Class Frm_Scale
         End Try
     End Sub
 
-    Private Sub Frm_SalesRep_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_Scale_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         FillColor()
         ' Groups are bound before scales, so the first FillGV call from the group list runs with
         ' no scale selected yet.
