@@ -163,13 +163,13 @@ Public Class Frm_ScaleSettings
         gv_data.DefaultCellStyle.ForeColor = Color.Black
     End Sub
 
-    Private Sub Frm_Tax_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Frm_ScaleSettings_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             ' If FillColor throws, the Catch skips Clear, so the grid stays empty on load.
             FillColor()
             Clear()
         Catch ex As Exception
-            Call PublicFunctions.Log_Error(Me.Text, "Frm_Tax_Load", ex)
+            Call PublicFunctions.Log_Error(Me.Text, "Frm_ScaleSettings_Load", ex)
         End Try
     End Sub
 
@@ -234,7 +234,7 @@ Public Class Frm_ScaleSettings
     ''' <summary>
     ''' Enter on the hide-first-row box switches the input language to Arabic.
     ''' </summary>
-    Private Sub Cb_IsActive_KeyDown(sender As Object, e As KeyEventArgs) Handles Cb_HideFirstRow.KeyDown
+    Private Sub Cb_HideFirstRow_KeyDown(sender As Object, e As KeyEventArgs) Handles Cb_HideFirstRow.KeyDown
         If e.KeyData = Keys.Enter Then
             Call PublicFunctions.ChangeLang("AR")
         End If
