@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Part 2 of the schema: items, groups, units, taxes, currencies, customers and suppliers, through
 ' the DA_* classes their screens call, on one migrated database for the class.
 <Collection("Database")>
-Public Class Part12_MasterDataTests
+Public Class MasterDataTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part12Master", _cs)
+        sql.UseMigratedDatabase("MasterData", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
