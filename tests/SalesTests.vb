@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' one transaction, as Frm_SalesPOS.SaveInvoice calls them), returns, delete, cash sessions, offers and
 ' numbering per branch, on one migrated database for the class.
 <Collection("Database")>
-Public Class Part13_SalesTests
+Public Class SalesTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part13Sales", _cs,
+        sql.UseMigratedDatabase("Sales", _cs,
             Sub()
                 Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1001', N'Tea', 1, 2, 1, 50)")
                 Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'1002', N'Sugar', 1, 3, 2, 40)")
