@@ -6,14 +6,14 @@ Imports SELNOLOR
 ' Schema part 4 through the program's own classes: held sales (S4), restaurant tables and the
 ' kitchen ticket (R1-R4), delivery dispatch (R6-R8), and the salon (B1-B5).
 <Collection("Database")>
-Public Class Part14_HoldSalonTests
+Public Class HoldSalonTests
     Private ReadOnly _sql As SqlStandIn
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
         _sql = sql
         If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("P14HoldSalon")
+            _cs = sql.UseNewDatabase("HoldSalon")
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
             Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods) VALUES " &
