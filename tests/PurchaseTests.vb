@@ -7,7 +7,7 @@ Imports SELNOLOR
 ' own DA classes (as Frm_Purchase, Frm_PurchaseHold, Frm_PurchaseRequest, Frm_QuotationComparison,
 ' Frm_MyApprovals and Frm_ApprovalRules call them) against the stand-in on one migrated database.
 <Collection("Database")>
-Public Class Part15_PurchaseTests
+Public Class PurchaseTests
     Private ReadOnly _sql As SqlStandIn
     Private Shared _cs As String
     Private Shared _store, _store2, _supplier, _supplier2, _clerk As Integer
@@ -15,7 +15,7 @@ Public Class Part15_PurchaseTests
     Public Sub New(sql As SqlStandIn)
         _sql = sql
         If _cs Is Nothing Then
-            _cs = sql.UseNewDatabase("Part15Purchases")
+            _cs = sql.UseNewDatabase("Purchase")
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
             _store = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Stores"))
