@@ -6,12 +6,12 @@ Imports DA_POS
 ' the reconcile and the integrity check, through DA_StockLedger as the screens call it, on one
 ' migrated database for the class.
 <Collection("Database")>
-Public Class Part16_StockLedgerTests
+Public Class StockLedgerTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_StockLedger
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part16Stock", _cs)
+        sql.UseMigratedDatabase("StockLedger", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
