@@ -7,7 +7,7 @@ Imports SELNOLOR
 ' account permissions, vouchers, expenses and the outside accounting database, through the
 ' program's own classes against the SQL Server stand-in. One database for the class.
 <Collection("Database")>
-Public Class Part17_AccountingTests
+Public Class AccountingTests
     Private Shared _cs As String, _port As Integer
     Private ReadOnly _sql As SqlStandIn
     Private ReadOnly _da As New DA_Accounting()
@@ -15,7 +15,7 @@ Public Class Part17_AccountingTests
     Public Sub New(sql As SqlStandIn)
         _sql = sql
         If _cs Is Nothing OrElse _port <> sql.Port Then
-            _cs = sql.UseNewDatabase("Part17Acc")
+            _cs = sql.UseNewDatabase("Accounting")
             _port = sql.Port
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
