@@ -6,12 +6,12 @@ Imports SELNOLOR
 ' Part 8 of the schema: HR, through DA_HR (the class every HR screen calls), on one migrated
 ' database for the class.
 <Collection("Database")>
-Public Class Part18_HrTests
+Public Class HrTests
     Private Shared _cs As String, _port As Integer
 
     Public Sub New(sql As SqlStandIn)
         If _cs Is Nothing OrElse _port <> sql.Port Then
-            _cs = sql.UseNewDatabase("Part18Hr")
+            _cs = sql.UseNewDatabase("Hr")
             _port = sql.Port
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
@@ -224,12 +224,12 @@ End Class
 ' Posting through part 7 (internal accounting, template accounts linked): the advance, its early
 ' repayment, the payroll and its payment each make their journal.
 <Collection("Database")>
-Public Class Part18_HrPostingTests
+Public Class HrPostingTests
     Private Shared _cs As String, _port As Integer
 
     Public Sub New(sql As SqlStandIn)
         If _cs Is Nothing OrElse _port <> sql.Port Then
-            _cs = sql.UseNewDatabase("Part18HrPost")
+            _cs = sql.UseNewDatabase("HrPosting")
             _port = sql.Port
             Dim r = DatabaseUpgrader.Run(_cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)
             Assert.True(r.Success, r.Message)
