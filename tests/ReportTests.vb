@@ -10,12 +10,12 @@ Imports SELNOLOR
 ' InvoiceType 2, TotalValue 4); branch 2 a cash sale 8.75; a receipt 4 from customer 2 (branch 1), a payment
 ' voucher 2 and an expense 3 (branch 2); opening cash 50 (point 1) and 30 (point 2).
 <Collection("Database")>
-Public Class Part19_ReportTests
+Public Class ReportTests
     Private Shared _cs As String
     Private Shared ReadOnly D As Date = Date.Today
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part19Reports", _cs, AddressOf Seed)
+        sql.UseMigratedDatabase("Report", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
         DocScope.SessionBranch = 0
