@@ -8,11 +8,11 @@ Imports SELNOLOR
 ' deleted with its archive as BranchArchiveUi does (DA_Branches.PurgePreview / Purge), listed,
 ' exported, restored and deleted as Frm_Archived does.
 <Collection("Database")>
-Public Class Part20_BranchTests
+Public Class BranchArchiveTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part20Branches", _cs,
+        sql.UseMigratedDatabase("BranchArchive", _cs,
             Sub()
                 Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES (N'3001', N'Milk', 1, 2, 1, 50)")
             End Sub)
