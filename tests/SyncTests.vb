@@ -6,7 +6,7 @@ Imports PointOfSale_System
 ' stand-in (stubs/SyncServer): a branch's sale pushed and pulled by the centre, and a push made while
 ' the server is down marked failed, then sent on the next cycle.
 <Collection("Database")>
-Public Class Part20_SyncTests
+Public Class SyncTests
     Implements IDisposable
 
     Private ReadOnly _sql As SqlStandIn
