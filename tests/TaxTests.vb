@@ -33,7 +33,7 @@ Public Class TaxGatewayStandIn
 End Class
 
 <Collection("Database")>
-Public Class Part21_TaxTests
+Public Class TaxTests
     Implements IClassFixture(Of TaxGatewayStandIn)
 
     Private Shared _cs As String
@@ -41,7 +41,7 @@ Public Class Part21_TaxTests
 
     Public Sub New(sql As SqlStandIn, gateway As TaxGatewayStandIn)
         _gateway = gateway
-        sql.UseMigratedDatabase("Part21Tax", _cs,
+        sql.UseMigratedDatabase("Tax", _cs,
             Sub()
                 Exec("INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue) VALUES (N'ضريبة 16', N'VAT 16', 16)")
                 Exec("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty, Tax) VALUES (N'2001', N'Soap', 1, 5, 3, 50, (SELECT MAX(ID) FROM dbo.Tbl_Tax))")
