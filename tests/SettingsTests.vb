@@ -5,13 +5,13 @@ Imports PointOfSale_System
 ' Issue 22: Enter navigation and the login window under Mono, and the settings, backup, users and
 ' licensing jobs, through the program's own classes against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part22_SettingsTests
+Public Class SettingsTests
     Private ReadOnly _sql As SqlStandIn
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
         _sql = sql
-        sql.UseMigratedDatabase("Part22", _cs)
+        sql.UseMigratedDatabase("Settings", _cs)
     End Sub
 
     <Fact>
@@ -54,7 +54,7 @@ Public Class Part22_SettingsTests
             Dim servers = DirectCast(form.Controls.Find("Cmb_GetServer", True).Single(), ComboBox)
             Dim databases = DirectCast(form.Controls.Find("CmbDatabaes", True).Single(), ComboBox)
             Assert.Equal("127.0.0.1," & _sql.Port, CStr(servers.Items(0)))
-            Assert.Contains("Part22", databases.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
+            Assert.Contains("Settings", databases.Items.Cast(Of Object)().Select(Function(o) CStr(o)))
             form.Close()
         End Using
     End Sub
@@ -102,7 +102,7 @@ Public Class Part22_SettingsTests
         Dim port = CType(dead.LocalEndpoint, Net.IPEndPoint).Port
         dead.Stop()
         Try
-            GeneralApp.Connection.AddToMySettings("Data Source=127.0.0.1," & port & ";Initial Catalog=Part22;User ID=sa;Password=x;")
+            GeneralApp.Connection.AddToMySettings("Data Source=127.0.0.1," & port & ";Initial Catalog=Settings;User ID=sa;Password=x;")
             Assert.False(CBool(probe.Invoke(Nothing, Nothing)))
         Finally
             GeneralApp.Connection.AddToMySettings(_cs)
