@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' Issue 22 (p24): the points screen hosted in the main window, and the hold combo's placeholder
 ' on the points and users screens, through the screens' own code against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part24_ScreensTests
+Public Class PointsUsersScreensTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part24", _cs)
+        sql.UseMigratedDatabase("PointsUsersScreens", _cs)
     End Sub
 
     ' As Frm_Main.MidShowForm hosts a screen: the entry card stays inside the 1072-px host, the grid
