@@ -8,11 +8,11 @@ Imports PointOfSale_System
 ' button where a user sees and clicks it, and the opening cash window forced by the POS closes
 ' after its save, through the screens' own code against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part25_CloseButtonTests
+Public Class CloseButtonTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part25Close", _cs)
+        sql.UseMigratedDatabase("CloseButton", _cs)
     End Sub
 
     ' As Frm_Main.MidShowForm opens a dialog screen: the exit button shows a caption, the window
