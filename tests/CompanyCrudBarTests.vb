@@ -8,11 +8,11 @@ Imports PointOfSale_System
 ' after a resize, and a grid bound before the theme was applied drew its cells empty. Through the
 ' company screen (Frm_Company) as the program makes it, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part25_CrudBarTests
+Public Class CompanyCrudBarTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part25", _cs)
+        sql.UseMigratedDatabase("CompanyCrudBar", _cs)
     End Sub
 
     ' Add shows Save and Cancel, and picking a row shows Edit and Delete, each laid out inside the
