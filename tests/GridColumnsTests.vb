@@ -5,11 +5,11 @@ Imports PointOfSale_System
 ' F2 invoice search grid and its invoice details grid show their display columns, not every
 ' id/technical column the code reads by name.
 <Collection("Database")>
-Public Class Part25_GridColumnsTests
+Public Class GridColumnsTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part25GridColumns", _cs)
+        sql.UseMigratedDatabase("GridColumns", _cs)
     End Sub
 
     ' The F2 search grid shows number, date, time, user, customer, payment, total, print, view,
