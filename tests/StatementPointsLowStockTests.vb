@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' the customer statement's invoice grid (RP5) and the point's e-invoicing keys reaching the sale
 ' screen (T1).
 <Collection("Database")>
-Public Class Part25_LeftoverTests
+Public Class StatementPointsLowStockTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part25Leftover", _cs)
+        sql.UseMigratedDatabase("StatementPointsLowStock", _cs)
     End Sub
 
     ' RP5: the statement's invoice grid shows only its display columns (number, date, time, user,
