@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' Issue 26 (p53): the customer and supplier cards show each caption beside the box the code pairs
 ' with it; a value typed into the box beside a caption lands in the data column that caption names.
 <Collection("Database")>
-Public Class Part26_CaptionTests
+Public Class CaptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part26Captions", _cs)
+        sql.UseMigratedDatabase("Caption", _cs)
     End Sub
 
     ' Each caption the card shows, found by its text, gets a value in the box the card's grid pairs
