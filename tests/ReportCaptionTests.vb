@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' the boxes it pairs them with (the CompactFilters pairs of Frm_SalesRep.ModernDesign.vb), read from the form as the
 ' program builds it, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part26_ReportCaptionTests
+Public Class ReportCaptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part26ReportCaptions", _cs,
+        sql.UseMigratedDatabase("ReportCaption", _cs,
             Sub()
                 Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")
                 Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point P26', N'Point P26', 1)")
