@@ -10,11 +10,11 @@ Imports PointOfSale_System
 ' the main window's 60 s company reload, the settings upgrade at start and the English PIN pad, through
 ' the program's own forms and classes against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part27_28_ReportMainTests
+Public Class SalesReportMainWindowTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part27_28", _cs)
+        sql.UseMigratedDatabase("SalesReportMainWindow", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
