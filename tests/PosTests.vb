@@ -8,11 +8,11 @@ Imports SELNOLOR
 ' POS (S1) and typing in the POS customer box (S9), through the program's own classes against the
 ' SQL Server stand-in.
 <Collection("Database")>
-Public Class Part27_PosTests
+Public Class PosTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part27Pos", _cs,
+        sql.UseMigratedDatabase("Pos", _cs,
             Sub()
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods) VALUES " &
                        "(N'2701', N'شاي', N'Tea', 2, 1, 0), (N'2702', N'قهوة', N'Coffee', 3, 1, 0); " &
