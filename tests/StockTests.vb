@@ -8,12 +8,12 @@ Imports SELNOLOR
 ' keeps its own balance (send, receive, sale, reconcile, integrity), through the program's own
 ' classes against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part27_StockTests
+Public Class StockTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_StockLedger
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part27", _cs)
+        sql.UseMigratedDatabase("Stock", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
