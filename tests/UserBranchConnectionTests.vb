@@ -9,11 +9,11 @@ Imports SELNOLOR
 ' after per-branch numbering (U10), employees from users for "all branches" (H1) and the connection
 ' saved from the connection screen (ST3), through the program's own classes against the SQL stand-in.
 <Collection("Database")>
-Public Class Part28_Tests
+Public Class UserBranchConnectionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part28", _cs)
+        sql.UseMigratedDatabase("UserBranchConnection", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
