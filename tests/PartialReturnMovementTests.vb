@@ -5,11 +5,11 @@ Imports SELNOLOR
 ' Issue 31 (h1): a partial return (S3) seen by the item movement report and reconcile (I16), through
 ' the program's own classes against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part31_CleanMovementTests
+Public Class PartialReturnMovementTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31_CleanMovement", _cs,
+        sql.UseMigratedDatabase("PartialReturnMovement", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductsGroup, SellPrice, Cost, Qty) VALUES " &
                                   "(N'3101', N'Tea', 1, 2, 1, 0), (N'3102', N'Sugar', 1, 3, 2, 0)")
