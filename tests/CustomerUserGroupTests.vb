@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' Issue 31 (h4): the customer card's price level (C1/S1) and the users of a deleted user group
 ' (U6), through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part31_CustomerUserGroupTests
+Public Class CustomerUserGroupTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31_CustomerUserGroup", _cs)
+        sql.UseMigratedDatabase("CustomerUserGroup", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
