@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 31 fault 3 and issue 32 fault 7: the dispatch board (R6) and its driver pick list (R7),
 ' through the program's own forms and ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part31_DispatchTests
+Public Class DispatchDriversTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31_Dispatch", _cs)
+        sql.UseMigratedDatabase("DispatchDrivers", _cs)
     End Sub
 
     ' R7: the pick list offers the users saved as drivers (user type 1 on the users screen), not the
