@@ -8,11 +8,11 @@ Imports SELNOLOR
 ' times typed on the attendance grid and saved while still on the row (H3), through the program's
 ' own forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part31_ExpenseAttendanceTests
+Public Class ExpenseAttendanceTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31_ExpenseAttendance", _cs)
+        sql.UseMigratedDatabase("ExpenseAttendance", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
