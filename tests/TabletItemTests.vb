@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' Issue 31 (h5): F3 on the barber's tablet screen (B4) and the quantity typed on the item card
 ' with a second store (I1), through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part31_TabletItemTests
+Public Class TabletItemTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part31_TabletItem", _cs,
+        sql.UseMigratedDatabase("TabletItem", _cs,
             Sub()
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, ProductsGroup) VALUES " &
                        "(N'3101', N'قص شعر', N'Haircut', 5, 0, 30, 1), (N'3102', N'حلاقة ذقن', N'Shave', 3, 0, 15, 1); " &
