@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' activated, the close-cash totals window shows rows in its grids, and the points grid keeps its
 ' column widths after a save, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part32_HostPointsCashTests
+Public Class HostPointsCashTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part32_HostPointsCash", _cs)
+        sql.UseMigratedDatabase("HostPointsCash", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
     End Sub
 
