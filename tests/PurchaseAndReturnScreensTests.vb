@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' line's cell is kept and saved; the sales return (S3) shows its return-quantity column wide
 ' enough to read. Through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part32_PurchaseReturnTests
+Public Class PurchaseAndReturnScreensTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part32PurchaseReturn", _cs,
+        sql.UseMigratedDatabase("PurchaseAndReturnScreens", _cs,
             Sub()
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) VALUES " &
                        "(N'3201', N'Tea', N'Tea', 1, 1, 1, 2, 1, 1, 1, '2030-01-01', 0), (N'3202', N'Sugar', N'Sugar', 1, 1, 1, 3, 1.5, 1.5, 1.5, '2030-01-01', 0); " &
