@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 32 (h7), through the program's own screens against the SQL Server stand-in: the customer
 ' statement's totals (RP5) and the low-stock alerts grid and filter caption (I18).
 <Collection("Database")>
-Public Class Part32_StatementAlertTests
+Public Class StatementAlertTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("Part32StatementAlert", _cs)
+        sql.UseMigratedDatabase("StatementAlert", _cs)
     End Sub
 
     ' RP5: the four totals and their captions sit inside the totals box (the balance and the
