@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' and Ctrl+N while an amount is being typed gives a new entry that takes input, through the form's
 ' own methods against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part35_JournalEntryTests
+Public Class JournalEntryTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p35journal", _cs)
+        sql.UseMigratedDatabase("JournalEntry", _cs)
     End Sub
 
     Private Shared Function Field(frm As Form, name As String) As Control
