@@ -8,12 +8,12 @@ Imports SELNOLOR
 ' dashboard's 7-day chart ends with today's total, through the program's own classes against the SQL Server stand-in.
 ' Sales as the POS writes them: today 2 at 09:00 (item 1001) and 3 at 11:00 (item 1002), yesterday 7 at 11:00.
 <Collection("Database")>
-Public Class Part35_ReportTimeDashboardTests
+Public Class ReportTimeDashboardTests
     Private Shared _cs As String
     Private Shared ReadOnly D As Date = Date.Today
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p35reports", _cs, AddressOf Seed)
+        sql.UseMigratedDatabase("ReportTimeDashboard", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
         DocScope.SessionBranch = 0
