@@ -5,11 +5,11 @@ Imports DA_POS
 ' Issue 35 fault 5: salon mode after a first-run setup as a salon, through BusinessProfile and
 ' AppOptions as the setup and the main window join them, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part35_SalonTests
+Public Class SalonTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p35salon", _cs)
+        sql.UseMigratedDatabase("Salon", _cs)
     End Sub
 
     ' B: the seed leaves salon mode to the business type: on for a salon, off for a retail shop.
@@ -34,11 +34,11 @@ End Class
 ' Issue 35 fault 6 and issue 36 fault 4: the dispatch board (R6) through its own form and
 ' ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part35_DispatchTests
+Public Class DispatchBoardTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p35dispatch", _cs)
+        sql.UseMigratedDatabase("DispatchBoard", _cs)
     End Sub
 
     ' R6: a delivery order saved by the POS 7 minutes ago shows its minutes waiting, not yellow.
