@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' Issue 35 (h1): the users screen's group box for a user of a deleted group (U3/U6), and the
 ' captions of the persons menu and of the stores screen's main-store box.
 <Collection("Database")>
-Public Class Part35_UsersCaptionTests
+Public Class UsersCaptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p35users", _cs)
+        sql.UseMigratedDatabase("UsersCaption", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
