@@ -8,11 +8,11 @@ Imports SELNOLOR
 ' it, keeps its width after each save and a clicked cell takes typing, through the program's own
 ' forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part36_AttendanceTests
+Public Class AttendanceTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36attend", _cs)
+        sql.UseMigratedDatabase("Attendance", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_CompanyInformations().SelectFirstCompany()
         GeneralApp.LookupCache.Clear()
     End Sub
@@ -66,11 +66,11 @@ End Class
 ' Issue 36 (item 9), h8: the branches dialog opened from the menu shows its toolbar and its whole
 ' branch list in the window together, through the program's own forms against the stand-in.
 <Collection("Database")>
-Public Class Part36_BranchTests
+Public Class BranchesDialogTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36branch", _cs)
+        sql.UseMigratedDatabase("BranchesDialog", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_CompanyInformations().SelectFirstCompany()
         GeneralApp.LookupCache.Clear()
     End Sub
