@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' item's own quantity box, and a click on the store cell's arrow of an item without store rows
 ' opens the store list, through the program's own screen against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part36_ItemCardTests
+Public Class ItemCardTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36itemcard", _cs)
+        sql.UseMigratedDatabase("ItemCard", _cs)
     End Sub
 
     ' Opened as the program opens it from other screens (AppPermissions.ShowAsMenuScreen), the
