@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' stand-in: the purchase total shows before saving (P1), the suppliers grid can be read (C3), the
 ' customer statement's receipts can be read and its print button is labelled inside its box (RP5).
 <Collection("Database")>
-Public Class Part36_PurchaseTotalTests
+Public Class PurchaseTotalTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36purch", _cs,
+        sql.UseMigratedDatabase("PurchaseTotal", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) VALUES " &
                        "(N'3601', N'Tea', N'Tea', 1, 1, 1, 2, 1250, 1, 1, '2030-01-01', 0), (N'3602', N'Sugar', N'Sugar', 1, 1, 1, 3, 1.5, 1.5, 1.5, '2030-01-01', 0); " &
@@ -49,11 +49,11 @@ Public Class Part36_PurchaseTotalTests
 End Class
 
 <Collection("Database")>
-Public Class Part36_SupplierGridTests
+Public Class SupplierGridTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36supp", _cs,
+        sql.UseMigratedDatabase("SupplierGrid", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Suppliers (GroupID, SuppName, Phone1, PersonName, Address) VALUES " &
                        "(1, N'Blue Sky Foods', N'0795556667', N'Sami', N'Amman'), (1, N'Delta Trade', N'0781112223', N'Lina', N'Irbid')")
@@ -83,11 +83,11 @@ Public Class Part36_SupplierGridTests
 End Class
 
 <Collection("Database")>
-Public Class Part36_StatementTests
+Public Class StatementTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36stmt", _cs,
+        sql.UseMigratedDatabase("Statement", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_ReceiptVouchers (RDate, JD, Fils, Total, CustomerID, TextValue, VoucherType, Statment, InvoiceID) VALUES " &
                        "(GETDATE(), 25, 0, 25, 1, N'twenty five', 1, N'Payment one', 0), (GETDATE(), 40, 0, 40, 1, N'forty', 1, N'Payment two', 0)")
