@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' item search opened from the POS shows its columns wide enough to read and its title (S1).
 ' Through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part36_ReturnSearchTests
+Public Class ReturnSearchTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p36return", _cs,
+        sql.UseMigratedDatabase("ReturnSearch", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'3601', N'Tea', N'Tea', 1, 1, 1, 2, 1, 1, 1, 20, '2030-01-01', 0), (N'3602', N'Sugar', N'Sugar', 1, 1, 1, 3, 1.5, 1.5, 1.5, 15, '2030-01-01', 0); " &
