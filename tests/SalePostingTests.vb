@@ -4,12 +4,12 @@
 ' Issue 43 items 2 and 4, h2: a return posts its cost back to stock (A12), and a card sale and its
 ' refund use the card method's own account (A13).
 <Collection("Database")>
-Public Class Part39_SalePostingTests
+Public Class SalePostingTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_POS.DA_Accounting()
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p39h1saleposting", _cs,
+        sql.UseMigratedDatabase("SalePosting", _cs,
             Sub()
                 _da.SetMode("Internal", DA_POS.DA_Users.OwnerUserId())
                 _da.SeedTemplate(Date.Today.Year, DA_POS.DA_Users.OwnerUserId())
