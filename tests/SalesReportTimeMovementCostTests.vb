@@ -7,12 +7,12 @@ Imports SELNOLOR
 ' Sales as the POS writes them (the line's cost in Cost, ProductCost 0): today 2 at 09:00 (item 3901) and 3 at 11:00
 ' (item 3902, two sold, both returned: one on a return document, one marked on the line only).
 <Collection("Database")>
-Public Class Part39_SalesReportTimeMovementCostTests
+Public Class SalesReportTimeMovementCostTests
     Private Shared _cs As String
     Private Shared ReadOnly D As Date = Date.Today
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p39h2reports", _cs, AddressOf Seed)
+        sql.UseMigratedDatabase("SalesReportTimeMovementCost", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
         DocScope.SessionBranch = 0
