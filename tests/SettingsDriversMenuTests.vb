@@ -9,11 +9,11 @@ Imports PointOfSale_System
 ' driver payment password (R10) and the sales report's "تقارير وطباعة" menu (RP2), through the
 ' program's own classes and forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part39_SettingsDriversMenuTests
+Public Class SettingsDriversMenuTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p39h3", _cs)
+        sql.UseMigratedDatabase("SettingsDriversMenu", _cs)
         GeneralApp.LookupCache.Clear()
         AppOptions.Invalidate()
     End Sub
