@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' Issue 40 (item 1), h4: HR master data (H2), hosted in the main window as the HR menu opens it,
 ' takes new rows under Mono, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part40_HrMasterDataTests
+Public Class HrMasterDataTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p40h4hrmaster", _cs)
+        sql.UseMigratedDatabase("HrMasterData", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_CompanyInformations().SelectFirstCompany()
         GeneralApp.LookupCache.Clear()
     End Sub
