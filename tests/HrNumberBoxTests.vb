@@ -2,11 +2,11 @@
 ' and keep a typed value, through the program's own screens as the HR menu opens them, against
 ' the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part40_HrNumberBoxTests
+Public Class HrNumberBoxTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p40h5numbers", _cs)
+        sql.UseMigratedDatabase("HrNumberBox", _cs)
         PointOfSale_System.Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
         GeneralApp.LookupCache.Clear()
     End Sub
