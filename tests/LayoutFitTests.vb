@@ -8,12 +8,12 @@ Imports SELNOLOR
 ' voucher show whole at 1366x768 under Mono, through the program's own forms against the SQL
 ' Server stand-in. The branches dialog's fit (item 4) is checked in BranchesDialogTests.
 <Collection("Database")>
-Public Class Part40_LayoutFitTests
+Public Class LayoutFitTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
         ' Past the first-run setup on this station, so the login window stays open.
-        sql.UseMigratedDatabase("p40h6layout", _cs,
+        sql.UseMigratedDatabase("LayoutFit", _cs,
             Sub()
                 Dim points As New DA_Points, point = points.SelectAll().Rows(0)
                 points.Update(New BR_Points With {.ID = CInt(point("ID")), .BranchID = CInt(point("BranchID")), .ArName = "Till One", .EnName = "Till One",
