@@ -5,11 +5,11 @@ Imports PointOfSale_System
 ' Issue 40 (items 5 and 6), h7: the procurement sidebar and the item card, opened from the main
 ' window at its start size (1148 x 678) through its own handlers, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part40_ProcurementItemCardTests
+Public Class ProcurementItemCardTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p40h7procitem", _cs)
+        sql.UseMigratedDatabase("ProcurementItemCard", _cs)
         Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
     End Sub
 
