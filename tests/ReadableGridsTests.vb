@@ -8,11 +8,11 @@ Imports SELNOLOR
 ' columns a user reads, each wide enough for its text, through the program's own forms against
 ' the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part40_ReadableGridsTests
+Public Class ReadableGridsTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p40h8grids", _cs,
+        sql.UseMigratedDatabase("ReadableGrids", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, SellPrice, Cost, WarnPeriods) VALUES " &
                                   "(N'4001', N'Chicken Shawarma Plate', N'Chicken Shawarma Plate', 1, 4.5, 2, 30), (N'4002', N'Mixed Grill Family Meal', N'Mixed Grill Family Meal', 1, 12, 6, 45); SELECT 1")
