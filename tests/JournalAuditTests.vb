@@ -2,12 +2,12 @@
 ' journal audit (SP_Acc_AuditSourcePostings) must leave that sale's SALE journal standing, and still
 ' flag and repost a sale whose row no longer matches its journal.
 <Collection("Database")>
-Public Class Part43_JournalAuditTests
+Public Class JournalAuditTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_POS.DA_Accounting()
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p43h3journalaudit", _cs,
+        sql.UseMigratedDatabase("JournalAudit", _cs,
             Sub()
                 _da.SetMode("Internal", DA_POS.DA_Users.OwnerUserId())
                 _da.SeedTemplate(Date.Today.Year, DA_POS.DA_Users.OwnerUserId())
