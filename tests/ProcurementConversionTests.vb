@@ -6,11 +6,11 @@ Imports PointOfSale_System
 ' Issue 43 item 6, h4: a purchase request converted to orders through DA_PurchaseDocument and
 ' DA_PurchaseWorkflow as Frm_PurchaseRequest calls them, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part43_ProcurementConversionTests
+Public Class ProcurementConversionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p43h4conversion", _cs)
+        sql.UseMigratedDatabase("ProcurementConversion", _cs)
     End Sub
 
     ' What Frm_PurchaseRequest.SaveDocument sends: the grid's lines, without their source line.
