@@ -8,12 +8,12 @@ Imports SELNOLOR
 ' cash box (RP2), through the program's own classes against the SQL Server stand-in. Today: a cash sale of 6 and a
 ' cash sale of 4 returned whole, both saved at 10:15:59.300, the last second of the 10:15 minute.
 <Collection("Database")>
-Public Class Part43_ReprintTotalsTests
+Public Class ReprintTotalsTests
     Private Shared _cs As String
     Private Shared ReadOnly At As Date = Date.Today.AddHours(10).AddMinutes(15).AddSeconds(59).AddMilliseconds(300)
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p43h1reprinttotals", _cs, AddressOf Seed)
+        sql.UseMigratedDatabase("ReprintTotals", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
     End Sub
