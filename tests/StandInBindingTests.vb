@@ -5,11 +5,11 @@ Imports DA_POS
 ' line's own item (r.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode). The stand-in bound the
 ' table name to the inner alias r, so a receipt of Tea alone marked Coffee received too.
 <Collection("Database")>
-Public Class Part43_StandInBindingTests
+Public Class StandInBindingTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p43h5binding", _cs,
+        sql.UseMigratedDatabase("StandInBinding", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr) VALUES (N'Tea', N'Tea'), (N'Coffee', N'Coffee')")
                 Call New DA_ApprovalRules().Save(0, 6, Nothing, 0, Nothing, 1, Nothing, Nothing, True)
