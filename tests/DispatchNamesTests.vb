@@ -5,11 +5,11 @@ Imports DA_POS
 ' Issue 44 item 3, h8: driver names of 30 characters, English and Arabic, on the dispatch board
 ' (R6) and in the out-driver dialog (R8), through the program's own forms against the stand-in.
 <Collection("Database")>
-Public Class Part44_DispatchNamesTests
+Public Class DispatchNamesTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p44h8dispatch", _cs)
+        sql.UseMigratedDatabase("DispatchNames", _cs)
     End Sub
 
     ' R6: two drivers on shift and two out, 30-character names of wide letters, read whole on both grids
