@@ -4,11 +4,11 @@ Imports System.Windows.Forms
 ' clear of their up-down buttons, through the program's own screens as its main window opens
 ' them, against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part44_NumberBoxTests
+Public Class NumberBoxTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p44h6numbers", _cs)
+        sql.UseMigratedDatabase("NumberBox", _cs)
         PointOfSale_System.Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
         GeneralApp.LookupCache.Clear()
     End Sub
