@@ -66,10 +66,10 @@ Public Class Part67_PurchaseTaxPickTests
                 Using frm As New Frm_PurchaseRequest()
                     frm.Show()
                     Pump()
-                    Dim barcode = CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_txtBarcode"), TextBox)
+                    Dim barcode = CType(PurchaseRequestDecimalTests.Field(frm, "_txtBarcode"), TextBox)
                     barcode.Text = "6701"
                     Invoke(frm, "OnBarcodeKeyDown", barcode, New KeyEventArgs(Keys.Enter))
-                    Dim grid = CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_grid"), DataGridView)
+                    Dim grid = CType(PurchaseRequestDecimalTests.Field(frm, "_grid"), DataGridView)
                     Dim cell = grid.Rows(0).Cells("Col_Store")
                     shown.Add(CStr(cell.FormattedValue))
                     grid.CurrentCell = cell
@@ -81,8 +81,8 @@ Public Class Part67_PurchaseTaxPickTests
                         Pump()
                         shown.Add(CStr(cell.FormattedValue))
                     Next
-                    CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_txtDepartment"), TextBox).Text = "Kitchen"
-                    CType(Part44_PurchaseRequestDecimalTests.Field(frm, "_actions"), Control).Controls.OfType(Of Button)().First(Function(b) b.Text = UiText.T("حفظ")).PerformClick()
+                    CType(PurchaseRequestDecimalTests.Field(frm, "_txtDepartment"), TextBox).Text = "Kitchen"
+                    CType(PurchaseRequestDecimalTests.Field(frm, "_actions"), Control).Controls.OfType(Of Button)().First(Function(b) b.Text = UiText.T("حفظ")).PerformClick()
                     Pump()
                 End Using
             End Sub)

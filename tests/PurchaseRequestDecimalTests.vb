@@ -5,11 +5,11 @@ Imports PointOfSale_System
 ' Issue 44 (item 2), h7: a purchase request line (P6) takes a decimal price and quantity typed into
 ' its cells, through the program's own screen against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part44_PurchaseRequestDecimalTests
+Public Class PurchaseRequestDecimalTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p44h7request", _cs,
+        sql.UseMigratedDatabase("PurchaseRequestDecimal", _cs,
             Sub() SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) " &
                                          "VALUES (N'4401', N'Tea', N'Tea', 1, 1, 1, 2, 1, 1, 1, '2030-01-01', 0)"))
     End Sub
