@@ -9,12 +9,12 @@ Imports SELNOLOR
 ' the program's own classes against the SQL Server stand-in. Today at 10:15:59.300, the last second of the 10:15
 ' minute: a receipt of 5, a payment of 2 and an expense of 3; three cash sales, the first of them returned.
 <Collection("Database")>
-Public Class Part47_CashBoxSearchTests
+Public Class CashBoxSearchTests
     Private Shared _cs As String
     Private Shared ReadOnly At As Date = Date.Today.AddHours(10).AddMinutes(15).AddSeconds(59).AddMilliseconds(300)
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p47h6cashboxsearch", _cs, AddressOf Seed)
+        sql.UseMigratedDatabase("CashBoxSearch", _cs, AddressOf Seed)
         DocScope.Mode = DocScope.ScopeMode.All
         DocScope.BranchFilter = -1
     End Sub
