@@ -5,11 +5,11 @@ Imports DA_POS
 ' Issue 47 item 5, h5: the dispatch board's first click on a driver out (R8), through the program's
 ' own form and ClsDelivery against the stand-in.
 <Collection("Database")>
-Public Class Part47_DispatchClickTests
+Public Class DispatchClickTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p47h5dispatchclick", _cs)
+        sql.UseMigratedDatabase("DispatchClick", _cs)
     End Sub
 
     ' Three drivers out; the first click on the third opens the third's dialog (before: the first's,
