@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 47 (item 3), h3: a recalled hold (S4) through the program's own classes against the SQL Server stand-in.
 ' Prices include tax (setting 17); VAT 16 on Tea 5 (default mode), Sugar 3 (inclusive) and Milk 2 (exclusive).
 <Collection("Database")>
-Public Class Part47_HoldRecallTaxTests
+Public Class HoldRecallTaxTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p47h3holdrecalltax", _cs,
+        sql.UseMigratedDatabase("HoldRecallTax", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, TaxMode) VALUES " &
                        "(N'4701', N'شاي', N'Tea', 5, 1, 0, 0), (N'4702', N'سكر', N'Sugar', 3, 1, 0, 1), (N'4703', N'حليب', N'Milk', 2, 1, 0, 2); " &
