@@ -3,11 +3,11 @@ Imports PointOfSale_System
 
 ' Issue 47 item 1, h1: payment methods, through the program's own form against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part47_PaymentMethodNewTests
+Public Class PaymentMethodNewTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p47h1paymethodnew", _cs)
+        sql.UseMigratedDatabase("PaymentMethodNew", _cs)
     End Sub
 
     ' With Delivery picked, "جديد", a name and حفظ add a sixth method and leave Delivery as it was
