@@ -4,11 +4,11 @@ Imports PointOfSale_System
 ' Issue 47 (item 2), h2: the users screen after a save on the permissions tab, through the program's own screen
 ' against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part47_UsersPermissionSaveTests
+Public Class UsersPermissionSaveTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p47h2userspermsave", _cs)
+        sql.UseMigratedDatabase("UsersPermissionSave", _cs)
         GeneralApp.LookupCache.Clear()
     End Sub
 
