@@ -9,11 +9,11 @@ Imports PointOfSale_System
 ' and the invoice save of Frm_Purchase, against the SQL Server stand-in; issue 52 item 2: a posted receipt cancelled
 ' through the workflow, as Frm_PurchaseRequest.PerformAction calls it.
 <Collection("Database")>
-Public Class Part48_ProcurementReceiptTests
+Public Class ProcurementReceiptTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p48h7receipt", _cs,
+        sql.UseMigratedDatabase("ProcurementReceipt", _cs,
             Sub()
                 For Each b In {"T", "C"}
                     SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr) VALUES (@p0, @p0)", b)
