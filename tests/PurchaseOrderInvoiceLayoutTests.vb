@@ -8,11 +8,11 @@ Imports PointOfSale_System
 ' 1366x768 shows the invoice's lines clear of the order panel, through the program's own form and
 ' procurement classes against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part48_PurchaseOrderInvoiceLayoutTests
+Public Class PurchaseOrderInvoiceLayoutTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("p48h8poinvoice", _cs,
+        sql.UseMigratedDatabase("PurchaseOrderInvoiceLayout", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) VALUES " &
                        "(N'4801', N'Tea', N'Tea', 1, 1, 1, 3, 2, 2, 2, '2030-01-01', 0), (N'4802', N'Coffee', N'Coffee', 1, 1, 1, 6, 4, 4, 4, '2030-01-01', 0); " &
