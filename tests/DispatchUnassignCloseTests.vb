@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 51 items 5 and 6, i51d: the dispatch board's unassign (R8) and closing a driver (R10),
 ' through the program's own forms and ClsDelivery against the stand-in.
 <Collection("Database")>
-Public Class Part51_DispatchUnassignCloseTests
+Public Class DispatchUnassignCloseTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i51d_dispatch", _cs)
+        sql.UseMigratedDatabase("DispatchUnassignClose", _cs)
     End Sub
 
     ' R8: Badr out with orders 5102 and 5105; unassigning 5105 leaves him out, unassigning 5102 frees
