@@ -7,7 +7,7 @@ Imports PointOfSale_System
 ' login, through the program's own classes against the SQL Server stand-in: Frm_Login's first-run path with the
 ' wizard's Finish, then the opening cash and the POS as the guide's step 8 opens them.
 <Collection("Database")>
-Public Class Part51_FirstRunGuideSaleTests
+Public Class FirstRunGuideSaleTests
     Private ReadOnly _sql As SqlStandIn
 
     Public Sub New(sql As SqlStandIn)
@@ -19,7 +19,7 @@ Public Class Part51_FirstRunGuideSaleTests
     ' (before: cash at point 0 by user -1, the × and the close threw "There is no row at position 0", no sale).
     <Fact>
     Public Sub GuidesFirstSaleRightAfterTheWizardIsTheOwnersAtTheWizardsPoint()
-        Dim cs = _sql.UseNewDatabase("i51cFirstRunSale")
+        Dim cs = _sql.UseNewDatabase("FirstRunGuideSale")
         Assert.True(DatabaseUpgrader.Run(cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing).Success)
         SqlStandIn.Scalar(cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) VALUES " &
                           "(N'5101', N'Tea', N'Tea', 1, 1, 1, 2, 1, 1, 1, '2030-01-01', 0), (N'5102', N'Coffee', N'Coffee', 1, 1, 1, 3, 2, 2, 2, '2030-01-01', 0), " &
