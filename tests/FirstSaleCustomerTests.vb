@@ -7,11 +7,11 @@ Imports SELNOLOR
 ' Issue 51 (item 1), i51a: the first walk-in sale of a POS opened again after a customer was added, through the
 ' program's own Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part51_FirstSaleCustomerTests
+Public Class FirstSaleCustomerTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i51afirstsalecustomer", _cs,
+        sql.UseMigratedDatabase("FirstSaleCustomer", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'5101', N'Tea', N'Tea', 1, 1, 1, 2, 1, 1, 1, 20, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
