@@ -4,11 +4,11 @@ Imports PointOfSale_System
 ' Issue 51 item 3 (I1): an item opened on the item card by its typed barcode and saved by Edit with no
 ' change keeps its type, tax mode and scale settings, through Frm_Products against the stand-in.
 <Collection("Database")>
-Public Class Part51_ItemCardBarcodeTests
+Public Class ItemCardBarcodeTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i51b_itemcardbarcode", _cs,
+        sql.UseMigratedDatabase("ItemCardBarcode", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, EndDate, WarnPeriods, ProductType, TaxMode, IsScale, ScaleKey, Supplier) VALUES " &
                        "(N'5101', N'Wash', N'Wash', 1, 1, 1, 5, 0, '2030-01-01', 0, 1, 0, 0, 21, 1), (N'5102', N'Milk', N'Milk', 1, 1, 1, 2, 1, '2030-01-01', 0, 0, 2, 0, 21, 1), " &
