@@ -8,11 +8,11 @@ Imports PointOfSale_System
 ' red return lines (RP2), under Mono, through the program's own forms against the SQL Server stand-in. Today: a
 ' cash sale of 4 (Tea returned, Sugar kept), a credit sale of 5 and a cash sale of 6.
 <Collection("Database")>
-Public Class Part51_MonoGridsTests
+Public Class MonoGridsTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i51e_monogrids", _cs,
+        sql.UseMigratedDatabase("MonoGrids", _cs,
             Sub()
                 For Each sale In {({1, 4, 1}), ({2, 5, 0}), ({1, 6, 0})}
                     SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, InvoiceTime, UserID, PointNo, CompanyID, BranchID, StoreID, CustomerID, [Year], " &
