@@ -7,11 +7,11 @@ Imports PointOfSale_System
 ' and DA_MasterPurchase against the stand-in. The invoice is the one "تحويل إلى المشتريات" makes, which the screen
 ' could not save again at all before issue 48 gave its lines a group and an expiry.
 <Collection("Database")>
-Public Class Part52_OrderInvoiceSaveAgainTests
+Public Class OrderInvoiceSaveAgainTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i52a_orderinvsave", _cs,
+        sql.UseMigratedDatabase("OrderInvoiceSaveAgain", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, EndDate, WarnPeriods) VALUES " &
                        "(N'5211', N'Tea', N'Tea', 1, 1, 1, 3, 2, 2, 2, '2030-01-01', 0), (N'5212', N'Coffee', N'Coffee', 1, 1, 1, 6, 4, 4, 4, '2030-01-01', 0); " &
