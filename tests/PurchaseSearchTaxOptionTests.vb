@@ -5,11 +5,11 @@ Imports PointOfSale_System
 ' Issue 52 (item 3), i52c: the purchase search's tax options, through Frm_SearchInvoicePurchase against the stand-in.
 ' Two purchase invoices of today: 1 saved without tax (InvoiceWithTax 1), 2 with tax (InvoiceWithTax 2).
 <Collection("Database")>
-Public Class Part52_PurchaseSearchTaxOptionTests
+Public Class PurchaseSearchTaxOptionTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i52cpurchsearchtax", _cs,
+        sql.UseMigratedDatabase("PurchaseSearchTaxOption", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_MasterPurchase (InvoiceID, InvoiceDate, InvoiceTime, UserID, BranchID, StoreID, SupplierID, InvoiceWithTax, TotalValue, PurchaseTypeID) " &
                        "VALUES (1, @p0, @p0, 1, 1, 1, 1, 1, 10, 1), (2, @p0, @p0, 1, 1, 1, 1, 2, 20, 1)", Date.Today)
