@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 55 item 1 (S3/S5): a sale loaded again after the point's "prices include tax" was unticked, through the
 ' program's own Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part55_ReloadedSaleTaxTests
+Public Class ReloadedSaleTaxTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i55reloadedsaletax", _cs,
+        sql.UseMigratedDatabase("ReloadedSaleTax", _cs,
             Sub()
                 Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, TaxMode) VALUES " &
