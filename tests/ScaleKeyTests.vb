@@ -6,11 +6,11 @@ Imports SELNOLOR
 ' Issue 55 item 2 (I1): an item made weighed on the item card with its proposed scale key sells its label's weight
 ' at the POS, through the program's own Frm_Products and Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part55_ScaleKeyTests
+Public Class ScaleKeyTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i55scalekey", _cs, Sub() SqlStandIn.Scalar(_cs, "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1"))
+        sql.UseMigratedDatabase("ScaleKey", _cs, Sub() SqlStandIn.Scalar(_cs, "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1"))
         Frm_Login.PointNo = CStr(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Points"))
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
         GeneralApp.LookupCache.Clear()
