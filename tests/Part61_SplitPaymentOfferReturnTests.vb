@@ -20,9 +20,9 @@ Public Class Part61_SplitPaymentOfferReturnTests
                        "EXEC dbo.SP_Offer_Save @Name = N'Bisc 3+1', @Items = N'6102', @StartDate = @p1, @EndDate = @p2, @Tiers = N'3||3|1'", vat, Date.Today, Date.Today.AddMonths(1))
                 _da.SetMode("Internal", DA_Users.OwnerUserId())
                 _da.SeedTemplate(Date.Today.Year, DA_Users.OwnerUserId())
-                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+                ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+        ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' Item 1: Tea paid 4 cash + 6 card, then Tea saved by F12 in the same window. The second sale stores no card
@@ -66,10 +66,10 @@ Public Class Part61_SplitPaymentOfferReturnTests
     ' counted as sold).
     <Fact>
     Public Sub WholeReturnUnderAnOfferGivesBackWhatWasPaid()
-        Dim id = Part58_ReturnTaxTotalsTests.Sell({"6101", "6102", "6102", "6102"}, 2)
+        Dim id = ReturnTaxTotalsTests.Sell({"6101", "6102", "6102", "6102"}, 2)
         Assert.Equal(16D, CDec(Scalar("SELECT TotalValue FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", id)))
         Dim shown As String = Nothing
-        Part58_ReturnTaxTotalsTests.Load(id, Sub(frm)
+        ReturnTaxTotalsTests.Load(id, Sub(frm)
                                                  DirectCast(Ctl(frm, "RB_SalesBack"), RadioButton).Checked = True
                                                  Pump()
                                                  For Each row As DataGridViewRow In DirectCast(Ctl(frm, "gv_data"), DataGridView).Rows

@@ -12,9 +12,9 @@ Public Class Part64_HomeRefreshTests
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'6401', N'Tea', N'Tea', 1, 1, 1, 10, 1, 1, 1, 50, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
-                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+                ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+        ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' A sale saved by F12, then a purchase saved by its save button, each raise SalesDataChanged once, after the
@@ -26,7 +26,7 @@ Public Class Part64_HomeRefreshTests
         Dim handler As EventHandler = Sub(s, e) stored.Add(CInt(SqlStandIn.Scalar(_cs, "SELECT (SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice) + (SELECT COUNT(*) FROM dbo.Tbl_MasterPurchase)")))
         AddHandler AppEvents.SalesDataChanged, handler
         Try
-            Part58_ReturnTaxTotalsTests.Sell({"6401"})
+            ReturnTaxTotalsTests.Sell({"6401"})
             Assert.Equal({1}, stored)
             DialogRunner.Run(
                 Sub()

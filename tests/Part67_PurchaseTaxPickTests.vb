@@ -16,9 +16,9 @@ Public Class Part67_PurchaseTaxPickTests
                        "(N'6701', N'Coffee', N'Coffee', 1, @p0, 1, 10, 5, 5, 5, 0, '2030-01-01', 0), (N'6702', N'Water', N'Water', 1, 1, 1, 2, 5, 5, 5, 0, '2030-01-01', 0); " &
                        "INSERT INTO dbo.Tbl_Stores (ArName, EnName, IsMasterStore, IsMasterCasher, BranchID) VALUES (N'Store2', N'Store2', 0, 0, 1); " &
                        "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1", vat)
-                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+                ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+        ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' Coffee (16) is left without a pick, and exempt Water is moved to 7.5 in its tax cell; each line shows and saves

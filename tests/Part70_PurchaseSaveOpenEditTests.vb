@@ -13,9 +13,9 @@ Public Class Part70_PurchaseSaveOpenEditTests
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1); " &
                        "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'7001', N'Water', N'Water', 1, 1, 1, 2, 5, 5, 5, 0, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
-                Part58_ReturnTaxTotalsTests.OpenTill(_cs)
+                ReturnTaxTotalsTests.OpenTill(_cs)
             End Sub)
-        Part58_ReturnTaxTotalsTests.SignIn(_cs)
+        ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
     ' Exempt Water is moved to 7.5 in its tax cell and saved with the cell's edit still open; the line and the saved

@@ -7,12 +7,12 @@ Imports SELNOLOR
 ' Btn_SearchInvoice_Click loads it, against the SQL Server stand-in. VAT 16, prices include tax (setting 17),
 ' internal accounting; Tea 10 (point default, inclusive) and Milk 2 (exclusive).
 <Collection("Database")>
-Public Class Part58_ReturnTaxTotalsTests
+Public Class ReturnTaxTotalsTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_Accounting()
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i58returntaxtotals", _cs,
+        sql.UseMigratedDatabase("ReturnTaxTotals", _cs,
             Sub()
                 Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, TaxMode) VALUES " &
