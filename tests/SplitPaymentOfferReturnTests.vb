@@ -6,12 +6,12 @@ Imports SELNOLOR
 ' Issue 61 items 1-3 through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
 ' prices include tax (setting 17), internal accounting; Tea 10 and Bisc 4 under the offer "from 3, 1 free".
 <Collection("Database")>
-Public Class Part61_SplitPaymentOfferReturnTests
+Public Class SplitPaymentOfferReturnTests
     Private Shared _cs As String
     Private ReadOnly _da As New DA_Accounting()
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i61splitofferreturn", _cs,
+        sql.UseMigratedDatabase("SplitPaymentOfferReturn", _cs,
             Sub()
                 Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods, TaxMode) VALUES " &
