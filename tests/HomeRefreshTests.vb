@@ -4,11 +4,11 @@ Imports PointOfSale_System
 ' Issue 64: a sale saved in the program's own Frm_SalesPOS and a purchase saved in Frm_Purchase tell the home
 ' screen (AppEvents.SalesDataChanged, which Frm_Main's tiles refresh on), against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part64_HomeRefreshTests
+Public Class HomeRefreshTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i64homerefresh", _cs,
+        sql.UseMigratedDatabase("HomeRefresh", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
                        "(N'6401', N'Tea', N'Tea', 1, 1, 1, 10, 1, 1, 1, 50, '2030-01-01', 0); UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
