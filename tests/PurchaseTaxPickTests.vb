@@ -5,11 +5,11 @@ Imports PointOfSale_System
 ' line's store picked in Frm_PurchaseRequest's grid, are what the line saves, under Mono, through the program's own
 ' screens against the SQL Server stand-in.
 <Collection("Database")>
-Public Class Part67_PurchaseTaxPickTests
+Public Class PurchaseTaxPickTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i67purchasetaxpick", _cs,
+        sql.UseMigratedDatabase("PurchaseTaxPick", _cs,
             Sub()
                 Dim vat = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1), (N'VAT 16', N'VAT 16', 16, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
