@@ -4,11 +4,11 @@ Imports PointOfSale_System
 ' Issue 70: Frm_Purchase's save (حفظ or F12) commits a line's cell still in edit, so a tax picked and saved at once is
 ' what the line stores, and the cleared screen then takes a new line.
 <Collection("Database")>
-Public Class Part70_PurchaseSaveOpenEditTests
+Public Class PurchaseSaveOpenEditTests
     Private Shared _cs As String
 
     Public Sub New(sql As SqlStandIn)
-        sql.UseMigratedDatabase("i70purchasesaveopenedit", _cs,
+        sql.UseMigratedDatabase("PurchaseSaveOpenEdit", _cs,
             Sub()
                 SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Tax (ArTax, EnTax, TaxValue, IsActive) VALUES (N'VAT 7.5', N'VAT 7.5', 7.5, 1); " &
                        "INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, ProductsGroup, Tax, Units, SellPrice, Cost, FirstCost, FinalCost, Qty, EndDate, WarnPeriods) VALUES " &
