@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 7: accounting setup, chart, manual journals and reversal, document posting and the queue,
+' Accounting setup, chart, manual journals and reversal, document posting and the queue,
 ' account permissions, vouchers, expenses and the outside accounting database, through the
 ' program's own classes against the SQL Server stand-in. One database for the class.
 <Collection("Database")>
