@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 36 (item 8), h8: the attendance grid (H3), hosted in the main window as the HR menu opens
+' The attendance grid (H3), hosted in the main window as the HR menu opens
 ' it, keeps its width after each save and a clicked cell takes typing, through the program's own
 ' forms against the SQL Server stand-in.
 <Collection("Database")>
@@ -63,7 +63,7 @@ Public Class AttendanceTests
     End Function
 End Class
 
-' Issue 36 (item 9), h8: the branches dialog opened from the menu shows its toolbar and its whole
+' The branches dialog opened from the menu shows its toolbar and its whole
 ' branch list in the window together, through the program's own forms against the stand-in.
 <Collection("Database")>
 Public Class BranchesDialogTests
@@ -75,8 +75,8 @@ Public Class BranchesDialogTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' As Frm_Main.MidShowForm opens it, with three branches: the dialog fits a 768-px screen
-    ' (issue 40 item 4), the toolbar (Edit, Delete) and the list lie in the window's view at once,
+    ' As Frm_Main.MidShowForm opens it, with three branches: the dialog fits a 768-px screen,
+    ' the toolbar (Edit, Delete) and the list lie in the window's view at once,
     ' and every branch row is displayed in the list.
     <Fact>
     Public Sub BranchesDialogShowsToolbarAndListTogether()
