@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 26 (p53): the customer and supplier cards show each caption beside the box the code pairs
+' The customer and supplier cards show each caption beside the box the code pairs
 ' with it; a value typed into the box beside a caption lands in the data column that caption names.
 <Collection("Database")>
 Public Class CaptionTests
