@@ -5,7 +5,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 47 (items 6 and 7), h6: the cash box's last second (RP) and the invoice search's red rows (S5), through
+' The cash box's last second (RP) and the invoice search's red rows (S5), through
 ' the program's own classes against the SQL Server stand-in. Today at 10:15:59.300, the last second of the 10:15
 ' minute: a receipt of 5, a payment of 2 and an expense of 3; three cash sales, the first of them returned.
 <Collection("Database")>
