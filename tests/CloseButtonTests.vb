@@ -4,7 +4,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 25, part 2 (p52): a borderless screen opened as the program opens it has its own close
+' A borderless screen opened as the program opens it has its own close
 ' button where a user sees and clicks it, and the opening cash window forced by the POS closes
 ' after its save, through the screens' own code against the SQL Server stand-in.
 <Collection("Database")>
