@@ -4,7 +4,7 @@ Imports System.Threading
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 25 (p51): under Mono the CRUD toolbar placed the buttons it shows after a mode change only
+' Under Mono the CRUD toolbar placed the buttons it shows after a mode change only
 ' after a resize, and a grid bound before the theme was applied drew its cells empty. Through the
 ' company screen (Frm_Company) as the program makes it, against the SQL Server stand-in.
 <Collection("Database")>
