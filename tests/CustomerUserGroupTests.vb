@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 31 (h4): the customer card's price level (C1/S1) and the users of a deleted user group
+' The customer card's price level (C1/S1) and the users of a deleted user group
 ' (U6), through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
 Public Class CustomerUserGroupTests
