@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Issue 31 fault 3 and issue 32 fault 7: the dispatch board (R6) and its driver pick list (R7),
+' The dispatch board (R6) and its driver pick list (R7),
 ' through the program's own forms and ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
 Public Class DispatchDriversTests
