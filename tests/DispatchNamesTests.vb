@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
 
-' Issue 44 item 3, h8: driver names of 30 characters, English and Arabic, on the dispatch board
+' Driver names of 30 characters, English and Arabic, on the dispatch board
 ' (R6) and in the out-driver dialog (R8), through the program's own forms against the stand-in.
 <Collection("Database")>
 Public Class DispatchNamesTests
