@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Issue 51 items 5 and 6, i51d: the dispatch board's unassign (R8) and closing a driver (R10),
+' The dispatch board's unassign (R8) and closing a driver (R10),
 ' through the program's own forms and ClsDelivery against the stand-in.
 <Collection("Database")>
 Public Class DispatchUnassignCloseTests
