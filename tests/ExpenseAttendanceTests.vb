@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 31 (items 2 and 5): a saved expense picked in the tree, edited and saved (A4), and In/Out
+' A saved expense picked in the tree, edited and saved (A4), and In/Out
 ' times typed on the attendance grid and saved while still on the row (H3), through the program's
 ' own forms against the SQL Server stand-in.
 <Collection("Database")>
