@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 51 (item 1), i51a: the first walk-in sale of a POS opened again after a customer was added, through the
+' The first walk-in sale of a POS opened again after a customer was added, through the
 ' program's own Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
 Public Class FirstSaleCustomerTests
