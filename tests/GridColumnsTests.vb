@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 25 part 3 (p60), through the program's own screens against the SQL Server stand-in: the
+' Through the program's own screens against the SQL Server stand-in: the
 ' F2 invoice search grid and its invoice details grid show their display columns, not every
 ' id/technical column the code reads by name.
 <Collection("Database")>
