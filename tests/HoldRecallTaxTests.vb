@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 47 (item 3), h3: a recalled hold (S4) through the program's own classes against the SQL Server stand-in.
+' A recalled hold (S4) through the program's own classes against the SQL Server stand-in.
 ' Prices include tax (setting 17); VAT 16 on Tea 5 (default mode), Sugar 3 (inclusive) and Milk 2 (exclusive).
 <Collection("Database")>
 Public Class HoldRecallTaxTests
