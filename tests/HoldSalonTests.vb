@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Schema part 4 through the program's own classes: held sales (S4), restaurant tables and the
+' Through the program's own classes: held sales (S4), restaurant tables and the
 ' kitchen ticket (R1-R4), delivery dispatch (R6-R8), and the salon (B1-B5).
 <Collection("Database")>
 Public Class HoldSalonTests
