@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 64: a sale saved in the program's own Frm_SalesPOS and a purchase saved in Frm_Purchase tell the home
+' A sale saved in the program's own Frm_SalesPOS and a purchase saved in Frm_Purchase tell the home
 ' screen (AppEvents.SalesDataChanged, which Frm_Main's tiles refresh on), against the SQL Server stand-in.
 <Collection("Database")>
 Public Class HomeRefreshTests
