@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 32 (items 1, 6, 8), h6: a screen hosted in the main window keeps its toolbar when its grid is
+' A screen hosted in the main window keeps its toolbar when its grid is
 ' activated, the close-cash totals window shows rows in its grids, and the points grid keeps its
 ' column widths after a save, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
