@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' Issue 40 (item 1), h4: HR master data (H2), hosted in the main window as the HR menu opens it,
+' HR master data (H2), hosted in the main window as the HR menu opens it,
 ' takes new rows under Mono, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class HrMasterDataTests
