@@ -1,4 +1,4 @@
-' Issue 40 (item 2), h5: the HR number boxes show their digits clear of their up-down buttons
+' The HR number boxes show their digits clear of their up-down buttons
 ' and keep a typed value, through the program's own screens as the HR menu opens them, against
 ' the SQL Server stand-in.
 <Collection("Database")>
