@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 8 of the schema: HR, through DA_HR (the class every HR screen calls), on one migrated
+' HR, through DA_HR (the class every HR screen calls), on one migrated
 ' database for the class.
 <Collection("Database")>
 Public Class HrTests
@@ -221,7 +221,7 @@ Public Class HrTests
 
 End Class
 
-' Posting through part 7 (internal accounting, template accounts linked): the advance, its early
+' Posting through internal accounting (template accounts linked): the advance, its early
 ' repayment, the payroll and its payment each make their journal.
 <Collection("Database")>
 Public Class HrPostingTests
