@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 36 (items 1 and 10), h5: the item card (I1) under Mono. The box beside "الكمية" is the
+' The item card (I1) under Mono. The box beside "الكمية" is the
 ' item's own quantity box, and a click on the store cell's arrow of an item without store rows
 ' opens the store list, through the program's own screen against the SQL Server stand-in.
 <Collection("Database")>
