@@ -1,4 +1,4 @@
-' Issue 43 item 3, h3: a return rewrites its sale's row (InvoiceType 2, the returned value), so the
+' A return rewrites its sale's row (InvoiceType 2, the returned value), so the
 ' journal audit (SP_Acc_AuditSourcePostings) must leave that sale's SALE journal standing, and still
 ' flag and repost a sale whose row no longer matches its journal.
 <Collection("Database")>
