@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 35 (item 2), h2: the manual journal entry's Enter flow moves from an empty Debit to Credit,
+' The manual journal entry's Enter flow moves from an empty Debit to Credit,
 ' and Ctrl+N while an amount is being typed gives a new entry that takes input, through the form's
 ' own methods against the SQL Server stand-in.
 <Collection("Database")>
