@@ -4,9 +4,9 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 40 (items 3, 9, 10), h6: the login links, the first-run setup's tax step and the payment
+' The login links, the first-run setup's tax step and the payment
 ' voucher show whole at 1366x768 under Mono, through the program's own forms against the SQL
-' Server stand-in. The branches dialog's fit (item 4) is checked in BranchesDialogTests.
+' Server stand-in. The branches dialog's fit is checked in BranchesDialogTests.
 <Collection("Database")>
 Public Class LayoutFitTests
     Private Shared _cs As String
