@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 2 of the schema: items, groups, units, taxes, currencies, customers and suppliers, through
+' Items, groups, units, taxes, currencies, customers and suppliers, through
 ' the DA_* classes their screens call, on one migrated database for the class.
 <Collection("Database")>
 Public Class MasterDataTests
