@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' Issue 51 (item 7), i51e: the invoice search's summary bar after the payment filter (S5) and the sales report's
+' The invoice search's summary bar after the payment filter (S5) and the sales report's
 ' red return lines (RP2), under Mono, through the program's own forms against the SQL Server stand-in. Today: a
 ' cash sale of 4 (Tea returned, Sugar kept), a credit sale of 5 and a cash sale of 6.
 <Collection("Database")>
