@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 
-' Issue 44 (item 1), h6: the number boxes outside HR keep a one-key edit and show their digits
+' The number boxes outside HR keep a one-key edit and show their digits
 ' clear of their up-down buttons, through the program's own screens as its main window opens
 ' them, against the SQL Server stand-in.
 <Collection("Database")>
