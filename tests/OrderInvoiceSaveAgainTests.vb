@@ -3,9 +3,9 @@ Imports DA_POS
 Imports SELNOLOR
 Imports PointOfSale_System
 
-' Issue 52 item 1: an order's invoice saved again from the purchases screen, then deleted, through Frm_Purchase
+' An order's invoice saved again from the purchases screen, then deleted, through Frm_Purchase
 ' and DA_MasterPurchase against the stand-in. The invoice is the one "تحويل إلى المشتريات" makes, which the screen
-' could not save again at all before issue 48 gave its lines a group and an expiry.
+' could not save again at all before its lines were given a group and an expiry.
 <Collection("Database")>
 Public Class OrderInvoiceSaveAgainTests
     Private Shared _cs As String
