@@ -2,7 +2,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 31 (h1): a partial return (S3) seen by the item movement report and reconcile (I16), through
+' A partial return (S3) seen by the item movement report and reconcile (I16), through
 ' the program's own classes against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PartialReturnMovementTests
