@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 47 item 1, h1: payment methods, through the program's own form against the SQL Server stand-in.
+' Payment methods, through the program's own form against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PaymentMethodNewTests
     Private Shared _cs As String
