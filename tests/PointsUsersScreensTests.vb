@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 22 (p24): the points screen hosted in the main window, and the hold combo's placeholder
+' The points screen hosted in the main window, and the hold combo's placeholder
 ' on the points and users screens, through the screens' own code against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PointsUsersScreensTests
