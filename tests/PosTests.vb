@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 27 (p56): held tables (R2/R4), the barber hold (B4), the dispatch reminder (R11), F1 on the
+' Held tables (R2/R4), the barber hold (B4), the dispatch reminder (R11), F1 on the
 ' POS (S1) and typing in the POS customer box (S9), through the program's own classes against the
 ' SQL Server stand-in.
 <Collection("Database")>
