@@ -3,7 +3,7 @@ Imports DA_POS
 Imports SELNOLOR
 Imports PointOfSale_System
 
-' Issue 43 item 6, h4: a purchase request converted to orders through DA_PurchaseDocument and
+' A purchase request converted to orders through DA_PurchaseDocument and
 ' DA_PurchaseWorkflow as Frm_PurchaseRequest calls them, against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ProcurementConversionTests
