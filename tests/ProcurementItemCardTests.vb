@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 40 (items 5 and 6), h7: the procurement sidebar and the item card, opened from the main
+' The procurement sidebar and the item card, opened from the main
 ' window at its start size (1148 x 678) through its own handlers, against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ProcurementItemCardTests
