@@ -5,8 +5,8 @@ Imports DA_POS
 Imports SELNOLOR
 Imports PointOfSale_System
 
-' Issue 48 items 1-3, h7: goods receipts of a purchase order through DA_PurchaseDocument, Frm_PurchaseRequest
-' and the invoice save of Frm_Purchase, against the SQL Server stand-in; issue 52 item 2: a posted receipt cancelled
+' Goods receipts of a purchase order through DA_PurchaseDocument, Frm_PurchaseRequest
+' and the invoice save of Frm_Purchase, against the SQL Server stand-in; and a posted receipt cancelled
 ' through the workflow, as Frm_PurchaseRequest.PerformAction calls it.
 <Collection("Database")>
 Public Class ProcurementReceiptTests
@@ -58,7 +58,7 @@ Public Class ProcurementReceiptTests
         Return CDbl(SqlStandIn.Scalar(_cs, "SELECT dbo.FN_Stock_BookQty(@p0, 1)", barcode))
     End Function
 
-    ' Item 1: an order converted to a receipt a second time before the first is posted is refused
+    ' An order converted to a receipt a second time before the first is posted is refused
     ' (before: each receipt took the whole order).
     <Fact>
     Public Sub SecondReceiptOfAnOrderTakesOnlyWhatLiveReceiptsLeft()
@@ -69,7 +69,7 @@ Public Class ProcurementReceiptTests
         Assert.Contains("لا توجد كميات متبقّية للتحويل.", ex.Message)
     End Sub
 
-    ' Item 2: a partly received order's screen offers its receipt; that receipt takes the Coffee left and
+    ' A partly received order's screen offers its receipt; that receipt takes the Coffee left and
     ' its posting makes the order fully received (before: only print was offered).
     <Fact>
     Public Sub PartlyReceivedOrderOffersReceiptOfItsRest()
@@ -110,7 +110,7 @@ Public Class ProcurementReceiptTests
         Return h.InvoiceID
     End Function
 
-    ' Item 3: the partly received order invoiced (its lines ordered - invoiced): the Tea its receipt stocked is not
+    ' The partly received order invoiced (its lines ordered - invoiced): the Tea its receipt stocked is not
     ' stocked again, the Coffee not received is (before: Tea rose by 3 twice).
     <Fact>
     Public Sub InvoiceOfAReceivedOrderStocksOnlyWhatWasNotReceived()
@@ -119,7 +119,7 @@ Public Class ProcurementReceiptTests
         Assert.Equal({tea + 3, coffee + 2}, {Stock("T"), Stock("C")})
     End Sub
 
-    ' Item 3, the other order of steps: a receipt converted as a draft, the order invoiced, then the receipt
+    ' The other order of steps: a receipt converted as a draft, the order invoiced, then the receipt
     ' posted brings the goods in once (before: Tea rose by 2 twice); deleting that invoice leaves them, and the
     ' order fully received (before: partly received). An order partly invoiced first takes a
     ' receipt of all its lines and makes it fully received (before: the receipt left out the invoiced Coffee and
@@ -157,7 +157,7 @@ Public Class ProcurementReceiptTests
             CDbl(SqlStandIn.Scalar(_cs, "SELECT DocStatus FROM dbo.Tbl_MasterPurchase WHERE InvoiceID = @p0", po))}
     End Function
 
-    ' Issue 52 item 2: order Tea 4, Coffee 2; its receipt of Tea 1 posted, then cancelled (no reason: refused) gives back
+    ' Order Tea 4, Coffee 2; its receipt of Tea 1 posted, then cancelled (no reason: refused) gives back
     ' its stock and the order's received Tea, the order approved again; reopened and posted it applies once; the order's
     ' next receipt takes Tea 3 and Coffee 2 (before: the cancelled receipt's Tea stayed in stock and received, and the
     ' next receipt took Tea 4).
