@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 32 (h8): the purchase screen (P1) opens with its calculator pad hidden and its keys in
+' The purchase screen (P1) opens with its calculator pad hidden and its keys in
 ' keypad order, its lines grid shows its columns wide enough to read, a quantity typed into a
 ' line's cell is kept and saved; the sales return (S3) shows its return-quantity column wide
 ' enough to read. Through the program's own screens against the SQL Server stand-in.
