@@ -4,7 +4,7 @@ Imports DA_POS
 Imports SELNOLOR
 Imports PointOfSale_System
 
-' Issue 48 item 4, h8: the purchase screen opened for an approved order ("فوترة الأمر المحدّد") at
+' The purchase screen opened for an approved order ("فوترة الأمر المحدّد") at
 ' 1366x768 shows the invoice's lines clear of the order panel, through the program's own form and
 ' procurement classes against the SQL Server stand-in.
 <Collection("Database")>
