@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 70: Frm_Purchase's save (حفظ or F12) commits a line's cell still in edit, so a tax picked and saved at once is
+' Frm_Purchase's save (حفظ or F12) commits a line's cell still in edit, so a tax picked and saved at once is
 ' what the line stores, and the cleared screen then takes a new line.
 <Collection("Database")>
 Public Class PurchaseSaveOpenEditTests
