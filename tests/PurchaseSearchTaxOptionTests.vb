@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' Issue 52 (item 3), i52c: the purchase search's tax options, through Frm_SearchInvoicePurchase against the stand-in.
+' The purchase search's tax options, through Frm_SearchInvoicePurchase against the stand-in.
 ' Two purchase invoices of today: 1 saved without tax (InvoiceWithTax 1), 2 with tax (InvoiceWithTax 2).
 <Collection("Database")>
 Public Class PurchaseSearchTaxOptionTests
