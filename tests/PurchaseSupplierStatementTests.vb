@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 36 (h7), items 3, 5 and 7, through the program's own screens against the SQL Server
+' Through the program's own screens against the SQL Server
 ' stand-in: the purchase total shows before saving (P1), the suppliers grid can be read (C3), the
 ' customer statement's receipts can be read and its print button is labelled inside its box (RP5).
 <Collection("Database")>
