@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 67: a line's tax picked in Frm_Purchase's grid (a combo bound to the active taxes, ID shown by rate), and a
+' A line's tax picked in Frm_Purchase's grid (a combo bound to the active taxes, ID shown by rate), and a
 ' line's store picked in Frm_PurchaseRequest's grid, are what the line saves, under Mono, through the program's own
 ' screens against the SQL Server stand-in.
 <Collection("Database")>
