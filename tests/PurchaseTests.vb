@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 5: purchases, holds, the procurement cycle, approvals and quotations, through the program's
+' Purchases, holds, the procurement cycle, approvals and quotations, through the program's
 ' own DA classes (as Frm_Purchase, Frm_PurchaseHold, Frm_PurchaseRequest, Frm_QuotationComparison,
 ' Frm_MyApprovals and Frm_ApprovalRules call them) against the stand-in on one migrated database.
 <Collection("Database")>
