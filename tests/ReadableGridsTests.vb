@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Issue 40 items 7 and 8, h8: driver names on the dispatch board (R6), and the purchase invoice
+' Driver names on the dispatch board (R6), and the purchase invoice
 ' search, purchase report (RP3), split-table (R3) and appointment services (B1) grids show the
 ' columns a user reads, each wide enough for its text, through the program's own forms against
 ' the SQL Server stand-in.
@@ -116,7 +116,7 @@ Public Class ReadableGridsTests
         Assert.Empty(cut)
     End Sub
 
-    ' Issue 76: in the split dialog, a line clicked, every line moved to the new table, and the
+    ' In the split dialog, a line clicked, every line moved to the new table, and the
     ' source grid clicked again leaves both lines moved (before: the click read the moved line's
     ' old row and threw).
     <Fact>
