@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 26 (p54): the sales report's filter captions (Frm_SalesRep.resx) name the lists the code fills into
+' The sales report's filter captions (Frm_SalesRep.resx) name the lists the code fills into
 ' the boxes it pairs them with (the CompactFilters pairs of Frm_SalesRep.ModernDesign.vb), read from the form as the
 ' program builds it, against the SQL Server stand-in.
 <Collection("Database")>
