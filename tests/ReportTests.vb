@@ -4,7 +4,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 9 of the schema: the sales reports, dashboard figures, customer statement and branch comparison, through
+' The sales reports, dashboard figures, customer statement and branch comparison, through
 ' the DA calls the report screens make, on one known day of documents (as the POS writes them): branch 1 a cash
 ' sale 9 (invoice 1) and a split sale 10.5 (4.5 cash + 6 credit, customer 2) later returned for 4 (the row turns
 ' InvoiceType 2, TotalValue 4); branch 2 a cash sale 8.75; a receipt 4 from customer 2 (branch 1), a payment
