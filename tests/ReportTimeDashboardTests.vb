@@ -4,7 +4,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Issue 35 (items 3, 4), h3: the sales report keeps the From/To times it sends (RP1, S11's shift report), and the
+' The sales report keeps the From/To times it sends (RP1, S11's shift report), and the
 ' dashboard's 7-day chart ends with today's total, through the program's own classes against the SQL Server stand-in.
 ' Sales as the POS writes them: today 2 at 09:00 (item 1001) and 3 at 11:00 (item 1002), yesterday 7 at 11:00.
 <Collection("Database")>
