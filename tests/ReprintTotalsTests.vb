@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 43 (items 1 and 5), h1: the invoice search's print column (S5) and the totals by payment method with the
+' The invoice search's print column (S5) and the totals by payment method with the
 ' cash box (RP2), through the program's own classes against the SQL Server stand-in. Today: a cash sale of 6 and a
 ' cash sale of 4 returned whole, both saved at 10:15:59.300, the last second of the 10:15 minute.
 <Collection("Database")>
