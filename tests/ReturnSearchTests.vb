@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 36 (h6): on the POS, a click on a line's return box ticks and unticks that line (S3); the
+' On the POS, a click on a line's return box ticks and unticks that line (S3); the
 ' item search opened from the POS shows its columns wide enough to read and its title (S1).
 ' Through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
@@ -105,7 +105,7 @@ Public Class ReturnSearchTests
         Assert.Equal(caption, title)
     End Sub
 
-    ' Issue 76: the item search opened without a name or barcode (as the purchase and item screens
+    ' The item search opened without a name or barcode (as the purchase and item screens
     ' open it) with one active item stays open for the user's pick (before: it picked that item and
     ' closed at once).
     <Fact>
