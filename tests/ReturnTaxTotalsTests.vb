@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 58 items 1-3: a sale and its return through the program's own Frm_SalesPOS, loaded by its search as
+' A sale and its return through the program's own Frm_SalesPOS, loaded by its search as
 ' Btn_SearchInvoice_Click loads it, against the SQL Server stand-in. VAT 16, prices include tax (setting 17),
 ' internal accounting; Tea 10 (point default, inclusive) and Milk 2 (exclusive).
 <Collection("Database")>
@@ -41,7 +41,7 @@ Public Class ReturnTaxTotalsTests
         AccountingPosting.ForgetMode()
     End Sub
 
-    ' Item 1: Tea 2 x 10 sold inclusive (20.000, tax 2.759) after Milk, and returned, posts Dr returns 17.241, Dr tax
+    ' Tea 2 x 10 sold inclusive (20.000, tax 2.759) after Milk, and returned, posts Dr returns 17.241, Dr tax
     ' 2.759, Cr cash 20.000 (before: 20, 3.2 and 23.2, the shelf price taken as the price before tax). Tea is the
     ' sale's second line and the return's first.
     <Fact>
@@ -53,7 +53,7 @@ Public Class ReturnTaxTotalsTests
         Assert.Equal({17.241D, 2.759D, 20D}, {side("4102", "Debit"), side("2102", "Debit"), side("1101", "Credit")})
     End Sub
 
-    ' Item 2: the sales-tax report's 16% base grows by the net before tax of what was sold less what was returned:
+    ' The sales-tax report's 16% base grows by the net before tax of what was sold less what was returned:
     ' Tea 2 x 10 inclusive, 17.241, with the Milk sold and returned (before: 20, the shelf price with the tax in it).
     <Fact>
     Public Sub SalesTaxReportHoldsTheNetBeforeTaxLessReturns()
@@ -62,7 +62,7 @@ Public Class ReturnTaxTotalsTests
         Assert.Equal(17.241D, Base16() - before)
     End Sub
 
-    ' Item 3: Tea x 3 and Milk x 3 with a discount of 3 (33.880), loaded, switched to return and back to sale, then
+    ' Tea x 3 and Milk x 3 with a discount of 3 (33.880), loaded, switched to return and back to sale, then
     ' saved again: the screen and the invoice keep 33.880, its tax, discount and payment (before: 0 and no payment).
     <Fact>
     Public Sub SaleSwitchedToReturnAndBackKeepsItsFigures()
