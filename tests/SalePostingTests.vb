@@ -1,7 +1,7 @@
-' Issue 39 item 1, h1: in Internal accounting mode a sale paid by one method (credit or card) is
+' In Internal accounting mode a sale paid by one method (credit or card) is
 ' saved by the POS with Cash, Visa and Credit 0 and the method in PayTypeID; SP_Acc_PostSource must
 ' post it to that method's account, and the return of a credit sale back to the customer.
-' Issue 43 items 2 and 4, h2: a return posts its cost back to stock (A12), and a card sale and its
+' A return posts its cost back to stock (A12), and a card sale and its
 ' refund use the card method's own account (A13).
 <Collection("Database")>
 Public Class SalePostingTests
