@@ -6,7 +6,7 @@ Imports System.Windows.Forms
 Imports Microsoft.VisualBasic.ApplicationServices
 Imports PointOfSale_System
 
-' Issues 27 (items 6, 7) and 28 (items 4, 7), p57: the sales report's printed list and hidden clean,
+' The sales report's printed list and hidden clean,
 ' the main window's 60 s company reload, the settings upgrade at start and the English PIN pad, through
 ' the program's own forms and classes against the SQL Server stand-in.
 <Collection("Database")>
