@@ -2,7 +2,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 39 (items 2 and 3), h2: the sales report's printed reports keep the times of their period (RP2), and the item
+' The sales report's printed reports keep the times of their period (RP2), and the item
 ' movement shows the cost of sales and returns (I16), through the program's own classes against the SQL Server stand-in.
 ' Sales as the POS writes them (the line's cost in Cost, ProductCost 0): today 2 at 09:00 (item 3901) and 3 at 11:00
 ' (item 3902, two sold, both returned: one on a return document, one marked on the line only).
