@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Part 3 of the schema: the sale save path (DA_MasterInvoice / DA_DetailsInvoice / DA_PaymentMethods in
+' The sale save path (DA_MasterInvoice / DA_DetailsInvoice / DA_PaymentMethods in
 ' one transaction, as Frm_SalesPOS.SaveInvoice calls them), returns, delete, cash sessions, offers and
 ' numbering per branch, on one migrated database for the class.
 <Collection("Database")>
