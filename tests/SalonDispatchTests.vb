@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
 
-' Issue 35 fault 5: salon mode after a first-run setup as a salon, through BusinessProfile and
+' Salon mode after a first-run setup as a salon, through BusinessProfile and
 ' AppOptions as the setup and the main window join them, against the SQL Server stand-in.
 <Collection("Database")>
 Public Class SalonTests
@@ -31,7 +31,7 @@ Public Class SalonTests
     End Sub
 End Class
 
-' Issue 35 fault 6 and issue 36 fault 4: the dispatch board (R6) through its own form and
+' The dispatch board (R6) through its own form and
 ' ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
 Public Class DispatchBoardTests
