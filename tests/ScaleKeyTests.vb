@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 55 item 2 (I1): an item made weighed on the item card with its proposed scale key sells its label's weight
+' I1: an item made weighed on the item card with its proposed scale key sells its label's weight
 ' at the POS, through the program's own Frm_Products and Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ScaleKeyTests
@@ -65,7 +65,7 @@ Public Class ScaleKeyTests
         Assert.Equal("6291041500213x1", line)
     End Sub
 
-    ' Issue 76: a scale added with its class type left empty says why nothing was saved (before:
+    ' A scale added with its class type left empty says why nothing was saved (before:
     ' the error was only logged and the screen stayed silent).
     <Fact>
     Public Sub ScaleAddedWithoutAClassTypeSaysWhyNothingWasSaved()
