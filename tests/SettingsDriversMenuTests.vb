@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' Issue 39 (items 4, 5 and 6), h3: the seeded settings a new database starts with (T1/ST5), the
+' The seeded settings a new database starts with (T1/ST5), the
 ' driver payment password (R10) and the sales report's "تقارير وطباعة" menu (RP2), through the
 ' program's own classes and forms against the SQL Server stand-in.
 <Collection("Database")>
