@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 22: Enter navigation and the login window under Mono, and the settings, backup, users and
+' Enter navigation and the login window under Mono, and the settings, backup, users and
 ' licensing jobs, through the program's own classes against the SQL Server stand-in.
 <Collection("Database")>
 Public Class SettingsTests
