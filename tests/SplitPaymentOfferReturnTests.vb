@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 61 items 1-3 through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
+' Through the program's own Frm_SalesPOS and Frm_Payment against the SQL Server stand-in. VAT 16,
 ' prices include tax (setting 17), internal accounting; Tea 10 and Bisc 4 under the offer "from 3, 1 free".
 <Collection("Database")>
 Public Class SplitPaymentOfferReturnTests
@@ -25,7 +25,7 @@ Public Class SplitPaymentOfferReturnTests
         ReturnTaxTotalsTests.SignIn(_cs)
     End Sub
 
-    ' Item 1: Tea paid 4 cash + 6 card, then Tea saved by F12 in the same window. The second sale stores no card
+    ' Tea paid 4 cash + 6 card, then Tea saved by F12 in the same window. The second sale stores no card
     ' or credit share and its journal debits cash 10 (before: the first sale's 4 / 6 split, 6 debited to the bank).
     <Fact>
     Public Sub CashSaleAfterASplitSaleStoresOnlyItsOwnPayment()
@@ -61,7 +61,7 @@ Public Class SplitPaymentOfferReturnTests
         Assert.Empty(lines.Select("Code = '1102'"))
     End Sub
 
-    ' Item 2: Tea and Bisc x 3 (offer, 8.000) with a discount of 2 (16.000), loaded and all returned: the screen and
+    ' Tea and Bisc x 3 (offer, 8.000) with a discount of 2 (16.000), loaded and all returned: the screen and
     ' the journal give back the 16.000 paid (before: 16.364, the discount's share taken against 22, the free unit
     ' counted as sold).
     <Fact>
@@ -84,7 +84,7 @@ Public Class SplitPaymentOfferReturnTests
         Assert.Equal(16D, CDec(lines.Compute("SUM(Credit)", "Code = '1101'")))
     End Sub
 
-    ' Item 3: in a POS window's second sale, a one-line basket takes a 10% discount through the toggles, and the
+    ' In a POS window's second sale, a one-line basket takes a 10% discount through the toggles, and the
     ' e-invoice button stands whole in the discount row, clear of where the toggles stand once the discount hides
     ' them (before: no current row for the keypad's Done to write to, and the button cut off at the row's end,
     ' then slid into the toggles' place).
