@@ -1,7 +1,7 @@
 Imports PointOfSale_System
 Imports DA_POS
 
-' Issue 43 item 7, h5: SP_PurchaseReceipt adds to each order line the receipt's quantity of that
+' SP_PurchaseReceipt adds to each order line the receipt's quantity of that
 ' line's own item (r.ProductBarcode = dbo.Tbl_DetailsPurchase.ProductBarcode). The stand-in bound the
 ' table name to the inner alias r, so a receipt of Tea alone marked Coffee received too.
 <Collection("Database")>
