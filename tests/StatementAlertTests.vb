@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 32 (h7), through the program's own screens against the SQL Server stand-in: the customer
+' Through the program's own screens against the SQL Server stand-in: the customer
 ' statement's totals (RP5) and the low-stock alerts grid and filter caption (I18).
 <Collection("Database")>
 Public Class StatementAlertTests
