@@ -3,7 +3,7 @@ Imports System.Threading.Tasks
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 25 leftovers (p59), through the program's own screens against the SQL Server stand-in:
+' Through the program's own screens against the SQL Server stand-in:
 ' the customer statement's invoice grid (RP5) and the point's e-invoicing keys reaching the sale
 ' screen (T1).
 <Collection("Database")>
