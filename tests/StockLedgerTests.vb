@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports PointOfSale_System
 Imports DA_POS
 
-' Part 6 of the schema: stocktake, transfers between stores and branches, the item movement report,
+' Stocktake, transfers between stores and branches, the item movement report,
 ' the reconcile and the integrity check, through DA_StockLedger as the screens call it, on one
 ' migrated database for the class.
 <Collection("Database")>
