@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 27 (p55): the item card's stores grid keeps the store picked in a row, and a branch's store
+' The item card's stores grid keeps the store picked in a row, and a branch's store
 ' keeps its own balance (send, receive, sale, reconcile, integrity), through the program's own
 ' classes against the SQL Server stand-in.
 <Collection("Database")>
