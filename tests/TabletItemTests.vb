@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 31 (h5): F3 on the barber's tablet screen (B4) and the quantity typed on the item card
+' F3 on the barber's tablet screen (B4) and the quantity typed on the item card
 ' with a second store (I1), through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class TabletItemTests
