@@ -5,7 +5,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 28 (p58): extra branches of a user (U4), deleting a user group (U6), numbering in a branch made
+' Extra branches of a user (U4), deleting a user group (U6), numbering in a branch made
 ' after per-branch numbering (U10), employees from users for "all branches" (H1) and the connection
 ' saved from the connection screen (ST3), through the program's own classes against the SQL stand-in.
 <Collection("Database")>
