@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Issue 35 (h1): the users screen's group box for a user of a deleted group (U3/U6), and the
+' The users screen's group box for a user of a deleted group (U3/U6), and the
 ' captions of the persons menu and of the stores screen's main-store box.
 <Collection("Database")>
 Public Class UsersCaptionTests
