@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' Issue 47 (item 2), h2: the users screen after a save on the permissions tab, through the program's own screen
+' The users screen after a save on the permissions tab, through the program's own screen
 ' against the SQL Server stand-in.
 <Collection("Database")>
 Public Class UsersPermissionSaveTests
