@@ -90,7 +90,7 @@ Public Class UserBranchConnectionTests
     <Fact>
     Public Sub ConnectionSavedFromTheConnectionScreenDoesNotEnlistUnderMono()
         Dim setup = AppDomain.CurrentDomain.SetupInformation
-        Dim child = AppDomain.CreateDomain("Part28ST3", Nothing, New AppDomainSetup With {
+        Dim child = AppDomain.CreateDomain("ConnectionScreen", Nothing, New AppDomainSetup With {
             .ApplicationBase = setup.ApplicationBase, .ConfigurationFile = setup.ConfigurationFile})
         Try
             child.SetData("cs", _cs)
