@@ -60,6 +60,8 @@ Public Class SqlStandIn
     ''' <summary>Makes the named database the program's connection: made, migrated and seeded when cs is
     ''' still Nothing (the class's first test), and only made the connection again afterwards.</summary>
     Public Sub UseMigratedDatabase(name As String, ByRef cs As String, Optional seed As Action = Nothing)
+        ' The program's own lookup cache is not keyed by database: a table cached by an earlier test class would be read here.
+        PointOfSale_System.LookupCache.Clear()
         If cs Is Nothing Then
             cs = UseNewDatabase(name)
             Dim r = DatabaseUpgrader.Run(cs, DatabaseUpgrader.EmbeddedMigrations(), Nothing)

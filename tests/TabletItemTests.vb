@@ -15,8 +15,11 @@ Public Class TabletItemTests
             Sub()
                 Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, ProductNameEn, SellPrice, Cost, WarnPeriods, ProductsGroup) VALUES " &
                        "(N'3101', N'قص شعر', N'Haircut', 5, 0, 30, 1), (N'3102', N'حلاقة ذقن', N'Shave', 3, 0, 15, 1); " &
-                       "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1")
+                       "UPDATE dbo.Tbl_Gen_Users SET IsActive = 1; " &
+                       "UPDATE dbo.Tbl_Points SET HoldID = N''")
             End Sub)
+        ' The point's HoldID is '' as StationBinding leaves a point it binds; it binds once a process, so a
+        ' point of this database is left unbound when an earlier class's point 1 was bound first.
         GeneralApp.LookupCache.Clear()
     End Sub
 
