@@ -305,7 +305,7 @@ Public Class Frm_Branches
             Clear()
             ArrangeCard()
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Tax_Load", ex)
+            Log_Error(Me.Text, "Frm_Branches_Load", ex)
         End Try
         ' This runs outside the Try, so the bar is attached even if loading failed. The lambda
         ' reads _ID at each call, not its value now.

@@ -329,7 +329,7 @@ Public Class Frm_Company
             Txt_ArName.Select()   ' cursor straight into the Arabic company name
 
         Catch ex As Exception
-            Log_Error(Me.Text, "Frm_Units_Load", ex)
+            Log_Error(Me.Text, "Frm_Company_Load", ex)
         End Try
 
         ' This sits outside the Try, so the toolbar is attached even if loading failed. The lambda

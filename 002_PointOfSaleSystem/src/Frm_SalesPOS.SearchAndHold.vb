@@ -112,7 +112,7 @@ Partial Public Class Frm_SalesPOS
 
 
         Catch ex As Exception
-            Log_Error(Me.Text, "Btn_addProducts_Click", ex)
+            Log_Error(Me.Text, "Btn_SearchInvoice_Click", ex)
         End Try
     End Sub
 
