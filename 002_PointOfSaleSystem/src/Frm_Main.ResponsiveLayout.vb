@@ -101,7 +101,7 @@ Partial Public Class Frm_Main
             End Using
             logoSize = If(_compact, 52, 58)
             circle = New Rectangle((Me.Width - logoSize) \ 2, 12, logoSize, logoSize)
-            Using shadowBrush As New SolidBrush(Color.FromArgb(StatusHeight, 0, 0, 0))
+            Using shadowBrush As New SolidBrush(Color.FromArgb(40, 0, 0, 0))
                 g.FillEllipse(shadowBrush, New Rectangle(circle.X, circle.Y + 3, logoSize, logoSize))
             End Using
             g.FillEllipse(Brushes.White, circle)

@@ -382,7 +382,7 @@ Partial Public Class Frm_Products
         If PictureBox1 IsNot Nothing Then
             PictureBox1.Dock = DockStyle.None
             PictureBox1.Anchor = AnchorStyles.Top Or AnchorStyles.Left
-            PictureBox1.Size = New Size(300, NarrowTreeWidth)
+            PictureBox1.Size = New Size(300, 170)
             PictureBox1.Location = New Point(12, 4)
             pv.Controls.Add(PictureBox1)
         End If
