@@ -76,7 +76,7 @@ Partial Public Class Frm_SalesPOS
             DisplayX = Selectby(DtSetting, 9)
             DisplayY = Selectby(DtSetting, 10)
             SalesEnterActive = Selectby(DtSetting, 13)
-            IsResturant = Selectby(DtSetting, 11)
+            IsResturant = Selectby(DtSetting, BusinessProfile.SettingRestaurantsActive)
 
             CountCopy = CashierPrinter.EffectiveCopies(Selectby(DtSetting, 16))
 
