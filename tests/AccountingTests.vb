@@ -43,7 +43,7 @@ Public Class AccountingTests
         Return t
     End Function
 
-    ' A5: the template seeds the chart, the year and every posting key; a key can be unlinked and linked again.
+    ' The template seeds the chart, the year and every posting key; a key can be unlinked and linked again.
     <Fact>
     Public Sub SetupSeedsChartYearAndMap()
         Dim overview = _da.Overview(AppSession.UserID)
@@ -60,7 +60,7 @@ Public Class AccountingTests
         Assert.Equal("1102", CStr(_da.Overview().Tables(2).Select("MapKey = 'BANK'")(0)("Code")))
     End Sub
 
-    ' A6: add, edit, move and delete an account; one with entries, children or a link is refused.
+    ' Add, edit, move and delete an account; one with entries, children or a link is refused.
     <Fact>
     Public Sub ChartAddEditMoveDelete()
         Dim parent = Acc("11")
@@ -84,7 +84,7 @@ Public Class AccountingTests
         Assert.Throws(Of SqlException)(Sub() _da.AddAccount(parent, "مكرر", Nothing, "1101", False, Nothing, Nothing, Nothing, Nothing, AppSession.UserID))
     End Sub
 
-    ' A8 + A7: a two-line manual entry is saved (once per token), an unbalanced one refused; reversal
+    ' A two-line manual entry is saved (once per token), an unbalanced one refused; reversal
     ' swaps its sides once, and the trial balance stays balanced.
     <Fact>
     Public Sub ManualJournalSaveReverseAndTrialBalance()
@@ -122,7 +122,7 @@ Public Class AccountingTests
         Return _da.Journals(Date.Today.AddYears(-1), Date.Today.AddDays(1), source, id, AppSession.UserID, "").Tables(0).Select("", "JournalID")
     End Function
 
-    ' A1, A2, A4 and A12: a receipt, a payment and an expense post on save (cash or cheque side by
+    ' A receipt, a payment and an expense post on save (cash or cheque side by
     ' voucher type) and are reversed on delete; the expense report and list read the expense back.
     <Fact>
     Public Sub VouchersAndExpensesPostOnSaveAndReverseOnDelete()
@@ -173,7 +173,7 @@ Public Class AccountingTests
         Assert.Equal(0, types.GetExpenseIsActive().Select("ID = " & typeId).Length)
     End Sub
 
-    ' A9: with a posting key unlinked the expense's posting is queued; once linked the retry posts it.
+    ' With a posting key unlinked the expense's posting is queued; once linked the retry posts it.
     <Fact>
     Public Sub QueuedPostingIsRetried()
         Dim types As New DA_Expenses
@@ -235,7 +235,7 @@ Public Class AccountingTests
         Assert.Equal(0, _da.Overview().Tables(4).Select("SourceID = 99999").Length)
     End Sub
 
-    ' A10: a restricted group sees only the accounts under its rules (and the path to them), may not
+    ' A restricted group sees only the accounts under its rules (and the path to them), may not
     ' post elsewhere; its rules copy to a user.
     <Fact>
     Public Sub AccountPermissionsRestrictAndCopy()
@@ -267,7 +267,7 @@ Public Class AccountingTests
         Assert.Equal(_da.Tree().Rows.Count, _da.Tree(user).Rows.Count)
     End Sub
 
-    ' A11: the outside accounting database (AccDB, made by the stand-in) lists voucher types and
+    ' The outside accounting database (AccDB, made by the stand-in) lists voucher types and
     ' accounts, and takes a sale's balanced voucher the way the sales screen writes it.
     <Fact>
     Public Sub OutsideAccountingDatabaseTakesASaleVoucher()
@@ -317,7 +317,7 @@ Public Class AccountingTests
         Assert.Equal(300D, _da.AccountBalance(Acc("5103"), AppSession.UserID))
     End Sub
 
-    ' A4: a new payment voucher keeps the supplier it opened with when text that names no supplier is typed
+    ' A new payment voucher keeps the supplier it opened with when text that names no supplier is typed
     ' and left, and a voucher opened from the list keeps its supplier when Escape is pressed in the
     ' supplier box (before: the box knew only a supplier picked by hand, and both emptied it).
     <Fact>
