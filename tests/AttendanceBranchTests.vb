@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The attendance grid (H3), hosted in the main window as the HR menu opens
+' The attendance grid, hosted in the main window as the HR menu opens
 ' it, keeps its width after each save and a clicked cell takes typing, through the program's own
 ' forms against the SQL Server stand-in.
 <Collection("Database")>
@@ -22,7 +22,7 @@ Public Class AttendanceTests
     ' columns still fill the grid's width.
     <Fact>
     Public Sub GridKeepsItsWidthAndTakesTypingAfterEachSave()
-        Dim ids = {"Ali 36", "Rana 36"}.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
+        Dim ids = {"Ali Nasser", "Rana Nasser"}.Select(Function(n) DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), n, Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
                                                                               Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
         Dim editing As New List(Of Boolean), filled As New List(Of Integer), room As Integer
         DialogRunner.Run(
@@ -80,7 +80,7 @@ Public Class BranchesDialogTests
     ' and every branch row is displayed in the list.
     <Fact>
     Public Sub BranchesDialogShowsToolbarAndListTogether()
-        For Each n In {"North 36", "South 36"}
+        For Each n In {"North Side", "South Side"}
             Call New DA_Branches().Insert(New BR_Branches With {.ArName = n, .CompanyID = 1, .Phone1 = "0790000000", .Phone2 = "",
                 .Fax = "", .Address1 = "", .Notes = "", .IsMaster = False, .ServerName = "", .DBName = "", .DBPassword = ""})
         Next
