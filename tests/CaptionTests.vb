@@ -19,8 +19,8 @@ Public Class CaptionTests
     ' back from the column the caption names.
     <Fact>
     Public Sub CustomerAndSupplierCaptionsNameTheColumnsTheirBoxesSaveTo()
-        Dim cgid = New DA_CustomersGroups().Insert(New BR_CustomersGroups With {.ArName = "Cap26", .EnName = "Cap26", .IsActive = True})
-        Dim sgid = New DA_SuppliersGroup().Insert(New BR_SuppliersGroup With {.ArName = "Cap26", .IsActive = True})
+        Dim cgid = New DA_CustomersGroups().Insert(New BR_CustomersGroups With {.ArName = "Captions", .EnName = "Captions", .IsActive = True})
+        Dim sgid = New DA_SuppliersGroup().Insert(New BR_SuppliersGroup With {.ArName = "Captions", .IsActive = True})
         Dim customer As New Dictionary(Of String, String) From {
             {"اسم العميل", "CustName"}, {"رقم البطاقة", "CardNo"}, {"الهاتف 1", "Phone1"}, {"الهاتف 2", "Phone2"},
             {"العنوان", "Address1"}, {"الفاكس", "Fax"}, {"البريد الإلكتروني", "Email"}, {"الخصم", "Discount"},
