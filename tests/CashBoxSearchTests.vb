@@ -5,7 +5,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The cash box's last second (RP) and the invoice search's red rows (S5), through
+' The cash box's last second and the invoice search's red rows, through
 ' the program's own classes against the SQL Server stand-in. Today at 10:15:59.300, the last second of the 10:15
 ' minute: a receipt of 5, a payment of 2 and an expense of 3; three cash sales, the first of them returned.
 <Collection("Database")>
@@ -42,7 +42,7 @@ Public Class CashBoxSearchTests
         Assert.Equal("5.000/2.000/3.000", $"{box("Receipts")}/{box("Payments")}/{box("Expenses")}")
     End Sub
 
-    ' S5: the search's sales mode paints only the returned invoice red (before, under Mono: all three rows, since
+    ' The search's sales mode paints only the returned invoice red (before, under Mono: all three rows, since
     ' the rows share one DefaultCellStyle), and still after a sort by a column and after the cashier filter
     ' (before: Mono rebuilds the rows and no row stayed red).
     <Fact>
