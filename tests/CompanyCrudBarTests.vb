@@ -42,7 +42,7 @@ Public Class CompanyCrudBarTests
         Assert.Equal("Btn_Edit placed, Btn_Delete placed", afterPick)
     End Sub
 
-    ' ST6: the company picked in the grid, edited with a tax number and saved through the form's
+    ' The company picked in the grid, edited with a tax number and saved through the form's
     ' own Edit and Save, is read back from the database.
     <Fact>
     Public Sub CompanyTaxNumberIsSavedThroughTheCompanyFormsOwnSave()
