@@ -4,8 +4,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The customer card's price level (C1/S1) and the users of a deleted user group
-' (U6), through the program's own screens against the SQL Server stand-in.
+' The customer card's price level and the users of a deleted user group,
+' through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
 Public Class CustomerUserGroupTests
     Private Shared _cs As String
@@ -15,7 +15,7 @@ Public Class CustomerUserGroupTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' C1: a customer saved on the card with the POS's level 3 keeps it, and the card shows it again.
+    ' A customer saved on the card with the POS's level 3 keeps it, and the card shows it again.
     <Fact>
     Public Sub CustomerCardSavesAndShowsThePriceLevelChosen()
         Dim shown As String = Nothing
@@ -24,23 +24,23 @@ Public Class CustomerUserGroupTests
                 Using frm As New Frm_Customers()
                     frm.Show()
                     DialogRunner.Pump()
-                    Ctl(frm, "Txt_CustName").Text = "Level 31"
+                    Ctl(frm, "Txt_CustName").Text = "Level Three"
                     Ctl(frm, "Txt_Phone1").Text = "0790000031"
                     DirectCast(Ctl(frm, "Cmb_PriceType"), ComboBox).SelectedIndex = 2
                     Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
-                    Invoke(frm, "LoadCustomerById", CInt(Scalar("SELECT ID FROM dbo.Tbl_Customers WHERE CustName = N'Level 31'")))
+                    Invoke(frm, "LoadCustomerById", CInt(Scalar("SELECT ID FROM dbo.Tbl_Customers WHERE CustName = N'Level Three'")))
                     shown = Ctl(frm, "Cmb_PriceType").Text
                 End Using
             End Sub)
-        Assert.Equal(3, CInt(Scalar("SELECT PriceType FROM dbo.Tbl_Customers WHERE CustName = N'Level 31'")))
+        Assert.Equal(3, CInt(Scalar("SELECT PriceType FROM dbo.Tbl_Customers WHERE CustName = N'Level Three'")))
         Assert.Equal("سعر 3", shown)
     End Sub
 
-    ' U6: the two users of a deleted group stay on the users screen; one is given the cashiers' group.
+    ' The two users of a deleted group stay on the users screen; one is given the cashiers' group.
     <Fact>
     Public Sub UsersOfADeletedGroupStayListedAndCanBeGivenAnotherGroup()
-        Dim group = New DA_UserGroups().Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Gone 31", .EnName = "Gone 31"})
-        For Each name In {"a31", "b31"}
+        Dim group = New DA_UserGroups().Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Gone Group", .EnName = "Gone Group"})
+        For Each name In {"amal", "basil"}
             Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (@p0, N'', @p0, @p1, N'079', 1)", name, group)
         Next
         Dim listed As New List(Of String)
@@ -56,15 +56,15 @@ Public Class CustomerUserGroupTests
                     Dim tree = DirectCast(Ctl(frm, "TV_Users"), TreeView)
                     Dim users = tree.Nodes(0).Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)())
                     listed.AddRange(users.Select(Function(n) n.Text))
-                    tree.SelectedNode = users.First(Function(n) n.Text = "a31")
-                    Ctl(frm, "Txt_UserPass").Text = "Pass31"
+                    tree.SelectedNode = users.First(Function(n) n.Text = "amal")
+                    Ctl(frm, "Txt_UserPass").Text = "Pass1234"
                     DirectCast(Ctl(frm, "Cmb_UserGroup"), ComboBox).SelectedValue = 2
                     Invoke(frm, "Btn_Edit_Click", Nothing, EventArgs.Empty)
                 End Using
             End Sub)
-        Assert.Contains("a31", listed)
-        Assert.Contains("b31", listed)
-        Assert.Equal(2, CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE UserName = N'a31'")))
+        Assert.Contains("amal", listed)
+        Assert.Contains("basil", listed)
+        Assert.Equal(2, CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE UserName = N'amal'")))
     End Sub
 
     Private Shared Function Ctl(frm As Form, name As String) As Control
