@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
 
-' The dispatch board's first click on a driver out (R8), through the program's
+' The dispatch board's first click on a driver out, through the program's
 ' own form and ClsDelivery against the stand-in.
 <Collection("Database")>
 Public Class DispatchClickTests
