@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' The dispatch board (R6) and its driver pick list (R7),
+' The dispatch board and its driver pick list,
 ' through the program's own forms and ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
 Public Class DispatchDriversTests
@@ -13,12 +13,12 @@ Public Class DispatchDriversTests
         sql.UseMigratedDatabase("DispatchDrivers", _cs)
     End Sub
 
-    ' R7: the pick list offers the users saved as drivers (user type 1 on the users screen), not the
+    ' The pick list offers the users saved as drivers (user type 1 on the users screen), not the
     ' owner or a barber.
     <Fact>
     Public Sub DriverPickListOffersOnlyDriverUsers()
         Dim da As New DA_Users
-        For Each u In {("P31Owner", 0), ("P31Barber", 2), ("P31Driver", 1)}
+        For Each u In {("ShopOwner", 0), ("ShopBarber", 2), ("ShopDriver", 1)}
             da.Insert(New BR_Users With {
                 .UserName = u.Item1, .UserPass = PublicFunctions.EncryptXl("1234"), .UserFullName = u.Item1,
                 .PhoneNo = "", .CardNo = PublicFunctions.EncryptXl(""), .Color = "", .TextColor = "",
@@ -36,10 +36,10 @@ Public Class DispatchDriversTests
                     Next
                 End Using
             End Sub)
-        Assert.Equal({"P31Driver"}, offered.ToArray())
+        Assert.Equal({"ShopDriver"}, offered.ToArray())
     End Sub
 
-    ' R7/R6: with two drivers put on shift, the board's available-drivers counter reads 2.
+    ' With two drivers put on shift, the board's available-drivers counter reads 2.
     <Fact>
     Public Sub AvailableCounterCountsTheDriversOnShift()
         Dim d As New ClsDelivery
@@ -57,7 +57,7 @@ Public Class DispatchDriversTests
         Assert.Equal("2", counter)
     End Sub
 
-    ' R6: the waiting-orders grid shows its display columns, each wide enough to read, inside the
+    ' The waiting-orders grid shows its display columns, each wide enough to read, inside the
     ' board (twelve columns of 14-27 px in a 302 px grid before).
     <Fact>
     Public Sub WaitingOrdersGridShowsReadableColumns()
