@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 
 ' Driver names of 30 characters, English and Arabic, on the dispatch board
-' (R6) and in the out-driver dialog (R8), through the program's own forms against the stand-in.
+' and in the out-driver dialog, through the program's own forms against the stand-in.
 <Collection("Database")>
 Public Class DispatchNamesTests
     Private Shared _cs As String
@@ -12,7 +12,7 @@ Public Class DispatchNamesTests
         sql.UseMigratedDatabase("DispatchNames", _cs)
     End Sub
 
-    ' R6: two drivers on shift and two out, 30-character names of wide letters, read whole on both grids
+    ' Two drivers on shift and two out, 30-character names of wide letters, read whole on both grids
     ' (before: "Abdulrahman Mohamm..." in 250 px at 14.25 pt bold; "Mamdouh Mohammed Waleed Ham..." at 9.75 pt).
     <Fact>
     Public Sub BoardShowsThirtyCharacterNamesWhole()
@@ -39,7 +39,7 @@ Public Class DispatchNamesTests
         Assert.Empty(cut)
     End Sub
 
-    ' R8: the out dialog, opened with the values the board's out grid passes, shows the whole name
+    ' The out dialog, opened with the values the board's out grid passes, shows the whole name
     ' beside the caption "السائق" and the out time beside "وقت الخروج"; in English, as the program
     ' styles each shown window, "Driver" and "Out time" (before: "السائقون المتاحون" beside a cut
     ' name, "السائق" beside the time).
