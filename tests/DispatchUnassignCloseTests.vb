@@ -3,7 +3,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' The dispatch board's unassign (R8) and closing a driver (R10),
+' The dispatch board's unassign and closing a driver,
 ' through the program's own forms and ClsDelivery against the stand-in.
 <Collection("Database")>
 Public Class DispatchUnassignCloseTests
@@ -13,7 +13,7 @@ Public Class DispatchUnassignCloseTests
         sql.UseMigratedDatabase("DispatchUnassignClose", _cs)
     End Sub
 
-    ' R8: Badr out with orders 5102 and 5105; unassigning 5105 leaves him out, unassigning 5102 frees
+    ' Badr out with orders 5102 and 5105; unassigning 5105 leaves him out, unassigning 5102 frees
     ' him (before: freed at the first, with 5102 still out).
     <Fact>
     Public Sub UnassigningOneOfTwoOrdersKeepsTheDriverOutAndTheLastFreesHim()
@@ -25,11 +25,11 @@ Public Class DispatchUnassignCloseTests
         Next
         d.UpdateDriversAvailable(5101, 2, False)
         Dim users As New DA_Users
-        users.Insert(New BR_Users With {.UserName = "i51dCashier", .UserPass = PublicFunctions.EncryptXl("1234"), .UserFullName = "i51d",
+        users.Insert(New BR_Users With {.UserName = "DeskCashier", .UserPass = PublicFunctions.EncryptXl("1234"), .UserFullName = "Desk",
             .PhoneNo = "", .CardNo = PublicFunctions.EncryptXl(""), .Color = "", .TextColor = "", .UserGroup = 1, .IsActive = True,
             .UserLanguage = 1, .ShiftWorkID = 0, .HiredDate = Date.Today, .UserType = 0, .HoldID = "", .BranchID = 1, .UserImg = New Byte() {}})
         Dim user = AppSession.UserID
-        AppSession.UserID = CInt(SqlStandIn.Scalar(_cs, "SELECT ID FROM dbo.Tbl_Gen_Users WHERE UserName = N'i51dCashier'"))
+        AppSession.UserID = CInt(SqlStandIn.Scalar(_cs, "SELECT ID FROM dbo.Tbl_Gen_Users WHERE UserName = N'DeskCashier'"))
         Dim status As New List(Of Integer)
         Try
             For Each order In {"5105", "5102"}
@@ -56,7 +56,7 @@ Public Class DispatchUnassignCloseTests
         Assert.Equal(2, CInt(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_DriverDispatch WHERE OrderNo IN (5102, 5105) AND Status = 0")))
     End Sub
 
-    ' R10: Ali, Carim and Dana on shift, order 5120 waiting; Dana double-clicked (her click first runs
+    ' Ali, Carim and Dana on shift, order 5120 waiting; Dana double-clicked (her click first runs
     ' the board's dispatch path, which rebuilds the list), the board refreshed while the close dialog
     ' is open, yes: Dana is closed (before: the driver of the current row after the rebuild).
     <Fact>
