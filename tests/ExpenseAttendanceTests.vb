@@ -4,8 +4,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' A saved expense picked in the tree, edited and saved (A4), and In/Out
-' times typed on the attendance grid and saved while still on the row (H3), through the program's
+' A saved expense picked in the tree, edited and saved, and In/Out
+' times typed on the attendance grid and saved while still on the row, through the program's
 ' own forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ExpenseAttendanceTests
@@ -16,14 +16,14 @@ Public Class ExpenseAttendanceTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' A4: each of two expenses of different types, picked in the tree, Edit, Save, keeps its own
+    ' Each of two expenses of different types, picked in the tree, Edit, Save, keeps its own
     ' type and date (Mono's date picker could not parse the date's text, under the program's
     ' day-first culture nor the runner's).
     <Fact>
     Public Sub PickedExpenseKeepsItsTypeAndDateThroughEditAndSave()
         Dim da As New DA_Expenses
-        Dim rent = da.Insert(New BR_Expenses With {.ArExpense = "Rent 31", .EnExpense = "Rent 31"})
-        Dim fuel = da.Insert(New BR_Expenses With {.ArExpense = "Fuel 31", .EnExpense = "Fuel 31"})
+        Dim rent = da.Insert(New BR_Expenses With {.ArExpense = "Shop Rent", .EnExpense = "Shop Rent"})
+        Dim fuel = da.Insert(New BR_Expenses With {.ArExpense = "Van Fuel", .EnExpense = "Van Fuel"})
         Dim a = New DA_AddExpense().Insert(New BR_AddExpense With {.ExpenseID = rent, .ExpenseValue = 10, .DateExpense = #10/13/2026#, .Note = "a"})
         Dim b = New DA_AddExpense().Insert(New BR_AddExpense With {.ExpenseID = fuel, .ExpenseValue = 20, .DateExpense = #11/20/2026#, .Note = "b"})
         DialogRunner.Run(
@@ -54,11 +54,11 @@ Public Class ExpenseAttendanceTests
                                                           Nothing, Nothing, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)).ToArray()
     End Function
 
-    ' H3: In and Out typed for each of two employees and Save pressed while still on that row save
+    ' In and Out typed for each of two employees and Save pressed while still on that row save
     ' each at once; the first is the row the screen opens on.
     <Fact>
     Public Sub TimesTypedOnTheCurrentRowAreSaved()
-        Dim ids = NewEmployees("Ali 31", "Rana 31")
+        Dim ids = NewEmployees("Ali Saleh", "Rana Saleh")
         Dim saved As New List(Of String)
         DialogRunner.Run(
             Sub()
@@ -82,11 +82,11 @@ Public Class ExpenseAttendanceTests
         Assert.Equal({"08:30:00|16:45:00", "08:30:00|16:45:00"}, saved)
     End Sub
 
-    ' H3: two rows typed, the later with a time that can't be read, one Save: nothing is saved (before: the
+    ' Two rows typed, the later with a time that can't be read, one Save: nothing is saved (before: the
     ' earlier row was saved before the error stopped the batch).
     <Fact>
     Public Sub BadTimeOnALaterRowSavesNoRowOfTheBatch()
-        Dim ids = NewEmployees("Omar 31", "Huda 31")
+        Dim ids = NewEmployees("Omar Saleh", "Huda Saleh")
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_HR_Attendance()
