@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' The first sale of the getting-started guide (ST2) straight after the first-run wizard, before any
+' The first sale of the getting-started guide straight after the first-run wizard, before any
 ' login, through the program's own classes against the SQL Server stand-in: Frm_Login's first-run path with the
 ' wizard's Finish, then the opening cash and the POS as the guide's step 8 opens them.
 <Collection("Database")>
