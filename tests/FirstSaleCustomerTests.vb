@@ -20,7 +20,7 @@ Public Class FirstSaleCustomerTests
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
     End Sub
 
-    ' S1: the POS opened once (its customers snapshot taken), a customer added, the POS opened again once the
+    ' The POS opened once (its customers snapshot taken), a customer added, the POS opened again once the
     ' snapshot is due for refresh; its reload merges the new customer into the list, and the first sale (Tea,
     ' F12) stores the walk-in, 1 (before: 0, Mono's combo lost its selection in the merge).
     <Fact>
