@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' A recalled hold (S4) through the program's own classes against the SQL Server stand-in.
+' A recalled hold through the program's own classes against the SQL Server stand-in.
 ' Prices include tax (setting 17); VAT 16 on Tea 5 (default mode), Sugar 3 (inclusive) and Milk 2 (exclusive).
 <Collection("Database")>
 Public Class HoldRecallTaxTests
@@ -31,16 +31,16 @@ Public Class HoldRecallTaxTests
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
     End Sub
 
-    ' S4: the held cart is recalled as Btn_HoldInvoice_Click binds it: 5 + 3 + 2 * 1.16 = 10.32 (before: 5.8 + 3 + 2 = 10.8).
+    ' The held cart is recalled as Btn_HoldInvoice_Click binds it: 5 + 3 + 2 * 1.16 = 10.32 (before: 5.8 + 3 + 2 = 10.8).
     <Fact>
     Public Sub RecalledHoldKeepsTheHeldCartsTotal()
-        HoldTeaSugarMilk("H47")
+        HoldTeaSugarMilk("Recall")
         Dim total As String = Nothing
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
                     Dim h = frm.Handle
-                    DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "H47"})
+                    DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).DataSource = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "Recall"})
                     frm.SumTotal()
                     total = DialogRunner.Ctl(frm, "Lbl_Total").Text
                 End Using
@@ -48,17 +48,17 @@ Public Class HoldRecallTaxTests
         Assert.Equal(10.32, Math.Round(Val(total), 2))
     End Sub
 
-    ' S4: a POS cart with an invoice discount of 1 on Tea 5, Sugar 3 and Milk 2 (10 percent) is held: each held line
+    ' A POS cart with an invoice discount of 1 on Tea 5, Sugar 3 and Milk 2 (10 percent) is held: each held line
     ' keeps the money the cart took off it, 0.5 + 0.3 + 0.2 = 1 (before: the percent times 100, 1000 a line).
     <Fact>
     Public Sub HeldPosCartKeepsEachLinesDiscountValue()
-        HoldTeaSugarMilk("H47D")
+        HoldTeaSugarMilk("Discount")
         Dim held As String = Nothing
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SalesPOS() With {.VarCurrencyDecimalDigit = 3}
                     Dim h = frm.Handle
-                    Dim cart = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "H47D"})
+                    Dim cart = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "Discount"})
                     DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView).DataSource = cart
                     DialogRunner.Ctl(frm, "Lbl_Discount").Text = "1"
                     frm.SumTotal()
