@@ -3,8 +3,8 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Through the program's own classes: held sales (S4), restaurant tables and the
-' kitchen ticket (R1-R4), delivery dispatch (R6-R8), and the salon (B1-B5).
+' Through the program's own classes: held sales, restaurant tables and the
+' kitchen ticket, delivery dispatch, and the salon.
 <Collection("Database")>
 Public Class HoldSalonTests
     Private ReadOnly _sql As SqlStandIn
@@ -45,7 +45,7 @@ Public Class HoldSalonTests
         Return Assert.Throws(Of SqlException)(a).Number
     End Function
 
-    ' S4: what Frm_HoldInvoice does: park, name, list, recall the lines, discard.
+    ' What Frm_HoldInvoice does: park, name, list, recall the lines, discard.
     <Fact>
     Public Sub RetailHoldIsNamedListedRecalledAndDeleted()
         Dim first = DA_HoldTables.CreateHold(1, 1, 1, 0)
@@ -73,7 +73,7 @@ Public Class HoldSalonTests
         Assert.Equal(0, Lines(second).Rows.Count)
     End Sub
 
-    ' R1/R2: tables are defined, a free one takes a cart, a busy one can't be renamed or deleted.
+    ' Tables are defined, a free one takes a cart, a busy one can't be renamed or deleted.
     <Fact>
     Public Sub FreeAndBusyTables()
         DA_HoldTables.Add("T-A")
@@ -112,7 +112,7 @@ Public Class HoldSalonTests
         Assert.Empty(DA_HoldTables.List().Select("ID = 'T-A'"))
     End Sub
 
-    ' R3/R4: the kitchen gets the whole order first, then only new and changed lines; a move
+    ' The kitchen gets the whole order first, then only new and changed lines; a move
     ' carries the sent quantities to the other table.
     <Fact>
     Public Sub KitchenTicketHoldsOnlyTheChangesAndFollowsAMove()
@@ -143,13 +143,13 @@ Public Class HoldSalonTests
         Assert.Equal(1.0, CDbl(DA_HoldTables.KitchenSent("K-2").Rows(0)("Qty")))
     End Sub
 
-    ' R6-R8: a delivery sale waits, goes out with a driver on shift, and comes back delivered.
+    ' A delivery sale waits, goes out with a driver on shift, and comes back delivered.
     <Fact>
     Public Sub DeliveryOrdersGoOutWithADriverAndComeBack()
         Dim d As New ClsDelivery
         d.InsertDriverDispatch("501", "Street 1", "0791", Now, "10:00", 0, 0, "", 7.5, 1, "Cash")
         d.InsertDriverDispatch("502", "Street 2", "0792", Now, "10:05", 0, 0, "", 3, 1, "Cash")
-        Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'P14Driver', N'', N'P14 Driver', 1, 1, 1, 1)")
+        Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'NightDriver', N'', N'Night Driver', 1, 1, 1, 1)")
         Dim driver = d.GetDrivers().Rows(0)
         d.InsertDriversAvailable(CInt(driver("ID")), CStr(driver("DriverName")), 1)
         Assert.Equal(1, d.Get_DriversByStatus(1).Rows.Count)
@@ -184,7 +184,7 @@ Public Class HoldSalonTests
             .CustomerID = 1, .TheStatus = 2, .FromTime = fromTime, .ToTime = toTime, .TotalAppointmentMinute = 45})
     End Function
 
-    ' B1/B2: working hours give the free slots; a booking takes its slot, overlaps are refused,
+    ' Working hours give the free slots; a booking takes its slot, overlaps are refused,
     ' cancelling frees the slot again.
     <Fact>
     Public Sub AppointmentSlotsAndOverlappingBookings()
@@ -210,7 +210,7 @@ Public Class HoldSalonTests
         Assert.Equal(30.0, CDbl(New DA_Appointment().GetPeriodByProductBarcode(New BR_Appointment With {.ProductBarcode = "2001"}).Rows(0)("WarnPeriods")))
     End Sub
 
-    ' B3/B4/B5: steps of a service in their order; a step needs a name; the barber history.
+    ' Steps of a service in their order; a step needs a name; the barber history.
     <Fact>
     Public Sub StandardOperationsAndBarberHistory()
         Dim haircut = CInt(Exec("SELECT ID FROM dbo.Tbl_Products WHERE ProductBarcode = N'2001'"))
