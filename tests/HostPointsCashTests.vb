@@ -15,7 +15,7 @@ Public Class HostPointsCashTests
         Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
     End Sub
 
-    ' ST8 hosted by Frm_Main.MidShowForm: a click on the currency grid activates it; after the
+    ' The currencies screen hosted by Frm_Main.MidShowForm: a click on the currency grid activates it; after the
     ' layout passes that follow, the toolbar (Edit, Delete) is still at the top of the screen.
     <Fact>
     Public Sub HostedScreenKeepsItsToolbarWhenItsGridIsActivated()
@@ -39,7 +39,7 @@ Public Class HostPointsCashTests
         Assert.Equal(0, toolbar.Top)
     End Sub
 
-    ' S11: Frm_CloseCash's total-sales button opens the sales report with room for two rows under
+    ' Frm_CloseCash's total-sales button opens the sales report with room for two rows under
     ' the header of its invoice grid. The report is measured at the first idle it is shown in,
     ' before DialogRunner closes it.
     <Fact>
@@ -68,7 +68,7 @@ Public Class HostPointsCashTests
         Assert.InRange(rowsRoom, 2 * 30, Integer.MaxValue)
     End Sub
 
-    ' ST7 hosted by Frm_Main.MidShowForm: after Btn_Add_Click saves a point and rebinds the grid,
+    ' The points screen hosted by Frm_Main.MidShowForm: after Btn_Add_Click saves a point and rebinds the grid,
     ' the shown columns still fill the grid's width.
     <Fact>
     Public Sub PointsGridColumnsKeepTheirWidthAfterASave()
@@ -81,7 +81,7 @@ Public Class HostPointsCashTests
                     Dim frm As Object = New Frm_Points()
                     main.MidShowForm(frm)
                     DialogRunner.Pump()
-                    For Each name In {"Till 32A", "Till 32B"}
+                    For Each name In {"Front Till A", "Front Till B"}
                         DialogRunner.Ctl(frm, "Txt_ArName").Text = name
                         DialogRunner.Ctl(frm, "Txt_ComputerName").Text = "PC-" & name
                         frm.GetType().GetMethod("Btn_Add_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
@@ -92,7 +92,7 @@ Public Class HostPointsCashTests
                     room = grid.ClientSize.Width - If(grid.RowHeadersVisible, grid.RowHeadersWidth, 0) - SystemInformation.VerticalScrollBarWidth
                 End Using
             End Sub)
-        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_Points WHERE ArName LIKE N'Till 32%'")))
+        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.Tbl_Points WHERE ArName LIKE N'Front Till %'")))
         Assert.InRange(filled, room, Integer.MaxValue)
     End Sub
 End Class
