@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' HR master data (H2), hosted in the main window as the HR menu opens it,
+' HR master data, hosted in the main window as the HR menu opens it,
 ' takes new rows under Mono, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class HrMasterDataTests
@@ -27,7 +27,7 @@ Public Class HrMasterDataTests
                     main.MidShowForm(frm)
                     DialogRunner.Pump()
                     Dim grid = frm.Controls.OfType(Of TabControl)().Single().TabPages(0).Controls.OfType(Of DataGridView)().Single()
-                    For Each name In {"P40 Sales", "P40 Stores"}
+                    For Each name In {"Field Sales", "Main Stores"}
                         Dim box = grid.GetCellDisplayRectangle(grid.Columns("Name").Index, grid.Rows.Count - 1, False)
                         GetType(DataGridView).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(grid,
                             {New MouseEventArgs(MouseButtons.Left, 1, box.X + box.Width \ 2, box.Y + box.Height \ 2, 0)})
@@ -42,6 +42,6 @@ Public Class HrMasterDataTests
                 End Using
             End Sub)
         Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Departments")))
-        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Departments WHERE Name IN (N'P40 Sales', N'P40 Stores')")))
+        Assert.Equal("2", Convert.ToString(SqlStandIn.Scalar(_cs, "SELECT COUNT(*) FROM dbo.HR_Departments WHERE Name IN (N'Field Sales', N'Main Stores')")))
     End Sub
 End Class
