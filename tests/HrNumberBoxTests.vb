@@ -15,8 +15,8 @@ Public Class HrNumberBoxTests
     ' saved with 3 installments.
     <Fact>
     Public Sub AdvanceKeepsTypedInstallmentCount()
-        Dim job = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.HR_JobTitles (Name, IsActive) VALUES (N'Clerk 40', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
-        Dim emp = DA_POS.DA_HR.SaveEmployee(0, DA_POS.DA_HR.NextEmployeeCode(), "Sami 40", Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
+        Dim job = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.HR_JobTitles (Name, IsActive) VALUES (N'Night Clerk', 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim emp = DA_POS.DA_HR.SaveEmployee(0, DA_POS.DA_HR.NextEmployeeCode(), "Sami Khalil", Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
                                             Nothing, job, Nothing, 1, 500D, 0D, 0D, 1, Nothing, 1)
         DialogRunner.Run(
             Sub()
