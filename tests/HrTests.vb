@@ -41,7 +41,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub MasterDataSheetsSaveThroughTheGrid()
-        ' H2: Frm_HR_MasterData edits the LoadLookup table and saves it with SaveLookup.
+        ' Frm_HR_MasterData edits the LoadLookup table and saves it with SaveLookup.
         Dim t = DA_HR.LoadLookup(DA_HR.LookupKind.Departments)
         t.Rows.Add(t.NewRow()) : t.Rows(t.Rows.Count - 1)("Name") = "Sales" : t.Rows(t.Rows.Count - 1)("IsActive") = True
         t.Rows.Add(t.NewRow()) : t.Rows(t.Rows.Count - 1)("Name") = "Stores" : t.Rows(t.Rows.Count - 1)("IsActive") = True
@@ -63,7 +63,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub EmployeesAreSavedLinkedAndMadeFromUsers()
-        ' H1: two employees, one linked to a POS user, the rest made from users; a document; social security.
+        ' Two employees, one linked to a POS user, the rest made from users; a document; social security.
         Dim a = NewEmployee("Huda Employee")
         Dim b = NewEmployee("Omar Employee")
         Assert.Equal(CStr(CInt(Scalar("SELECT Code FROM dbo.HR_Employees WHERE ID = @p0", b)) + 1), DA_HR.NextEmployeeCode())
@@ -95,7 +95,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub AttendanceIsSavedAndPulledFromTheCheckIns()
-        ' H3: one day typed in, another employee's day pulled from the POS check-in/out log.
+        ' One day typed in, another employee's day pulled from the POS check-in/out log.
         Dim shiftId = CInt(Scalar("INSERT INTO dbo.Tbl_ShiftWork (ArName, StartShift, EndShift) VALUES (N'Day', '2000-01-01 09:00', '2000-01-01 17:00'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         DA_HR.SyncUsers(1)
         Dim a = DA_HR.SaveEmployee(0, DA_HR.NextEmployeeCode(), "Late Comer", Nothing, Nothing, Nothing, Nothing, #1/1/2024#,
@@ -125,7 +125,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub LeavesRefuseOverlapsAndOverdrawnBalances()
-        ' H4 and its rules: an overlapping request is found, approval follows the balance.
+        ' Leaves and their rules: an overlapping request is found, approval follows the balance.
         Dim job = CInt(Scalar("INSERT INTO dbo.HR_JobTitles (Name) VALUES (N'Clerk'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim typ = CInt(Scalar("INSERT INTO dbo.HR_LeaveTypes (Name, DaysPerYear, IsPaid) VALUES (N'Annual', 5, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim e = NewEmployee("Leave Taker", 600D, job)
@@ -151,7 +151,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub AdvanceScheduleFollowsPostponementEditAndRepayment()
-        ' H5: 300 in three installments from June; June postponed to after August.
+        ' Advances: 300 in three installments from June; June postponed to after August.
         Dim job = CInt(Scalar("INSERT INTO dbo.HR_JobTitles (Name) VALUES (N'Driver'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim e = NewEmployee("Advance Taker", 600D, job)
         Dim adv = DA_HR.AddAdvance(e, #5/20/2025#, 300D, 3, "car", 1, 0D, #6/1/2025#)
@@ -181,7 +181,7 @@ Public Class HrTests
 
     <Fact>
     Public Sub PayrollNetTakesAbsenceLeaveSocialSecurityAndAdvances()
-        ' H6: the month generated, approved, posted, paid; net after the deductions.
+        ' The month generated, approved, posted, paid; net after the deductions.
         DA_HR.SetSetting("SS_EmployeePct", "7.5")
         DA_HR.SetSetting("SS_CompanyPct", "14.25")
         Assert.Equal("7.5", DA_HR.GetSetting("SS_EmployeePct", "0"))
@@ -258,7 +258,7 @@ Public Class HrPostingTests
 
     <Fact>
     Public Sub AdvanceRepaymentAndPayrollArePosted()
-        ' H7: the HR keys of the account map (LIKE 'HR[_]%'), linked by the template.
+        ' The HR keys of the account map (LIKE 'HR[_]%'), linked by the template.
         Dim map = DA_HR.AccountMap()
         Assert.Equal(7, map.Rows.Count)
         Assert.All(map.Rows.Cast(Of DataRow), Sub(r) Assert.False(IsDBNull(r("AccountID"))))
