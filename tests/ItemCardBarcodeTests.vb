@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' I1: an item opened on the item card by its typed barcode and saved by Edit with no
+' An item opened on the item card by its typed barcode and saved by Edit with no
 ' change keeps its type, tax mode and scale settings, through Frm_Products against the stand-in.
 <Collection("Database")>
 Public Class ItemCardBarcodeTests
