@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' The item card (I1) under Mono. The box beside "الكمية" is the
+' The item card under Mono. The box beside "الكمية" is the
 ' item's own quantity box, and a click on the store cell's arrow of an item without store rows
 ' opens the store list, through the program's own screen against the SQL Server stand-in.
 <Collection("Database")>
@@ -41,7 +41,7 @@ Public Class ItemCardTests
     ' empty rows and no list).
     <Fact>
     Public Sub StoreArrowOfAnItemWithoutStoreRowsOpensTheList()
-        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Stores (ArName, EnName, BranchID) VALUES (N'P36 Shelf', N'P36 Shelf', 1)")
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Stores (ArName, EnName, BranchID) VALUES (N'Back Shelf', N'Back Shelf', 1)")
         Dim rows As Integer = -1, dropped As Boolean
         DialogRunner.Run(
             Sub()
@@ -49,8 +49,8 @@ Public Class ItemCardTests
                     frm.Show()
                     DialogRunner.Pump()
                     Dim code = DialogRunner.Ctl(frm, "Txt_ProductBarcode").Text
-                    DialogRunner.Ctl(frm, "Txt_ProductNameAr").Text = "P36 tea"
-                    DialogRunner.Ctl(frm, "Txt_ProductNameEn").Text = "P36 tea"
+                    DialogRunner.Ctl(frm, "Txt_ProductNameAr").Text = "Shelf tea"
+                    DialogRunner.Ctl(frm, "Txt_ProductNameEn").Text = "Shelf tea"
                     DialogRunner.Ctl(frm, "Txt_SellPrice").Text = "5"
                     GetType(Frm_Products).GetMethod("Btn_Add_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {Nothing, EventArgs.Empty})
                     frm.SearchProductsByBarcode(code)
