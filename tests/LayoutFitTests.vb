@@ -24,7 +24,7 @@ Public Class LayoutFitTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' U1: the two visible links (the language link and the password/PIN link) each draw the whole
+    ' The two visible links (the language link and the password/PIN link) each draw the whole
     ' of their text.
     <Fact>
     Public Sub LoginLinksDrawTheirWholeText()
@@ -51,7 +51,7 @@ Public Class LayoutFitTests
         Next
     End Sub
 
-    ' ST1, step 3: choosing "taxable" leaves the radio buttons and check boxes clear of any
+    ' Step 3 of the first-run setup wizard: choosing "taxable" leaves the radio buttons and check boxes clear of any
     ' vertical scrollbar that scrolls them.
     <Fact>
     Public Sub TaxStepKeepsItsChoicesClearOfTheScrollbar()
