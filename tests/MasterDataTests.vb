@@ -65,7 +65,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub ItemCardCreatesEditsAndDeletesItemsWithStoreQuantities()
-        ' I1 as Frm_Products saves: next code of the group, duplicate check, insert, opening
+        ' Items as Frm_Products saves them: next code of the group, duplicate check, insert, opening
         ' quantity in a second store, edit, the delete checks and the delete.
         Dim groups As New DA_GroupItems
         Dim gid = groups.Insert(New BR_GroupItems With {.ArName = "Drinks", .EnName = "Drinks", .IsActive = True, .Ordered = 1})
@@ -114,7 +114,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub ScaleItemsNumberFromTheirScaleKeyAndGroupDeletePreviewsBlockedItems()
-        ' I8/D7/I9: next scale barcode per key, scale formats, and the group delete preview.
+        ' Next scale barcode per key, scale formats, and the group delete preview.
         Dim products As New DA_Products
         Dim groups As New DA_GroupItems
         Dim gid = groups.Insert(New BR_GroupItems With {.ArName = "Weighed", .IsActive = True})
@@ -154,7 +154,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub PackUnitsFlavoursAndAlternativesLinkItems()
-        ' I2-I4 as the item card saves its sections.
+        ' Pack units, flavours and alternatives as the item card saves its sections.
         Dim products As New DA_Products
         For Each bc In {"5001", "5002", "5003"}
             products.Insert(NewItem(1, bc, "Item " & bc, 0))
@@ -177,7 +177,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub CustomersRefuseADuplicatePhoneAndADeleteOnceTheyHaveASale()
-        ' C1/C2 as Frm_Customers and Frm_CustomersGroups call them.
+        ' Customers and customer groups as Frm_Customers and Frm_CustomersGroups call them.
         Dim groups As New DA_CustomersGroups
         Dim gid = groups.Insert(New BR_CustomersGroups With {.ArName = "Wholesale", .EnName = "Wholesale", .IsActive = True})
         Assert.Equal(1, groups.CheckCustomerGroupIsExsist(New BR_CustomersGroups With {.ArName = "Wholesale"}))
@@ -201,7 +201,7 @@ Public Class MasterDataTests
 
     <Fact>
     Public Sub SuppliersTaxesCurrenciesAndAddOnsKeepTheirLists()
-        ' C3/C4, ST9, ST8, I12 and the ST2 checklist counts.
+        ' Suppliers and their groups, taxes, currencies, add-ons and the getting-started checklist counts.
         Dim sg As New DA_SuppliersGroup
         Dim sgid = sg.Insert(New BR_SuppliersGroup With {.ArName = "Local", .IsActive = True})
         Dim suppliers As New DA_Suppliers
