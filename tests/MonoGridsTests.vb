@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' The invoice search's summary bar after the payment filter (S5) and the sales report's
-' red return lines (RP2), under Mono, through the program's own forms against the SQL Server stand-in. Today: a
+' The invoice search's summary bar after the payment filter and the sales report's
+' red return lines, under Mono, through the program's own forms against the SQL Server stand-in. Today: a
 ' cash sale of 4 (Tea returned, Sugar kept), a credit sale of 5 and a cash sale of 6.
 <Collection("Database")>
 Public Class MonoGridsTests
@@ -26,7 +26,7 @@ Public Class MonoGridsTests
         DocScope.BranchFilter = -1
     End Sub
 
-    ' S5: the first payment choice picked: the summary bar counts and sums the rows shown (before, under Mono: the
+    ' The first payment choice picked: the summary bar counts and sums the rows shown (before, under Mono: the
     ' bar kept the unfiltered 3 / 15.00).
     <Fact>
     Public Sub SearchSummaryFollowsThePaymentFilter()
@@ -49,7 +49,7 @@ Public Class MonoGridsTests
         Assert.Equal(shown, bar)
     End Sub
 
-    ' RP2: the lines of the first sale: only the returned Tea is red (before, under Mono: Sugar too, since the rows
+    ' The lines of the first sale: only the returned Tea is red (before, under Mono: Sugar too, since the rows
     ' share one DefaultCellStyle).
     <Fact>
     Public Sub SalesReportPaintsOnlyTheReturnedLineRed()
