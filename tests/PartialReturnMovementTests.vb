@@ -2,7 +2,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' A partial return (S3) seen by the item movement report and reconcile (I16), through
+' A partial return seen by the item movement report and reconcile, through
 ' the program's own classes against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PartialReturnMovementTests
@@ -17,7 +17,7 @@ Public Class PartialReturnMovementTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' I16: a two-line sale of which only the tea line is ticked for return. SaveInvoice stores the
+    ' A two-line sale of which only the tea line is ticked for return. SaveInvoice stores the
     ' unticked sugar line with its full return quantity (IsReturnCheck 0) and leaves its stock out;
     ' the report shows no return of sugar, reconcile finds no difference and the return document
     ' is not a full refund.
