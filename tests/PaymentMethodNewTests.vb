@@ -24,7 +24,7 @@ Public Class PaymentMethodNewTests
                     DialogRunner.Pump()
                     Dim button = Function(t As String) All(frm).OfType(Of Button)().First(Function(b) b.Text = UiText.T(t))
                     button("جديد").PerformClick()
-                    All(frm).OfType(Of TextBox)().First().Text = "P47 Voucher"
+                    All(frm).OfType(Of TextBox)().First().Text = "Gift Voucher"
                     button("حفظ").PerformClick()
                     DialogRunner.Pump()
                 End Using
