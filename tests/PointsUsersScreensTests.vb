@@ -32,15 +32,15 @@ Public Class PointsUsersScreensTests
                     card = Ctl(frm, "GroupBox3").Bounds
                     gridBox = Ctl(frm, "GroupBox2").Bounds
                     display = frm.DisplayRectangle
-                    Ctl(frm, "Txt_ArName").Text = "Till 24"
-                    Ctl(frm, "Txt_ComputerName").Text = "PC-P24"
+                    Ctl(frm, "Txt_ArName").Text = "Side Till"
+                    Ctl(frm, "Txt_ComputerName").Text = "PC-SIDE"
                     DirectCast(Ctl(frm, "Cmb_HoldID"), ComboBox).SelectedIndex = 0
                     Click(frm, "Btn_Add_Click")
                 End Using
             End Sub)
         Assert.InRange(card.Right, 1, display.Width)
         Assert.InRange(gridBox.Height, 50, 700)
-        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Points WHERE ArName = N'Till 24'"))
+        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Points WHERE ArName = N'Side Till'"))
     End Sub
 
     ' Frm_Users.Btn_Add_Click with the placeholder saves an empty HoldID; a table keeps its name.
@@ -52,7 +52,7 @@ Public Class PointsUsersScreensTests
                 Using frm As New Frm_Users()
                     frm.Show()
                     Application.DoEvents()
-                    For Each u In {New With {.Name = "p24a", .Hold = 0}, New With {.Name = "p24b", .Hold = 1}}
+                    For Each u In {New With {.Name = "sara", .Hold = 0}, New With {.Name = "omar", .Hold = 1}}
                         Ctl(frm, "Txt_UserName").Text = u.Name
                         Ctl(frm, "Txt_UserPass").Text = "Pass1234"
                         Ctl(frm, "Txt_UserFullName").Text = u.Name
@@ -63,8 +63,8 @@ Public Class PointsUsersScreensTests
                     Next
                 End Using
             End Sub)
-        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'p24a'"))
-        Assert.Equal("Table 1", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'p24b'"))
+        Assert.Equal("", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'sara'"))
+        Assert.Equal("Table 1", Scalar("SELECT HoldID FROM dbo.Tbl_Gen_Users WHERE UserName = N'omar'"))
     End Sub
 
     Private Shared Function Ctl(frm As Form, name As String) As Control
