@@ -4,8 +4,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Held tables (R2/R4), the barber hold (B4), the dispatch reminder (R11), F1 on the
-' POS (S1) and typing in the POS customer box (S9), through the program's own classes against the
+' Held tables, the barber hold, the dispatch reminder, F1 on the
+' POS and typing in the POS customer box, through the program's own classes against the
 ' SQL Server stand-in.
 <Collection("Database")>
 Public Class PosTests
@@ -20,14 +20,14 @@ Public Class PosTests
             End Sub)
     End Sub
 
-    ' R2/R4: a recalled table, a line removed with the cross, parked again: the hold keeps only the
+    ' A recalled table, a line removed with the cross, parked again: the hold keeps only the
     ' other line and its total, and the kitchen gets a DELTA cancelling the removed one.
     <Fact>
     Public Sub LineRemovedFromARecalledTableStaysRemovedAndTheKitchenGetsItsCancel()
-        DA_HoldTables.Add("R2-A")
-        AddLine("R2-A", "2701", 1, 2, 1)
-        AddLine("R2-A", "2702", 1, 3, 2)
-        KitchenTicket.AfterHold("R2-A", True)
+        DA_HoldTables.Add("Terrace")
+        AddLine("Terrace", "2701", 1, 2, 1)
+        AddLine("Terrace", "2702", 1, 3, 2)
+        KitchenTicket.AfterHold("Terrace", True)
         Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
         Dim gridRows As Integer = -1
         DialogRunner.Run(
@@ -37,29 +37,29 @@ Public Class PosTests
                     frm.ScreenPermissions()
                     Dim grid = DirectCast(Ctl(frm, "gv_data"), DataGridView)
                     ' Recalled as Btn_HoldInvoice_Click binds it; the cross is column 0 of the coffee line.
-                    Dim recalled = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "R2-A"})
+                    Dim recalled = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "Terrace"})
                     grid.DataSource = recalled
                     Dim coffee = grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CStr(r.Cells("Col_Barcode").Value) = "2702").Index
                     Invoke(frm, "gv_data_CellClick", grid, New DataGridViewCellEventArgs(0, coffee))
                     gridRows = grid.Rows.Count
                     ' F3 on the recalled table: the bound table is written back and the kitchen told.
                     recalled.AcceptChanges()
-                    frm.UpdateHoldDetails("R2-A", recalled)
-                    KitchenTicket.AfterHold("R2-A", False)
+                    frm.UpdateHoldDetails("Terrace", recalled)
+                    KitchenTicket.AfterHold("Terrace", False)
                 End Using
             End Sub)
         Assert.Equal(1, gridRows)
-        Assert.Equal("1:2701", Scalar("SELECT CAST(COUNT(*) AS nvarchar(10)) + N':' + MIN(ProductBarcode) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = N'R2-A'"))
-        Assert.Equal(2.0, CDbl(Scalar("SELECT Total FROM dbo.Tbl_HoldInvoice WHERE ID = N'R2-A'")))
-        Assert.Equal("DELTA|2702:1->0", Scalar("SELECT TOP 1 Kind + N'|' + Body FROM dbo.Tbl_KitchenLog WHERE HoldID = N'R2-A' ORDER BY ID DESC"))
+        Assert.Equal("1:2701", Scalar("SELECT CAST(COUNT(*) AS nvarchar(10)) + N':' + MIN(ProductBarcode) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = N'Terrace'"))
+        Assert.Equal(2.0, CDbl(Scalar("SELECT Total FROM dbo.Tbl_HoldInvoice WHERE ID = N'Terrace'")))
+        Assert.Equal("DELTA|2702:1->0", Scalar("SELECT TOP 1 Kind + N'|' + Body FROM dbo.Tbl_KitchenLog WHERE HoldID = N'Terrace' ORDER BY ID DESC"))
     End Sub
 
-    ' B4: a barber's F3 on a point with no table of its own opens the table map without a cast
+    ' A barber's F3 on a point with no table of its own opens the table map without a cast
     ' error; the chair picked then takes the lines.
     <Fact>
     Public Sub BarberHoldOnAPointWithoutATableOpensTheMapAndParksOnTheChairPicked()
-        DA_HoldTables.Add("B4-1")
-        Scalar("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID, HoldID) VALUES (N'B4', N'B4', 1, N'')")
+        DA_HoldTables.Add("Chair 1")
+        Scalar("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID, HoldID) VALUES (N'Salon', N'Salon', 1, N'')")
         Frm_Login.PointNo = Scalar("SELECT MAX(ID) FROM dbo.Tbl_Points")
         Dim lines As New DataTable()
         For Each c In {"ProductBarcode", "PtoductsDesc"}
@@ -79,7 +79,7 @@ Public Class PosTests
                         frm.Show()
                         Application.DoEvents()
                         mapOpen = frm.Visible AndAlso Not frm.IsDisposed
-                        Invoke(frm, "Pnl_Hold_Click", New Button With {.Name = "B4-1", .Text = "B4-1"}, EventArgs.Empty)
+                        Invoke(frm, "Pnl_Hold_Click", New Button With {.Name = "Chair 1", .Text = "Chair 1"}, EventArgs.Empty)
                     End Using
                 End Sub)
             Assert.Empty(shown)
@@ -87,11 +87,11 @@ Public Class PosTests
             AppSession.UserID = userBefore
         End Try
         Assert.True(mapOpen)
-        Assert.Equal("1:2701", Scalar("SELECT CAST(COUNT(*) AS nvarchar(10)) + N':' + MIN(ProductBarcode) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = N'B4-1'"))
-        Assert.Equal("True", Scalar("SELECT HoldStatus FROM dbo.Tbl_HoldInvoice WHERE ID = N'B4-1'"))
+        Assert.Equal("1:2701", Scalar("SELECT CAST(COUNT(*) AS nvarchar(10)) + N':' + MIN(ProductBarcode) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = N'Chair 1'"))
+        Assert.Equal("True", Scalar("SELECT HoldStatus FROM dbo.Tbl_HoldInvoice WHERE ID = N'Chair 1'"))
     End Sub
 
-    ' R11: the reminder counts down from its start value and closes itself at zero.
+    ' The reminder counts down from its start value and closes itself at zero.
     <Fact>
     Public Sub DispatchReminderCountsDownFromItsStartAndClosesItself()
         Dim start As String = Nothing, lastShown As String = Nothing, openBeforeLast As Boolean, closedAtZero As Boolean
@@ -118,7 +118,7 @@ Public Class PosTests
         Assert.True(closedAtZero)
     End Sub
 
-    ' S1: F1 on the POS opens the item search, as the magnifier button does.
+    ' F1 on the POS opens the item search, as the magnifier button does.
     <Fact>
     Public Sub F1OnThePosOpensTheItemSearch()
         Dim shown = DialogRunner.Run(
@@ -131,7 +131,7 @@ Public Class PosTests
         Assert.Contains(shown, Function(s) s.StartsWith(New Frm_SearchProducts(True, "").Text))
     End Sub
 
-    ' S9: typing into a lookup box keeps the keys in the box while its list opens, so the text is
+    ' Typing into a lookup box keeps the keys in the box while its list opens, so the text is
     ' searched and Enter on a name that matches nobody hands it to the add action.
     <Fact>
     Public Sub TypingInTheLookupBoxKeepsTheFocusAndEnterAddsAnUnknownName()
