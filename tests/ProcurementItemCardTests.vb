@@ -21,7 +21,7 @@ Public Class ProcurementItemCardTests
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x}.Concat(All(x)))
     End Function
 
-    ' P10: the sidebar list scrolls to its end, where the settings entry (approval rules) then lies
+    ' The sidebar list scrolls to its end, where the settings entry (approval rules) then lies
     ' inside the list (before: no scroll range, the entry stayed below the list's bottom).
     <Fact>
     Public Sub ProcurementSidebarScrollsToTheSettingsEntry()
@@ -45,7 +45,7 @@ Public Class ProcurementItemCardTests
         Assert.True(list.Contains(entry), entry.ToString() & " outside " & list.ToString())
     End Sub
 
-    ' I1: the barcode, English name and cost boxes lie inside the card, and the third row of the
+    ' The barcode, English name and cost boxes lie inside the card, and the third row of the
     ' extra-data panel (first cost), opened, inside its scroll host (before: the right column ran past the
     ' window's edge and the panel showed one row).
     <Fact>
