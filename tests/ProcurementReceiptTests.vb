@@ -94,7 +94,7 @@ Public Class ProcurementReceiptTests
         Dim da As New DA_MasterPurchase
         Dim h As New BR_MasterPurchase With {.InvoiceID = da.GetMaxID(), .InvoiceDate = Today, .InvoiceTime = Now, .PrintNo = 0,
             .UserID = DA_Users.OwnerUserId(), .PointNo = 1, .CompanyID = 1, .BranchID = 1, .StoreID = 1, .SupplierID = Supplier(),
-            .Year = Today.Year, .TotalValue = 10, .PurchaseTypeID = 1, .SupplierInvoiceNumber = "S48", .Note = "", .ChangeValue = 0,
+            .Year = Today.Year, .TotalValue = 10, .PurchaseTypeID = 1, .SupplierInvoiceNumber = "SUP-100", .Note = "", .ChangeValue = 0,
             .ReceivedStore = 0, .CurrancyID = 1, .InvoiceWithTax = 2}
         Assert.Equal(1, da.Insert(h))
         For i = 0 To lines.Length - 1
