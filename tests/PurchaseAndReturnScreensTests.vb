@@ -2,9 +2,9 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' The purchase screen (P1) opens with its calculator pad hidden and its keys in
+' The purchase screen opens with its calculator pad hidden and its keys in
 ' keypad order, its lines grid shows its columns wide enough to read, a quantity typed into a
-' line's cell is kept and saved; the sales return (S3) shows its return-quantity column wide
+' line's cell is kept and saved; the sales return shows its return-quantity column wide
 ' enough to read. Through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PurchaseAndReturnScreensTests
@@ -21,7 +21,7 @@ Public Class PurchaseAndReturnScreensTests
         Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
     End Sub
 
-    ' P1: the pad is not over the lines at open; its digits sit 7 8 9 / 4 5 6 / 1 2 3 inside it.
+    ' The pad is not over the lines at open; its digits sit 7 8 9 / 4 5 6 / 1 2 3 inside it.
     <Fact>
     Public Sub PurchaseScreenOpensWithThePadHiddenAndItsKeysInKeypadOrder()
         Dim padShown As Boolean = True, rows As New List(Of String), outside As New List(Of String)
@@ -47,7 +47,7 @@ Public Class PurchaseAndReturnScreensTests
         Assert.Empty(outside)
     End Sub
 
-    ' P1: with two lines the grid shows the line columns, none squeezed to "..." (25 columns of
+    ' With two lines the grid shows the line columns, none squeezed to "..." (25 columns of
     ' about 23 px before).
     <Fact>
     Public Sub PurchaseLinesGridShowsItsLineColumnsWideEnoughToRead()
@@ -70,7 +70,7 @@ Public Class PurchaseAndReturnScreensTests
         Assert.Empty(narrow)
     End Sub
 
-    ' P1: "12" typed into a line's quantity cell stays 12 (its first key was selected and replaced)
+    ' "12" typed into a line's quantity cell stays 12 (its first key was selected and replaced)
     ' and the saved invoice has it.
     <Fact>
     Public Sub QuantityTypedIntoALineCellIsKeptAndSaved()
@@ -107,7 +107,7 @@ Public Class PurchaseAndReturnScreensTests
         Assert.Equal(1.0, CDbl(Scalar("SELECT Qty FROM dbo.Tbl_DetailsPurchase WHERE SInvoiceID = @p0 AND ProductBarcode = N'3202'", invoice)))
     End Sub
 
-    ' S3: switched to return mode, the return-quantity column (المرتجع) takes its share of the
+    ' Switched to return mode, the return-quantity column (المرتجع) takes its share of the
     ' grid like the quantity column (it kept a stale 22 px under Mono).
     <Fact>
     Public Sub ReturnModeShowsTheReturnQuantityColumnWideEnoughToRead()
