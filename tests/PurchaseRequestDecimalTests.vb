@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' A purchase request line (P6) takes a decimal price and quantity typed into
+' A purchase request line takes a decimal price and quantity typed into
 ' its cells, through the program's own screen against the SQL Server stand-in.
 <Collection("Database")>
 Public Class PurchaseRequestDecimalTests
