@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports PointOfSale_System
 
 ' Through the program's own screens against the SQL Server
-' stand-in: the purchase total shows before saving (P1), the suppliers grid can be read (C3), the
-' customer statement's receipts can be read and its print button is labelled inside its box (RP5).
+' stand-in: the purchase total shows before saving, the suppliers grid can be read, the
+' customer statement's receipts can be read and its print button is labelled inside its box.
 <Collection("Database")>
 Public Class PurchaseTotalTests
     Private Shared _cs As String
@@ -21,7 +21,7 @@ Public Class PurchaseTotalTests
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
     End Sub
 
-    ' P1: with two lines the total label holds the running total and is tall and wide enough for
+    ' With two lines the total label holds the running total and is tall and wide enough for
     ' it at its 28 pt font (150x24 before: Mono painted nothing).
     <Fact>
     Public Sub PurchaseTotalLabelShowsTheRunningTotal()
@@ -60,7 +60,7 @@ Public Class SupplierGridTests
             End Sub)
     End Sub
 
-    ' C3: the suppliers list card shows the supplier's name and phone, each wide enough for its
+    ' The suppliers list card shows the supplier's name and phone, each wide enough for its
     ' text (all twelve columns were about 20 px each).
     <Fact>
     Public Sub SuppliersGridShowsNameAndPhoneReadable()
@@ -94,7 +94,7 @@ Public Class StatementTests
             End Sub)
     End Sub
 
-    ' RP5: the receipts grid shows each receipt's shown cells whole (about twelve columns were
+    ' The receipts grid shows each receipt's shown cells whole (about twelve columns were
     ' squeezed to "..." before).
     <Fact>
     Public Sub StatementReceiptsAreReadable()
@@ -116,7 +116,7 @@ Public Class StatementTests
         Assert.Empty(cut)
     End Sub
 
-    ' RP5: the print button beside the totals is labelled, whole inside the totals box and wide
+    ' The print button beside the totals is labelled, whole inside the totals box and wide
     ' enough for its caption (it was a blank block, cut at the box's edge).
     <Fact>
     Public Sub StatementPrintButtonIsLabelledInsideTheTotalsBox()
