@@ -3,8 +3,8 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' Driver names on the dispatch board (R6), and the purchase invoice
-' search, purchase report (RP3), split-table (R3) and appointment services (B1) grids show the
+' Driver names on the dispatch board, and the purchase invoice
+' search, purchase report, split-table and appointment services grids show the
 ' columns a user reads, each wide enough for its text, through the program's own forms against
 ' the SQL Server stand-in.
 <Collection("Database")>
@@ -30,7 +30,7 @@ Public Class ReadableGridsTests
         Return DialogRunner.CutCells(grid.Rows.Cast(Of DataGridViewRow)().SelectMany(Function(r) r.Cells.OfType(Of DataGridViewTextBoxCell)()).Where(Function(c) c.Visible))
     End Function
 
-    ' R6: "Khalid Mahmoud Haddad" on shift and "Yousef Ibrahim Nasser" out read whole (before:
+    ' "Khalid Mahmoud Haddad" on shift and "Yousef Ibrahim Nasser" out read whole (before:
     ' "Khalid Mahmoud H..." beside the id column, "Khalid Mah..." beside the out time and count).
     <Fact>
     Public Sub DispatchBoardShowsOrdinaryDriverNamesWhole()
@@ -71,7 +71,7 @@ Public Class ReadableGridsTests
         Assert.Empty(cut)
     End Sub
 
-    ' RP3: the report's invoice grid and the lines of its first invoice read whole.
+    ' The report's invoice grid and the lines of its first invoice read whole.
     <Fact>
     Public Sub PurchaseReportGridsAreReadable()
         Dim cut As New List(Of String), rows As Integer, lines As Integer
@@ -93,18 +93,18 @@ Public Class ReadableGridsTests
         Assert.Empty(cut)
     End Sub
 
-    ' R3: a held table's two lines read whole in the split dialog the table map opens.
+    ' A held table's two lines read whole in the split dialog the table map opens.
     <Fact>
     Public Sub SplitTableLinesAreReadable()
-        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_HoldInvoice (ID, HoldStatus, StoreID, CustomerID, Total, BranchID) VALUES (N'P40T1', 1, 1, 1, 28.5, 1); " &
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_HoldInvoice (ID, HoldStatus, StoreID, CustomerID, Total, BranchID) VALUES (N'Patio 1', 1, 1, 1, 28.5, 1); " &
                           "INSERT INTO dbo.Tbl_DetailsHold (SInvoiceID, ProductBarcode, PtoductsDesc, Price, SellPrice, Qty, Total, DiscountPer, TaxPer, TaxValue, serial, GroupID, Cost, IndexRow) VALUES " &
-                          "(N'P40T1', N'4001', N'Chicken Shawarma Plate', 4.5, 4.5, 1, 4.5, 0, 0, 0, 0, 1, 2, 1), (N'P40T1', N'4002', N'Mixed Grill Family Meal', 12, 12, 2, 24, 0, 0, 0, 0, 1, 6, 2); SELECT 1")
+                          "(N'Patio 1', N'4001', N'Chicken Shawarma Plate', 4.5, 4.5, 1, 4.5, 0, 0, 0, 0, 1, 2, 1), (N'Patio 1', N'4002', N'Mixed Grill Family Meal', 12, 12, 2, 24, 0, 0, 0, 0, 1, 6, 2); SELECT 1")
         Dim cut As New List(Of String), rows As Integer
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SplitTables()
-                    frm.HoldID = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "P40T1"})
-                    DialogRunner.Ctl(frm, "lbl_TableName").Text = "P40T1"
+                    frm.HoldID = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "Patio 1"})
+                    DialogRunner.Ctl(frm, "lbl_TableName").Text = "Patio 1"
                     frm.Show()
                     DialogRunner.Pump()
                     Dim grid = DirectCast(DialogRunner.Ctl(frm, "GV_From"), DataGridView)
@@ -121,14 +121,14 @@ Public Class ReadableGridsTests
     ' old row and threw).
     <Fact>
     Public Sub SplitSourceClickedAfterItsLinesMovedThrowsNothing()
-        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_HoldInvoice (ID, HoldStatus, StoreID, CustomerID, Total, BranchID) VALUES (N'P40T2', 1, 1, 1, 28.5, 1); " &
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_HoldInvoice (ID, HoldStatus, StoreID, CustomerID, Total, BranchID) VALUES (N'Patio 2', 1, 1, 1, 28.5, 1); " &
                           "INSERT INTO dbo.Tbl_DetailsHold (SInvoiceID, ProductBarcode, PtoductsDesc, Price, SellPrice, Qty, Total, DiscountPer, TaxPer, TaxValue, serial, GroupID, Cost, IndexRow) VALUES " &
-                          "(N'P40T2', N'4001', N'Tea', 4.5, 4.5, 1, 4.5, 0, 0, 0, 0, 1, 2, 1), (N'P40T2', N'4002', N'Coffee', 12, 12, 2, 24, 0, 0, 0, 0, 1, 6, 2); SELECT 1")
+                          "(N'Patio 2', N'4001', N'Tea', 4.5, 4.5, 1, 4.5, 0, 0, 0, 0, 1, 2, 1), (N'Patio 2', N'4002', N'Coffee', 12, 12, 2, 24, 0, 0, 0, 0, 1, 6, 2); SELECT 1")
         Dim moved As Integer
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_SplitTables()
-                    frm.HoldID = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "P40T2"})
+                    frm.HoldID = New DA_DetailsHold()._GetDetails(New BR_DetailsHold With {.SInvoiceID = "Patio 2"})
                     frm.Show()
                     DialogRunner.Pump()
                     Dim source = DirectCast(DialogRunner.Ctl(frm, "GV_From"), DataGridView)
@@ -143,7 +143,7 @@ Public Class ReadableGridsTests
         Assert.Equal(2, moved)
     End Sub
 
-    ' B1: two services added to an appointment read whole in its services grid.
+    ' Two services added to an appointment read whole in its services grid.
     <Fact>
     Public Sub AppointmentServicesAreReadable()
         Dim cut As New List(Of String), rows As Integer
