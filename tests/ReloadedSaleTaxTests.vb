@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' S3/S5: a sale loaded again after the point's "prices include tax" was unticked, through the
+' A sale loaded again after the point's "prices include tax" was unticked, through the
 ' program's own Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ReloadedSaleTaxTests
