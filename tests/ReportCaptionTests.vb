@@ -12,11 +12,11 @@ Public Class ReportCaptionTests
     Public Sub New(sql As SqlStandIn)
         sql.UseMigratedDatabase("ReportCaption", _cs,
             Sub()
-                Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch P26', N'Branch P26', 1)")
-                Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point P26', N'Point P26', 1)")
-                Exec("INSERT INTO dbo.Tbl_CustomersGroups (ArName, EnName, IsActive) VALUES (N'Group P26', N'Group P26', 1)")
-                Exec("INSERT INTO dbo.Tbl_Customers (GroupID, CustName, PayType, IsActive) VALUES (1, N'Cust P26', 1, 1)")
-                Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'user p26', N'x', N'User P26', 1, 1, 1, 0)")
+                Exec("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Branch Ridge', N'Branch Ridge', 1)")
+                Exec("INSERT INTO dbo.Tbl_Points (ArName, EnName, BranchID) VALUES (N'Point Ridge', N'Point Ridge', 1)")
+                Exec("INSERT INTO dbo.Tbl_CustomersGroups (ArName, EnName, IsActive) VALUES (N'Group Ridge', N'Group Ridge', 1)")
+                Exec("INSERT INTO dbo.Tbl_Customers (GroupID, CustName, PayType, IsActive) VALUES (1, N'Cust Ridge', 1, 1)")
+                Exec("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, IsActive, UserLanguage, UserType) VALUES (N'user ridge', N'x', N'User Ridge', 1, 1, 1, 0)")
             End Sub)
         GeneralApp.LookupCache.Clear()
     End Sub
@@ -43,12 +43,12 @@ Public Class ReportCaptionTests
                     Next
                 End Using
             End Sub)
-        Assert.Contains("Cust P26", lists("العميل"))
-        Assert.Contains("Branch P26", lists("الفرع"))
-        Assert.Contains("Point P26", lists("رقم نقطة البيع"))
-        Assert.Contains("user p26", lists("المستخدم"))
+        Assert.Contains("Cust Ridge", lists("العميل"))
+        Assert.Contains("Branch Ridge", lists("الفرع"))
+        Assert.Contains("Point Ridge", lists("رقم نقطة البيع"))
+        Assert.Contains("user ridge", lists("المستخدم"))
         Assert.Contains("نقدي", lists("طريقة الدفع"))
-        Assert.Contains("Group P26", lists("مجموعة العملاء"))
+        Assert.Contains("Group Ridge", lists("مجموعة العملاء"))
     End Sub
 
     Private Shared Sub Exec(sqlText As String)
