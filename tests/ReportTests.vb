@@ -78,7 +78,7 @@ Public Class ReportTests
         Return Convert.ToDecimal(dt.Rows(0)(col))
     End Function
 
-    ' RP2: the sales report's grid, totals, cash box and Crystal data (Frm_SalesRep.ListsAndInvoices, .PaymentMethods, .TotalsAndClose, .ReportsAndRepost).
+    ' The sales report's grid, totals, cash box and Crystal data (Frm_SalesRep.ListsAndInvoices, .PaymentMethods, .TotalsAndClose, .ReportsAndRepost).
     <Fact>
     Public Sub SalesReportFiguresFollowTheDocuments()
         Dim da As New DA_MasterInvoice
@@ -110,7 +110,7 @@ Public Class ReportTests
         Assert.Equal("24|250", tax.Tables(0).Rows(0)("SalesTaxZeroJ") & "|" & tax.Tables(0).Rows(0)("SalesTaxZeroF"))
     End Sub
 
-    ' RP2 filters: branch, customer, pay method (-(100 + method ID)), split, an empty period, a wrong @What.
+    ' Filters: branch, customer, pay method (-(100 + method ID)), split, an empty period, a wrong @What.
     <Fact>
     Public Sub SalesReportFiltersAndRefusals()
         Dim da As New DA_MasterInvoice
@@ -125,7 +125,7 @@ Public Class ReportTests
         Assert.Contains("unknown @What", ex.Message)
     End Sub
 
-    ' RP4: the dashboard's today figures, and after one more sale.
+    ' The dashboard's today figures, and after one more sale.
     <Fact>
     Public Sub DashboardTodayFiguresChangeAfterASale()
         Dim before = DA_MasterInvoice.SalesSummary(D, D.AddDays(1).AddSeconds(-1), -1)
@@ -143,7 +143,7 @@ Public Class ReportTests
         End Try
     End Sub
 
-    ' RP5: the customer statement's totals, ledger and invoice list (Frm_CustAccountStatement).
+    ' The customer statement's totals, ledger and invoice list (Frm_CustAccountStatement).
     <Fact>
     Public Sub CustomerStatementShowsSalesReturnReceiptAndBalance()
         Dim sm = DA_MasterInvoice.CustomerStatement(D, D.AddDays(1).AddSeconds(-1), 2, 3)
@@ -159,7 +159,7 @@ Public Class ReportTests
         Assert.Equal(1, New DA_MasterInvoice().GetInvoiceBySearchCustIDRpt(New BR_MasterInvoice With {.FromDate = D, .ToDate = D, .CustomerID = 2}).Tables(0).Rows.Count)
     End Sub
 
-    ' RP6: branch comparison figures and top items per branch (Frm_BranchCompare.Compute).
+    ' Branch comparison figures and top items per branch (Frm_BranchCompare.Compute).
     <Fact>
     Public Sub BranchComparisonPerBranch()
         Dim b1 = New DA_MasterInvoice().GetInvoiceBySearch(Filter(branch:=1))
