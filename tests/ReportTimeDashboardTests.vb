@@ -4,7 +4,7 @@ Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
 
-' The sales report keeps the From/To times it sends (RP1, S11's shift report), and the
+' The sales report keeps the From/To times it sends (also for the shift close), and the
 ' dashboard's 7-day chart ends with today's total, through the program's own classes against the SQL Server stand-in.
 ' Sales as the POS writes them: today 2 at 09:00 (item 1001) and 3 at 11:00 (item 1002), yesterday 7 at 11:00.
 <Collection("Database")>
@@ -33,7 +33,7 @@ Public Class ReportTimeDashboardTests
         Sale(3, D.AddDays(-1).AddHours(11), "1002", 7)
     End Sub
 
-    ' RP1/S11: From 10:00 To 12:00 of today, as Frm_SalesRep combines its boxes: the grid, the cost
+    ' From 10:00 To 12:00 of today, as Frm_SalesRep combines its boxes: the grid, the cost
     ' (SP_Rpt_SalesTotals) and the top items (SP_Rpt_BranchTopItems) hold the 11:00 sale only.
     <Fact>
     Public Sub SalesReportKeepsTheTimesOfItsPeriod()
@@ -46,7 +46,7 @@ Public Class ReportTimeDashboardTests
         Assert.Equal({"1002"}, DA_MasterInvoice.BranchTopItems(f.FromDate, f.ToDate, -1, 10).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("ProductBarcode"))).ToArray())
     End Sub
 
-    ' RP4: on a first load (no past day cached) the chart's last bar, today, holds the today tile's total.
+    ' On a first load (no past day cached) the chart's last bar, today, holds the today tile's total.
     <Fact>
     Public Sub DashboardChartEndsWithTodaysTotal()
         CType(GetType(DashboardPanel).GetField("_pastDays", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing), System.Collections.IDictionary).Clear()
