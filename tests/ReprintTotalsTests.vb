@@ -4,8 +4,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The invoice search's print column (S5) and the totals by payment method with the
-' cash box (RP2), through the program's own classes against the SQL Server stand-in. Today: a cash sale of 6 and a
+' The invoice search's print column and the totals by payment method with the
+' cash box, through the program's own classes against the SQL Server stand-in. Today: a cash sale of 6 and a
 ' cash sale of 4 returned whole, both saved at 10:15:59.300, the last second of the 10:15 minute.
 <Collection("Database")>
 Public Class ReprintTotalsTests
@@ -27,11 +27,11 @@ Public Class ReprintTotalsTests
         Next
     End Sub
 
-    ' S5: a click on the invoice number prints nothing; a click on "طباعة" reaches the printer (before: the other way round).
+    ' A click on the invoice number prints nothing; a click on "طباعة" reaches the printer (before: the other way round).
     <Fact>
     Public Sub PrintColumnPrintsTheInvoiceAndTheNumberColumnDoesNot()
         Dim printed As New List(Of String), printer = PointOfSale_System.PublicVariables.CashPrinterName
-        PointOfSale_System.PublicVariables.CashPrinterName = "p43h1 printer"
+        PointOfSale_System.PublicVariables.CashPrinterName = "absent printer"
         Try
             DialogRunner.Run(
                 Sub()
@@ -51,10 +51,10 @@ Public Class ReprintTotalsTests
         Finally
             PointOfSale_System.PublicVariables.CashPrinterName = printer
         End Try
-        Assert.Equal({"Col_Print: Invalid printer specified: p43h1 printer"}, printed)
+        Assert.Equal({"Col_Print: Invalid printer specified: absent printer"}, printed)
     End Sub
 
-    ' RP2: From and To both 10:15, as Frm_SalesRep combines its boxes: the totals by payment method list the sale and
+    ' From and To both 10:15, as Frm_SalesRep combines its boxes: the totals by payment method list the sale and
     ' the return that the printed sales report lists, and the cash box pays the return back (before: none of them).
     <Fact>
     Public Sub TotalsAndCashBoxKeepTheLastSecondOfTheToMinute()
