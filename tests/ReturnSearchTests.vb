@@ -2,8 +2,8 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 
-' On the POS, a click on a line's return box ticks and unticks that line (S3); the
-' item search opened from the POS shows its columns wide enough to read and its title (S1).
+' On the POS, a click on a line's return box ticks and unticks that line; the
+' item search opened from the POS shows its columns wide enough to read and its title.
 ' Through the program's own screens against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ReturnSearchTests
@@ -20,7 +20,7 @@ Public Class ReturnSearchTests
         Frm_Login.ID = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
     End Sub
 
-    ' S3: a mouse click on the first line's return box ticks it (and the tick stays once the grid
+    ' A mouse click on the first line's return box ticks it (and the tick stays once the grid
     ' ends its edit), a second click unticks it; the other line is left alone. Mono's check-box cell
     ' flipped back what the click handler had set.
     <Fact>
@@ -58,7 +58,7 @@ Public Class ReturnSearchTests
         Assert.Equal("True/True/False False/False/False", String.Join(" ", seen))
     End Sub
 
-    ' S1: the search opened as the POS opens it lists the two items with every shown cell wide
+    ' The search opened as the POS opens it lists the two items with every shown cell wide
     ' enough for its text (about 25 columns were squeezed side by side), and a tick picks one.
     <Fact>
     Public Sub ItemSearchShowsItsColumnsWideEnoughToReadAndPicksATickedItem()
@@ -87,7 +87,7 @@ Public Class ReturnSearchTests
         Assert.Equal("3602", picked)
     End Sub
 
-    ' S1: the search's header shows the form's title (it was empty; only the exit button's cut
+    ' The search's header shows the form's title (it was empty; only the exit button's cut
     ' text could be read there).
     <Fact>
     Public Sub ItemSearchHeaderShowsItsTitle()
