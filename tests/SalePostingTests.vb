@@ -1,8 +1,8 @@
 ' In Internal accounting mode a sale paid by one method (credit or card) is
 ' saved by the POS with Cash, Visa and Credit 0 and the method in PayTypeID; SP_Acc_PostSource must
 ' post it to that method's account, and the return of a credit sale back to the customer.
-' A return posts its cost back to stock (A12), and a card sale and its
-' refund use the card method's own account (A13).
+' A return posts its cost back to stock, and a card sale and its
+' refund use the card method's own account.
 <Collection("Database")>
 Public Class SalePostingTests
     Private Shared _cs As String
@@ -64,7 +64,7 @@ Public Class SalePostingTests
         Assert.Equal({4D, 0D}, {Side("SALE_RETURN", rid, "1103", "Credit"), Side("SALE_RETURN", rid, "1101", "Credit")})
     End Sub
 
-    ' A12: Coffee (cost 4) sold on credit and returned, kept and posted as Frm_SalesPOS does it, goes back to
+    ' Coffee (cost 4) sold on credit and returned, kept and posted as Frm_SalesPOS does it, goes back to
     ' stock: Dr 1104 / Cr 5101 at 4 beside Dr 4102 / Cr 1103 at 10 (before: no stock or cost lines).
     <Fact>
     Public Sub ReturnPostsItsCostBackToStock()
@@ -76,7 +76,7 @@ Public Class SalePostingTests
         Assert.Equal({4D, 4D, 10D}, {Side("SALE_RETURN", rid, "1104", "Debit"), Side("SALE_RETURN", rid, "5101", "Credit"), Side("SALE_RETURN", rid, "1103", "Credit")})
     End Sub
 
-    ' A13: the card method linked to 1101 as Frm_PaymentMethods saves it; a card sale of 5 debits 1101, not the
+    ' The card method linked to 1101 as Frm_PaymentMethods saves it; a card sale of 5 debits 1101, not the
     ' bank 1102 (before: 1102 whatever the method's account), and its refund credits 1101 back (before: 1102).
     <Fact>
     Public Sub CardSaleAndItsRefundUseItsMethodsAccount()
