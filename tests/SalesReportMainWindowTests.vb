@@ -18,11 +18,11 @@ Public Class SalesReportMainWindowTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' RP2: a sale that later had a return (the POS leaves it as InvoiceType 2) is in the grid, and
+    ' A sale that later had a return (the POS leaves it as InvoiceType 2) is in the grid, and
     ' "Preview and print" with the customer filter lists the same invoices instead of "no data".
     <Fact>
     Public Sub PrintedSalesListShowsTheReturnedSaleTheGridShows()
-        Dim cust = CInt(Scalar("INSERT INTO dbo.Tbl_Customers (CustName, PayType, IsActive) VALUES (N'P27 Sami', 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim cust = CInt(Scalar("INSERT INTO dbo.Tbl_Customers (CustName, PayType, IsActive) VALUES (N'Sami Haddad', 1, 1); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim returned = Invoice(1, cust, 2, 2)
         Invoice(1, 1, 3, 1)
         Dim gridIds As New List(Of Integer)
@@ -47,13 +47,13 @@ Public Class SalesReportMainWindowTests
         Assert.Equal(gridIds.ToArray(), printedIds)
     End Sub
 
-    ' ST16: "clean" typed on the report bar's search button shows Btn_Clean where it can be clicked
+    ' "clean" typed on the report bar's search button shows Btn_Clean where it can be clicked
     ' (its designer box GroupBox4 is hidden); clicking it cleans the chosen branch only and the grid
     ' is searched again. The report opened again cleans again: the first clean closed and disposed
     ' DA_MasterInvoice's shared connection, as a saved sale does.
     <Fact>
     Public Sub TypedCleanShowsAClickableButtonThatCleansTheBranch()
-        Dim branch = CInt(Scalar("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'P27 Test', N'P27 Test', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+        Dim branch = CInt(Scalar("INSERT INTO dbo.Tbl_Branches (CompanyID, ArName, EnName, IsMaster) VALUES (1, N'Test Branch', N'Test Branch', 0); SELECT CAST(SCOPE_IDENTITY() AS int)"))
         Dim gone = {Invoice(branch, 1, 5, 1), 0}
         Dim keep = Invoice(1, 1, 7, 1)
         Dim visible As Boolean
@@ -88,23 +88,23 @@ Public Class SalesReportMainWindowTests
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_MasterInvoice WHERE InvoiceID = @p0", keep)))
     End Sub
 
-    ' Y4: the main window's timed reload keeps the fetched company where ReadBrandInfo reads it, so
+    ' The main window's timed reload keeps the fetched company where ReadBrandInfo reads it, so
     ' a company renamed while the window is open shows its new name.
     <Fact>
     Public Sub MainWindowReloadShowsTheRenamedCompany()
-        Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'P28 Old', EnName = N'P28 Old'")
+        Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'Old Name', EnName = N'Old Name'")
         Frm_Main.dtMainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
         Dim brand As String = Nothing
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_Main()
-                    Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'P28 New', EnName = N'P28 New'")
+                    Exec("UPDATE dbo.Tbl_CompanyInformations SET ArName = N'New Name', EnName = N'New Name'")
                     ' Mono posts a WindowsFormsSynchronizationContext to the thread that first made one (an
                     ' earlier test's), so the worker reports back through a plain context here.
                     Threading.SynchronizationContext.SetSynchronizationContext(New Threading.SynchronizationContext())
                     Invoke(frm, "ReloadCompanyAndUserAsync")
                     Dim until = Date.Now.AddSeconds(20)
-                    While Date.Now < until AndAlso CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")) <> "P28 New"
+                    While Date.Now < until AndAlso CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")) <> "New Name"
                         Application.DoEvents()
                         Threading.Thread.Sleep(50)
                     End While
@@ -112,11 +112,11 @@ Public Class SalesReportMainWindowTests
                     brand = CStr(GetType(Frm_Main).GetField("_brandName", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm))
                 End Using
             End Sub)
-        Assert.Equal("P28 New", CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")))
-        Assert.Equal("P28 New", brand)
+        Assert.Equal("New Name", CStr(Frm_Main.dtMainCompanyInfo.Rows(0)("ArName")))
+        Assert.Equal("New Name", brand)
     End Sub
 
-    ' ST14: under Mono the program's start (MyApplication_Startup) runs no settings upgrade: the
+    ' Under Mono the program's start (MyApplication_Startup) runs no settings upgrade: the
     ' user.config it looked for is a path Mono's settings provider never writes, so the upgrade (and
     ' its save) ran at every start. The decision is read from the program's own log line.
     <Fact>
@@ -135,7 +135,7 @@ Public Class SalesReportMainWindowTests
         Assert.Equal(before, count())
     End Sub
 
-    ' ST14 after the switch: on the English login the PIN pad's Clear (and the clear after a failed
+    ' After the language switch: on the English login the PIN pad's Clear (and the clear after a failed
     ' try) empties the PIN instead of typing the Arabic key word into it, so PIN 1234 signs in.
     <Fact>
     Public Sub EnglishPinPadClearEmptiesThePin()
