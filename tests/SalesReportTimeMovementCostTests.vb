@@ -2,8 +2,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The sales report's printed reports keep the times of their period (RP2), and the item
-' movement shows the cost of sales and returns (I16), through the program's own classes against the SQL Server stand-in.
+' The sales report's printed reports keep the times of their period, and the item
+' movement shows the cost of sales and returns, through the program's own classes against the SQL Server stand-in.
 ' Sales as the POS writes them (the line's cost in Cost, ProductCost 0): today 2 at 09:00 (item 3901) and 3 at 11:00
 ' (item 3902, two sold, both returned: one on a return document, one marked on the line only).
 <Collection("Database")>
@@ -34,7 +34,7 @@ Public Class SalesReportTimeMovementCostTests
              "INSERT INTO dbo.Tbl_ReturnDocumentLines (ReturnID, IndexRow, Barcode, Qty, Price, TaxPer) VALUES (SCOPE_IDENTITY(), 1, N'3902', 1, 2, 0)", D)
     End Sub
 
-    ' RP2: From 10:00 To 12:00 of today, as Frm_SalesRep combines its boxes: the preview (SalesInv, RepSalesInv) and
+    ' From 10:00 To 12:00 of today, as Frm_SalesRep combines its boxes: the preview (SalesInv, RepSalesInv) and
     ' the A4 details (TotalSalesDetails) list the 11:00 sale only (before: both sales of the day).
     <Fact>
     Public Sub PrintedSalesReportsKeepTheTimesOfTheirPeriod()
@@ -47,7 +47,7 @@ Public Class SalesReportTimeMovementCostTests
         Assert.Equal({2}, ids(New DA_MasterInvoice().TotalSalesDetails(f)))
     End Sub
 
-    ' I16: the item movement of 3902 shows the line's cost 1.5 on its sale and on both returns (before: 0 on each).
+    ' The item movement of 3902 shows the line's cost 1.5 on its sale and on both returns (before: 0 on each).
     <Fact>
     Public Sub ItemMovementShowsTheCostOfSalesAndReturns()
         Dim moves = New DA_StockLedger().Report(D, D, Nothing, Nothing, "3902", Nothing, Nothing, Nothing, Nothing, -1, 1, 0).Tables(0)
