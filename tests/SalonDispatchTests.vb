@@ -31,7 +31,7 @@ Public Class SalonTests
     End Sub
 End Class
 
-' The dispatch board (R6) through its own form and
+' The dispatch board through its own form and
 ' ClsDelivery against the SQL Server stand-in.
 <Collection("Database")>
 Public Class DispatchBoardTests
@@ -41,7 +41,7 @@ Public Class DispatchBoardTests
         sql.UseMigratedDatabase("DispatchBoard", _cs)
     End Sub
 
-    ' R6: a delivery order saved by the POS 7 minutes ago shows its minutes waiting, not yellow.
+    ' A delivery order saved by the POS 7 minutes ago shows its minutes waiting, not yellow.
     <Fact>
     Public Sub WaitingOrderShowsItsMinutes()
         Dim at = Now.AddMinutes(-7)
@@ -64,7 +64,7 @@ Public Class DispatchBoardTests
         Assert.NotEqual(Drawing.Color.Yellow, back)
     End Sub
 
-    ' R6 under Mono: the two drivers on shift show their whole names, a driver's out time shows
+    ' Under Mono: the two drivers on shift show their whole names, a driver's out time shows
     ' whole, and the three grids end inside the board.
     <Fact>
     Public Sub BoardGridsAreReadableInsideTheWindow()
