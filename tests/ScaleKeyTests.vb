@@ -3,7 +3,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' I1: an item made weighed on the item card with its proposed scale key sells its label's weight
+' An item made weighed on the item card with its proposed scale key sells its label's weight
 ' at the POS, through the program's own Frm_Products and Frm_SalesPOS against the SQL Server stand-in.
 <Collection("Database")>
 Public Class ScaleKeyTests
