@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 Imports DA_POS
 Imports PointOfSale_System
 
-' The seeded settings a new database starts with (T1/ST5), the
-' driver payment password (R10) and the sales report's "تقارير وطباعة" menu (RP2), through the
+' The seeded settings a new database starts with, the
+' driver payment password and the sales report's "تقارير وطباعة" menu, through the
 ' program's own classes and forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class SettingsDriversMenuTests
@@ -18,7 +18,7 @@ Public Class SettingsDriversMenuTests
         AppOptions.Invalidate()
     End Sub
 
-    ' T1/ST5: on a new database, tax posting (22), closing the previous screen (23) and the automatic
+    ' On a new database, tax posting (22), closing the previous screen (23) and the automatic
     ' number pad (28) follow the code's defaults, on (before: seeded '0', all three off).
     <Fact>
     Public Sub NewDatabaseLeavesTaxPostingPreviousScreenAndNumPadOn()
@@ -37,12 +37,12 @@ Public Class SettingsDriversMenuTests
         Assert.True(FieldAssist.AutoNumPad)
     End Sub
 
-    ' R10: the signed-in user's own password opens the driver payment screen, a wrong one is refused
+    ' The signed-in user's own password opens the driver payment screen, a wrong one is refused
     ' (before: the typed text was compared with the stored encoded password, so both were refused).
     <Fact>
     Public Sub SignedInUsersPasswordOpensDriverPayment()
         Dim ownerId = DA_Users.OwnerUserId()
-        DA_Users.SetOwnerLogin(ownerId, "p39owner", PublicFunctions.EncryptXl("pass1234"))
+        DA_Users.SetOwnerLogin(ownerId, "shopowner", PublicFunctions.EncryptXl("pass1234"))
         Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
         Dim saved = settings("UserName")
         settings("UserName") = ownerId.ToString()
@@ -66,7 +66,7 @@ Public Class SettingsDriversMenuTests
         Assert.True(right)
     End Sub
 
-    ' RP2: the report bar's "تقارير وطباعة" menu lists the totals by payment type and the sales
+    ' The report bar's "تقارير وطباعة" menu lists the totals by payment type and the sales
     ' details by customer under their names, and each item opens its report with the day's sale
     ' (before: the first was left out for its empty caption, the second read "Dialog").
     <Fact>
@@ -74,7 +74,7 @@ Public Class SettingsDriversMenuTests
         Dim inv = CInt(SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_MasterInvoice (InvoiceDate, InvoiceTime, UserID, PointNo, CompanyID, BranchID, StoreID, CustomerID, [Year], " &
                                          "PayTypeID, TotalValue, PayValue, InvoiceType, Cash, Credit) VALUES (@p0, @p1, 1, 1, 1, 1, 1, 1, @p2, 1, 39, 39, 1, 0, 0); SELECT CAST(SCOPE_IDENTITY() AS int)",
                                          Date.Today, Date.Now, Date.Today.Year))
-        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Price, Qty, Total, Cost) VALUES (@p0, N'P39', 13, 3, 39, 5)", inv)
+        SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_DetailsInvoice (SInvoiceID, ProductBarcode, Price, Qty, Total, Cost) VALUES (@p0, N'TEA1', 13, 3, 39, 5)", inv)
         Dim items As New List(Of String)
         Dim shown = DialogRunner.Run(
             Sub()
@@ -99,6 +99,6 @@ Public Class SettingsDriversMenuTests
         Assert.Contains("تفاصيل المبيعات حسب العملاء", items)
         Assert.DoesNotContain("Dialog", items)
         Assert.Contains(shown, Function(s) s.Contains("CR_TotalSales") AndAlso s.Contains("نقدي | 1 | 39"))
-        Assert.Contains(shown, Function(s) s.Contains("CR_TotalSlaesDetailsCustomersA4") AndAlso s.Contains("P39"))
+        Assert.Contains(shown, Function(s) s.Contains("CR_TotalSlaesDetailsCustomersA4") AndAlso s.Contains("TEA1"))
     End Sub
 End Class
