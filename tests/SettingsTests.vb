@@ -43,7 +43,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ' ST3: where servers can't be browsed (Mono), Get Server keeps the server typed in and lists its databases.
+    ' Where servers can't be browsed (Mono), Get Server keeps the server typed in and lists its databases.
     <Fact>
     Public Sub GetServerListsTheDatabasesOfTheServerTypedIn()
         Using form As New Frm_DatabaseConnection()
@@ -59,7 +59,7 @@ Public Class SettingsTests
         End Using
     End Sub
 
-    ' ST5: a point's settings as the settings screen saves them, read back the way it reads them.
+    ' A point's settings as the settings screen saves them, read back the way it reads them.
     <Fact>
     Public Sub SystemSettingsAreSavedPerPointAndReadBack()
         Dim da As New DA_POS.DA_ProgramSettings
@@ -72,27 +72,27 @@ Public Class SettingsTests
         Assert.Equal("1366", rows(9))
     End Sub
 
-    ' U1: five failed sign-ins lock the key; a good sign-in of another key is not affected and OK frees the key.
+    ' Five failed sign-ins lock the key; a good sign-in of another key is not affected and OK frees the key.
     <Fact>
     Public Sub FiveFailedSignInsLockTheKeyUntilCleared()
         For i = 1 To 4
-            Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost22", "FAIL"))
+            Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost", "FAIL"))
         Next
-        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost22", "FAIL") > 0)
-        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost22", "CHECK") > 0)
-        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:owner22", "CHECK"))
-        DA_POS.DA_Users.LoginLock("U:ghost22", "OK")
-        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost22", "CHECK"))
+        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost", "FAIL") > 0)
+        Assert.True(DA_POS.DA_Users.LoginLock("U:ghost", "CHECK") > 0)
+        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:owner", "CHECK"))
+        DA_POS.DA_Users.LoginLock("U:ghost", "OK")
+        Assert.Equal(0, DA_POS.DA_Users.LoginLock("U:ghost", "CHECK"))
     End Sub
 
-    ' L6: a made-up activation code for a remittance code is refused.
+    ' A made-up activation code for a remittance code is refused.
     <Fact>
     Public Sub MadeUpLegacyActivationCodeIsRefused()
         Assert.False(Frm_SupportAuthorization.bVerifyTheValidityOfActivationCode("622248330", "12345678"))
         Assert.False(Frm_SupportAuthorization.bVerifyTheValidityOfActivationCode("622248330", "99887766"))
     End Sub
 
-    ' Y3: with the database server unreachable the connection probe reports offline (Mono gives error number 0).
+    ' With the database server unreachable the connection probe reports offline (Mono gives error number 0).
     <Fact>
     Public Sub ProbeReportsOfflineWhenTheServerIsUnreachable()
         Dim probe = GetType(Frm_Main).GetMethod("Probe", BindingFlags.Static Or BindingFlags.NonPublic)
