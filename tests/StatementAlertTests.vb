@@ -4,7 +4,7 @@ Imports PointOfSale_System
 Imports SELNOLOR
 
 ' Through the program's own screens against the SQL Server stand-in: the customer
-' statement's totals (RP5) and the low-stock alerts grid and filter caption (I18).
+' statement's totals and the low-stock alerts grid and filter caption.
 <Collection("Database")>
 Public Class StatementAlertTests
     Private Shared _cs As String
@@ -13,7 +13,7 @@ Public Class StatementAlertTests
         sql.UseMigratedDatabase("StatementAlert", _cs)
     End Sub
 
-    ' RP5: the four totals and their captions sit inside the totals box (the balance and the
+    ' The four totals and their captions sit inside the totals box (the balance and the
     ' credit-returns amount ran off its edge in the 300 px box).
     <Fact>
     Public Sub StatementTotalsSitInsideTheirBox()
@@ -35,7 +35,7 @@ Public Class StatementAlertTests
         Assert.Empty(bad)
     End Sub
 
-    ' I18: the alerts grid shows barcode, group, demand limit, quantity and the two names, each wide
+    ' The alerts grid shows barcode, group, demand limit, quantity and the two names, each wide
     ' enough to read, the barcode a 13-digit one (every result column was bound before, about 25 of
     ' them as "..", the barcode as "...").
     <Fact>
@@ -61,14 +61,14 @@ Public Class StatementAlertTests
         Assert.Empty(narrow)
     End Sub
 
-    ' I18: the check box keeps the items at or under their demand limit, and its caption names that
+    ' The check box keeps the items at or under their demand limit, and its caption names that
     ' limit as the grid's limit column does (it read "with credit limit").
     <Fact>
     Public Sub LowStockCheckBoxNamesTheDemandLimitItFilters()
-        Dim gid = New DA_GroupItems().Insert(New BR_GroupItems With {.ArName = "Alert32", .EnName = "Alert32", .IsActive = True, .Ordered = 1})
+        Dim gid = New DA_GroupItems().Insert(New BR_GroupItems With {.ArName = "Alerts", .EnName = "Alerts", .IsActive = True, .Ordered = 1})
         Dim products As New DA_Products
-        products.Insert(Item(gid, gid & "000000001", "Under32", 2))
-        products.Insert(Item(gid, gid & "000000002", "Over32", 20))
+        products.Insert(Item(gid, gid & "000000001", "Scarce item", 2))
+        products.Insert(Item(gid, gid & "000000002", "Plenty item", 20))
         Dim caption = "", header = ""
         Dim rows As New List(Of String)
         DialogRunner.Run(
@@ -86,8 +86,8 @@ Public Class StatementAlertTests
                     Next
                 End Using
             End Sub)
-        Assert.Contains("Under32", rows)
-        Assert.DoesNotContain("Over32", rows)
+        Assert.Contains("Scarce item", rows)
+        Assert.DoesNotContain("Plenty item", rows)
         Assert.Contains(header, caption)
     End Sub
 
