@@ -4,8 +4,8 @@ Imports System.Windows.Forms
 Imports PointOfSale_System
 
 ' Through the program's own screens against the SQL Server stand-in:
-' the customer statement's invoice grid (RP5) and the point's e-invoicing keys reaching the sale
-' screen (T1).
+' the customer statement's invoice grid and the point's e-invoicing keys reaching the sale
+' screen.
 <Collection("Database")>
 Public Class StatementPointsLowStockTests
     Private Shared _cs As String
@@ -14,7 +14,7 @@ Public Class StatementPointsLowStockTests
         sql.UseMigratedDatabase("StatementPointsLowStock", _cs)
     End Sub
 
-    ' RP5: the statement's invoice grid shows only its display columns (number, date, time, user,
+    ' The statement's invoice grid shows only its display columns (number, date, time, user,
     ' customer, payment method, total), each wide enough for a value, instead of 28 columns of "..".
     <Fact>
     Public Sub StatementInvoiceGridShowsItsDisplayColumnsWideEnoughToRead()
@@ -38,7 +38,7 @@ Public Class StatementPointsLowStockTests
         Assert.Empty(narrow)
     End Sub
 
-    ' T1: Client-Id and Secret saved for a point on the Points screen are what the sale screen's
+    ' Client-Id and Secret saved for a point on the Points screen are what the sale screen's
     ' point read (SaleCatalog.Point) hands out next, even when that point was read just before.
     <Fact>
     Public Sub PointsScreenSaveReachesTheSaleScreensPointRead()
@@ -55,18 +55,18 @@ Public Class StatementPointsLowStockTests
                         Invoke(grid, {New DataGridViewCellEventArgs(1, row)})
                     Pump()
                     Field(Of CheckBox)(frm, "_chkTaxEnabled").Checked = True
-                    Field(Of TextBox)(frm, "_txtClientId").Text = "client-p59"
-                    Field(Of TextBox)(frm, "_txtClientSecret").Text = "secret-p59"
+                    Field(Of TextBox)(frm, "_txtClientId").Text = "client-one"
+                    Field(Of TextBox)(frm, "_txtClientSecret").Text = "secret-one"
                     Field(Of TextBox)(frm, "_txtTaxRegNo").Text = "11223344"
                     DirectCast(frm.Controls.Find("ToolStrip1", True).First(), ToolStrip).Items("Btn_Edit").PerformClick()
                     Pump()
                 End Using
             End Sub)
         Dim after = SalePoint(1)
-        Assert.Equal("client-p59|secret-p59", after.Rows(0)("ClientId").ToString() & "|" & after.Rows(0)("ClientSecret").ToString())
+        Assert.Equal("client-one|secret-one", after.Rows(0)("ClientId").ToString() & "|" & after.Rows(0)("ClientSecret").ToString())
     End Sub
 
-    ' I18: the low-stock screen's search row shows its group list, search box and limit box inside
+    ' The low-stock screen's search row shows its group list, search box and limit box inside
     ' its group, each wide enough to type in (the captions took the whole 360 px group before).
     <Fact>
     Public Sub LowStockSearchRowShowsItsInputBoxesInsideItsGroup()
