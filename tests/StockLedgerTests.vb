@@ -25,7 +25,7 @@ Public Class StockLedgerTests
     End Function
 
     Private Shared Function NewItem(Optional cost As Double = 2.5) As String
-        Dim code = "P16" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        Dim code = "ITM" & Guid.NewGuid().ToString("N").Substring(0, 10)
         Scalar("INSERT INTO dbo.Tbl_Products (ProductBarcode, ProductNameAr, Cost, SellPrice) VALUES (@p0, N'مادة ' + @p0, @p1, 5)", code, cost)
         Return code
     End Function
