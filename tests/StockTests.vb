@@ -31,8 +31,8 @@ Public Class StockTests
                     Application.DoEvents()
                     Dim grid = DirectCast(Ctl(frm, "gv_MultiStore"), DataGridView)
                     code = Ctl(frm, "Txt_ProductBarcode").Text
-                    Ctl(frm, "Txt_ProductNameAr").Text = "P27 item"
-                    Ctl(frm, "Txt_ProductNameEn").Text = "P27 item"
+                    Ctl(frm, "Txt_ProductNameAr").Text = "Stock item"
+                    Ctl(frm, "Txt_ProductNameEn").Text = "Stock item"
                     Ctl(frm, "Txt_SellPrice").Text = "5"
                     Pick(grid, 0, back)
                     TypeQty(grid, 0, "7")
@@ -59,7 +59,7 @@ Public Class StockTests
     ' check find nothing.
     <Fact>
     Public Sub NewBranchStoreKeepsItsOwnBalanceThroughSendReceiveAndSale()
-        Dim b2 = NewBranch("P27 North")
+        Dim b2 = NewBranch("Branch North")
         Dim s2 = CInt(New DA_Branches().Provision(b2).Rows(0)("StoreID"))
         Dim store = New DA_Store().SelectByID(New BR_Store With {.ID = s2}).Rows(0)
         Assert.True(CBool(store("IsMasterStore")))
@@ -81,7 +81,7 @@ Public Class StockTests
     ' the migration, applied again, gives it its own balance and makes it its branch's main store.
     <Fact>
     Public Sub ReappliedMigrationSplitsAnOldSecondCashierStore()
-        Dim b3 = NewBranch("P27 South")
+        Dim b3 = NewBranch("Branch South")
         Dim s3 = CInt(New DA_Branches().Provision(b3).Rows(0)("StoreID"))
         Scalar("UPDATE dbo.Tbl_Stores SET IsMasterStore = 0, IsMasterCasher = 1 WHERE ID = @p0", s3)
         Dim cashier = DA_MultiStore.MasterStoreId().Value
@@ -104,21 +104,21 @@ Public Class StockTests
     ' store (before: that store had already lost its flag, and the branch was left without one).
     <Fact>
     Public Sub StoreRefusedAsASecondCashierStoreLeavesTheBranchItsMainStore()
-        Dim b4 = NewBranch("P27 East")
+        Dim b4 = NewBranch("Branch East")
         Dim s4 = CInt(New DA_Branches().Provision(b4).Rows(0)("StoreID"))
         DialogRunner.Run(
             Sub()
                 Using frm As New Frm_Store()
                     frm.Show()
                     Pump()
-                    Ctl(frm, "Txt_ArName").Text = "P27 East 2"
+                    Ctl(frm, "Txt_ArName").Text = "Branch East 2"
                     DirectCast(Ctl(frm, "Cmb_BranchID"), ComboBox).SelectedValue = b4
                     DirectCast(Ctl(frm, "Cb_IsMasterStore"), CheckBox).Checked = True
                     DirectCast(Ctl(frm, "Cb_IsMasterCasher"), CheckBox).Checked = True
                     DialogRunner.Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
                 End Using
             End Sub, answerWith:=Sub(f) f.DialogResult = DialogResult.OK)
-        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Stores WHERE ArName = N'P27 East 2'")))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_Stores WHERE ArName = N'Branch East 2'")))
         Assert.Equal(s4, DA_MultiStore.BranchMainStoreId(b4))
     End Sub
 
@@ -126,7 +126,7 @@ Public Class StockTests
     ' opening, the details list only the selected first check's rows (before: every check's rows).
     <Fact>
     Public Sub IntegrityScreenOpensWithTheDetailsOfTheSelectedCheck()
-        Dim b5 = NewBranch("P27 West")
+        Dim b5 = NewBranch("Branch West")
         Dim s5 = CInt(New DA_Branches().Provision(b5).Rows(0)("StoreID"))
         Dim a = NewItem(25)
         Send(DA_MultiStore.MasterStoreId().Value, s5, a, 3, b5)
@@ -147,7 +147,7 @@ Public Class StockTests
         Assert.All(listed, Sub(n) Assert.Equal(selected, n))
     End Sub
 
-    ' Reconcile (I16) and the integrity check (I17) list nothing for the item.
+    ' Reconcile and the integrity check list nothing for the item.
     Private Sub AssertLedgerClean(code As String)
         Assert.Equal(0, _da.Reconcile(Nothing, Nothing, code, -1, True).Rows.Count)
         Dim findings = _da.IntegrityCheck(-1).Tables(1).Rows.Cast(Of DataRow)()
