@@ -4,8 +4,8 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' F3 on the barber's tablet screen (B4) and the quantity typed on the item card
-' with a second store (I1), through the program's own forms against the SQL Server stand-in.
+' F3 on the barber's tablet screen and the quantity typed on the item card
+' with a second store, through the program's own forms against the SQL Server stand-in.
 <Collection("Database")>
 Public Class TabletItemTests
     Private Shared _cs As String
@@ -23,7 +23,7 @@ Public Class TabletItemTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' B4: one F3 on the tablet screen with two services parks one hold with both lines.
+    ' One F3 on the tablet screen with two services parks one hold with both lines.
     <Fact>
     Public Sub OneF3OnTheTabletParksOneHold()
         Frm_Login.ID = CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
@@ -44,12 +44,12 @@ Public Class TabletItemTests
         Assert.Equal(2, CInt(Scalar("SELECT COUNT(*) FROM dbo.Tbl_DetailsHold WHERE SInvoiceID = (SELECT MAX(ID) FROM dbo.Tbl_HoldInvoice WHERE HoldStatus = 1)")))
     End Sub
 
-    ' I1: with a second store made the branch's main store (the box then shows that store's
+    ' With a second store made the branch's main store (the box then shows that store's
     ' balance), a quantity typed on Edit is the cashier store's, posted as a count.
     <Fact>
     Public Sub QuantityTypedOnEditIsKeptWhenASecondStoreIsTheBranchMainStore()
         Dim cashier = DA_MultiStore.MasterStoreId().Value
-        Call New DA_Store().Insert(New BR_Store With {.ArName = "P31 Back", .EnName = "P31 Back", .BranchID = 1, .IsMasterStore = True})
+        Call New DA_Store().Insert(New BR_Store With {.ArName = "Back Store", .EnName = "Back Store", .BranchID = 1, .IsMasterStore = True})
         DA_MultiStore.ClearMainStore(cashier)
         Dim code As String = Nothing
         AppSession.BranchID = 1
@@ -60,8 +60,8 @@ Public Class TabletItemTests
                         frm.Show()
                         Application.DoEvents()
                         code = Ctl(frm, "Txt_ProductBarcode").Text
-                        Ctl(frm, "Txt_ProductNameAr").Text = "P31 item"
-                        Ctl(frm, "Txt_ProductNameEn").Text = "P31 item"
+                        Ctl(frm, "Txt_ProductNameAr").Text = "Store item"
+                        Ctl(frm, "Txt_ProductNameEn").Text = "Store item"
                         Ctl(frm, "Txt_SellPrice").Text = "5"
                         Ctl(frm, "txt_Qty").Text = "25"
                         Invoke(frm, "Btn_Add_Click", Nothing, EventArgs.Empty)
