@@ -5,9 +5,9 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' Extra branches of a user (U4), deleting a user group (U6), numbering in a branch made
-' after per-branch numbering (U10), employees from users for "all branches" (H1) and the connection
-' saved from the connection screen (ST3), through the program's own classes against the SQL stand-in.
+' Extra branches of a user, deleting a user group, numbering in a branch made
+' after per-branch numbering, employees from users for "all branches" and the connection
+' saved from the connection screen, through the program's own classes against the SQL stand-in.
 <Collection("Database")>
 Public Class UserBranchConnectionTests
     Private Shared _cs As String
@@ -20,19 +20,19 @@ Public Class UserBranchConnectionTests
     ' Frm_Users.EditUserBranches opens its dialog for a user with a home branch and two extra ones.
     <Fact>
     Public Sub ExtraBranchesDialogOpensForAUserWithAHomeAndTwoExtraBranches()
-        Dim north = NewBranch("North 28")
-        Dim south = NewBranch("South 28")
-        Dim userId = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'u28', N'x', N'u28', @p0); SELECT CAST(SCOPE_IDENTITY() AS int);", south))
+        Dim north = NewBranch("North Side")
+        Dim south = NewBranch("South Side")
+        Dim userId = CInt(Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, BranchID) VALUES (N'rami', N'x', N'rami', @p0); SELECT CAST(SCOPE_IDENTITY() AS int);", south))
         DA_Users.SetUserBranches(userId, {1, north})
         Dim shown = DialogRunner.Run(
             Sub()
                 Using frm As New Frm_Users()
                     frm.GetType().GetField("_ID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(frm, userId)
-                    frm.Controls.Find("Txt_UserName", True).Single().Text = "u28"
+                    frm.Controls.Find("Txt_UserName", True).Single().Text = "rami"
                     frm.GetType().GetMethod("EditUserBranches", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
                 End Using
             End Sub)
-        Assert.Contains(shown, Function(s) s.Contains("u28"))
+        Assert.Contains(shown, Function(s) s.Contains("rami"))
         Assert.Equal(south, CInt(DA_Users.UserBranches(userId).Select("IsPrimary = 1").Single()("ID")))
     End Sub
 
@@ -40,9 +40,9 @@ Public Class UserBranchConnectionTests
     <Fact>
     Public Sub DeletedGroupWithOrWithoutUsersLeavesTheTableAsTheScreenReports()
         Dim da As New DA_UserGroups
-        Dim empty = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Empty 28", .EnName = "Empty 28"})
-        Dim used = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Used 28", .EnName = "Used 28"})
-        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup) VALUES (N'g28', N'x', N'g28', @p0)", used)
+        Dim empty = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Empty Group", .EnName = "Empty Group"})
+        Dim used = da.Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Used Group", .EnName = "Used Group"})
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup) VALUES (N'ghada', N'x', N'ghada', @p0)", used)
         For Each id In {empty, used}
             DialogRunner.Run(
                 Sub()
@@ -61,7 +61,7 @@ Public Class UserBranchConnectionTests
         DA_MasterInvoice.SaveNumbering("Sale", True, 100, 1)
         DA_MasterInvoice.SaveDefaultPrefix("Sale", "INV-")
         DA_MasterInvoice.SavePrefix("Sale", 1, "INV-BR1-")
-        Dim branch = NewBranch("New 28")
+        Dim branch = NewBranch("Late Branch")
         Dim master As New BR_MasterInvoice With {.InvoiceDate = Date.Today, .InvoiceTime = Date.Now, .UserID = 1, .PointNo = 1, .CompanyID = 1,
             .BranchID = branch, .StoreID = 1, .CustomerID = 1, .Year = Date.Today.Year, .PayTypeID = 1, .TotalValue = 2,
             .PayValue = 2, .InvoiceType = 1, .Cash = 2, .CurrancyID = 1, .OrderNo = New DA_MasterInvoice().GetOrderNo(), .VisaRefNo = "", .VisaStatus = ""}
@@ -77,10 +77,10 @@ Public Class UserBranchConnectionTests
     ' Frm_HR_Advances passes AppSession.BranchFilter (-1 = all branches); the owner (no home branch) gets a real one.
     <Fact>
     Public Sub EmployeesFromUsersForAllBranchesGiveAnUnboundUserARealBranch()
-        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, IsActive) VALUES (N'h28', N'x', N'Owner 28', 1)")
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, IsActive) VALUES (N'hadi', N'x', N'Hadi Owner', 1)")
         Assert.True(DA_HR.EmployeesFromUsers(-1, 1) >= 1)
         Assert.Equal(CInt(Scalar("SELECT MIN(ID) FROM dbo.Tbl_Branches")),
-                     CInt(Scalar("SELECT e.BranchID FROM dbo.HR_Employees e JOIN dbo.Tbl_Gen_Users u ON u.ID = e.UserID WHERE u.UserName = N'h28'")))
+                     CInt(Scalar("SELECT e.BranchID FROM dbo.HR_Employees e JOIN dbo.Tbl_Gen_Users u ON u.ID = e.UserID WHERE u.UserName = N'hadi'")))
     End Sub
 
     ' Frm_DatabaseConnection (F12 on the login) saves a connection that, under Mono, does not enlist in the
