@@ -4,7 +4,7 @@ Imports DA_POS
 Imports PointOfSale_System
 Imports SELNOLOR
 
-' The users screen's group box for a user of a deleted group (U3/U6), and the
+' The users screen's group box for a user of a deleted group, and the
 ' captions of the persons menu and of the stores screen's main-store box.
 <Collection("Database")>
 Public Class UsersCaptionTests
@@ -15,13 +15,13 @@ Public Class UsersCaptionTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' 35.1: picked after a user of another group, a user whose group was deleted shows an empty
+    ' Picked after a user of another group, a user whose group was deleted shows an empty
     ' group box, and Edit asks for a group instead of saving the first group (Administrators).
     <Fact>
     Public Sub UserOfADeletedGroupShowsNoGroupAndEditAsksForOne()
-        Dim group = New DA_UserGroups().Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Gone 35", .EnName = "Gone 35"})
-        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (N'g35', N'', N'g35', @p0, N'079', 1)", group)
-        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (N'c35', N'', N'c35', 2, N'079', 1)")
+        Dim group = New DA_UserGroups().Insert(New BR_UserGroup With {.TypeGroupID = 3, .ArName = "Gone Group", .EnName = "Gone Group"})
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (N'ghada', N'', N'ghada', @p0, N'079', 1)", group)
+        Scalar("INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) VALUES (N'carim', N'', N'carim', 2, N'079', 1)")
         Dim index = 0
         DialogRunner.Run(
             Sub()
@@ -34,18 +34,18 @@ Public Class UsersCaptionTests
                     DialogRunner.Pump()
                     Dim tree = DirectCast(DialogRunner.Ctl(frm, "TV_Users"), TreeView)
                     Dim users = tree.Nodes(0).Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)())
-                    tree.SelectedNode = users.First(Function(n) n.Text = "c35")
-                    tree.SelectedNode = users.First(Function(n) n.Text = "g35")
+                    tree.SelectedNode = users.First(Function(n) n.Text = "carim")
+                    tree.SelectedNode = users.First(Function(n) n.Text = "ghada")
                     index = DirectCast(DialogRunner.Ctl(frm, "Cmb_UserGroup"), ComboBox).SelectedIndex
-                    DialogRunner.Ctl(frm, "Txt_UserPass").Text = "Pass35"
+                    DialogRunner.Ctl(frm, "Txt_UserPass").Text = "Pass1234"
                     Invoke(frm, "Btn_Edit_Click", Nothing, EventArgs.Empty)
                 End Using
             End Sub)
         Assert.Equal(-1, index)
-        Assert.Equal(group, CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE UserName = N'g35'")))
+        Assert.Equal(group, CInt(Scalar("SELECT UserGroup FROM dbo.Tbl_Gen_Users WHERE UserName = N'ghada'")))
     End Sub
 
-    ' 35.7: each persons-menu item reads the title of the screen its click opens (the user groups
+    ' Each persons-menu item reads the title of the screen its click opens (the user groups
     ' as a dialog, the users screen hosted in the main window), and the stores screen's main-store
     ' box and its grid column read "main store", not "store manager".
     <Fact>
