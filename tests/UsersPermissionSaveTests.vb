@@ -12,11 +12,11 @@ Public Class UsersPermissionSaveTests
         GeneralApp.LookupCache.Clear()
     End Sub
 
-    ' A group's permissions saved while user b47 is on the screen, then Edit: b47 takes the new name (before: the
+    ' A group's permissions saved while user basil is on the screen, then Edit: basil takes the new name (before: the
     ' save put the permission row's id in _ID, and Edit wrote over another user).
     <Fact>
     Public Sub EditAfterAPermissionsSaveUpdatesTheUserOnTheScreen()
-        Dim ids = {"a47", "b47"}.Select(Function(n) SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) " &
+        Dim ids = {"amal", "basil"}.Select(Function(n) SqlStandIn.Scalar(_cs, "INSERT INTO dbo.Tbl_Gen_Users (UserName, UserPass, UserFullName, UserGroup, PhoneNo, IsActive) " &
                                                                      "VALUES (@p0, N'', @p0, 2, N'079', 1); SELECT SCOPE_IDENTITY()", n)).ToList()
         DialogRunner.Run(
             Sub()
@@ -24,13 +24,13 @@ Public Class UsersPermissionSaveTests
                     frm.Show()
                     DialogRunner.Pump()
                     Dim tree = DirectCast(DialogRunner.Ctl(frm, "TV_Users"), TreeView)
-                    tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Text = "b47")
+                    tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)()).First(Function(n) n.Text = "basil")
                     DialogRunner.Invoke(frm, "Btn_SaveUpdate_Click", Nothing, EventArgs.Empty)
-                    DialogRunner.Ctl(frm, "Txt_UserFullName").Text = "b47 edited"
-                    DialogRunner.Ctl(frm, "Txt_UserPass").Text = "Pass47"
+                    DialogRunner.Ctl(frm, "Txt_UserFullName").Text = "basil edited"
+                    DialogRunner.Ctl(frm, "Txt_UserPass").Text = "Pass1234"
                     DialogRunner.Invoke(frm, "Btn_Edit_Click", Nothing, EventArgs.Empty)
                 End Using
             End Sub)
-        Assert.Equal({"a47", "b47 edited"}, ids.Select(Function(i) CStr(SqlStandIn.Scalar(_cs, "SELECT UserFullName FROM dbo.Tbl_Gen_Users WHERE ID = @p0", i))))
+        Assert.Equal({"amal", "basil edited"}, ids.Select(Function(i) CStr(SqlStandIn.Scalar(_cs, "SELECT UserFullName FROM dbo.Tbl_Gen_Users WHERE ID = @p0", i))))
     End Sub
 End Class
