@@ -7,8 +7,8 @@ Imports Microsoft.VisualBasic.ApplicationServices
 Imports PointOfSale_System
 
 ' The sales report's printed list and hidden clean,
-' the main window's 60 s company reload, the settings upgrade at start and the English PIN pad, through
-' the program's own forms and classes against the SQL Server stand-in.
+' the main window's 60 s company reload and failed backup on exit, the settings upgrade at start and the
+' English PIN pad, through the program's own forms and classes against the SQL Server stand-in.
 <Collection("Database")>
 Public Class SalesReportMainWindowTests
     Private Shared _cs As String
@@ -133,6 +133,28 @@ Public Class SalesReportMainWindowTests
                     Invoke(app, {app, New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {}))})
             End Sub)
         Assert.Equal(before, count())
+    End Sub
+
+    ' The main window's backup on exit, to a folder that does not exist, fails on the server: the
+    ' failure is in the program's log, not dropped without a trace.
+    <Fact>
+    Public Sub FailedBackupOnExitIsLogged()
+        Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Error [Frm_Main] query"
+        Dim logFile = Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
+        Dim count = Function() If(File.Exists(logFile), File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark)), 0)
+        Dim before = count()
+        TestConniction.CheckMainConnection()
+        DialogRunner.Run(
+            Sub()
+                Using main As New Frm_Main()
+                    Dim settings As New DataTable
+                    settings.Columns.Add("BathBackup")
+                    settings.Rows.Add(Path.Combine(Path.GetTempPath(), "no-such-folder", "DeepPOS"))
+                    GetType(Frm_Main).GetField("dtBackup", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(main, settings)
+                    main.BackupDatabase("backup")
+                End Using
+            End Sub)
+        Assert.Equal(before + 1, count())
     End Sub
 
     ' After the language switch: on the English login the PIN pad's Clear (and the clear after a failed

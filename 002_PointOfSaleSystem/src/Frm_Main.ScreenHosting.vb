@@ -428,7 +428,7 @@ Partial Public Class Frm_Main
             cmd = New SqlCommand(que, con)
             cmd.ExecuteNonQuery()
         Catch ex As Exception
-
+            Log_Error("Frm_Main", "query", ex)
         End Try
     End Sub
 
