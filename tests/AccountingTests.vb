@@ -346,4 +346,35 @@ Public Class AccountingTests
         Assert.Equal(first, keptFirst)
         Assert.Equal(supplierId, CInt(kept))
     End Sub
+    ' The tablet's posting of a sale to the outside accounting database, with a branch set up to
+    ' post sales to an account that takes no lines: the failure is in the program's log, and
+    ' nothing is posted.
+    <Fact>
+    Public Sub FailedTabletPostingIsLogged()
+        GeneralApp.Connection.AddToMySettingsAcc(_sql.ConnectionString("AccDB"))
+        Dim branch = Frm_Login.BranchNo
+        Try
+            Call New DA_AccConfigrations().Insert(New BR_AccConfigrations With {.BranchNo = 2, .SalesTypeNo = 1, .SalesAccNo = "1", .BoxAccNo = "1101", .CustomerAccNo = "1102",
+                        .TaxAccNo = "2102", .DiscountAccNo = "4103", .ServerName = "127.0.0.1," & _sql.Port, .DatabaseName = "AccDB", .UserName = "sa"})
+            Frm_Login.BranchNo = "2"
+            Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Error ["
+            Dim logFile = IO.Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
+            Dim count = Function() If(IO.File.Exists(logFile), IO.File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark) AndAlso l.Contains("] SaveTransaction: ")), 0)
+            Dim before = count()
+            Dim linesBefore = CInt(SqlStandIn.Scalar(_sql.ConnectionString("AccDB"), "SELECT COUNT(*) FROM dbo.Transday"))
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_TabletSales()
+                        DialogRunner.Ctl(frm, "Lbl_Total").Text = "116"
+                        DialogRunner.Ctl(frm, "Lbl_Tax").Text = "16"
+                        frm.SaveTransaction()
+                    End Using
+                End Sub)
+            Assert.Equal(before + 1, count())
+            Assert.Equal(linesBefore, CInt(SqlStandIn.Scalar(_sql.ConnectionString("AccDB"), "SELECT COUNT(*) FROM dbo.Transday")))
+        Finally
+            Frm_Login.BranchNo = branch
+            GeneralApp.Connection.AddToMySettingsAcc("")
+        End Try
+    End Sub
 End Class

@@ -361,6 +361,7 @@ Partial Public Class Frm_Sales
                 Da_Param.CommitTransaction()
             End If
         Catch ex As Exception
+            Log_Error(Text, "SaveTransaction", ex)
             RollbackPosting(Da_Param, Text, "SaveTransaction")
         End Try
 

@@ -303,7 +303,8 @@ Partial Public Class Frm_TabletSales
     End Sub
     ''' <summary>
     ''' Writes the sale to the external accounting tables for this branch. Nothing happens when the
-    ''' branch has no configuration row. Exceptions are caught without any message.
+    ''' branch has no configuration row. An exception is logged and the posting rolled back, without
+    ''' any message.
     ''' </summary>
     Public Sub SaveTransaction()
         Dim daAccConfigrations As DA_AccConfigrations = Nothing
@@ -363,6 +364,7 @@ Partial Public Class Frm_TabletSales
             End If
 
         Catch ex As Exception
+            PublicFunctions.Log_Error(Text, "SaveTransaction", ex)
             PublicFunctions.RollbackPosting(daAccConfigrations, Text, "SaveTransaction")
 
         End Try
