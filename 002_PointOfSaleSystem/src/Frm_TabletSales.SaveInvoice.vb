@@ -274,11 +274,10 @@ Partial Public Class Frm_TabletSales
                 End If
             End If
 
-            ' The form is cleared before the result message is set, so the message stays visible
-            ' on the empty invoice.
-            IsClear()
-
+            ' A saved invoice clears the form before the result message is set, so the message stays
+            ' visible on the empty invoice. After a failed save the invoice stays on screen.
             If TranctionOk > 0 Then
+                IsClear()
                 TotalAndChangeVisible(True)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = MessageHandler.ResManager.GetString("SaveDone")

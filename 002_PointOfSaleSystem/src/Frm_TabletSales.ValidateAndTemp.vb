@@ -365,11 +365,11 @@ Partial Public Class Frm_TabletSales
                 End If
             End If
 
-            ' IsClear comes after the voucher and printing because both read Lbl_InvoiceNo and the
-            ' customer labels.
-            IsClear()
             ' Result holds either the last line write or 0 after a failed commit.
             If Result > 0 Then
+                ' IsClear comes after the voucher and printing because both read Lbl_InvoiceNo and
+                ' the customer labels. After a failed save the invoice stays on screen.
+                IsClear()
                 TotalAndChangeVisible(True)
                 lbl_Error.ForeColor = Color.Green
                 lbl_Error.Text = ResManager.GetString("SaveDone")
