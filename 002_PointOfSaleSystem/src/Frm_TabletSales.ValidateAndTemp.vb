@@ -258,7 +258,7 @@ Partial Public Class Frm_TabletSales
                             Else 'multi store
                                 Dim objBRMluti As New BR_MultiStore
                                 Dim objDAMulti As New DA_MultiStore
-                                objBRMluti.SaleQty = CDbl(gv_data.Rows(i).Cells("Col_Qty").Value)
+                                objBRMluti.SaleQty = CDbl(gv_data.Rows(i).Cells("Col_Qty").Value - New DA_Products().GetOldQtyFromSale(New BR_Products With {.ProductBarcode = CStr(gv_data.Rows(i).Cells("Col_Barcode").Value), .InvoiceNo = CInt(Lbl_InvoiceNo.Text.Trim)}))
                                 objBRMluti.Barcodeno = CStr(gv_data.Rows(i).Cells("Col_Barcode").Value)
                                 objBRMluti.Storeid = CInt(Cmb_Warehouse.SelectedValue)
                                 Dim dt As DataTable
