@@ -211,12 +211,12 @@ Public Class Frm_Dispatch
 
     ''' <summary>
     ''' Records the row index of each mouse-down in pickedRowIndexes, except the first one after a load or
-    ''' refresh. Any press also shortens the refresh to 20 seconds.
+    ''' refresh and any while gvOrders has no current row. Any press also shortens the refresh to 20 seconds.
     ''' </summary>
     Private Sub gvOrders_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles gvOrders.CellMouseDown
         If IsLoad = True Then
             IsLoad = False
-        Else
+        ElseIf gvOrders.CurrentRow IsNot Nothing Then
             pickedRowIndexes.Rows.Add(gvOrders.CurrentRow.Index)
         End If
         tiRferesh.Interval = 20000
