@@ -35,12 +35,52 @@ Public Class DispatchClickTests
         Assert.DoesNotContain(shown, Function(s) s.Contains("Out Driver 1"))
     End Sub
 
+    ' A press and click on a waiting order as the grid gives them: at the press the current row is
+    ' still the one clicked before, then the grid moves to the pressed row, then the click.
+    Private Shared Sub ClickOrder(g As DataGridView, row As Integer)
+        Dim press As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+        DialogRunner.Invoke(g, "OnCellMouseDown", New DataGridViewCellMouseEventArgs(g.Columns("Col_DAddress").Index, row, 5, 5, press))
+        g.CurrentCell = g.Rows(row).Cells("Col_DAddress")
+        DialogRunner.Invoke(g, "OnMouseClick", press)
+    End Sub
+
     ' Orders left waiting by an earlier test are sent off, so each test starts from its own list.
     Private Shared Sub SendOffWaitingOrders()
         Dim d As New ClsDelivery
         For Each r As DataRow In d.Get_DispatchDriversByStatus(0).Rows
             d.UpdateDriverDispatch(CStr(r("OrderNo")), Now.ToString(), 1, 4740, "Other Driver")
         Next
+    End Sub
+
+    ' Three waiting orders; the last two picked, the first sent off by another desk, the board
+    ' refreshed, then the second of the two left is clicked: only that order is picked (before: the
+    ' old picks were replayed on the shorter list and the click failed out of range).
+    <Fact>
+    Public Sub ClickAfterRefreshPicksOnlyTheClickedOrder()
+        SendOffWaitingOrders()
+        Dim d As New ClsDelivery
+        For i = 1 To 3
+            d.InsertDriverDispatch(CStr(4730 + i), "Amman", "0790000000", Now, Now.ToLocalTime, 0, 0, "", 5, 1, "Cust")
+        Next
+        Dim rows As Integer, clicked As String = Nothing, picked As String() = Nothing
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Dispatch()
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim g = DirectCast(DialogRunner.Ctl(frm, "gvOrders"), DataGridView)
+                    ClickOrder(g, 2)
+                    ClickOrder(g, 1)
+                    d.UpdateDriverDispatch(CStr(g.Rows(0).Cells("Col_OrderNo").Value), Now.ToString(), 1, 4740, "Other Driver")
+                    DialogRunner.Invoke(frm, "Btn_AddTogv_Click", frm, EventArgs.Empty)
+                    ClickOrder(g, 1)
+                    rows = g.Rows.Count
+                    clicked = CStr(g.Rows(1).Cells("Col_OrderNo").Value)
+                    picked = g.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("Col_OrderNo").Value)).ToArray()
+                End Using
+            End Sub)
+        Assert.Equal(2, rows)
+        Assert.Equal({clicked}, picked)
     End Sub
 
     ' With no waiting orders, pressing the order grid's header twice does nothing (before: the

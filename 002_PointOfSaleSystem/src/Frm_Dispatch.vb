@@ -64,13 +64,18 @@ Public Class Frm_Dispatch
     End Sub
 
     ''' <summary>
-    ''' Reloads all three grids. Status 0 feeds the order grid and status 1 feeds the out grid. Any
-    ''' exception is swallowed, leaving the grids as far as the reload got.
+    ''' Reloads all three grids. Status 0 feeds the order grid and status 1 feeds the out grid. Rebinding
+    ''' gvOrders changes row positions, so recorded indexes are cleared and IsLoad is set so the next
+    ''' mouse-down is skipped. Any exception is swallowed, leaving the grids as far as the reload got.
     ''' </summary>
     Sub FillData()
         Try
             Dim delivery As New ClsDelivery
             gvOrders.DataSource = delivery.Get_DispatchDriversByStatus(0)
+            If Not IsNothing(pickedRowIndexes) Then
+                pickedRowIndexes.Clear()
+            End If
+            IsLoad = True
             gv_Out.DataSource = delivery.Get_DispatchDriversByStatus(1)
             Me.lbl_OrderCount.Text = gvOrders.Rows.Count
             Me.lbl_OutCount.Text = gv_Out.Rows.Count
