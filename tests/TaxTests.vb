@@ -1,5 +1,6 @@
 Imports System.Configuration
 Imports System.IO
+Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
 Imports SELNOLOR
@@ -138,6 +139,30 @@ Public Class TaxTests
         Assert.True(TaxRepost.RepostInvoice(sale.InvoiceID, message), message)
         Assert.False(TaxRepost.IsUnposted(sale.InvoiceID))
         Assert.Equal(2, CInt(Scalar("SELECT Attempts FROM dbo.Tbl_TaxSubmissions WHERE InvoiceID = @p0", sale.InvoiceID)))
+    End Sub
+
+    ' The sales report's "re-post this invoice" on a right-clicked row, while another row is the
+    ' current one, posts the right-clicked invoice and leaves the other unposted.
+    <Fact>
+    Public Sub RepostThisInvoicePostsTheRightClickedRow()
+        Dim current = SaveSale().InvoiceID
+        Dim clicked = SaveSale().InvoiceID
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_SalesRep()
+                    frm.Show()
+                    DialogRunner.Pump()
+                    DialogRunner.Invoke(frm, "Btn_SearchInv_Click", Nothing, EventArgs.Empty)
+                    Dim grid = DirectCast(DialogRunner.Ctl(frm, "gv_data"), DataGridView)
+                    Dim rowOf = Function(id As Integer) grid.Rows.Cast(Of DataGridViewRow)().Single(Function(r) CInt(r.Cells("Col_InvoiceID").Value) = id).Index
+                    Dim col = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Visible).Index
+                    grid.CurrentCell = grid.Rows(rowOf(current)).Cells(col)
+                    DialogRunner.Invoke(grid, "OnCellMouseDown", New DataGridViewCellMouseEventArgs(col, rowOf(clicked), 5, 5, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)))
+                    DialogRunner.Invoke(frm, "RepostCurrent_Click", Nothing, EventArgs.Empty)
+                End Using
+            End Sub)
+        Assert.False(TaxRepost.IsUnposted(clicked))
+        Assert.True(TaxRepost.IsUnposted(current))
     End Sub
 
     <Fact>

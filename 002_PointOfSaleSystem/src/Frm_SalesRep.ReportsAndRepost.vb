@@ -299,6 +299,9 @@ Partial Public Class Frm_SalesRep
             ' Right-clicking inside an existing selection leaves it intact, so "selected" re-posts
             ' every highlighted row, not just the clicked one.
             If Not gv_data.Rows(e.RowIndex).Selected Then
+                ' A right-click does not move the current row, and "this invoice" re-posts the
+                ' current row, so the clicked row is made current too.
+                gv_data.CurrentCell = gv_data.Rows(e.RowIndex).Cells(e.ColumnIndex)
                 gv_data.ClearSelection()
                 gv_data.Rows(e.RowIndex).Selected = True
             End If
