@@ -36,6 +36,38 @@ Public Class CustomerUserGroupTests
         Assert.Equal("سعر 3", shown)
     End Sub
 
+    ' Picking a customer for a sale: with one customer loaded, a double-click on the group's "load
+    ' more" line (251 customers, 250 a batch), or on the customer that then stands in its place,
+    ' loads the rest and leaves the window open instead of closing it with the earlier customer.
+    <Fact>
+    Public Sub DoubleClickOnLoadMoreDoesNotPickTheEarlierCustomer()
+        Dim group = New DA_CustomersGroups().Insert(New BR_CustomersGroups With {.ArName = "Many", .EnName = "Many", .IsActive = True})
+        Scalar("INSERT INTO dbo.Tbl_Customers (CustName, GroupID, PayType, IsActive) VALUES " &
+               String.Join(", ", Enumerable.Range(1, 251).Select(Function(i) $"(N'Many {i:000}', @p0, 1, 1)")), group)
+        Dim result As DialogResult
+        Dim loaded As Integer
+        DialogRunner.Run(
+            Sub()
+                Using frm As New Frm_Customers() With {.IsSales = True}
+                    frm.Show()
+                    DialogRunner.Pump()
+                    Dim tree = DirectCast(Ctl(frm, "TV_Data"), TreeView)
+                    Dim groupNode = tree.Nodes.Cast(Of TreeNode)().Single(Function(n) CStr(n.Tag) = "G:" & group)
+                    groupNode.Expand()
+                    tree.SelectedNode = groupNode.Nodes(0)
+                    Dim loadMore = groupNode.Nodes(250)
+                    tree.SelectedNode = loadMore
+                    For Each node In {loadMore, groupNode.Nodes(250)}
+                        Invoke(frm, "TV_Data_NodeMouseDoubleClick", tree, New TreeNodeMouseClickEventArgs(node, MouseButtons.Left, 2, 0, 0))
+                    Next
+                    loaded = groupNode.Nodes.Count
+                    result = frm.DialogResult
+                End Using
+            End Sub)
+        Assert.Equal(251, loaded)
+        Assert.Equal(DialogResult.None, result)
+    End Sub
+
     ' The two users of a deleted group stay on the users screen; one is given the cashiers' group.
     <Fact>
     Public Sub UsersOfADeletedGroupStayListedAndCanBeGivenAnotherGroup()

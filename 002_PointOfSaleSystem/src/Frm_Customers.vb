@@ -915,9 +915,9 @@ Public Class Frm_Customers
 
 
     Private Sub TV_Data_NodeMouseDoubleClick(sender As Object, e As TreeNodeMouseClickEventArgs) Handles TV_Data.NodeMouseDoubleClick
-        ' _ID holds whatever the last selected node loaded. A group node sets it to -1, so
-        ' double-clicking a group does not close the form.
-        If IsSales And _ID <> -1 Then
+        ' _ID holds whatever the last selected node loaded, so the form closes only when the
+        ' double-clicked node is that customer's node. A group or load-more node does not close it.
+        If IsSales And _ID <> -1 AndAlso Convert.ToString(e.Node.Tag) = "C:" & _ID Then
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
             Me.Close()
         End If
