@@ -1,4 +1,6 @@
+Imports System.Configuration
 Imports System.Data.SqlClient
+Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
 Imports DA_POS
@@ -144,6 +146,46 @@ Public Class LoginPathTests
             Assert.Contains(texts, Function(t) t.Contains("Downtown"))
             login.Close()
         End Using
+    End Sub
+
+    ' The owner signs in with his PIN outside his work shift: the login is refused with the
+    ' shift message and no check-in is recorded for him.
+    <Fact>
+    Public Sub LoginOutsideTheShiftRecordsNoCheckIn()
+        Dim ownerId = SetUp("LoginOutOfShift")
+        Dim cs = _sql.ConnectionString("LoginOutOfShift")
+        ' A shift of one hour starting two hours from now.
+        Dim shiftStart = Date.Today.AddHours(Date.Now.Hour + 2)
+        Dim shiftId = New DA_ShiftWork().Insert(New BR_ShiftWork With {.ArName = "Later", .EnName = "Later",
+                                                .StartShift = shiftStart, .EndShift = shiftStart.AddHours(1)})
+        SqlStandIn.Scalar(cs, "UPDATE dbo.Tbl_Gen_Users SET ShiftWorkID = @p0 WHERE ID = @p1", shiftId, ownerId)
+        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim names = {"UserName", "Password", "CardNo", "RememberMe", "LanguagID", "SystemColor", "TextColor"}
+        Dim saved = names.Select(Function(n) settings(n)).ToArray()
+        Dim shown As List(Of String)
+        Try
+            shown = DialogRunner.Run(
+                Sub()
+                    Using login As New Frm_Login()
+                        login.Show()
+                        DialogRunner.Pump()
+                        Dim pad = DirectCast(login.GetType().GetField("_pinPad", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(login), PinPad)
+                        For Each digit In OwnerPin
+                            pad.Press(digit)
+                        Next
+                        DialogRunner.Invoke(login, "Btn_Login_Click", Nothing, EventArgs.Empty)
+                        login.Close()
+                    End Using
+                End Sub)
+        Finally
+            ' The login saved its settings to disk; the saved copy gets the restored values too.
+            For i = 0 To names.Length - 1
+                settings(names(i)) = saved(i)
+            Next
+            settings.Save()
+        End Try
+        Assert.Contains(Format(shiftStart, "hh:mm:ss"), Assert.Single(shown))
+        Assert.Equal(0, CInt(SqlStandIn.Scalar(cs, "SELECT COUNT(*) FROM dbo.Tbl_UserInOut WHERE UserId = @p0 AND InOrOut = 1", ownerId)))
     End Sub
 
     Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)

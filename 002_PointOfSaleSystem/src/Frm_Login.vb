@@ -1442,10 +1442,6 @@ Public Class Frm_Login
         My.Settings.Save()
         Txt_Password.Clear()
 
-        ' Check-in record (skipped in diagnostic mode by InsertAction).
-        InOrOut = 1
-        InsertAction()
-
         Usrobj.ID = loginUserId
         dtUserPermision = Usrda.GetUserbyUserPermitionandGroub(Usrobj)
 
@@ -1471,6 +1467,10 @@ Public Class Frm_Login
             Txt_Password.Select()
             Exit Sub
         End If
+
+        ' Check-in record (skipped in diagnostic mode by InsertAction).
+        InOrOut = 1
+        InsertAction()
 
         If dtPermission.Rows(0)("UG_TypeGroupID") = 1 OrElse dtPermission.Rows(0)("UG_TypeGroupID") = 2 Then
 
