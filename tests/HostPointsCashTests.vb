@@ -1,3 +1,4 @@
+Imports System.Configuration
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -66,6 +67,31 @@ Public Class HostPointsCashTests
             RemoveHandler Application.Idle, measure
         End Try
         Assert.InRange(rowsRoom, 2 * 30, Integer.MaxValue)
+    End Sub
+
+    ' The cashier closes his shift with the counted cash typed with a thousands separator, "1,250":
+    ' the closed shift keeps 1250 as its counted cash.
+    <Fact>
+    Public Sub CloseCashKeepsCountedCashTypedWithAThousandsSeparator()
+        Dim userId = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
+        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim saved = settings("UserName")
+        settings("UserName") = userId.ToString()
+        Try
+            Dim beginId = New DA_POS.DA_BeginCash().Insert(New SELNOLOR.BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = userId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+            DialogRunner.Run(
+                Sub()
+                    Using frm As New Frm_CloseCash With {.ShiftBeginID = beginId}
+                        frm.Show()
+                        DialogRunner.Pump()
+                        DialogRunner.Ctl(frm, "txt_Cash").Text = "1,250"
+                        DialogRunner.Invoke(frm, "Btn_Save_Click", Nothing, EventArgs.Empty)
+                    End Using
+                End Sub)
+            Assert.Equal(1250.0, CDbl(SqlStandIn.Scalar(_cs, "SELECT CashValue FROM dbo.Tbl_EndCash WHERE BeginID = @p0", beginId)))
+        Finally
+            settings("UserName") = saved
+        End Try
     End Sub
 
     ' The points screen hosted by Frm_Main.MidShowForm: after Btn_Add_Click saves a point and rebinds the grid,

@@ -181,7 +181,7 @@ Public Class Frm_CloseCash
         End If
         ' Close the selected shift — cashier today, or the manager's pick.
         Try
-            Dim closed As DataRow = DA_BeginCash.CloseSession(Convert.ToInt32(drv("BeginID")), Val(txt_Cash.Text))
+            Dim closed As DataRow = DA_BeginCash.CloseSession(Convert.ToInt32(drv("BeginID")), PublicFunctions.ToDouble(txt_Cash.Text))
             _closedUser = Convert.ToInt32(drv("UserID"))
             If drv.Row.Table.Columns.Contains("PointID") AndAlso Not IsDBNull(drv("PointID")) Then _closedPoint = Convert.ToInt32(drv("PointID"))
             _closedFrom = Convert.ToDateTime(drv("BeginAt"))
