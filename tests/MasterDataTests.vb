@@ -248,4 +248,18 @@ Public Class MasterDataTests
         ImageFiles.NormalizeStored(_cs)
         Assert.Equal(stored, DirectCast(Scalar("SELECT GroupImage FROM dbo.Tbl_GroupItems WHERE ID = @p0", gid), Byte()))
     End Sub
+
+    <Fact>
+    Public Sub ActiveCustomerGroupsFromTheItemGroupsClassAreCustomerGroups()
+        ' The item groups class also lists the active customer groups; it must return the
+        ' customer group, under CustomerGroupName, and none of the item groups.
+        Dim groups As New DA_GroupItems
+        Call New DA_CustomersGroups().Insert(New BR_CustomersGroups With {.ArName = "Wholesale buyers", .EnName = "Wholesale buyers", .IsActive = True})
+        groups.Insert(New BR_GroupItems With {.ArName = "Frozen food", .EnName = "Frozen food", .IsActive = True, .Ordered = 1})
+        Dim dt = groups.GetCustomerGroupIsActive()
+        Assert.True(dt.Columns.Contains("CustomerGroupName"))
+        Dim names = dt.Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("CustomerGroupName"))).ToList()
+        Assert.Contains("Wholesale buyers", names)
+        Assert.DoesNotContain("Frozen food", names)
+    End Sub
 End Class

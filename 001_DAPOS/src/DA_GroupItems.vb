@@ -39,8 +39,8 @@ Public Class DA_GroupItems
             comm = New SqlCommand
             comm.Connection = conn
             comm.CommandType = CommandType.StoredProcedure
-            comm.CommandText = "SP_GroupItems"
-            comm.Parameters.AddWithValue("@Type", "GetItemsGroupIsActive")
+            comm.CommandText = "SP_CustomersGroups"
+            comm.Parameters.AddWithValue("@Type", "GetCustomerGroupIsActive")
             comm.Parameters.AddWithValue("@Language", IIf(PublicVariables.LanguageID = PublicVariables.Languages.Arabic, 0, 1))
             da.SelectCommand = comm
             da.Fill(dt)
