@@ -138,7 +138,7 @@ Public Class DA_UserPermissions
             comm.CommandType = CommandType.StoredProcedure
             comm.CommandText = "SP_UserPermissions"
             comm.Parameters.AddWithValue("@Type", "SelectByID")
-            comm.Parameters.AddWithValue("@GroupUserID ", Obj_BR_UserPermissions.GroupUserID)
+            comm.Parameters.AddWithValue("@GroupUserID", Obj_BR_UserPermissions.GroupUserID)
             da.SelectCommand = comm
             da.Fill(dt)
         Catch ex As Exception
