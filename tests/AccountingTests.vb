@@ -299,6 +299,25 @@ Public Class AccountingTests
             GeneralApp.Connection.AddToMySettingsAcc("")
         End Try
     End Sub
+
+    ' When the outside accounting database refuses a delete inside a posting, the failure reaches
+    ' the caller after the two message boxes, so the sale's posting stops there.
+    <Fact>
+    Public Sub OutsideAccountingDeleteThatFailsReachesTheCaller()
+        GeneralApp.Connection.AddToMySettingsAcc(_sql.ConnectionString("AccDB"))
+        Try
+            Dim link As New DA_AccConfigrations
+            Dim failure As Exception = Nothing
+            Dim shown = DialogRunner.Run(Sub()
+                                             link.BeginTransaction()
+                                             failure = Record.Exception(Sub() link.DeleteWithTransaction(-1, "SP_Transday", "Delete", {"ddl_TypeID", "txt_Nope"}, {1, 1}))
+                                         End Sub)
+            Assert.Equal(2, shown.Count)
+            Assert.IsType(Of SqlException)(failure)
+        Finally
+            GeneralApp.Connection.AddToMySettingsAcc("")
+        End Try
+    End Sub
     ' The lines HR hands over (#AccLines by map key) post only when debit equals credit.
     <Fact>
     Public Sub PostedLinesMustBalance()

@@ -354,13 +354,13 @@ Public Class DA_AccConfigrations
             MessageBox.Show(ex.ToString)
             MessageBox.Show("لم تتم عملية الحذف ", "عملية الحذف", MessageBoxButtons.OK, MessageBoxIcon.Error)
             ' The rollback undoes every line posted earlier in the same transaction, not just this
-            ' one. The exception is not rethrown, so the caller learns of the failure only through
-            ' the message boxes.
+            ' one. The exception is then rethrown, so the caller stops its posting.
             SQLTransaction.Rollback()
             ConTrans.Close()
             If ConTrans.State = ConnectionState.Open Then
                 ConTrans.Close()
             End If
+            Throw
         End Try
     End Sub
 
@@ -403,13 +403,14 @@ Public Class DA_AccConfigrations
             Return Cmd.ExecuteScalar()
         Catch ex As Exception
             MessageBox.Show("لم تتم عملية الحفظ ", "عملية الحفظ", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' After a failure the function falls through without a Return, so it yields 0, the
-            ' Integer default. Earlier lines in the transaction are rolled back with this one.
+            ' After a failure the exception is rethrown. Earlier lines in the transaction are
+            ' rolled back with this one.
             SQLTransaction.Rollback()
             ConTrans.Close()
             If ConTrans.State = ConnectionState.Open Then
                 ConTrans.Close()
             End If
+            Throw
         Finally
         End Try
     End Function
@@ -479,6 +480,7 @@ Public Class DA_AccConfigrations
             If ConTrans.State = ConnectionState.Open Then
                 ConTrans.Close()
             End If
+            Throw
         Finally
         End Try
     End Function
