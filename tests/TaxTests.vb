@@ -218,4 +218,22 @@ Public Class TaxTests
         Assert.NotEqual("", JordanTaxService.Messages)
         Assert.True(TaxRepost.IsUnposted(sale.InvoiceID))
     End Sub
+
+    ' The seller's tax identity is read from the company information saved on the company screen:
+    ' name, tax number, income-source sequence (kept in Fax) and the under-tax flag.
+    <Fact>
+    Public Sub CompanyTaxIdentityComesFromTheSavedCompany()
+        Dim companyDA As New DA_CompanyInformations
+        Dim id = CInt(companyDA.SelectFirstCompany().Rows(0)("ID"))
+        companyDA.Update(New BR_CompanyInformations With {
+            .ID = id, .ArName = "Corner Shop", .EnName = "Corner Shop", .CompAddress = "", .Phone = "", .Email = "", .Website = "",
+            .Fax = "4455", .UnderTax = True, .TaxNumber = "11223344",
+            .TaxDate = #1/1/1900#, .StartWorkDate = #1/1/1900#, .StartWork = #1/1/1900#, .EndWork = #1/1/1900#})
+        Dim company = JordanTaxService.Get_CompanyInfo(1)
+        Assert.Equal(id, company.compId)
+        Assert.Equal("Corner Shop", company.CompanyName)
+        Assert.Equal("11223344", company.NumberTax)
+        Assert.Equal("4455", company.IncomeSequence)
+        Assert.True(company.CompanyUnderTax)
+    End Sub
 End Class

@@ -301,12 +301,13 @@ Public Class JordanTaxService
         Dim dt_MainCompanyInfo As DataTable
 
         Try
-            StCompany.compId = dt_MainCompanyInfo.Rows(0)("Comp_Id")
-            StCompany.CompanyName = dt_MainCompanyInfo.Rows(0)("Comp_EName")
-            StCompany.NumberTax = dt_MainCompanyInfo.Rows(0)("Tax_Number")
-            IncomeSequence = IIf(IsDBNull(dt_MainCompanyInfo.Rows(0)("IncomeSourceSequence")), " ", dt_MainCompanyInfo.Rows(0)("IncomeSourceSequence"))
+            dt_MainCompanyInfo = New DA_POS.DA_CompanyInformations().SelectFirstCompany()
+            StCompany.compId = dt_MainCompanyInfo.Rows(0)("ID")
+            StCompany.CompanyName = dt_MainCompanyInfo.Rows(0)("CompanyName")
+            StCompany.NumberTax = dt_MainCompanyInfo.Rows(0)("TaxNumber")
+            IncomeSequence = IIf(IsDBNull(dt_MainCompanyInfo.Rows(0)("Fax")), " ", dt_MainCompanyInfo.Rows(0)("Fax"))
             StCompany.IncomeSequence = IncomeSequence
-            StCompany.CompanyUnderTax = IIf(Not IsDBNull(dt_MainCompanyInfo.Rows(0)("Comp_UnderTax")) And dt_MainCompanyInfo.Rows(0)("Comp_UnderTax") = True, True, False)
+            StCompany.CompanyUnderTax = IIf(Not IsDBNull(dt_MainCompanyInfo.Rows(0)("UnderTax")) And dt_MainCompanyInfo.Rows(0)("UnderTax") = True, True, False)
         Catch ex As Exception
             Debug.Print(ex.Message)
         End Try
