@@ -69,16 +69,24 @@ Public Class HostPointsCashTests
         Assert.InRange(rowsRoom, 2 * 30, Integer.MaxValue)
     End Sub
 
-    ' The cashier closes his shift with the counted cash typed with a thousands separator, "1,250":
-    ' the closed shift keeps 1250 as its counted cash.
+    ' The cashier opens and closes his shift with the cash typed with a thousands separator, "1,250":
+    ' the shift keeps 1250 as its opening cash and as its counted cash.
     <Fact>
-    Public Sub CloseCashKeepsCountedCashTypedWithAThousandsSeparator()
+    Public Sub CashTypedWithAThousandsSeparatorIsKeptWhole()
         Dim userId = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
         Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
         Dim saved = settings("UserName")
         settings("UserName") = userId.ToString()
         Try
-            Dim beginId = New DA_POS.DA_BeginCash().Insert(New SELNOLOR.BR_BeginCash With {.PointID = Frm_Login.PointNumber, .UserID = userId, .OnDate = Date.Now, .CashValue = 100}, "SP_BeginCash")
+            DialogRunner.Run(
+                Sub()
+                    Using cash As New Frm_BeginCash With {.IsSale = True}
+                        DialogRunner.Ctl(cash, "txt_begnCash").Text = "1,250"
+                        DialogRunner.Invoke(cash, "Btn_Save_Click", Nothing, EventArgs.Empty)
+                    End Using
+                End Sub)
+            Dim beginId = CInt(SqlStandIn.Scalar(_cs, "SELECT MAX(ID) FROM dbo.Tbl_BeginCash WHERE UserID = @p0", userId))
+            Assert.Equal(1250.0, CDbl(SqlStandIn.Scalar(_cs, "SELECT CashValue FROM dbo.Tbl_BeginCash WHERE ID = @p0", beginId)))
             DialogRunner.Run(
                 Sub()
                     Using frm As New Frm_CloseCash With {.ShiftBeginID = beginId}

@@ -176,9 +176,9 @@ Public Class Frm_BeginCash
         ' If there is no user row, no cap applies.
         If dt.Rows.Count > 0 Then
             ' Cap check: a null or zero OpenBalVal means no limit. With a limit of 500, an entry
-            ' of 600 is rejected and 500 is accepted. Text that Val cannot read counts as 0, so it
-            ' always passes.
-            If Val(Me.txt_begnCash.Text) > IIf(IsDBNull(dt.Rows(0)("OpenBalVal")) = True, 0, dt.Rows(0)("OpenBalVal")) And IIf(IsDBNull(dt.Rows(0)("OpenBalVal")) = True, 0, dt.Rows(0)("OpenBalVal")) <> 0 Then
+            ' of 600 is rejected and 500 is accepted. Text that cannot be read as a number counts
+            ' as 0, so it always passes.
+            If PublicFunctions.ToDouble(Me.txt_begnCash.Text) > IIf(IsDBNull(dt.Rows(0)("OpenBalVal")) = True, 0, dt.Rows(0)("OpenBalVal")) And IIf(IsDBNull(dt.Rows(0)("OpenBalVal")) = True, 0, dt.Rows(0)("OpenBalVal")) <> 0 Then
                 Dim frm As New Frm_Message(" الرجاء ادخال قيمة اقل من او تساوي " & dt.Rows(0)("OpenBalVal"), ResManager.GetString("Add"), False, "", False)
                 frm.ShowDialog()
                 Exit Sub
@@ -194,7 +194,7 @@ Public Class Frm_BeginCash
                 ' The stored date is always the current time. DateTimePicker1 is only displayed
                 ' and never saved.
                 .OnDate = Date.Now
-                .CashValue = Val(Me.txt_begnCash.Text)
+                .CashValue = PublicFunctions.ToDouble(Me.txt_begnCash.Text)
                 .UserID = Frm_Login.SavedUserId
             End With
 
