@@ -376,10 +376,7 @@ Public Class AccountingTests
             Call New DA_AccConfigrations().Insert(New BR_AccConfigrations With {.BranchNo = 2, .SalesTypeNo = 1, .SalesAccNo = "1", .BoxAccNo = "1101", .CustomerAccNo = "1102",
                         .TaxAccNo = "2102", .DiscountAccNo = "4103", .ServerName = "127.0.0.1," & _sql.Port, .DatabaseName = "AccDB", .UserName = "sa"})
             Frm_Login.BranchNo = "2"
-            Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Error ["
-            Dim logFile = IO.Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
-            Dim count = Function() If(IO.File.Exists(logFile), IO.File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark) AndAlso l.Contains("] SaveTransaction: ")), 0)
-            Dim before = count()
+            Dim before = DialogRunner.LogLines("Error [", "] SaveTransaction: ")
             Dim linesBefore = CInt(SqlStandIn.Scalar(_sql.ConnectionString("AccDB"), "SELECT COUNT(*) FROM dbo.Transday"))
             DialogRunner.Run(
                 Sub()
@@ -389,7 +386,7 @@ Public Class AccountingTests
                         frm.SaveTransaction()
                     End Using
                 End Sub)
-            Assert.Equal(before + 1, count())
+            Assert.Equal(before + 1, DialogRunner.LogLines("Error [", "] SaveTransaction: "))
             Assert.Equal(linesBefore, CInt(SqlStandIn.Scalar(_sql.ConnectionString("AccDB"), "SELECT COUNT(*) FROM dbo.Transday")))
         Finally
             Frm_Login.BranchNo = branch

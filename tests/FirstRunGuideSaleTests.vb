@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports PointOfSale_System
@@ -26,7 +25,7 @@ Public Class FirstRunGuideSaleTests
                           "(N'5103', N'Sugar', N'Sugar', 1, 1, 1, 4, 2, 2, 2, '2030-01-01', 0)")
         ' As the program starts: nobody signed in yet.
         Frm_Login.ID = 0 : Frm_Login.PointNo = "" : Frm_Login.ISAdmin = False
-        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim settings = DialogRunner.UserSettings()
         Dim savedUser = settings("UserName")
         settings("UserName") = ""
         Dim lines As Integer = -1, closed As Boolean, failure As String = ""

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Drawing
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -74,7 +73,7 @@ Public Class HostPointsCashTests
     <Fact>
     Public Sub CashTypedWithAThousandsSeparatorIsKeptWhole()
         Dim userId = CInt(SqlStandIn.Scalar(_cs, "SELECT MIN(ID) FROM dbo.Tbl_Gen_Users"))
-        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim settings = DialogRunner.UserSettings()
         Dim saved = settings("UserName")
         settings("UserName") = userId.ToString()
         Try

@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Data.SqlClient
 Imports System.Reflection
 Imports System.Windows.Forms
@@ -159,7 +158,7 @@ Public Class LoginPathTests
         Dim shiftId = New DA_ShiftWork().Insert(New BR_ShiftWork With {.ArName = "Later", .EnName = "Later",
                                                 .StartShift = shiftStart, .EndShift = shiftStart.AddHours(1)})
         SqlStandIn.Scalar(cs, "UPDATE dbo.Tbl_Gen_Users SET ShiftWorkID = @p0 WHERE ID = @p1", shiftId, ownerId)
-        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim settings = DialogRunner.UserSettings()
         Dim names = {"UserName", "Password", "CardNo", "RememberMe", "LanguagID", "SystemColor", "TextColor"}
         Dim saved = names.Select(Function(n) settings(n)).ToArray()
         Dim shown As List(Of String)

@@ -90,6 +90,20 @@ Friend Module DialogRunner
         Next
     End Sub
 
+    ' The program's own settings (My.Settings), as its forms read and save them.
+    Public Function UserSettings() As System.Configuration.ApplicationSettingsBase
+        Return CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), System.Configuration.ApplicationSettingsBase)
+    End Function
+
+    ' The lines of today's program log written by this test process whose message starts with
+    ' parts(0) and also holds each of the other parts.
+    Public Function LogLines(ParamArray parts() As String) As Integer
+        Dim logFile = IO.Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
+        Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  " & parts(0)
+        If Not IO.File.Exists(logFile) Then Return 0
+        Return IO.File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark) AndAlso parts.Skip(1).All(Function(p) l.Contains(p)))
+    End Function
+
     Private Function Texts(c As Control) As IEnumerable(Of String)
         Return c.Controls.Cast(Of Control)().SelectMany(Function(x) {x.Text}.Concat(Texts(x))).Where(Function(t) t <> "")
     End Function

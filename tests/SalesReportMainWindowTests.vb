@@ -122,27 +122,21 @@ Public Class SalesReportMainWindowTests
     <Fact>
     Public Sub StartUnderMonoRunsNoSettingsUpgrade()
         If Type.GetType("Mono.Runtime") Is Nothing Then Return
-        Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Settings: upgraded"
-        Dim logFile = Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
-        Dim count = Function() If(File.Exists(logFile), File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark)), 0)
-        Dim before = count()
+        Dim before = DialogRunner.LogLines("Settings: upgraded")
         DialogRunner.Run(
             Sub()
                 Dim app = Activator.CreateInstance(GetType(Frm_Main).Assembly.GetType("PointOfSale_System.My.MyApplication"), True)
                 app.GetType().GetMethod("MyApplication_Startup", BindingFlags.Instance Or BindingFlags.NonPublic).
                     Invoke(app, {app, New StartupEventArgs(New ReadOnlyCollection(Of String)(New String() {}))})
             End Sub)
-        Assert.Equal(before, count())
+        Assert.Equal(before, DialogRunner.LogLines("Settings: upgraded"))
     End Sub
 
     ' The main window's backup on exit, to a folder that does not exist, fails on the server: the
     ' failure is in the program's log, not dropped without a trace.
     <Fact>
     Public Sub FailedBackupOnExitIsLogged()
-        Dim mark = "pid=" & Process.GetCurrentProcess().Id & "  Error [Frm_Main] query"
-        Dim logFile = Path.Combine(CrashLog.Folder, "app-" & Date.Now.ToString("yyyyMMdd") & ".log")
-        Dim count = Function() If(File.Exists(logFile), File.ReadAllLines(logFile).Count(Function(l) l.Contains(mark)), 0)
-        Dim before = count()
+        Dim before = DialogRunner.LogLines("Error [Frm_Main] query")
         TestConniction.CheckMainConnection()
         DialogRunner.Run(
             Sub()
@@ -154,7 +148,7 @@ Public Class SalesReportMainWindowTests
                     main.BackupDatabase("backup")
                 End Using
             End Sub)
-        Assert.Equal(before + 1, count())
+        Assert.Equal(before + 1, DialogRunner.LogLines("Error [Frm_Main] query"))
     End Sub
 
     ' After the language switch: on the English login the PIN pad's Clear (and the clear after a failed

@@ -1,5 +1,4 @@
 Imports System.Collections
-Imports System.Configuration
 Imports System.Reflection
 Imports System.Windows.Forms
 Imports DA_POS
@@ -43,7 +42,7 @@ Public Class SettingsDriversMenuTests
     Public Sub SignedInUsersPasswordOpensDriverPayment()
         Dim ownerId = DA_Users.OwnerUserId()
         DA_Users.SetOwnerLogin(ownerId, "shopowner", PublicFunctions.EncryptXl("pass1234"))
-        Dim settings = CType(GetType(Frm_Login).Assembly.GetType("PointOfSale_System.My.MySettings").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+        Dim settings = DialogRunner.UserSettings()
         Dim saved = settings("UserName")
         settings("UserName") = ownerId.ToString()
         Dim wrong As Boolean = True, right As Boolean
